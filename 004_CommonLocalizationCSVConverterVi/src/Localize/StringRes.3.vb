@@ -1,0 +1,412 @@
+Namespace Localize
+Partial Public Class StringRes
+  ''' <summary>
+  ''' Adds this group's status, error and message-box texts for one language to the caller's ResX
+  ''' writer. The caller owns the writer: nothing here generates or closes the file, so the caller
+  ''' must finish adding entries before it does. The method can run once per language, each time
+  ''' with that language's own writer.
+  ''' </summary>
+  Private Sub Localize_Hauptaktivitäten(ByRef w As System.Resources.ResXResourceWriter, ByVal sLanguage As String)
+    ' Only the codes "de", "gb" and "cz" are handled, and only as written here. Any other code
+    ' adds no entries and raises no error, so the file for that language has none of these keys.
+    ' If w is Nothing, a handled code fails on the first AddResource call, but an unhandled code
+    ' returns normally.
+    Select Case sLanguage
+      ' All three branches add the same keys, so any key can be looked up in every language. A key
+      ' added in one branch must also be added in the other two, or lookups in those languages
+      ' will not find it. Keep the three lists in the same order so a missing line is easy to
+      ' spot.
+      Case "de"
+        ' Several texts stop at a preposition ("für", "for", "pro"), so they do not form a full
+        ' sentence. Whatever is shown after them comes from somewhere else, not from this
+        ' resource.
+        w.AddResource("Activity_WritingXMLCommandsFor", "Schreibe XML Befehle für")
+        w.AddResource("Activity_WritingAutomationCommandsFor", "Schreibe Messprogramm über Automation für")
+        w.AddResource("Activity_WritingVectorPointFor", "Schreibe PO Vektorpunkte für")
+        w.AddResource("Activity_SectionCutPlaneFor", "Schreibe Schnittebene nach PC-DMIS für")
+        w.AddResource("Activity_CreateNewMeasurementRoutine", "Neues Messprogramm erstellen")
+        ' Key names are a mix of German and English words, including umlauts such as "Ü", "ö" and
+        ' "ä". Lookups must use each key exactly as it is spelled here, with the same characters
+        ' and the same case. The language of a key name has nothing to do with the language of its
+        ' text.
+        w.AddResource("Activity_EinlesenDerDefaultParameter", "Einlesen der Standardparameter")
+        w.AddResource("Activity_MapFeatureFor", "Element im Messprogramm mappen mit den Elementen in der CSV-Datei für")
+        w.AddResource("Activity_UpdatingPPWithMappedFeaturesFor", "Aktualisiere Messprogramm mit gemappten Element für")
+        w.AddResource("Activity_SearchingPPForVectorPoint", "Suche PO Vektorpunkte im Messprogramm")
+        w.AddResource("Activity_ReplacingVectorPointFor", "Ersetzen der PO Vektorpunkte für")
+        w.AddResource("Activity_ExamineVectorPointFor", "Untersuchen der PO Vektorpunkte für")
+        w.AddResource("Activity_MirrorAllCSVFeatures", "Spiegeln aller CSV Elemente")
+        w.AddResource("Activity_CreateListWithMirroredFeatures", "Erstelle Liste der gespiegelten Elemente")
+        w.AddResource("Activity_ErstellenDerAnsicht", "Erstellen der Ansicht")
+        w.AddResource("Activity_CreatingTheWrappedCommands", "Erstellen der umschlossenen Befehle")
+        w.AddResource("Activity_SearchingForGroups", "Messprogramm wird nach Gruppenbefehlen durchsucht")
+        w.AddResource("Activity_AddingWorkplanes", "Hinzufügen von Arbeitsebenen Anweisungen")
+        w.AddResource("Activity_DeletingGroups", "Löschen der Gruppenbefehlen im Messprogramm")
+        w.AddResource("Activity_WritingGroupCommandsFor", "Schreibe Gruppenbefehl für")
+        w.AddResource("Activity_DeletingStructurLabels", "Löschen der Struktur-Sprungmarken im Messprogramm")
+        w.AddResource("Activity_ComparingCSVListWithPPFor", "Vergleiche Element in CSV Liste und Messprogramm für")
+        w.AddResource("Activity_VerifyIfFeatureVectorIsFlipped", "Überprüfe ob Elementvektoren umgekehrt wurden")
+        ' Activity_Auf and Activity_Of are single words with no surrounding spaces. Any spacing
+        ' around them must be added when the text is put together.
+        w.AddResource("Activity_Auf", "auf")
+        ' Activity_Thread and Activity_Threads are separate keys, so the singular and plural can
+        ' differ per language.
+        w.AddResource("Activity_Thread", "Thread")
+        w.AddResource("Activity_Threads", "Threads")
+        w.AddResource("Activity_VerifyIfFeaturesAndOperationsExistsOnlyOnce", "Überprüfe ob Elemente mehrfach vorhanden sind")
+        w.AddResource("Activity_VerifyThatAllOperationsAreDefinedCompletely", "Überprüfe ob alle Elemente des Typs Operation vollständig definiert sind")
+        w.AddResource("Activity_VerifyThatAllMSTStatementsAreDefinedCompletely", "Überprüfe ob alle MST Anweisungen vollständig definiert sind")
+        w.AddResource("Activity_ImportingXMLCommands", "Einlesen der XML Datei")
+        w.AddResource("Activity_ExpandingGroup", "Öffnen der Gruppe")
+        w.AddResource("Activity_RemoveEndGroupCommandFor", "Entferne Gruppenende Befehl für")
+        w.AddResource("Activity_RemoveStartGroupCommandFor", "Entferne Gruppenstart Befehl für")
+        ' Any trailing space inside a text is stored as part of the value.
+        w.AddResource("Activity_SortingFeaturesAndOPRInExecutionOrder", "Sortiere die Elemente in Ausführungsreihenfolge ")
+        w.AddResource("Activity_MirroringFeaturesAndOPR", "Elemente Spiegeln")
+        w.AddResource("Activity_SortingFeaturesAndOPRBySets", "Elemente nach Sets sortieren")
+        w.AddResource("Activity_CreatingTheExecutionOrderedList", "Ausführungsreihenfolge erstellen")
+        w.AddResource("Activity_AnalyzingTheArmAssignment", "Armzuweisung ermitteln")
+        w.AddResource("Activity_ProcessingTOLStatements", "Bearbeiten der TOL Statements")
+        w.AddResource("Activity_AssigningTGAndTOLStatements", "Zuweisen der TG und TOL Statements")
+        w.AddResource("Activity_AssigningMSTStatements", "Zuweisen der MST Statements")
+        w.AddResource("Activity_AssigningTXTStatements", "Zuweisen der TXT Statements")
+        w.AddResource("Activity_AssigningFeaturesToTheOperations", "Assigning the Features to the Operations")
+        w.AddResource("Activity_SortingFeaturesInsideOfOperations", "Sortieren der Elemente innerhalb der Operations")
+        w.AddResource("Activity_AnalyzingSupportedFeaturesAndOperations", "Überprüfe ob Element unterstützt wird")
+        w.AddResource("Activity_VerifiyingThatFeaturesAndOperationsExistsOnlyOnce", "Überprüfe ob Element mehr als einmal vorhanden ist")
+        w.AddResource("Activity_VerifiyingThatStandardPartArePresent", "Überprüfe ob alle Normteile vorhanden sind")
+        w.AddResource("Activity_VerifiyingThatMSTStatementsAreComplete", "Überprüfe ob alle MST Statements vollständig definiert sind")
+        w.AddResource("Activity_VerifiyingTheExistenceOfFeaturesThatAreMarkedToMirror", "Überprüfe ob zum Spiegeln gekennzeichnetes Element vorhanden ist")
+        w.AddResource("Activity_VerifiyingThatOPRStatementsAreComplete", "Überprüfe ob alle OPR Statements vollständig definiert sind")
+        w.AddResource("Activity_VerifiyingThatDISTStatementsAreComplete", "Überprüfe ob DIST Statements nur unterstützte E-Rules aufweisen")
+        w.AddResource("Activity_VerifiyingIfFeatureExistsInPP", "Überprüfe ob Element im Messprogramm vorhanden ist")
+        w.AddResource("Activity_VerifiyingIfFeatureOrOPRWereModified", "Überprüfe ob Element verändert wurde")
+        ' Some texts keep German technical terms such as "Funktionsmass" in the other languages as
+        ' well. Each text is stored exactly as written in its branch.
+        w.AddResource("Activity_ReadingFunktionsmasskatalog", "Einlesen Funktionsmasskatalog")
+        w.AddResource("Activity_EinlesenBereich", "Einlesen Bereich - Folie")
+        w.AddResource("Activity_UpdatingThePartProgram", "Aktualisiere Werkstückprogramm für Element")
+        w.AddResource("Activity_ÜberprüfeFunktionsmasse", "Überprüfe Funktionsmasse für")
+        w.AddResource("Activity_ErstelleXYZDateien", "Erstelle XYZ Dateien")
+        w.AddResource("Activity_SucheAngehängteMessprogramme", "Suche nach angehängten Messprogrammen")
+        w.AddResource("Activity_LeseMessprogramme", "Einlesen Messprogramm")
+        w.AddResource("Activity_ErstelleListeMitElementenZumVergleich", "Erstelle Liste mit den Elementen zum Vergleich")
+        w.AddResource("Activity_LeseLizens", "Lizenz lesen")
+        w.AddResource("Activity_ESFMatchCAD", "Abgleich ESF mit CAD")
+        w.AddResource("Activity_UpdateESFFromCAD", "Update ESF von CAD")
+        w.AddResource("Activity_ImportBWMIppFileFromComment", "Einlesen der BMWIPP Datei aus den Messprogramm")
+        w.AddResource("Activity_ImportBWMIppFileWithMeasurementResults", "Einlesen der BMWIPP Datei mit Messergebnissen")
+        w.AddResource("Activity_ExportMeasurementRoutineToBWMIppFile", "Export der Messergebnisse in eine BMWIPP Datei")
+        w.AddResource("Activity_ExportMeasurementRoutineToBWMIppDMSFile", "Export der Messergebnisse in eine I++DMS Datei")
+        w.AddResource("Activity_WritingFunktionsmassFor", "Schreibe Funktionsmass")
+        w.AddResource("Activity_SucheKandidatenZumLöschen", "Suche nach Elementen zum Entfernen")
+        w.AddResource("Activity_DerVorgangWurdeBeendet", "Der Vorgang wurde beendet")
+        w.AddResource("Activity_UnterstützteElementeSuchen", "Die unterstützten Elemente suchen")
+        w.AddResource("Activity_ErstelleListMitAnweisungenZumLöschen", "Erstelle Liste mit den Anweisungen zum Löschen")
+        w.AddResource("Activity_DeleteAnweisungenFür", "Löschen der Anweisungen für")
+        w.AddResource("Activity_AnsichtAnzeigen", "Ansicht anzeigen")
+        w.AddResource("Activity_ReadingCSVFeature", "Einlesen")
+        w.AddResource("Activity_Process", "Bearbeite")
+        w.AddResource("Activity_Close", "Schliessen")
+        w.AddResource("Activity_Ready", "Fertig")
+        w.AddResource("Activity_ReadingLicense", "Lese Lizenz")
+        w.AddResource("Activity_ExportToCSVFile", "Export in CSV Datei")
+        w.AddResource("Activity_AnalyzingCommands", "Analysiere Anweisungen")
+        w.AddResource("Activity_Of", "von")
+        w.AddResource("Activity_OperationWasCancelled", "Der Vorgang wurde abgebrochen")
+        ' Error texts use the Fehler_ prefix and share the same key set across languages, just
+        ' like the Activity_ texts.
+        w.AddResource("Fehler_BeimEinlesenDesMessprogramms", "Beim Einlesen des Messprogrammes ist ein Fehler aufgetreten")
+        w.AddResource("Fehler_DerVorgangWirdAbgebrochen", "Der Vorgang wird abgebrochen")
+        ' These timing labels end with a colon. The measured value goes after the text and is not
+        ' part of the resource.
+        w.AddResource("Message_TimeForImportingThroughAutomation", "Zeit zum Einlesen der Elemente über Automation:")
+        w.AddResource("Message_TimeForImportingThisXMLFile", "Zeit zum Import dieser XML Datei:")
+        w.AddResource("Message_TimeForWritingThisXMLFile", "Zeit zum Schreiben dieser XML Datei:")
+        w.AddResource("Message_TimeForHealingTheXMLImport", "Zeit zum Heilen des XML Import:")
+        ' The label itself names the layout hh:mm:ss. Any duration shown beside it should use that
+        ' same layout, or the label and the value will not match.
+        w.AddResource("Message_DuratedTime", "Verstrichene Zeitspanne (hh:mm:ss)")
+        ' Keys ending in ".Message" and ".Caption" come in pairs: the body text and the title of
+        ' the same message box. If one half of a pair is renamed, the other half must be renamed
+        ' too, or the box will show one text without the other.
+        w.AddResource("Message_SuccessfullyExportedToXYZ.Message", "Erfolgreich nach XYZ exportiert.")
+        w.AddResource("Message_SuccessfullyExportedToXYZ.Caption", "Export XYZ")
+        ' Some message-box keys start with "Messagbox_" and others with "Message_". Each key must
+        ' be looked up with the prefix shown on its own line.
+        w.AddResource("Messagbox_SuccessfullyExportedToIXVIVANIpp.Message", "Erfolgreich nach IXVIVANIpp exportiert.")
+        w.AddResource("Messagbox_SuccessfullyExportedToIXVIVANIpp.Caption", "Export IXVIVANIpp")
+        w.AddResource("Message_SuccessfullyExportedToCoreView.Message", "Erfolgreich nach CoreView exportiert.")
+        w.AddResource("Message_SuccessfullyExportedToCoreView.Caption", "Export CoreView")
+        w.AddResource("Message_SuccessfullyExportedToIP.Message", "Erfolgreich nach IP exportiert.")
+        w.AddResource("Message_SuccessfullyExportedToIP.Caption", "Export IP")
+        w.AddResource("Messagbox_AddLeftFeatures.Caption", "Linke Elemente hinzufügen")
+        ' The AddLeftFeatures keys share one prefix and hold the title and several pieces of text
+        ' for the same message box.
+        w.AddResource("Messagbox_AddLeftFeatures.Message_LeftFeaturesFound", "In der CSV-Datei wurde ein linkes Elemente gefunden.")
+        w.AddResource("Messagbox_AddLeftFeatures.Message_OperationGetCancelled", "Der Vorgang wird abgebrochen.")
+        ' Message_TheFile ends with a colon and Message_WithTheLeftFeaturesHasBeenCreated starts
+        ' in lower case. Together they read as one sentence with a file name between them.
+        ' Changing one half in a language means checking that the joined sentence still reads
+        ' correctly there.
+        w.AddResource("Messagbox_AddLeftFeatures.Message_TheFile", "Die Datei:")
+        w.AddResource("Messagbox_AddLeftFeatures.Message_WithTheLeftFeaturesHasBeenCreated", "mit den linken CSV Elementen wurde erstellt.")
+        ' Unlike the other message boxes, this one holds a complete two-sentence instruction in a
+        ' single value, so nothing is added to it from outside.
+        w.AddResource("Messagbox_COPCommandIsMissing.Message", "Laser Elemente können nur geschrieben werden wenn ein Punktewolke Befehl vorhanden ist. Bitte ins Messprogramm einfügen.")
+        w.AddResource("Messagbox_COPCommandIsMissing.Caption", "Punktewolke Befehl nicht vorhanden")
+        ' This key has a ".Message" text but no ".Caption" entry in any of the three branches.
+        w.AddResource("Messagbox_MissingReferencedFeatureOnOPR.Message", "Bitte sorgen Sie dafür, dass alle fehlenden Referenzelemente der OPR Anweisungen in den CSV-Dateien vorhanden sind.")
+        ' The three filter prompts are complete sentences with no trailing punctuation or
+        ' placeholder. They can be shown as they are.
+        w.AddResource("Message_EnterFilterName", "Bitte einen Filternamen eingeben")
+        w.AddResource("Message_EnterValidFilterName", "Bitte einen gültigen Filternamen eingeben")
+        w.AddResource("Message_DefineFilterFirst", "Bitte zuerst einen Filter festlegen")
+        ' This is the last key in each branch. A new key added after it must be added at the same
+        ' place in the "gb" and "cz" branches too.
+        w.AddResource("Activity_AutoInsertMovesFromCSVConverter", "Auto Insert Moves über CSV-Konverter")
+
+      ' English texts are stored under the code "gb". Callers must pass exactly that code to get
+      ' them.
+      Case "gb"
+        w.AddResource("Activity_WritingXMLCommandsFor", "Writing XML commands for")
+        w.AddResource("Activity_WritingAutomationCommandsFor", "Writing part program through automation for")
+        w.AddResource("Activity_WritingVectorPointFor", "Writing PO vector points for")
+        w.AddResource("Activity_SectionCutPlaneFor", "Writing section cut plane to PC-DMIS for")
+        w.AddResource("Activity_CreateNewMeasurementRoutine", "Create new measurement routine")
+        w.AddResource("Activity_EinlesenDerDefaultParameter", "Reading in the standard parameters")
+        w.AddResource("Activity_MapFeatureFor", "Map feature im measurement routine with features in the CSV file for")
+        w.AddResource("Activity_UpdatingPPWithMappedFeaturesFor", "Updating measurement routine with mapped feature for")
+        w.AddResource("Activity_SearchingPPForVectorPoint", "Searching PO vektor points in part program")
+        w.AddResource("Activity_ReplacingVectorPointFor", "Replacing PO vector points for")
+        w.AddResource("Activity_ExamineVectorPointFor", "Examine PO vector points for")
+        w.AddResource("Activity_MirrorAllCSVFeatures", "Mirror all CSV features")
+        w.AddResource("Activity_CreateListWithMirroredFeatures", "Create list with mirrored features")
+        w.AddResource("Activity_ErstellenDerAnsicht", "Create the view")
+        w.AddResource("Activity_CreatingTheWrappedCommands", "Creating the wrapped commands")
+        w.AddResource("Activity_SearchingForGroups", "Searching for group commands in the part program")
+        w.AddResource("Activity_AddingWorkplanes", "Adding workplane commands")
+        w.AddResource("Activity_DeletingGroups", "Deleting the group commands from the part programm")
+        w.AddResource("Activity_WritingGroupCommandsFor", "Writing group command for")
+        w.AddResource("Activity_DeletingStructurLabels", "Deleting the structur labels in the measurement routine")
+        w.AddResource("Activity_ComparingCSVListWithPPFor", "Comparing feature in CSV list and part program for")
+        w.AddResource("Activity_VerifyIfFeatureVectorIsFlipped", "Verifying if feature vectors are flipped")
+        w.AddResource("Activity_Auf", "on")
+        w.AddResource("Activity_Thread", "thread")
+        w.AddResource("Activity_Threads", "threads")
+        w.AddResource("Activity_VerifyIfFeaturesAndOperationsExistsOnlyOnce", "Verify if feature exists just once")
+        w.AddResource("Activity_VerifyThatAllOperationsAreDefinedCompletely", "Verify if all features of typ operation are defined completely")
+        w.AddResource("Activity_VerifyThatAllMSTStatementsAreDefinedCompletely", "Verify if all MST statements are defined completely")
+        w.AddResource("Activity_ImportingXMLCommands", "Importing the XML file")
+        w.AddResource("Activity_ExpandingGroup", "Expanding group")
+        w.AddResource("Activity_RemoveEndGroupCommandFor", "Deleting end group command for")
+        w.AddResource("Activity_RemoveStartGroupCommandFor", "Deleting start group command for")
+        w.AddResource("Activity_SortingFeaturesAndOPRInExecutionOrder", "Sorting the Features and Operations in execution order")
+        w.AddResource("Activity_MirroringFeaturesAndOPR", "Mirroring Features and Operations")
+        w.AddResource("Activity_SortingFeaturesAndOPRBySets", "Sorting the Features and Operations by Sets")
+        w.AddResource("Activity_CreatingTheExecutionOrderedList", "Creating the execution ordered list")
+        w.AddResource("Activity_AnalyzingTheArmAssignment", "Analyzing the arm assignment")
+        w.AddResource("Activity_ProcessingTOLStatements", "Processing TOL statements")
+        w.AddResource("Activity_AssigningTGAndTOLStatements", "Assigning TG and TOL statements")
+        w.AddResource("Activity_AssigningMSTStatements", "Assigning MST statements")
+        w.AddResource("Activity_AssigningTXTStatements", "Assigning TXT statements")
+        ' The English texts for these keys are the same as the German branch's text for
+        ' Activity_AssigningFeaturesToTheOperations.
+        w.AddResource("Activity_AssigningFeaturesToTheOperations", "Assigning the Features to the Operations")
+        w.AddResource("Activity_SortingFeaturesInsideOfOperations", "Sorting the Features inside the Operations")
+        w.AddResource("Activity_AnalyzingSupportedFeaturesAndOperations", "Analyzing supported Features and Operations")
+        w.AddResource("Activity_VerifiyingThatFeaturesAndOperationsExistsOnlyOnce", "Verifying that Features and Operations exists only once")
+        w.AddResource("Activity_VerifiyingThatStandardPartArePresent", "Verifying that all standard parts are present")
+        w.AddResource("Activity_VerifiyingThatMSTStatementsAreComplete", "Verifying that all MST statements are defined completely")
+        w.AddResource("Activity_VerifiyingTheExistenceOfFeaturesThatAreMarkedToMirror", "Verifying the existence of Features that are marked to mirror")
+        w.AddResource("Activity_VerifiyingThatOPRStatementsAreComplete", "Verifying that all OPR statements are defined completely")
+        w.AddResource("Activity_VerifiyingThatDISTStatementsAreComplete", "Verifying that all DIST statements have supported E-Rules only")
+        w.AddResource("Activity_VerifiyingIfFeatureExistsInPP", "Verifying if Feature and Operation exists in current part program")
+        w.AddResource("Activity_VerifiyingIfFeatureOrOPRWereModified", "Verifying if Feature or Operation were modified")
+        w.AddResource("Activity_ReadingFunktionsmasskatalog", "Reading Funktionsmasskatalog")
+        w.AddResource("Activity_EinlesenBereich", "Reading Range - Slide")
+        w.AddResource("Activity_UpdatingThePartProgram", "Updating measurement routine for feature")
+        w.AddResource("Activity_ÜberprüfeFunktionsmasse", "Verify Funktionsmasse for")
+        w.AddResource("Activity_ErstelleXYZDateien", "Creating XYZ files")
+        w.AddResource("Activity_SucheAngehängteMessprogramme", "Browsing for attached measurement routines")
+        w.AddResource("Activity_LeseMessprogramme", "Reading measurement routine")
+        w.AddResource("Activity_ErstelleListeMitElementenZumVergleich", "Create list with the features to compare")
+        w.AddResource("Activity_LeseLizens", "Reading license")
+        w.AddResource("Activity_ESFMatchCAD", "Match ESF with CAD")
+        w.AddResource("Activity_UpdateESFFromCAD", "Update ESF from CAD")
+        w.AddResource("Activity_ImportBWMIppFileFromComment", "Import of the BMWIPP file from the measurement routine")
+        w.AddResource("Activity_ImportBWMIppFileWithMeasurementResults", "Import of the BMWIPP file with measurement results")
+        w.AddResource("Activity_ExportMeasurementRoutineToBWMIppFile", "Export of the measurement results to a BMWIPP file")
+        w.AddResource("Activity_ExportMeasurementRoutineToBWMIppDMSFile", "Export of the measurement results to a I++DMS file")
+        w.AddResource("Activity_WritingFunktionsmassFor", "Writing Funktionsmass")
+        w.AddResource("Activity_SucheKandidatenZumLöschen", "Browsing for Deletion Candidates")
+        ' Activity_DerVorgangWurdeBeendet and Activity_OperationWasCancelled are separate keys
+        ' even where their texts are the same. Each one can be changed without affecting the
+        ' other.
+        w.AddResource("Activity_DerVorgangWurdeBeendet", "The operation was cancelled")
+        w.AddResource("Activity_UnterstützteElementeSuchen", "Find the supported features")
+        w.AddResource("Activity_ErstelleListMitAnweisungenZumLöschen", "Create list with commands to delete")
+        w.AddResource("Activity_DeleteAnweisungenFür", "Delete commands for")
+        w.AddResource("Activity_AnsichtAnzeigen", "Show view")
+        w.AddResource("Activity_ReadingCSVFeature", "Reading")
+        w.AddResource("Activity_Process", "Process")
+        w.AddResource("Activity_Close", "Close")
+        w.AddResource("Activity_Ready", "Ready")
+        w.AddResource("Activity_ReadingLicense", "Reading License")
+        w.AddResource("Activity_ExportToCSVFile", "Export to CSV File")
+        w.AddResource("Activity_AnalyzingCommands", "Analyzing commands")
+        w.AddResource("Activity_Of", "of")
+        w.AddResource("Activity_OperationWasCancelled", "The operation was cancelled")
+        w.AddResource("Fehler_BeimEinlesenDesMessprogramms", "An error occurred when reading the measuring routine")
+        w.AddResource("Fehler_DerVorgangWirdAbgebrochen", "The operation is aborted")
+        w.AddResource("Message_TimeForImportingThroughAutomation", "Time for importing the features through automation:")
+        w.AddResource("Message_TimeForImportingThisXMLFile", "Time for importing this XML file:")
+        w.AddResource("Message_TimeForWritingThisXMLFile", "Time for writing this XML file:")
+        w.AddResource("Message_TimeForHealingTheXMLImport", "Time for healing this XML import:")
+        ' This text keeps the hh:mm:ss layout given in the other two branches, so the duration
+        ' format is the same whichever language is chosen.
+        w.AddResource("Message_DuratedTime", "Duration Time (hh:mm:ss)")
+        w.AddResource("Message_SuccessfullyExportedToXYZ.Message", "Successfully exported to XYZ.")
+        w.AddResource("Message_SuccessfullyExportedToXYZ.Caption", "Export XYZ")
+        w.AddResource("Messagbox_SuccessfullyExportedToIXVIVANIpp.Message", "Successfully exported to IXVIVANIpp.")
+        w.AddResource("Messagbox_SuccessfullyExportedToIXVIVANIpp.Caption", "Export IXVIVANIpp")
+        w.AddResource("Message_SuccessfullyExportedToCoreView.Message", "Successfully exported to CoreView.")
+        w.AddResource("Message_SuccessfullyExportedToCoreView.Caption", "Export CoreView")
+        w.AddResource("Message_SuccessfullyExportedToIP.Message", "Successfully exported to IP.")
+        w.AddResource("Message_SuccessfullyExportedToIP.Caption", "Export IP")
+        w.AddResource("Messagbox_AddLeftFeatures.Caption", "Add left features")
+        w.AddResource("Messagbox_AddLeftFeatures.Message_LeftFeaturesFound", "A feft side feature was found in the CSV file.")
+        w.AddResource("Messagbox_AddLeftFeatures.Message_OperationGetCancelled", "The operation gets cancelled.")
+        w.AddResource("Messagbox_AddLeftFeatures.Message_TheFile", "The file:")
+        w.AddResource("Messagbox_AddLeftFeatures.Message_WithTheLeftFeaturesHasBeenCreated", "with the left CSV features has been created.")
+        w.AddResource("Messagbox_COPCommandIsMissing.Message", "Laser features can be written only if a COP command is present. Please add it to the measurement routine.")
+        w.AddResource("Messagbox_COPCommandIsMissing.Caption", "COP command is missing")
+        w.AddResource("Messagbox_MissingReferencedFeatureOnOPR.Message", "Please take care, that all missing referenced features on the OPR statements are available in the CSV files.")
+        w.AddResource("Message_EnterFilterName", "Please enter a filter name")
+        w.AddResource("Message_EnterValidFilterName", "Please enter a valid filter name")
+        w.AddResource("Message_DefineFilterFirst", "Please define a filter first")
+        w.AddResource("Activity_AutoInsertMovesFromCSVConverter", "Auto Insert Moves from CSV converter")
+
+      ' Czech texts are stored under the code "cz". Callers must pass exactly that code to get
+      ' them.
+      Case "cz"
+        w.AddResource("Activity_WritingXMLCommandsFor", "Zapisování příkazu XML pro")
+        w.AddResource("Activity_WritingAutomationCommandsFor", "Zapisování měřícího programu pomocí automatizace pro")
+        w.AddResource("Activity_WritingVectorPointFor", "Zapisování vektorových PO bodů pro")
+        w.AddResource("Activity_SectionCutPlaneFor", "Zapište rovinu řezu do PC-DMIS pro")
+        w.AddResource("Activity_CreateNewMeasurementRoutine", "Vytvořte nový program měření")
+        w.AddResource("Activity_EinlesenDerDefaultParameter", "Odečítání standardních parametrů")
+        w.AddResource("Activity_MapFeatureFor", "Mapovat prvek v měřícím programu s funkcemi v souboru CSV pro")
+        w.AddResource("Activity_UpdatingPPWithMappedFeaturesFor", "Aktualizace měřícího programu s mapovaným prvkem pro")
+        w.AddResource("Activity_SearchingPPForVectorPoint", "Hledání vektorových PO bodů v měřícím programu")
+        w.AddResource("Activity_ReplacingVectorPointFor", "Nahrazování vektorových PO bodů pro")
+        w.AddResource("Activity_ExamineVectorPointFor", "Prozkoumat vektorových PO bodů pro")
+        w.AddResource("Activity_MirrorAllCSVFeatures", "Zrcadlit všechny prvky CSV")
+        w.AddResource("Activity_CreateListWithMirroredFeatures", "Vytvořte seznam se zrcadlenými funkcemi")
+        ' Each value is stored under the key on its own line. Lookups use only the key and do not
+        ' compare texts across languages.
+        w.AddResource("Activity_ErstellenDerAnsicht", "Vytváření zabalených příkazů")
+        w.AddResource("Activity_CreatingTheWrappedCommands", "Creating the wrapped commands")
+        w.AddResource("Activity_SearchingForGroups", "Hledání příkazů seskupení v měřícím programu")
+        w.AddResource("Activity_AddingWorkplanes", "Přidání příkazů pracovní roviny")
+        w.AddResource("Activity_DeletingGroups", "Mazání příkazů seskupení v měřícím programu")
+        w.AddResource("Activity_WritingGroupCommandsFor", "Zapisování příkazu seskupení pro")
+        w.AddResource("Activity_DeletingStructurLabels", "Mazání příkazů strukturních štítků v měřícím programu")
+        w.AddResource("Activity_ComparingCSVListWithPPFor", "Porovnávání prvky v seznamu CSV a měřícím programu pro")
+        w.AddResource("Activity_VerifyIfFeatureVectorIsFlipped", "Ověřování, zda byly vektory prvku překlopeny")
+        w.AddResource("Activity_Auf", "na")
+        ' In this branch Activity_Thread and Activity_Threads hold the same word. Choosing between
+        ' them by count shows the same text in Czech, whatever the count.
+        w.AddResource("Activity_Thread", "vláknech")
+        w.AddResource("Activity_Threads", "vláknech")
+        w.AddResource("Activity_VerifyIfFeaturesAndOperationsExistsOnlyOnce", "Ověření, zda prvek existuje jen jednou")
+        w.AddResource("Activity_VerifyThatAllOperationsAreDefinedCompletely", "Ověřte, zda jsou všechny funkce typové operace zcela definovány")
+        w.AddResource("Activity_VerifyThatAllMSTStatementsAreDefinedCompletely", "Ověřte, zda jsou všechny příkazy MST definovány úplně")
+        w.AddResource("Activity_ImportingXMLCommands", "Import souboru XML")
+        w.AddResource("Activity_ExpandingGroup", "Rozbalování skupiny")
+        w.AddResource("Activity_RemoveEndGroupCommandFor", "Mazání konečného příkazu skupiny pro")
+        w.AddResource("Activity_RemoveStartGroupCommandFor", "Mazání počátečního příkazu skupiny pro")
+        w.AddResource("Activity_SortingFeaturesAndOPRInExecutionOrder", "Třídění prvků a operací v pořadí provedení")
+        w.AddResource("Activity_MirroringFeaturesAndOPR", "Zrcadlení prvků a operací")
+        w.AddResource("Activity_SortingFeaturesAndOPRBySets", "Řazení prvků a operací dle sad")
+        w.AddResource("Activity_CreatingTheExecutionOrderedList", "Vytvoření seznamu příkazů k provádění")
+        w.AddResource("Activity_AnalyzingTheArmAssignment", "Analýza přiřazení ramen")
+        w.AddResource("Activity_ProcessingTOLStatements", "Zpracování příkazů TOL")
+        w.AddResource("Activity_AssigningTGAndTOLStatements", "Přiřazení příkazů TG a TOL")
+        w.AddResource("Activity_AssigningMSTStatements", "Přiřazení příkazů MST")
+        w.AddResource("Activity_AssigningTXTStatements", "Přiřazení příkazů TXT")
+        w.AddResource("Activity_AssigningFeaturesToTheOperations", "Přiřazení prvků k operacím")
+        w.AddResource("Activity_SortingFeaturesInsideOfOperations", "Třídění prvků uvnitř operací")
+        w.AddResource("Activity_AnalyzingSupportedFeaturesAndOperations", "Analýza podporovaných prvků a operací")
+        w.AddResource("Activity_VerifiyingThatFeaturesAndOperationsExistsOnlyOnce", "Ověřování, zda prvky a operace existují pouze jednou")
+        w.AddResource("Activity_VerifiyingThatStandardPartArePresent", "Ověřování, zda jsou k dispozici všechny standardní součásti")
+        w.AddResource("Activity_VerifiyingThatMSTStatementsAreComplete", "Ověřeování, zda jsou všechny příkazy MST definovány úplně")
+        w.AddResource("Activity_VerifiyingTheExistenceOfFeaturesThatAreMarkedToMirror", "Ověření existence prvků označených pro zrcadlení")
+        w.AddResource("Activity_VerifiyingThatOPRStatementsAreComplete", "Ověřování, zda jsou všechny příkazy OPR definovány úplně")
+        w.AddResource("Activity_VerifiyingThatDISTStatementsAreComplete", "Ověřování, zda všechny příkazy DIST podporují pouze E-pravidla")
+        w.AddResource("Activity_VerifiyingIfFeatureExistsInPP", "Ověřování, zda prvky a funkce existují v aktuálním programu")
+        w.AddResource("Activity_VerifiyingIfFeatureOrOPRWereModified", "Ověřování, zda byl změněn prvek nebo operace")
+        w.AddResource("Activity_ReadingFunktionsmasskatalog", "Čtení katalogu funkčních rozměrů")
+        ' Some Czech entries hold English text. Each branch stores its text exactly as written,
+        ' and a lookup returns it as it is.
+        w.AddResource("Activity_EinlesenBereich", "Reading Range - Slide")
+        w.AddResource("Activity_UpdatingThePartProgram", "Aktualizace měřícého programu pro prvek")
+        w.AddResource("Activity_ÜberprüfeFunktionsmasse", "Ověřování funkčních rozměrů pro")
+        w.AddResource("Activity_ErstelleXYZDateien", "Vytváření souborů XYZ")
+        w.AddResource("Activity_SucheAngehängteMessprogramme", "Prohlížení přiřazených měřících programů")
+        w.AddResource("Activity_LeseMessprogramme", "Čtení měřícího programu")
+        w.AddResource("Activity_ErstelleListeMitElementenZumVergleich", "Vytvořte seznam s funkcemi k porovnání")
+        w.AddResource("Activity_LeseLizens", "Přečíst licenci")
+        w.AddResource("Activity_ESFMatchCAD", "Match ESF with CAD")
+        w.AddResource("Activity_UpdateESFFromCAD", "Update ESF from CAD")
+        w.AddResource("Activity_ImportBWMIppFileFromComment", "Import souboru BMWIPP z měřícího programu")
+        w.AddResource("Activity_ImportBWMIppFileWithMeasurementResults", "Import souboru BMWIPP")
+        w.AddResource("Activity_ExportMeasurementRoutineToBWMIppFile", "Export výsledků měření do souboru BMWIPP")
+        w.AddResource("Activity_ExportMeasurementRoutineToBWMIppDMSFile", "Export výsledků měření do souboru I++DMS")
+        w.AddResource("Activity_WritingFunktionsmassFor", "Zapisování funkčních rozměrů")
+        w.AddResource("Activity_SucheKandidatenZumLöschen", "Procházení kandidátů pro smazání")
+        w.AddResource("Activity_DerVorgangWurdeBeendet", "Operace byla zrušena")
+        w.AddResource("Activity_UnterstützteElementeSuchen", "Najděte podporované funkce")
+        w.AddResource("Activity_ErstelleListMitAnweisungenZumLöschen", "Vytvořte seznam s příkazy k odstranění")
+        w.AddResource("Activity_DeleteAnweisungenFür", "Smazat příkazy pro")
+        w.AddResource("Activity_AnsichtAnzeigen", "Zobrazit pohled")
+        w.AddResource("Activity_ReadingCSVFeature", "Načítání")
+        w.AddResource("Activity_Process", "Upravit")
+        w.AddResource("Activity_Close", "Zavřít")
+        w.AddResource("Activity_Ready", "Připraven")
+        w.AddResource("Activity_ReadingLicense", "Načítání licence")
+        w.AddResource("Activity_ExportToCSVFile", "Export do souboru CSV")
+        w.AddResource("Activity_AnalyzingCommands", "Analýza příkazů")
+        w.AddResource("Activity_Of", "z")
+        w.AddResource("Activity_OperationWasCancelled", "Operace byla zrušena")
+        w.AddResource("Fehler_BeimEinlesenDesMessprogramms", "Při čtení měřicího programu došlo k chybě")
+        w.AddResource("Fehler_DerVorgangWirdAbgebrochen", "Operace je přerušena")
+        w.AddResource("Message_TimeForImportingThroughAutomation", "Čas importu prvků prostřednictvím automatizace:")
+        w.AddResource("Message_TimeForImportingThisXMLFile", "Čas importu tohoto souboru XML:")
+        w.AddResource("Message_TimeForWritingThisXMLFile", "Čas pro zápis tohoto souboru XML:")
+        w.AddResource("Message_TimeForHealingTheXMLImport", "Čas pro léčbu tohoto importu XML:")
+        w.AddResource("Message_DuratedTime", "Doba trvání (hh:mm:ss)")
+        w.AddResource("Message_SuccessfullyExportedToXYZ.Message", "Úspěšně vyexportováno do XYZ.")
+        w.AddResource("Message_SuccessfullyExportedToXYZ.Caption", "Export XYZ")
+        w.AddResource("Messagbox_SuccessfullyExportedToIXVIVANIpp.Message", "Úspěšně vyexportováno do IXVIVANIpp.")
+        w.AddResource("Messagbox_SuccessfullyExportedToIXVIVANIpp.Caption", "Export IXVIVANIpp")
+        w.AddResource("Message_SuccessfullyExportedToCoreView.Message", "Úspěšně vyexportováno do CoreView.")
+        w.AddResource("Message_SuccessfullyExportedToCoreView.Caption", "Export CoreView")
+        w.AddResource("Message_SuccessfullyExportedToIP.Message", "Úspěšně vyexportováno do IP.")
+        w.AddResource("Message_SuccessfullyExportedToIP.Caption", "Export IP")
+        w.AddResource("Messagbox_AddLeftFeatures.Caption", "Přidat levé prvky")
+        w.AddResource("Messagbox_AddLeftFeatures.Message_LeftFeaturesFound", "V souboru CSV byl nalezen prvek levé strany.")
+        w.AddResource("Messagbox_AddLeftFeatures.Message_OperationGetCancelled", "Operace se zruší.")
+        w.AddResource("Messagbox_AddLeftFeatures.Message_TheFile", "Soubor:")
+        w.AddResource("Messagbox_AddLeftFeatures.Message_WithTheLeftFeaturesHasBeenCreated", "s levými prvky CSV byl vytvořen.")
+        w.AddResource("Messagbox_COPCommandIsMissing.Message", "Prvky laseru mohou být zapsány pouze v případě, že je přítomen příkaz COP. Přidejte jej do měřícího programu.")
+        w.AddResource("Messagbox_COPCommandIsMissing.Caption", "Příkaz COP chybí")
+        w.AddResource("Messagbox_MissingReferencedFeatureOnOPR.Message", "Ujistěte se, že všechny chybějící referenční prvky v příkazu OPR jsou k dispozici v souborech CSV.")
+        w.AddResource("Message_EnterFilterName", "Zadejte název filtru")
+        w.AddResource("Message_EnterValidFilterName", "Zadejte platný název filtru")
+        w.AddResource("Message_DefineFilterFirst", "Nejprve definujte filtr")
+        w.AddResource("Activity_AutoInsertMovesFromCSVConverter", "Auto Insert Moves from CSV converter")
+    End Select
+  End Sub
+End Class
+End Namespace
