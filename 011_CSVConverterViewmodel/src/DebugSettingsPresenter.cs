@@ -5,6 +5,7 @@ using AvalonDock.Presentation.ViewModel;
 using CSVConverter.Common;
 using CSVConverter.ViewmodelHelpers;
 using Common.BasisKlassen;
+using LogfileWriter = CSVConverter.DataAccessFromXMLFile.LogfileCSVImportWriter;
 
 namespace CSVConverter.Viewmodel
 {

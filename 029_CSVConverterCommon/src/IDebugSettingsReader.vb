@@ -1,0 +1,8 @@
+''' <summary>
+''' Reads the debug settings (DebugSettings.xml).
+''' </summary>
+Public Interface IDebugSettingsReader
+
+    Function GetSettings() As DebugSettings
+
+End Interface
