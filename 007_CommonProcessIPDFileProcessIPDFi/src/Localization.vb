@@ -84,6 +84,10 @@ Class StringRes
 
                 w.AddResource("Button_AssignIPDFile.Text", "IPD Technologie-Datei zuweisen")
                 w.AddResource("Button_ImportWithoutIPDFile.Text", "Einlesen ohne Technologie-Datei")
+                w.AddResource("FileNotFound", "Die Datei wurde nicht gefunden.")
+                w.AddResource("msgFileNotFound", "Datei nicht gefunden")
+                w.AddResource("msgNoIPDFileDefine", "Es ist keine IPD Technologiedatei zugewiesen.")
+                w.AddResource("msgNoIPDFileDefineCaption", "Keine IPD Technologiedatei")
 
 
             Case "gb"
@@ -96,6 +100,10 @@ Class StringRes
 
                 w.AddResource("Button_AssignIPDFile.Text", "Assign a IPD technology file")
                 w.AddResource("Button_ImportWithoutIPDFile.Text", "Import without IPD technology file")
+                w.AddResource("FileNotFound", "The file was not found.")
+                w.AddResource("msgFileNotFound", "File not found")
+                w.AddResource("msgNoIPDFileDefine", "No IPD technology file is assigned.")
+                w.AddResource("msgNoIPDFileDefineCaption", "No IPD technology file")
 
         End Select
     End Sub

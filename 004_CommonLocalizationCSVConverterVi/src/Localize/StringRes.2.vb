@@ -412,6 +412,7 @@ Namespace Localize
 
             '51
             LocalizeThePropertyGrid(resxFileWriter, curLanguage)
+            Module_PropertyGrid.Localize_AudiplanProperties(resxFileWriter, curLanguage)
 
             '53
             LocalizeTheContextMenuStrips(resxFileWriter, curLanguage)

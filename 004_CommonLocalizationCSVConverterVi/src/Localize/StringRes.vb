@@ -44,7 +44,7 @@ Namespace Localize
                     rr = New ResXResourceReader(ReadRESX_de)
                 Case "gb", "en"
                     rr = New ResXResourceReader(ReadRESX_gb)
-                Case "cz"
+                Case "cz", "cs"
                     rr = New ResXResourceReader(ReadRESX_cz)
                 ' Unknown or Nothing language codes fall back to the en-GB file.
                 Case Else

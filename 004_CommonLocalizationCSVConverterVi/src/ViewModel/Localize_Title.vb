@@ -126,12 +126,12 @@ Namespace ViewModel
         End Property
         Public ReadOnly Property SaveAsDialog_DCA3Plus_Title As String
             Get
-                Return m_Res.Read_ResX(i_Language, "SaveAsDialog_DCA3Plus.Title")
+                Return m_Res.Read_ResX(i_Language, "SaveAsDialog_SaveAsDialog_DCA3Plus.Title")
             End Get
         End Property
         Public ReadOnly Property SaveAsDialog_DCA3Plus_Filter As String
             Get
-                Return m_Res.Read_ResX(i_Language, "SaveAsDialog_DCA3Plus.Filter")
+                Return m_Res.Read_ResX(i_Language, "SaveAsDialog_SaveAsDialog_DCA3Plus.Filter")
             End Get
         End Property
         Public ReadOnly Property SaveAsDialog_IXVIVANIppDMSDatei_Title As String

@@ -148,7 +148,7 @@ Namespace ViewModel
                 _ChangeManager_ThicknessType = m_Res.Read_ResX(i_Language, "ChangeManager_ThicknessType.ToolTip")
                 _ChangeManager_TheoSuffix = m_Res.Read_ResX(i_Language, "ChangeManager_TheoSuffix.ToolTip")
                 _ChangeManager_TargSuffix = m_Res.Read_ResX(i_Language, "ChangeManager_TargSuffix.ToolTip")
-                _QDASKField = m_Res.Read_ResX(i_Language, "QDASKField.TooMirrorCSV_ToolTiplTip")
+                _QDASKField = m_Res.Read_ResX(i_Language, "QDASKField.ToolTip")
                 ' If the constructor throws before reaching this line, the field keeps its English
                 ' initializer.
                 _Filter_GruppiereFunktionsmasseMTA = m_Res.Read_ResX(i_Language, "Filter_GruppiereFunktionsmasseMTA.ToolTip")
@@ -1045,7 +1045,7 @@ Namespace ViewModel
 
         Public ReadOnly Property ImportEBM_ToolTip() As String
             Get
-                Return m_Res.Read_ResX(i_Language, "MenuItem_ImportEBM.ToolTip")
+                Return m_Res.Read_ResX(i_Language, "MenuItem_ImportEMB.ToolTip")
             End Get
         End Property
 

@@ -221,10 +221,10 @@ Namespace Global.Common.Localization.DMISConverterView
 
                 Select Case _Language
                     Case "de"
-                        w = New Resources.ResXResourceWriter(MakeRESX_de)
+                        w = New System.Resources.ResXResourceWriter(MakeRESX_de)
 
                     Case "en"
-                        w = New Resources.ResXResourceWriter(MakeRESX_en)
+                        w = New System.Resources.ResXResourceWriter(MakeRESX_en)
 
                     Case Else
                         ' An unsupported language stops here before any writer is opened. The
