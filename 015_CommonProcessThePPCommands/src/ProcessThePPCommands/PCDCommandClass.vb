@@ -22,6 +22,23 @@ Public Class PCDCommandClass
         READ_POINT
         MS_END_FEAT
         UNKOWN
+        ' The names the change-manager classes use; where one means an IS_ member above, it has that value.
+        UNKNOWN = UNKOWN
+        ALIGN = IS_ALIGNMENT
+        ALIGNMENT = IS_ALIGNMENT
+        HIT = IS_HIT
+        DCC_FEATURE = IS_DCC_FEATURE
+        KNOWN_FEATURE = IS_FEATURE
+        CONSTRUCTED_FEATURE = IS_CONST_FEATURE
+        COMMENT = 10
+        DISTANCE
+        VARIABLE
+        CONSTRUCTED_DATUM
+        clsVWCM_DimCmd
+        ucmdFlowCmd
+        ucmdHitCmd
+        ucmdSymCartesianPointCmd
+        ucmdSymCartesianPlaneCmd
     End Enum
 
     ''' <summary>
