@@ -46,7 +46,7 @@ Public Class ClsEinlesenBMWCSV
         ' read. Features added before that stay in AllCSVFeatures.
         Try
             ' Laden der Einstellungen
-            Dim settings As CSVSettings = AllCSVFeatures.CSVSettings
+            Dim settings As oCSVSettings = AllCSVFeatures.CSVSettings
 
             Dim fsep As Char
             Dim Fields As String()
@@ -171,6 +171,7 @@ Public Class ClsEinlesenBMWCSV
                 End If
 
             Next i
+            erg = True
 
         Catch ex As Exception
             MessageBox.Show(ex.Message, MsgboxTitle, System.Windows.MessageBoxButton.OK, MessageBoxImage.Exclamation)

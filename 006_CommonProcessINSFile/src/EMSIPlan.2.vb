@@ -221,11 +221,11 @@ Partial Public Class EMSIPlan
                         End If
                         If locFeatMPL_FormPt1.LocationDimension IsNot Nothing Then
                             'Rechts
-                            Dim locDimAxis_KL As Common.SerializableCommentClasses.EMSIPlanDimensionAxis = GetSelectedDimensionAxis("RT", locFeatMPL_FormPt1.LocationDimension.DimensionAxisList)
+                            Dim locDimAxis_KL As EMSIPlanDimensionAxis = GetSelectedDimensionAxis("RT", locFeatMPL_FormPt1.LocationDimension.DimensionAxisList)
                             'Rechts-Süd
-                            Dim locDimAxis_KLS As Common.SerializableCommentClasses.EMSIPlanDimensionAxis = GetSelectedDimensionAxis("RS", locFeatMPL_FormPt1.LocationDimension.DimensionAxisList)
+                            Dim locDimAxis_KLS As EMSIPlanDimensionAxis = GetSelectedDimensionAxis("RS", locFeatMPL_FormPt1.LocationDimension.DimensionAxisList)
                             'Süd
-                            Dim locDimAxis_KS As Common.SerializableCommentClasses.EMSIPlanDimensionAxis = GetSelectedDimensionAxis("S", locFeatMPL_FormPt1.LocationDimension.DimensionAxisList)
+                            Dim locDimAxis_KS As EMSIPlanDimensionAxis = GetSelectedDimensionAxis("S", locFeatMPL_FormPt1.LocationDimension.DimensionAxisList)
                             'hole die Toleranz
                             If locDimAxis_KLS Is Nothing And locDimAxis_KS IsNot Nothing Then
                                 locDimAxis_KLS = locDimAxis_KS
@@ -317,7 +317,7 @@ Partial Public Class EMSIPlan
             For Each locCommand As Object In locPlan.IPCommands
 
                 _type = locCommand.GetType()
-                Select Case _type.FullName
+                Select Case "EMS_IPlannerNS." & _type.Name
                     Case "EMS_IPlannerNS.EMSIPlanFeatPOLYGON"
                 End Select
 
@@ -331,10 +331,10 @@ Partial Public Class EMSIPlan
                     ConvertIPObjectToMTAFormat(locCommand)
                 End If
 
-                ' Commands are matched by full type name as a string. A type with no Case
-                ' here, or a renamed class or namespace, is passed over and writes nothing to
+                ' Commands are matched by type name as a string (under the plan's old namespace prefix). A type with no Case
+                ' here, or a renamed class, is passed over and writes nothing to
                 ' the file.
-                Select Case _type.FullName
+                Select Case "EMS_IPlannerNS." & _type.Name
                     Case "EMS_IPlannerNS.VW_CA"
                         Dim loc_Ca As VW_CA = TryCast(locCommand, VW_CA)
                         ' The VW_ group types are always written with their CSV writers,
@@ -345,11 +345,11 @@ Partial Public Class EMSIPlan
                         VW_CB.Write_ToCSVFile(locIPWriter, i_DefaultParams_TELRILIN, loc_Cb, i_TGCount, i_MSTCount, New oCSVSettings, Nothing)
                     Case "EMS_IPlannerNS.VW_DG"
                         Dim loc_DG As VW_DG = TryCast(locCommand, VW_DG)
-                        Dim lCBCA As VW_CA = i_DefaultParams_TELRILIN.CB
+                        Dim lCBCA As DG = i_DefaultParams_TELRILIN.DG
                         VW_DG.Write_ToCSVFile(locIPWriter, i_DefaultParams_TELRILIN, loc_DG, i_TGCount, i_MSTCount, New oCSVSettings)
                     Case "EMS_IPlannerNS.VW_GA"
                         Dim loc_GA As VW_GA = TryCast(locCommand, VW_GA)
-                        Dim lCBCA As VW_CA = i_DefaultParams_TELRILIN.GA
+                        Dim lCBCA As DG = i_DefaultParams_TELRILIN.GA
                         VW_GA.Write_ToCSVFile(locIPWriter, i_DefaultParams_TELRILIN, loc_GA, i_TGCount, i_MSTCount, New oCSVSettings)
                     Case "EMS_IPlannerNS.VWContourPoint"
                         Dim loc_VWContourPoint As VWContourPoint = TryCast(locCommand, VWContourPoint)
@@ -364,7 +364,7 @@ Partial Public Class EMSIPlan
                         locIPWriter.WriteLine(locString)
                         locString = "UNITS/MM;"
                         locIPWriter.WriteLine(locString)
-                    Case "EMS_IPlannerNS.EMSIplanComment"
+                    Case "EMS_IPlannerNS.EMSIPlanComment"
                         Dim locIPlanComment As EMSIPlanComment = TryCast(locCommand, EMSIPlanComment)
 
                         ' FILE EXTENSION
@@ -730,7 +730,7 @@ Partial Public Class EMSIPlan
                                     ' uses the reference label itself as the TG number, so
                                     ' that label must be numeric. Other features use the
                                     ' running TG counter.
-                                    Select Case _FeatureLine.Feature.GetType.FullName
+                                    Select Case "EMS_IPlannerNS." & _FeatureLine.Feature.GetType.Name
                                         Case "EMS_IPlannerNS.EMSIPlanFeatEDGEPOINT"
                                             Dim _FeatureEdgePoint As EMSIPlanFeatEDGEPOINT = DirectCast(_FeatureLine.Feature, EMSIPlanFeatEDGEPOINT)
                                             If _FeatureEdgePoint IsNot Nothing Then

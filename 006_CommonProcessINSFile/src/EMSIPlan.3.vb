@@ -377,9 +377,8 @@ Partial Public Class EMSIPlan
 
             For Each planobj In LocPlan
                 'nach Funktionspunkt (Feature) suchen
-                If planobj.IType = IPLANCOMMANDTYPE.Feature Then
-                    ' Every command of type Feature is cast to a point here. Any other feature
-                    ' class throws InvalidCastException and stops the pass through the Catch.
+                If planobj.IType = ENUM_TYPE.POINT Then
+                    ' Only point commands get here, so the cast to a point holds.
                     Dim LocFeaturePoint = CType(planobj, EMSIPlanFeatPOINT)
                     'nach Funktionspunkt (Feature) suchen, der BA_01 im Namen hat
                     Select Case LocFeaturePoint.Label.Substring(LocFeaturePoint.Label.Length - 5, 5)

@@ -9,7 +9,7 @@ Imports Common.ProcessThePPCommands.ProcessThePPCommands
 Imports Common.ProcessINSFile.ProcessINSFile
 Imports Common.PCDWrapper.PCDWrapper
 Imports Common.SerializableCommentClasses
-Imports Common.CommonEnumerations.ENUM_TYPE
+Imports Common.ProcessINSFile.ENUM_TYPE
 Imports Common.Math.WAI.Structures
 Imports Common.Math.WAI.Math
 Imports Common.Math.CalculationFunctions
@@ -234,7 +234,7 @@ Partial Public Class EMSIPlan
                             Case Else
                                 Continue For
                         End Select
-                    Case POINT
+                    Case ENUM_TYPE.POINT
                         sType = pnFeatCmd.ILabel.Substring(12, 2)
                         Dim pnFeat As EMSIPlanFeature = CType(i_Features.FindByID(pnCmd.ILabel), EMSIPlanFeature)
                         Select Case sType
@@ -317,7 +317,7 @@ Partial Public Class EMSIPlan
             Dim pnFeat As IPlanFeature = Nothing
 
             Select Case obj.IType
-                Case POINT, CIRCLE
+                Case ENUM_TYPE.POINT, CIRCLE
                     pnFeat = TryCast(obj, IPlanFeature)
             End Select
 

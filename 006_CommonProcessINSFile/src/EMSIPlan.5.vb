@@ -10,7 +10,6 @@ Imports System.IO
 Imports System.Reflection
 Imports System.Runtime.Serialization.Formatters.Soap
 Imports System.Windows
-Imports System.Xml.Serialization.IXmlSerializable
 Imports System.Xml.Serialization
 
 Partial Public Class EMSIPlan

@@ -98,7 +98,7 @@ Public Class EMSIPlanCFEAT
 #Region "IPlanCommand"
 
     <System.Diagnostics.CodeAnalysis.SuppressMessage("Microsoft.Design", "CA1065")>
-    Public Property ILabel As String
+    Public Property ILabel As String Implements IPlanCommand.ILabel
         Get
             Return Me.Label
         End Get

@@ -44,7 +44,7 @@ Public Class EMSIPlanFeatCONE
     ''' <summary>
     ''' Alias for the base Label; setting either changes both.
     ''' </summary>
-    Public Property ILabel As String
+    Public Property ILabel As String Implements IPlanCommand.ILabel
         Get
             Return Me.Label
         End Get

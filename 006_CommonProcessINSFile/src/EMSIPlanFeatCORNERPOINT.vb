@@ -79,7 +79,7 @@ Public Class EMSIPlanFeatCORNERPOINT
 
 #Region "IPlanCommand"
 
-    Public Property ILabel As String
+    Public Property ILabel As String Implements IPlanCommand.ILabel
         Get
             Return Me.Label
         End Get

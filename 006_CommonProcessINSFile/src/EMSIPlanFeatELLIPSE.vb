@@ -66,7 +66,7 @@ Public Class EMSIPlanFeatELLIPSE
 
 #Region "IPlanCommand"
 
-    Public Property ILabel As String
+    Public Property ILabel As String Implements IPlanCommand.ILabel
         Get
             Return Me.Label
         End Get

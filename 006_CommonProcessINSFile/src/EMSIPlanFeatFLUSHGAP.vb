@@ -55,7 +55,7 @@ Public Class EMSIPlanFeatFLUSHGAP
 
 #Region "IPlanCommand"
 
-    Public Property ILabel As String
+    Public Property ILabel As String Implements IPlanCommand.ILabel
         Get
             Return Me.Label
         End Get

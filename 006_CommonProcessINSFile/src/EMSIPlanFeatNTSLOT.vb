@@ -47,7 +47,7 @@ Public Class EMSIPlanFeatNTSLOT
     ''' <summary>
     ''' Alias for the base Label; setting either changes both.
     ''' </summary>
-    Public Property ILabel As String
+    Public Property ILabel As String Implements IPlanCommand.ILabel
         Get
             Return Me.Label
         End Get

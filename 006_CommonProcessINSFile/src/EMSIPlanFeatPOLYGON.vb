@@ -82,7 +82,7 @@ Public Class EMSIPlanFeatPOLYGON
 
 #Region "IPlanCommand"
 
-    Public Property ILabel As String
+    Public Property ILabel As String Implements IPlanCommand.ILabel
         Get
             Return Me.Label
         End Get

@@ -72,7 +72,7 @@ Public Class EMSIPlanFeatRDSLOT
     ''' <summary>
     ''' Reads and writes the base Label, so a change made through either name shows in both.
     ''' </summary>
-    Public Property ILabel As String
+    Public Property ILabel As String Implements IPlanCommand.ILabel
         Get
             Return Me.Label
         End Get

@@ -195,6 +195,8 @@ Public Class EMSIPlanComment
     Private _Text As String
     Private _Label As String
     Private _DimensionID As String
+    ''' <summary>The dimension ID before the last rename of DimensionID.</summary>
+    Public Property Old_DimensionID As String
     Public Sub New()
 
     End Sub
@@ -220,7 +222,7 @@ Public Class EMSIPlanComment
             _Text = value
         End Set
     End Property
-    Public Property ILabel As String
+    Public Property ILabel As String Implements IPlanCommand.ILabel
         Get
             Return _Label
         End Get
@@ -327,11 +329,25 @@ Public Class LabelXYZIJK
     Property K As String Implements IPlanFeature.K
     Property Thicknessvalue As String Implements IPlanFeature.Thicknessvalue
 
-    <NonSerialized()>
-    Property IsCheckedForLayer As Boolean = True Implements IPlanFeature.IsCheckedForLayer
-    <NonSerialized()>
+    <NonSerialized()> Private _IsCheckedForLayer As Boolean = True
+    Property IsCheckedForLayer As Boolean Implements IPlanFeature.IsCheckedForLayer
+        Get
+            Return _IsCheckedForLayer
+        End Get
+        Set(value As Boolean)
+            _IsCheckedForLayer = value
+        End Set
+    End Property
+    <NonSerialized()> Private _Image As BitmapImage = New BitmapImage
     <Xml.Serialization.XmlIgnore()>
-    Property Image As New BitmapImage Implements IPlanFeature.Image
+    Property Image As BitmapImage Implements IPlanFeature.Image
+        Get
+            Return _Image
+        End Get
+        Set(value As BitmapImage)
+            _Image = value
+        End Set
+    End Property
     Property IsReferenceForLocationDimension As Boolean Implements IPlanFeature.IsReferenceForLocationDimension
     Property FeatureType As String Implements IPlanFeature.FeatureType
 
@@ -396,7 +412,7 @@ Public Class EMSIPlanFeatPOINT
     ''' <summary>
     ''' ILabel is an alias for Label, so both names read and write the same value.
     ''' </summary>
-    Public Property ILabel As String
+    Public Property ILabel As String Implements IPlanCommand.ILabel
         Get
             Return Label
         End Get
@@ -443,7 +459,7 @@ Public Class EMSIPlanFeatEDGEPOINT
         Me.K2 = K2
         Me.Thicknessvalue = Thicknessvalue
     End Sub
-    Public Property ILabel As String
+    Public Property ILabel As String Implements IPlanCommand.ILabel
         Get
             Return Label
         End Get
@@ -484,7 +500,7 @@ Public Class EMSIPlanFeatLINE
         Me.K = K
         Me.Thicknessvalue = Thicknessvalue
     End Sub
-    Public Property ILabel As String
+    Public Property ILabel As String Implements IPlanCommand.ILabel
         Get
             Return Label
         End Get
@@ -517,7 +533,7 @@ Public Class EMSIPlanFeatPLANE
         Me.K = K
         Me.Thicknessvalue = Thicknessvalue
     End Sub
-    Public Property ILabel As String
+    Public Property ILabel As String Implements IPlanCommand.ILabel
         Get
             Return Label
         End Get
@@ -558,7 +574,7 @@ Public Class EMSIPlanFeatCIRCLE
     Public Function Clone() As Object Implements ICloneable.Clone
         Return MemberwiseClone()
     End Function
-    Public Property ILabel As String
+    Public Property ILabel As String Implements IPlanCommand.ILabel
         Get
             Return Label
         End Get
@@ -592,7 +608,7 @@ Public Class EMSIPlanFeatCYLINDER
         Me.L = L
         Me.Thicknessvalue = Thicknessvalue
     End Sub
-    Public Property ILabel As String
+    Public Property ILabel As String Implements IPlanCommand.ILabel
         Get
             Return Label
         End Get
@@ -627,7 +643,7 @@ Public Class EMSIPlanFeatSPHERE
         Me.Thicknessvalue = Thicknessvalue
     End Sub
 
-    Public Property ILabel As String
+    Public Property ILabel As String Implements IPlanCommand.ILabel
         Get
             Return Label
         End Get
@@ -666,7 +682,7 @@ Public Class EMSIPlanFeatSQSLOT
         Me.Thicknessvalue = Thicknessvalue
     End Sub
 
-    Public Property ILabel As String
+    Public Property ILabel As String Implements IPlanCommand.ILabel
         Get
             Return Label
         End Get

@@ -42,7 +42,7 @@ Public Class EMSIPlanGenericFEATURE
 
 #Region "IPlanCommand"
 
-    Public Property ILabel As String
+    Public Property ILabel As String Implements IPlanCommand.ILabel
         Get
             Return Me.Label
         End Get

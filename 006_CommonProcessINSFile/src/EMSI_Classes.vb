@@ -9,7 +9,7 @@ Imports Common.CommonEnumerations
 Imports Common.PCDWrapper
 Imports Common.SerializableCommentClasses
 
-<Serializable()> Public Class EMSIPlanFeature : Implements Common.BasisKlassen.IPlanFeature, ICloneable
+<Serializable()> Public Class EMSIPlanFeature : Implements IPlanFeature, ICloneable
 
     Private _Feature As IPlanBasicFeature
 
@@ -447,9 +447,9 @@ End Class
     ''' </summary>
     Public Property DimensionAxisList As New List(Of EMSIPlanDimensionAxis)
     Public Property DimensionComment As EMSIPlanComment
-    Public Property ReferenceFeature As Common.BasisKlassen.IPlanBasicFeature
+    Public Property ReferenceFeature As IPlanBasicFeature
 
-    Public Property ILabel As String
+    Public Property ILabel As String Implements IPlanCommand.ILabel
         Get
             Return Label
         End Get
@@ -605,10 +605,10 @@ End Class
 
     Public Property DimensionComment As EMSIPlanComment
     Public Property ReferenceFeature1 As EMSIPlanFeature
-    Public Property ReferenceFeature2 As Common.BasisKlassen.IPlanBasicFeature
+    Public Property ReferenceFeature2 As IPlanBasicFeature
     Public Property DimensionAxisList As List(Of EMSIPlanDimensionAxis)
 
-    Public Property ILabel As String
+    Public Property ILabel As String Implements IPlanCommand.ILabel
         Get
             Return Label
         End Get
@@ -625,7 +625,7 @@ End Class
 
 End Class
 
-<Serializable()> Public Class EMSIPlanDimensionANGLE : Implements Common.BasisKlassen.IPlanCommand
+<Serializable()> Public Class EMSIPlanDimensionANGLE : Implements IPlanCommand
 
     Public Sub New()
 
@@ -677,7 +677,7 @@ End Class
     Public Property DistanceType As String 'enum: 2D/3D
     Public Property AlongAxis As String
 
-    Public Property ILabel As String
+    Public Property ILabel As String Implements IPlanCommand.ILabel
         Get
             Return Label
         End Get
@@ -686,7 +686,7 @@ End Class
         End Set
     End Property
 
-    Public ReadOnly Property IType As Common.CommonEnumerations.ENUM_TYPE Implements Common.BasisKlassen.IPlanCommand.IType
+    Public ReadOnly Property IType As ENUM_TYPE Implements IPlanCommand.IType
         Get
             Return ENUM_TYPE.DIMENSION_ANGLE
         End Get
@@ -737,7 +737,7 @@ Public Class VWContourPoint : Inherits Common.ProcessINSFile.ProcessINSFile.VWCo
     End Sub
 
     ''' <summary>The Identification of the command.</summary>
-    Public Property ILabel As String
+    Public Property ILabel As String Implements IPlanCommand.ILabel
         Get
             Return ID
         End Get
@@ -763,7 +763,7 @@ Public Class VW_CA : Inherits Common.ProcessINSFile.ProcessINSFile.VW_CA : Imple
     End Sub
 
     ''' <summary>The Identification of the command.</summary>
-    Public Property ILabel As String
+    Public Property ILabel As String Implements IPlanCommand.ILabel
         Get
             Return ID
         End Get
@@ -788,7 +788,7 @@ Public Class VW_CB : Inherits Common.ProcessINSFile.ProcessINSFile.VW_CB : Imple
     End Sub
 
     ''' <summary>The Identification of the command.</summary>
-    Public Property ILabel As String
+    Public Property ILabel As String Implements IPlanCommand.ILabel
         Get
             Return ID
         End Get
@@ -813,7 +813,7 @@ Public Class VW_DG : Inherits Common.ProcessINSFile.ProcessINSFile.VW_DG : Imple
     End Sub
 
     ''' <summary>The Identification of the command.</summary>
-    Public Property ILabel As String
+    Public Property ILabel As String Implements IPlanCommand.ILabel
         Get
             Return ID
         End Get
@@ -838,7 +838,7 @@ Public Class VW_GA : Inherits Common.ProcessINSFile.ProcessINSFile.VW_GA : Imple
     End Sub
 
     ''' <summary>The Identification of the command.</summary>
-    Public Property ILabel As String
+    Public Property ILabel As String Implements IPlanCommand.ILabel
         Get
             Return ID
         End Get
@@ -867,7 +867,7 @@ Public Class VW_Point : Inherits Common.ProcessINSFile.ProcessINSFile.VW_Point :
     End Sub
 
     ''' <summary>The Identification of the command.</summary>
-    Public Property ILabel As String
+    Public Property ILabel As String Implements IPlanCommand.ILabel
 
     ''' <summary>The type of the command.</summary>
     Public ReadOnly Property IType As ENUM_TYPE Implements IPlanCommand.IType

@@ -104,6 +104,34 @@ Public Enum ENUM_ARMASSIGNMENT
     ARM2
     BOTHARMS
     NOTDEFINED
+    MainArm = ARM1
+    AA_MASTER = ARM1
+    asMaster = ARM1
+    ENUM_MASTER = ARM1
+    AdditionalArm = ARM2
+    AA_SLAVE = ARM2
+    asSlave = ARM2
+    ENUM_SLAVE = ARM2
+    asBoth = BOTHARMS
+    BEIDE = BOTHARMS
+    ENUM_BOTH = BOTHARMS
+    asUnknown = NOTDEFINED
+    NONE = NOTDEFINED
+    NICHTEINGEFÜGT = NOTDEFINED
+    Left = ARM1
+    LeftArm = ARM1
+    L = ARM1
+    ARM_L = ARM1
+    ENUM_ARMASSIGNMENT_LEFT = ARM1
+    Rechts = ARM2
+    RightArm = ARM2
+    R = ARM2
+    ARM_R = ARM2
+    ENUM_ARMASSIGNMENT_RIGHT = ARM2
+    GERAET
+    KUPPEL
+    ENUM_ARM_ACTIVE
+    ENUM_ARM_MOBIL
 End Enum
 
 Public Enum ENUM_VWMP
@@ -142,6 +170,130 @@ Public Enum ENUM_VWMP
     LF
     LG
     HM
+    GA_Red
+    GA_Green
+    GA_Blue
+    GB_Red
+    GB_Green
+    GB_Blue
+    GK_Red
+    GK_Green
+    GK_Blue
+    A
+    Alignment_BuenzwischenDreiEbenen_Antastung
+    Alignment_BuenzwischenDreiEbenen_Antastung_Ausr
+    Alignment_BuenzwischenDreiEbenen_Spiralgestastet
+    Alignment_BuenzwischenDreiEbenen_Spiralgestastet2
+    Alignment_IntersectionPoint_LaserScanner
+    Alignment_LinearSpiralgestastet
+    Alignment_PlaneAndTransRotationsachse_Spiralgestastet
+    Alignment_RadialTasten
+    Alignment_TranslatorischeAchse
+    Alignment_TranslatorischeAchse_Antastung_Ausr
+    Alignment_TranslatorischeAchse_BestFunkt
+    Alignment_TranslatorischeAchse_BestFunkt_ZUKO
+    Alignment_TranslatorischeAchse_Empty
+    AlignmentBuenzwischenDreiEbenen_AntastungFuehrung
+    AXISMIDPL
+    AXISMIDPLA
+    BOHRUNG
+    DOPPELTEHALBRUND
+    DOPPELTEHALBRUNDPASSE
+    Einzel_Ebene_Antastung
+    Einzel_Ebene_Potentialgefuehrt
+    Einzel_Ebene_Spiralgestastet
+    Einzel_Kreis_Winklig_Antastung_Ausr
+    ENGEZUSAMMENBAU
+    ENGEZUSAMMENBAUPASSE
+    GEKRÜMMTEFLÄCHE
+    HALBRONDUNDNAHT
+    IOK
+    KRAGENLANGLOCH
+    KRAGENLOCH
+    KRAGENLOCH_100_ZIFFERN
+    KRAGENLOCH_FAST_SIZE
+    KREISAUSSCHNITT
+    KREISLOCH
+    KREISLOCH_FAST_SIZE
+    KREISLOCH_FLAECHENSCHNITTPUNKT
+    KZ
+    LAGERAUSSENRING
+    LAGERINNENRING
+    LANGLOCH
+    LANGLOCH_FLAECHENSCHNITTPUNKT
+    LANGLOCH_SLOTHOLE
+    LR
+    MarkUpMeasurementVector
+    Meßpunkttyp_1
+    Meßpunkttyp_11
+    Meßpunkttyp_12
+    Meßpunkttyp_2
+    Meßpunkttyp_4
+    Meßpunkttyp_5
+    Meßpunkttyp_6
+    Meßpunkttyp_8
+    NECK_OCTAGON
+    NECK_OCTAGON_FAST_SIZE
+    NECK_OCTAGON_FLAECHENSCHNITTPUNKT
+    NIETL
+    Ovallochgueltig
+    PLANETODOPPELTEHALBRUND
+    PLANETOGTP
+    PLANETOPLANE
+    PLANETOPLANEOBERKANTE
+    Radlochsonderform
+    RECHTECKLOCH
+    RECHTECKLOCH_FAST_SIZE
+    SLOTBEZELLABMT
+    SLOTENDGRINDABMT
+    SX_VWMP_PERIMETER_HOLE
+    SX_VWMP_PERIMETER_HOLE_VDA
+    TELRILIN_AA
+    TELRILIN_AB
+    TELRILIN_AC
+    TELRILIN_AC_TMW
+    TELRILIN_AD
+    TELRILIN_AE
+    TELRILIN_AF
+    TELRILIN_AG
+    TELRILIN_AH
+    TELRILIN_AI
+    TELRILIN_BA
+    TELRILIN_BB
+    TELRILIN_BC
+    TELRILIN_BD
+    TELRILIN_BE
+    TELRILIN_BF
+    TELRILIN_GA
+    TELRILIN_GB
+    TELRILIN_PC_FLAECHE_3
+    TELRILIN_PC_FLAECHE_3_SAFE
+    TELRILIN_PC_FLAECHE_4
+    VORMONTAGEBOHRUNG
+    VW_GA
+    VW_LG
+    VWFSlotBezel
+    VWKRAGENRUNDLOCH
+    VWLANGLOCH
+    VWLANGLOCH_KURZ
+    VWLANGLOCH_LANG
+    VWM1_14
+    VWM1_33
+    VWM2_1
+    VWM2_2
+    VWMP_08
+    VWMP_09
+    VWMP_10
+    VWMP_Circle_3D_BESTFIT
+    VWMP_CircleBestfit_2D
+    VWMP_Ebene_Parallelebene
+    VWMP_LCHMSSNG_DREH_SCHRG
+    VWMP_PNCT_MSRMNT
+    VWMP_Profillinie
+    VWMP_RabattebeneZuLochkante
+    VWMP_STND_MSSNG
+    VWRECHTECKLOCH
+    VWRUNDLOCH
 End Enum
 
 ''' <summary>
@@ -163,6 +315,7 @@ Public Enum ENUM_K2005
     IC  'Orientation point
     SC  'Scale point
     CC  'Center of circle
+    [Nothing] = NONE
 End Enum
 
 ''' <summary>
@@ -175,6 +328,7 @@ End Enum
 Public Enum ENUM_K2434
     NONE
     BC  'Clamped feature will be described as BC
+    [Nothing] = NONE
 End Enum
 
 ''' <summary>
@@ -187,6 +341,7 @@ End Enum
 Public Enum ENUM_K2006
     NONE
     CTQ
+    [Nothing] = NONE
 End Enum
 
 Public Enum ENUM_IMPORT_FROM
@@ -279,6 +434,67 @@ Public Enum ENUM_SCHRITT
     SCHRITT_66
     SCHRITT_67
     SCHRITT_68
+    eSchritt16 = SCHRITT_16
+    eSchritt17 = SCHRITT_17
+    eSchritt18 = SCHRITT_18
+    eSchritt19 = SCHRITT_19
+    eSchritt20 = SCHRITT_20
+    eSchritt21 = SCHRITT_21
+    eSchritt22 = SCHRITT_22
+    eSchritt23 = SCHRITT_23
+    eSchritt24 = SCHRITT_24
+    eSchritt25 = SCHRITT_25
+    eSchritt26 = SCHRITT_26
+    eSchritt27 = SCHRITT_27
+    eSchritt28 = SCHRITT_28
+    eSchritt29 = SCHRITT_29
+    eSchritt30 = SCHRITT_30
+    eSchritt31 = SCHRITT_31
+    eSchritt32 = SCHRITT_32
+    eSchritt33 = SCHRITT_33
+    Schritt10 = SCHRITT_10
+    Schritt11 = SCHRITT_11
+    Schritt12 = SCHRITT_12
+    Schritt13 = SCHRITT_13
+    Schritt14 = SCHRITT_14
+    Schritt15 = SCHRITT_15
+    Schritt16 = SCHRITT_16
+    Schritt17 = SCHRITT_17
+    Schritt18 = SCHRITT_18
+    Schritt19 = SCHRITT_19
+    Schritt20 = SCHRITT_20
+    Schritt21 = SCHRITT_21
+    Schritt22 = SCHRITT_22
+    Schritt23 = SCHRITT_23
+    Schritt24 = SCHRITT_24
+    Schritt25 = SCHRITT_25
+    Schritt26 = SCHRITT_26
+    Schritt27 = SCHRITT_27
+    SCHRITT28 = SCHRITT_28
+    SCHRITT29 = SCHRITT_29
+    SCHRITT3 = SCHRITT_03
+    Schritt30 = SCHRITT_30
+    Schritt31 = SCHRITT_31
+    Schritt32 = SCHRITT_32
+    Schritt33 = SCHRITT_33
+    Schritt34 = SCHRITT_34
+    SCHRITT35 = SCHRITT_35
+    SCHRITT36 = SCHRITT_36
+    SCHRITT37 = SCHRITT_37
+    SCHRITT38 = SCHRITT_38
+    SCHRITT39 = SCHRITT_39
+    SCHRITT40 = SCHRITT_40
+    SCHRITT41 = SCHRITT_41
+    SCHRITT42 = SCHRITT_42
+    SCHRITT43 = SCHRITT_43
+    SCHRITT44 = SCHRITT_44
+    SCHRITT_3 = SCHRITT_03
+    Schritt6 = SCHRITT_06
+    Schritt7 = SCHRITT_07
+    Schritt8 = SCHRITT_08
+    Schritt9 = SCHRITT_09
+    STP_29_Messung_Drehschrauben_Langloch = SCHRITT_29
+    VERSCHIEBEN_IN_DEN_SOLL_MITTELPUNKT_DES_FEATURES = SCHRITT_02
 End Enum
 
 ''' <summary>

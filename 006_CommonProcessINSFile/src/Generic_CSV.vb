@@ -105,6 +105,7 @@ Module Generic_CSV
                     End If
                 End If
             Next
+            Einlesen = True
 
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Module Generic_CSV - Einlesen()", MessageBoxButton.OK, MessageBoxImage.Exclamation)

@@ -7,6 +7,7 @@ Imports System.Windows.Media.Imaging
 ''' </summary>
 Public Interface IPlanCommand
     ReadOnly Property IType() As ENUM_TYPE
+    Property ILabel As String
 
 End Interface
 

@@ -108,13 +108,13 @@ Module NORRALOR_CSV
                                                              AllCSVFeatures)
 
           ' Each feature keeps the header and its own raw line.
+          If oCSVFeature Is Nothing Then Throw New Exception("CSVFeature IsNot Nothing")
           oCSVFeature.CSVInputLines.Add(al(0))
           oCSVFeature.CSVInputLines.Add(al(iLineNumber))
           oCSVFeature.ImportType = ENUM_IMPORT_FROM.NORRALOR_CSV
 
 
           '--- When all ok, CSV ist FileMeasurement-Input
-          If oCSVFeature Is Nothing Then Throw New Exception("CSVFeature IsNot Nothing")
 
           If Not oCSVFeature Is Nothing Then
 
@@ -126,6 +126,7 @@ Module NORRALOR_CSV
               Continue For
             End If
 
+            oCSVFeature.NorralorAttributes = New oNORRALORAttributes(oCSVFeature)
             AllCSVFeatures.AllCSVFeaturesAndOperations.Add(oCSVFeature)
           End If
           '---
@@ -196,6 +197,7 @@ Module NORRALOR_CSV
 
       ' Must stay last: it replaces the main list.
       SortCSVFeaturesByTypeAndAngle(AllCSVFeatures)
+      returnValue = True
 
     Catch ex As Exception
       Windows.MessageBox.Show(ex.Message, sMethodeName, MessageBoxButton.OK, MessageBoxImage.Exclamation)

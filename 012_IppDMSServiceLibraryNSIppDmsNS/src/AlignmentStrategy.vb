@@ -45,7 +45,7 @@ Public MustInherit Class AlignmentStrategy
 			' This changes only the bytes in the memory stream and the encoding named in the XML
 			' declaration.
 			xmlWriterSettings.Encoding = encoding
-			Dim xmlWriter = XmlWriter.Create(memoryStream, xmlWriterSettings)
+			Dim xmlWriter As System.Xml.XmlWriter = System.Xml.XmlWriter.Create(memoryStream, xmlWriterSettings)
 			Serializer.Serialize(xmlWriter, Me)
 			memoryStream.Seek(0, SeekOrigin.Begin)
 			' StreamReader checks for a byte order mark, so text from an encoding that writes one,
@@ -268,7 +268,7 @@ Public Class Alignment_321
 			memoryStream = New MemoryStream()
 			Dim xmlWriterSettings As New XmlWriterSettings()
 			xmlWriterSettings.Encoding = encoding
-			Dim xmlWriter = XmlWriter.Create(memoryStream, xmlWriterSettings)
+			Dim xmlWriter As System.Xml.XmlWriter = System.Xml.XmlWriter.Create(memoryStream, xmlWriterSettings)
 			Serializer.Serialize(xmlWriter, Me)
 			memoryStream.Seek(0, SeekOrigin.Begin)
 			streamReader = New StreamReader(memoryStream)

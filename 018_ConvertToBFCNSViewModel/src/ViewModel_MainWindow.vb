@@ -43,8 +43,8 @@ Public Class ViewModel_MainWindow : Implements INotifyPropertyChanged
     Public Sub New()
         Dim I_FncName As String = String.Format("{0} - {1}", ConstClassName, "Sub New()")
         Try
-            Me.IsCommandLineHasError = VerifyCommandLineArgumentsHasErrors()
             InitMainWindow()
+            Me.IsCommandLineHasError = VerifyCommandLineArgumentsHasErrors()
         Catch ex As Exception
             MessageBox.Show(ex.Message, I_FncName, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
@@ -299,8 +299,8 @@ Public Class ViewModel_MainWindow : Implements INotifyPropertyChanged
             Me._VM_StatusBar = New ViewModel_StatusBar(Me)
             Me._FeaturesInExecutionOrder = New ICSVFeatures
             ' This resets the company through the field, not the setter. The saved setting is
-            ' therefore not overwritten, and any value parsed from the command line is
-            ' replaced.
+            ' therefore not overwritten; the command line is parsed after this and sets the
+            ' company through the setter.
             Me._SelectedFirma = ENUM_COMPANIES.none
             Me._ScaleTransform = New ScaleTransform
             ' The value 100 matches the default scale of 1 in the new ScaleTransform, so the

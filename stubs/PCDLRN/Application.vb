@@ -3,6 +3,7 @@
 
 Namespace PCDLRN
 
+    <Runtime.InteropServices.ProgId("PCDLRN.Application")>
     Partial Public Class Application
         Private ReadOnly m_PartPrograms As PartPrograms
 
@@ -22,11 +23,6 @@ Namespace PCDLRN
         Public Property MinorVersion As Integer = 0
         Public Property StatusBar As String = ""
         Public Property Visible As Boolean = True
-        Public ReadOnly Property Application As Application
-            Get
-                Return Me
-            End Get
-        End Property
     End Class
 
     Partial Public Class PartPrograms
@@ -38,11 +34,6 @@ Namespace PCDLRN
         End Sub
 
         Public ReadOnly Property Parent As Application
-        Public ReadOnly Property Application As Application
-            Get
-                Return Parent
-            End Get
-        End Property
         Public ReadOnly Property Count As Integer
             Get
                 Return m_List.Count
@@ -51,15 +42,15 @@ Namespace PCDLRN
 
         ''' 1-based index or the program's name.
         Public Function Item(NameOrNum As Object) As PartProgram
-                If TypeOf NameOrNum Is String AndAlso Not IsNumeric(NameOrNum) Then
-                    Return m_List.FirstOrDefault(Function(p) String.Equals(p.Name, CStr(NameOrNum), StringComparison.OrdinalIgnoreCase))
-                End If
-                Dim i As Integer = CInt(NameOrNum)
-                If i < 1 OrElse i > m_List.Count Then Return Nothing
-                Return m_List(i - 1)
+            If TypeOf NameOrNum Is String AndAlso Not IsNumeric(NameOrNum) Then
+                Return m_List.FirstOrDefault(Function(p) String.Equals(p.Name, CStr(NameOrNum), StringComparison.OrdinalIgnoreCase))
+            End If
+            Dim i As Integer = CInt(NameOrNum)
+            If i < 1 OrElse i > m_List.Count Then Return Nothing
+            Return m_List(i - 1)
         End Function
 
-        Public Function Add(FileName As String, Optional Units As UNITTYPE = UNITTYPE.UT_MILLIMETER, Optional Machine As String = "", Optional Probe As String = "") As PartProgram
+        Friend Function Add(FileName As String) As PartProgram
             Dim p As New PartProgram(Me, FileName)
             m_List.Add(p)
             Return p

@@ -173,9 +173,6 @@ Namespace PCDLRN
                 Return New Command(List.Owner)
             End Get
         End Property
-        Public Function Add(Type As OBTYPE, Optional InsAfterMarked As Boolean = True) As Command
-            Return List.Add(Type, InsAfterMarked)
-        End Function
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
             Return List.GetEnumerator()
         End Function
@@ -398,6 +395,30 @@ Namespace PCDLRN
             End If
             Dim d As Double
             If Double.TryParse(e, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, d) Then Return Variable.FromText(e)
+            ' GETCOMMAND(type, "UP"|"DOWN", n): the n-th command of that type above or below this one.
+            Dim m = Text.RegularExpressions.Regex.Match(e, "^GETCOMMAND\(\s*(\d+)\s*,\s*""(UP|DOWN)""\s*,\s*(\d+)\s*\)$", Text.RegularExpressions.RegexOptions.IgnoreCase)
+            If m.Success Then
+                Dim nodes = Data.Owner.Nodes, step1 As Integer = If(m.Groups(2).Value.ToUpper() = "UP", -1, 1), left As Integer = CInt(m.Groups(3).Value)
+                Dim i As Integer = nodes.IndexOf(Data) + step1
+                While i >= 0 AndAlso i < nodes.Count
+                    If CInt(nodes(i).Type) = CInt(m.Groups(1).Value) Then
+                        left -= 1
+                        If left <= 0 Then Return New Variable With {.CommandValue = New Command(nodes(i))}
+                    End If
+                    i += step1
+                End While
+                Return New Variable()
+            End If
+            ' PROBEDATA("ID"): the tip of the last load-tip command above; other probe data are not known here.
+            If String.Equals(e.Replace(" ", ""), "PROBEDATA(""ID"")", StringComparison.OrdinalIgnoreCase) Then
+                Dim nodes = Data.Owner.Nodes
+                For i As Integer = nodes.IndexOf(Data) - 1 To 0 Step -1
+                    If CInt(nodes(i).Type) = 60 AndAlso nodes(i).Tip IsNot Nothing Then
+                        Return New Variable With {.StringValue = nodes(i).Tip.TipID, .VariableType = VARIABLE_TYPE_TYPES.VARIABLE_TYPE_STRING}
+                    End If
+                Next
+                Return New Variable()
+            End If
             If depth < 20 Then
                 Dim nodes = Data.Owner.Nodes
                 Dim last As Integer = nodes.IndexOf(Data)

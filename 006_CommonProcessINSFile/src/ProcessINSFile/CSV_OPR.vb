@@ -124,8 +124,15 @@ Namespace ProcessINSFile
             End Set
         End Property
 
-        <NonSerialized>
-        Public Property CSVFeature_List As New List(Of ClsCSVFeature)
+        <NonSerialized> Private _CSVFeature_List As New List(Of ClsCSVFeature)
+        Public Property CSVFeature_List As List(Of ClsCSVFeature)
+            Get
+                Return _CSVFeature_List
+            End Get
+            Set(value As List(Of ClsCSVFeature))
+                _CSVFeature_List = value
+            End Set
+        End Property
 
 
         <NonSerialized> Private _WrappedCmd As ClsCommandWrapper
@@ -445,19 +452,19 @@ Namespace ProcessINSFile
         ''' </summary>
         Public ReadOnly Property IsAbstandDeltaA As Boolean
             Get
-                Dim isAbstandDeltaA As Boolean = False
+                Dim bIsAbstandDeltaA As Boolean = False
                 If Me.CSVFeature Is Nothing OrElse Me.CSVFeature.ImportDictionary Is Nothing Then
-                    isAbstandDeltaA = False
+                    bIsAbstandDeltaA = False
                 Else
                     Dim sLowerTolerance As String = String.Empty
                     Dim sUpperTolerance As String = String.Empty
                     Me.CSVFeature.ImportDictionary.TryGetValue("TolCharacteristic5.LowerToleranceValue", sLowerTolerance)
-                    Me.CSVFeature.ImportDictionary.TryGetValue("TolCharacteristic5.LowerToleranceValue", sUpperTolerance)
+                    Me.CSVFeature.ImportDictionary.TryGetValue("TolCharacteristic5.UpperToleranceValue", sUpperTolerance)
                     If Not String.IsNullOrEmpty(sLowerTolerance) AndAlso Not String.IsNullOrEmpty(sUpperTolerance) Then
-                        isAbstandDeltaA = True
+                        bIsAbstandDeltaA = True
                     End If
                 End If
-                Return isAbstandDeltaA
+                Return bIsAbstandDeltaA
             End Get
         End Property
 
@@ -605,7 +612,7 @@ Namespace ProcessINSFile
 
 
         'Wird als Key bei der Schlüsselerzeugung für die _ICSV_OPR_Collection verwendet
-        Public Overridable Property ID As String
+        Public Overridable Property ID As String Implements ICSVFeature.ID
             Get
                 Return Me._Name
             End Get
@@ -670,6 +677,9 @@ Namespace ProcessINSFile
         Public Enum ENUM_INNEROUTER
             INNER
             OUTER
+            INNENKOERPER = INNER
+            AUSSENKOERPER = OUTER
+            UNDEFINED
         End Enum
 
         ''' <summary>
@@ -956,7 +966,7 @@ Namespace ProcessINSFile
         '     enthält dann alle Merkale aus dem Bezug-Set (ZZ-KW....
         '    Wird in CSV_SetAndRahmen.ParseZugCommand. (CSV_SetAndRahmen.ParseZugCommand) gesetzt
         Private _ReferencedZZCSVFeatures As List(Of ICSVFeature) = New List(Of ICSVFeature)
-        Public Property ReferencedZZCSVFeatures As List(Of ICSVFeature)
+        Public Property ReferencedZZCSVFeatures As List(Of ICSVFeature) Implements ICSVFeature.ReferencedZZCSVFeatures
             Get
                 Return _ReferencedZZCSVFeatures
             End Get

@@ -207,7 +207,7 @@ Namespace ProcessINSFile
     ''' ID is backed by _Name, which starts as String.Empty, so an unset ID reads empty rather than
     ''' Nothing.
     ''' </summary>
-    Public Overridable Property ID() As String
+    Public Overridable Property ID() As String Implements ICSVFeature.ID
         Get
             Return _Name
         End Get
@@ -386,7 +386,7 @@ Namespace ProcessINSFile
     ''' Not part of ICSVFeature, so only code holding the concrete CSV_SET reaches this list. It
     ''' starts empty and is returned live.
     ''' </summary>
-    Public Property ReferencedZZCSVFeatures As List(Of ICSVFeature)
+    Public Property ReferencedZZCSVFeatures As List(Of ICSVFeature) Implements ICSVFeature.ReferencedZZCSVFeatures
         Get
             Return Me._ReferencedZZCSVFeature
         End Get

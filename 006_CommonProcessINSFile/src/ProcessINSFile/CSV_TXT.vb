@@ -76,11 +76,12 @@ Namespace ProcessINSFile
 
             If arr.Length >= 5 Then
                 If Not String.IsNullOrEmpty(arr(4)) Then
-                    Me.Upper = ClsCSVFeatures.ToMTAFormattedString(arr(4), 3)
-                Else
                     If arr(4).StartsWith("+-") Then
                         Me.Upper = ClsCSVFeatures.ToMTAFormattedString(arr(4).Replace("+", ""), 3)
                     Else
+                        Me.Upper = ClsCSVFeatures.ToMTAFormattedString(arr(4), 3)
+                    End If
+                Else
                         ' An empty upper value for TESTCOMPANY gets the positive default, so 0.2
                         ' gives "0.200".
                         If Me.CSVSettings IsNot Nothing Then
@@ -91,7 +92,6 @@ Namespace ProcessINSFile
                                 Case Else
                             End Select
                         End If
-                    End If
                 End If
             End If
 

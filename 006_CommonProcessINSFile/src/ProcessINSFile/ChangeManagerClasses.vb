@@ -52,7 +52,7 @@ Namespace ProcessINSFile
             End Try
         End Sub
 
-        Public Property CM_VWFeatureInPCD As ChangeManager_VWFeatureInPCD
+        Public Property CM_VWFeatureInPCD As ChangeManager_VWFeatureInPCD Implements IChangeManagerCommand.CM_VWFeatureInPCD
             Get
                 Return _CM_VWFeatureInPCD
             End Get
@@ -82,7 +82,7 @@ Namespace ProcessINSFile
         ''' Returns False after showing a message on any failure, including a missing PCDCmd, so
         ''' callers must check the result.
         ''' </summary>
-        Public Function ReadNominals() As Boolean
+        Public Function ReadNominals() As Boolean Implements IChangeManagerCommand.ReadNominals
             Dim blnRetVal As Boolean = False
             Try
                 If PCDCmd Is Nothing Then Throw New Exception("PCDCmd Is Nothing")
@@ -106,7 +106,7 @@ Namespace ProcessINSFile
         ''' Writes the stored XYZ back into the move. If ReadNominals was never called, XYZ is
         ''' Nothing.
         ''' </summary>
-        Public Function RestoreNominals() As Boolean
+        Public Function RestoreNominals() As Boolean Implements IChangeManagerCommand.RestoreNominals
             Dim blnRetVal As Boolean = False
             Try
                 If PCDCmd Is Nothing Then Throw New Exception("PCDCmd Is Nothing")
@@ -206,7 +206,7 @@ Namespace ProcessINSFile
             End Try
         End Sub
 
-        Public Property CM_VWFeatureInPCD As ChangeManager_VWFeatureInPCD
+        Public Property CM_VWFeatureInPCD As ChangeManager_VWFeatureInPCD Implements IChangeManagerCommand.CM_VWFeatureInPCD
             Get
                 Return _CM_VWFeatureInPCD
             End Get
@@ -253,7 +253,7 @@ Namespace ProcessINSFile
         ''' Reads the nominal centre and vector in TECS, relative to the alignment that is current
         ''' at this command.
         ''' </summary>
-        Public Function ReadNominals() As Boolean
+        Public Function ReadNominals() As Boolean Implements IChangeManagerCommand.ReadNominals
             Dim blnRetVal As Boolean = False
             Try
                 If PCDCmd Is Nothing Then Throw New Exception("PCDCmd Is Nothing")
@@ -283,7 +283,7 @@ Namespace ProcessINSFile
         ''' Uses the same insertion-point and alignment steps as ReadNominals, so the values are
         ''' written in the same frame they were read in.
         ''' </summary>
-        Public Function RestoreNominals() As Boolean
+        Public Function RestoreNominals() As Boolean Implements IChangeManagerCommand.RestoreNominals
             Dim blnRetVal As Boolean = False
             Try
                 If PCDCmd Is Nothing Then Throw New Exception("PCDCmd Is Nothing")
@@ -547,7 +547,7 @@ Namespace ProcessINSFile
                 MessageBox.Show(ex.Message, "ChangeManager_CommentCmdClass  - Sub New()", MessageBoxButton.OK, MessageBoxImage.Exclamation)
             End Try
         End Sub
-        Public Property CM_VWFeatureInPCD As ChangeManager_VWFeatureInPCD
+        Public Property CM_VWFeatureInPCD As ChangeManager_VWFeatureInPCD Implements IChangeManagerCommand.CM_VWFeatureInPCD
             Get
                 Return _CM_VWFeatureInPCD
             End Get
@@ -555,6 +555,13 @@ Namespace ProcessINSFile
                 _CM_VWFeatureInPCD = value
             End Set
         End Property
+        ''' <summary>A flow command has no nominals: nothing is read or restored, the result is False.</summary>
+        Public Function ReadNominals() As Boolean Implements IChangeManagerCommand.ReadNominals
+            Return False
+        End Function
+        Public Function RestoreNominals() As Boolean Implements IChangeManagerCommand.RestoreNominals
+            Return False
+        End Function
 
         Public Property PCDCmd As PCDLRN.Command
             Get

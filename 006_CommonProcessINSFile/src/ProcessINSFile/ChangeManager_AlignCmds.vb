@@ -82,6 +82,13 @@ Namespace ProcessINSFile
                 _CM_VWFeatureInPCD = value
             End Set
         End Property
+        ''' <summary>An alignment has no nominals: nothing is read or restored, the result is False.</summary>
+        Public Function ReadNominals() As Boolean Implements IChangeManagerCommand.ReadNominals
+            Return False
+        End Function
+        Public Function RestoreNominals() As Boolean Implements IChangeManagerCommand.RestoreNominals
+            Return False
+        End Function
 
         Public Property CM_AlignCmds() As ChangeManager_AlignCmds
             Get

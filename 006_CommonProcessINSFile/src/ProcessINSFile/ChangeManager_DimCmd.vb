@@ -107,7 +107,7 @@ Namespace ProcessINSFile
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Property CM_VWFeatureInPCD As ChangeManager_VWFeatureInPCD
+    Public Property CM_VWFeatureInPCD As ChangeManager_VWFeatureInPCD Implements IChangeManagerCommand.CM_VWFeatureInPCD
       Get
         Return Me._CM_VWFeatureInPCD
       End Get
@@ -115,6 +115,13 @@ Namespace ProcessINSFile
         Me._CM_VWFeatureInPCD = value
       End Set
     End Property
+    ''' <summary>A dimension command (its nominals are not feature nominals) has no nominals: nothing is read or restored, the result is False.</summary>
+    Public Function ReadNominals() As Boolean Implements IChangeManagerCommand.ReadNominals
+        Return False
+    End Function
+    Public Function RestoreNominals() As Boolean Implements IChangeManagerCommand.RestoreNominals
+        Return False
+    End Function
 
     ''' <summary>
     ''' Will hold a reference to the parent object of type ChangeManager_DimCmds

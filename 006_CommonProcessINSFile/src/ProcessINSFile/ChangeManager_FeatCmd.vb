@@ -65,7 +65,7 @@ Public Class ChangeManager_FeatCmd
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Property CM_VWFeatureInPCD() As ChangeManager_VWFeatureInPCD
+    Public Property CM_VWFeatureInPCD() As ChangeManager_VWFeatureInPCD Implements IChangeManagerCommand.CM_VWFeatureInPCD
         Get
             Return _CM_VWFeatureInPCD
         End Get

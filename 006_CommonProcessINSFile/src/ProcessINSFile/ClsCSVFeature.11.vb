@@ -24,7 +24,6 @@ Partial Public Class ClsCSVFeature
     ''' <summary>
     ''' Defines the ConstClassName
     ''' </summary>
-    Private Const ConstClassName As String = "ClsCSVFeature"
 
 #End Region
 

@@ -8,8 +8,8 @@ Imports System.Runtime.Serialization.Formatters.Binary
 Imports System.Security.Cryptography
 Imports Common.BasisKlassen.clsBasisKlassen
 Imports Common.Math.clsMathStatic
-Imports Common.ProcessINSFile.ProcessINSFile.ClsCSV_TG
-Imports Common.ProcessINSFile.ProcessINSFile.ClsCSV_TXT
+Imports Common.ProcessINSFile.ProcessINSFile.CSV_TG
+Imports Common.ProcessINSFile.ProcessINSFile.CSV_TXT
 Imports Common.CommonEnumerations
 Imports Common.ProcessINSFile.ProcessINSFile.ClsCSVFeatures
 Imports Common.PCDWrapper

@@ -13,7 +13,6 @@ Partial Public Class ClsCSVFeature
     Implements INotifyPropertyChanged
     Implements ICSVFeature
 
-    Private Const ConstClassName As String = "ClsCSVFeature"
 
     ''' <summary>
     ''' Exportiert das aktuelle Feature im Core View Format in den ExportTarget-Stream.
@@ -457,7 +456,7 @@ Partial Public Class ClsCSVFeature
                 ' Each role (level, rotate, origin) adds at most one axis. The same axis can
                 ' therefore appear more than once when roles share it.
                 Select Case Me.RPSAlignmentFeature.IsLevelFeature
-                    Case o321AlignmentFeature.IS_LEVEL_FEATURE.LEVEL_FEAT_FIRST, o321AlignmentFeature.IS_LEVEL_FEATURE.LEVEL_FEAT_SECOND, o321AlignmentFeature.IS_LEVEL_FEATURE.LEVEL_FEAT_THIRD
+                    Case o321AlignmentFeature.IS_LEVEL_FEATURE.LEVEL_FEAT1, o321AlignmentFeature.IS_LEVEL_FEATURE.LEVEL_FEAT2, o321AlignmentFeature.IS_LEVEL_FEATURE.LEVEL_FEAT3
                         ' PAXISTYPE values map 1 to X, 2 to Y and 0 to Z. Any other value adds no
                         ' axis.
                         Select Case CmdAlign.IterativeLevelAxis
@@ -471,7 +470,7 @@ Partial Public Class ClsCSVFeature
                 End Select
 
                 Select Case Me.RPSAlignmentFeature.IsRotateFeature
-                    Case o321AlignmentFeature.IS_ROTATE_FEATURE.ROTATE_FEAT_FIRST, o321AlignmentFeature.IS_ROTATE_FEATURE.ROTATE_FEAT_SECOND
+                    Case o321AlignmentFeature.IS_ROTATE_FEATURE.ROTATE_FEAT1, o321AlignmentFeature.IS_ROTATE_FEATURE.ROTATE_FEAT2
                         Select Case CmdAlign.IterativeRotateAxis
                             Case CType(1, PCDLRN.PAXISTYPE)
                                 Me.RPSAlignmentFeature.AdjustAxisList.Add("X")

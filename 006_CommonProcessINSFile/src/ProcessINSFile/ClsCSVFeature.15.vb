@@ -20,7 +20,6 @@ Imports OBLAVIO_CATIA_INTERFACE
 Namespace ProcessINSFile
     Partial Public Class ClsCSVFeature
 
-        Private Const ConstClassName As String = "ClsCSVFeature"
 
 #Region "Convert Dictionary to PROPS"
 
@@ -382,6 +381,24 @@ Namespace ProcessINSFile
                             TXT.Items.Add(str)
 
                         End If
+
+                    Case ENUM_COMPANIES.Generisch
+
+                        ' The generic columns as sketched above: PTY type, NAM name, X Y Z, I J K, C1 C2
+                        ' (Var1, Var2) and I1 J1 K1. A missing column leaves its property empty.
+                        CSVFeatureName = If(Get_ValueFromDictionaryIfKeyExist("NAM"), String.Empty).ToUpper
+                        CSVFeatureType = If(Get_ValueFromDictionaryIfKeyExist("PTY"), String.Empty).ToUpper
+                        X = ConvertToFormattedString(ImportDictionary, "X", 5)
+                        Y = ConvertToFormattedString(ImportDictionary, "Y", 5)
+                        Z = ConvertToFormattedString(ImportDictionary, "Z", 5)
+                        I = ConvertToFormattedString(ImportDictionary, "I", 7)
+                        J = ConvertToFormattedString(ImportDictionary, "J", 7)
+                        K = ConvertToFormattedString(ImportDictionary, "K", 7)
+                        Var1 = ConvertToFormattedString(ImportDictionary, "C1", 5)
+                        Var2 = ConvertToFormattedString(ImportDictionary, "C2", 5)
+                        I1 = ConvertToFormattedString(ImportDictionary, "I1", 7)
+                        J1 = ConvertToFormattedString(ImportDictionary, "J1", 7)
+                        K1 = ConvertToFormattedString(ImportDictionary, "K1", 7)
 
 
                 End Select

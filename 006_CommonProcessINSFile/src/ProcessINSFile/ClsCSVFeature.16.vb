@@ -8,7 +8,6 @@ Imports Common.Resources.GlobalImageSourceUriClass
 Namespace ProcessINSFile
 Partial Public Class ClsCSVFeature
 
-    Private Const ConstClassName As String = "ClsCSVFeature"
 
 #Region "Methods"
     ''' <summary>

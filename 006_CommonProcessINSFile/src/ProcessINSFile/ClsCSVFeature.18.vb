@@ -15,7 +15,6 @@ Namespace ProcessINSFile
         Implements ICSVFeature
 
 #Region "private consts"
-        Private Const ConstClassName As String = "ClsCSVFeature"
 #End Region
 
 #Region "Initialization"
@@ -167,8 +166,6 @@ Namespace ProcessINSFile
 #Region "INotifyPropertyChanged"
 
         'Implementierung von INotifyPropertyChanged
-        Public Event PropertyChanged As PropertyChangedEventHandler _
-            Implements INotifyPropertyChanged.PropertyChanged
         ''' <summary>
         ''' The sender is always this instance.
         ''' </summary>

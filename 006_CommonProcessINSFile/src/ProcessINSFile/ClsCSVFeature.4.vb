@@ -367,7 +367,7 @@ Namespace ProcessINSFile
                             'Die Merkmalsbezeichnung BMWIPPL0014-01F01K01 mit der Emulation IXVIVAN Lad Lae Laz
                             'Die Merkmalsbezeichnung BMWIPPL0020-01F01M01 mit der Emulation IXVIVAN Lad Lae Laz
                             ' The IXVIVAN-IPL and IXVIVAN-IPH features shall be emulated ALWAYS as GROUP features in Inspection Plan
-                            If (Me.IppDmsFeature) Then
+                            If (Me.IppDmsFeature IsNot Nothing) Then
                             End If
                             ' IXVIVAN_IPP features always get a GROUP label with the "BMWIPP" prefix,
                             ' whatever IppDmsFeature returns.
@@ -442,7 +442,7 @@ Namespace ProcessINSFile
         ''' in that setter. A name set through ID reaches MP only through the fallback in the MP
         ''' getter.
         ''' </summary>
-        Public Overridable Property ID As String
+        Public Overridable Property ID As String Implements ICSVFeature.ID
             Get
                 Return Me._CSVFeatureName
             End Get
@@ -1187,7 +1187,7 @@ Namespace ProcessINSFile
         ''' SHOULD NOT BE CONFUSED with the case where a feature should reference more than one feature, like CD, AK, etc
         ''' Also the TELRILIN_ZZ property is completely different from this. It is only needed when a TELRILIN_ZZ macro is created for a part. see documentation for details
         ''' </remarks>
-        Public Property ReferencedZZCSVFeatures As List(Of ICSVFeature)
+        Public Property ReferencedZZCSVFeatures As List(Of ICSVFeature) Implements ICSVFeature.ReferencedZZCSVFeatures
 
         Public Property IsFlipped As Boolean
             Get

@@ -562,7 +562,7 @@ Namespace ProcessINSFile
         Try
             If Cmd Is Nothing Then Throw New Exception("Cmd Is Nothing")
 
-            Dim PrgLine As PCDLRN.PrgLine = Cmd.Parent
+            Dim PrgLine As PCDLRN.PrgLine = TryCast(Cmd.Parent, PCDLRN.PrgLine)
 
             Dim _Retract As Double = Me.GetCurrentRetract(Cmd)
             Dim _Prehit As Double = Me.GetCurrentPrehit(Cmd)

@@ -6,7 +6,6 @@ Namespace ProcessINSFile
     Partial Public Class ClsCSVFeature
         Implements ICSVFeature, ICloneable, System.ComponentModel.INotifyPropertyChanged
 
-        Private Const ConstClassName As String = "ClsCSVFeature"
 
         ''' <summary>
         ''' Looks up this feature's command by name, then by name with _PO. It returns an empty
@@ -553,7 +552,7 @@ Weiter:
                     Case ENUM_COMPANIES.LANROMEX
                         ProcessTOLItemLanromex()
                     Case ENUM_COMPANIES.DAIMLER
-                        ProcessTOLItemDaimler()
+                        ProcessTOLItemEvlelix()
                     Case ENUM_COMPANIES.GM
                         ProcessTOLItemGM()
                     Case ENUM_COMPANIES.VolvoCars

@@ -147,8 +147,6 @@ Namespace ProcessINSFile
     <Browsable(False)>
     Protected _CSVSettings As oCSVSettings
 
-    <DebuggerBrowsable(DebuggerBrowsableState.Never)>
-    Protected _ParentDistOrSymOPR As CSV_OPR
 
     ''' <summary>
     ''' This is another ClsCSVFeature stored by reference. It is serialized as part of this
@@ -157,14 +155,10 @@ Namespace ProcessINSFile
     <DebuggerBrowsable(DebuggerBrowsableState.Never)>
     Protected _SectionCutPlane As ClsCSVFeature
 
-    <DebuggerBrowsable(DebuggerBrowsableState.Never)>
-    Protected _IsInReplaceByFeatureMode As Boolean
 
     <DebuggerBrowsable(DebuggerBrowsableState.Never)>
     Protected _WinkelToRotateToForStandardParts As Double
 
-    <DebuggerBrowsable(DebuggerBrowsableState.Never)>
-    Protected _ParentCSV_SET As CSV_SET
 
     <DebuggerBrowsable(DebuggerBrowsableState.Never)>
     Protected _IDInAttachPP As String
@@ -172,17 +166,11 @@ Namespace ProcessINSFile
     <DebuggerBrowsable(DebuggerBrowsableState.Never)>
     Private _CSVInputLine As String
 
-    <DebuggerBrowsable(DebuggerBrowsableState.Never)>
-    Private _CSVInputLines As List(Of String)
 
     <DebuggerBrowsable(DebuggerBrowsableState.Never)>
     Private _CSVFileName As String
 
-    <DebuggerBrowsable(DebuggerBrowsableState.Never)>
-    Private _PartProgramList As List(Of String)
 
-    <DebuggerBrowsable(DebuggerBrowsableState.Never)>
-    Private _RoleName As String
 
     <DebuggerBrowsable(DebuggerBrowsableState.Never)>
     Protected _CSVFullFileName As String
@@ -200,8 +188,6 @@ Namespace ProcessINSFile
     <DebuggerBrowsable(DebuggerBrowsableState.Never)>
     Protected _NewCSVFeatureName As String
 
-    <DebuggerBrowsable(DebuggerBrowsableState.Never)>
-    Protected _MST As oCSV_MST
 
     <DebuggerBrowsable(DebuggerBrowsableState.Never)>
     Protected _TXT As CSV_TXT

@@ -541,7 +541,7 @@ Namespace ProcessINSFile
 
                                 ' IPE_Group features are neither registered nor checked, so they
                                 ' never count as duplicates.
-                                Case NameOf(IPE_Group)
+                                Case NameOf(IppDMSServiceLibraryNS.IppDmsNS.IPE_Group)
 
 
                                 Case Else

@@ -19,10 +19,6 @@ Partial Public Class ClsCSVFeatures
 #End Region
 
 #Region "Public member variables"
-	<DebuggerBrowsable(DebuggerBrowsableState.Never)>
-	Protected _StatusFeatures As StatusFeatures
-	<DebuggerBrowsable(DebuggerBrowsableState.Never)>
-	Protected _StatusCSVImport As StatusFeatures
 #End Region
 
 #Region "Public properties"
@@ -62,8 +58,6 @@ Partial Public Class ClsCSVFeatures
 		End Set
 	End Property
 
-	<XmlIgnore>
-	Private _IPDDefaults As IPDDefaults
 
 	Public Property CSVSettings As oCSVSettings
 		Get

@@ -20,7 +20,6 @@ Namespace ProcessINSFile
 #Region "Variablendefinition"
 
         ' Klassenname
-        Private Const ConstClassName As String = NameOf(ClsCSVFeatures)
 
 #End Region ' Variablendefinition
 
@@ -266,7 +265,7 @@ Namespace ProcessINSFile
                                     CreateFeatureListInExecutionOrderRecursive(_MainIppDmsFeature, FoundCSVFeature, _IppDmsPlan, DictionaryCSVFeatures, ListOfFeaturesAndOPRinPPOrder)
 
                                     If FoundCSVFeature.IppDmsFeature.DependentIppFeatureInExecOrderDictionary IsNot Nothing Then
-                                        For Each item In FoundCSVFeature.IppDmsFeature.DependentIppFeatureInExecOrderDictionary
+                                        For Each item As KeyValuePair(Of String, IPE) In FoundCSVFeature.IppDmsFeature.DependentIppFeatureInExecOrderDictionary
                                             _MainIppDmsFeature.DependentIppFeatureInExecOrderDictionary.Add(item.Key, item.Value)
                                         Next
                                         FoundCSVFeature.IppDmsFeature.DependentIppFeatureInExecOrderDictionary.Add(id, FoundCSVFeature.IppDmsFeature)

@@ -145,7 +145,7 @@ Partial Public Class ClsCSVFeatures
             ' pass.
             Select Case CSVSettings.Firma
                 Case ENUM_COMPANIES.Unknown, ENUM_COMPANIES.VW, ENUM_COMPANIES.Mercedes
-                    Dim curCSVFeatureMSTNr As String = curCSVFeature.MST
+                    Dim curCSVFeatureMSTNr As String = curCSVFeature.MSTName
                     Dim resultFeature = String.Empty
                     If curCSVFeature.CSVFeatureName.Length = 14 Then
                         resultFeature = curCSVFeature.CSVFeatureName.Substring(12, 2)

@@ -68,7 +68,7 @@ Partial Public Class ClsCSVFeatures
                                 Dim strError = String.Format("This file tpye is not yet supported:{0}{0}{1}",
                                                                 System.Environment.NewLine,
                                                                 CSVFileType.InspectionFileType)
-                                Dim messageBoxMessage As New Messages.SentMessagboxMessage(strError, strMethodeName, MessageBoxButton.OK, MessageBoxImage.Information)
+                                Dim messageBoxMessage As New Common.Localization.Messages.SentMessagboxMessage(strError, strMethodeName, MessageBoxButton.OK, MessageBoxImage.Information)
                                 ' ReportProgress raises ProgressChanged on the thread that started
                                 ' the worker, which is where the message box request is handled.
                                 ' The read returns False here whether or not cancellation is
@@ -84,7 +84,7 @@ Partial Public Class ClsCSVFeatures
 
                     Dim s_ReadHeaderInformation As New ClsReadHeaderInformation(locAllCSVFeatures, al)
                     s_ReadHeaderInformation.ReadHeaderInformation(locAllCSVFeatures, alFeatureCSVFeatures, AllCSVFeaturesAndOperations, InspectioFileType, FI)
-                    Dim HeaderCSVLines As List(Of Object) = locAllCSVFeatures.CSVHeaderLinesList
+                    Dim HeaderCSVLines As ArrayList = locAllCSVFeatures.CSVHeaderLinesList
 
                     Dim bAssignDimensions As Boolean = False
                     Dim bInSetCommandFound As Boolean = False
@@ -738,7 +738,7 @@ Partial Public Class ClsCSVFeatures
                                             End If
                                             If (aInputLine.Length >= 3) Then
                                                 If Not String.IsNullOrEmpty(aInputLine(2)) Then
-                                                    VersionOfAUDIExtensions = aInputLine(2)
+                                                    VersionOfVALVIVIAExtensions = aInputLine(2)
                                                 End If
                                             End If
                                             If (aInputLine.Length >= 4) Then
@@ -887,7 +887,7 @@ Partial Public Class ClsCSVFeatures
 
                     ' Nun wird dem Feature der gefundene MST (Messstrategie) zugewiesen
                     index = 0
-                    StatusBarInfo.PGBMaximum = alTGCommands.Count
+                    StatusBarInfo.PGBMaximum = alFeatureCSVFeatures.Count
                     StatusBarInfo.Message = "Assigning MST items"
                     For Each FeatureCSVFeature In alFeatureCSVFeatures
                         index = alFeatureCSVFeatures.IndexOf(FeatureCSVFeature)

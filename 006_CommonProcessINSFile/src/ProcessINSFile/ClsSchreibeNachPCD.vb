@@ -242,7 +242,7 @@ Namespace ProcessINSFile
                                                                                         ' instance's CSVFeature.
                                                                                         Me.Struktur.CSVFeature.Schreibe.Feature.WriteNominalFeatureWithLineInFeatureDirection(Me.Cmds.CurrentCommand, CSVFeature.MathAttibutesMTA.LineInSolllochRichtungCAD)
 
-                                                                                        Diagnostics.Debugger.Break()
+                                                                                        System.Diagnostics.Debugger.Break()
                                                                                     Catch ex As Exception
                                                                                         MessageBox.Show(ex.Message, StrMethodeName, MessageBoxButton.OK, MessageBoxImage.Exclamation)
                                                                                     End Try

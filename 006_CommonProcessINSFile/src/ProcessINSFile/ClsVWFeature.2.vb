@@ -13,7 +13,7 @@ Imports Common.Resources
 Imports Common.Math
 Imports Common.ProcessIPDFile
 Imports Common.ProcessINSFile.ProcessINSFile
-Imports Common.ProcessIPDFile.ProcessIPDFile.VerifyIf
+Imports Common.ProcessINSFile.ProcessINSFile.VerifyIf
 
 Namespace ProcessINSFile
     Partial Public Class ClsVWFeature
@@ -58,7 +58,7 @@ Namespace ProcessINSFile
                         Stop
                     End If
 
-                    Dim PCdPart As PCDLRN.Part = CSVFeature.Parent
+                    Dim PCdPart As PCDLRN.Part = TryCast(CSVFeature.Parent, PCDLRN.Part)
 
                     '--- Change Status überall gleich setzen!
                     CSVFeature.SetIsChangeStatus()

@@ -4,7 +4,7 @@ Option Explicit On
 Imports Common.MathematicsCommon.Mathematics.Mathematics
 Imports Common.CommonEnumerations.CommonEnumerations
 Imports Common.Resources.Enumerations
-Imports Common.Utilities.VerifyIf
+Imports Common.ProcessINSFile.ProcessINSFile.VerifyIf
 Imports Common.Utilities.StringUtilities
 Imports Common.SerializableCommentClasses.SharedSerializableCommentClasses
 Imports Common.ProcessThePPCommands.SharedPattern
@@ -270,7 +270,7 @@ Namespace ProcessINSFile
         '//IMA,TXT2,,,,,,,,-1.0000000,-2.0000000,6mm deep.
         'In this Feature Line  the TXT_Commands will written (if available)
         'If a standard feature will be processed then the TXT-Command should not be written!
-        Dim regMPVW As New System.Text.RegularExpressions.Regex("MP " & SharedPattern.RegexPattern.PatternVWMP)
+        Dim regMPVW As New System.Text.RegularExpressions.Regex("MP " & RegexPattern.PatternVWMP)
 
         Dim matchMP As System.Text.RegularExpressions.MatchCollection = Nothing
 

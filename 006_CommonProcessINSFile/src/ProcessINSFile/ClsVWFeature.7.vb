@@ -8,7 +8,7 @@ Imports Common.PCDWrapper
 Imports Common.SerializableCommentClasses
 Imports Common.LocalizationObsolete
 Imports Common.ClsReadFidesCSV
-Imports PCDLRN = Interop.PCDLRN
+Imports Interop.PCDLRN
 Imports Common.ProcessThePPCommands
 Imports System.Runtime
 

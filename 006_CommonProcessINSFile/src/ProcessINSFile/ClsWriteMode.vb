@@ -15,6 +15,12 @@ Namespace ProcessINSFile
       ESF_OPTICAL
       EINZELSCHRITT_TACTILE
       EINZELSCHRITT_OPTICAL
+        EINZELSCHRITT_LASER
+        Verzweigung
+        PROFILE
+        PCDAutoFEATURE
+        PCDConstruction
+        PCDFeature
     End Enum
 
 #End Region ' Regions ================================================================================

@@ -422,8 +422,15 @@ End Class
 #Region "PowerPack_New_PCDCommand_Classes"
 
 
-  <NonSerialized()>
+  <NonSerialized()> Private _ROTATEOFF_ALIGN As PCDLRN.Command
   Public Property ROTATEOFF_ALIGN As PCDLRN.Command
+      Get
+          Return _ROTATEOFF_ALIGN
+      End Get
+      Set(value As PCDLRN.Command)
+          _ROTATEOFF_ALIGN = value
+      End Set
+  End Property
 
 #End Region
 
@@ -455,7 +462,7 @@ End Class
 
   End Sub
 
-  Public Property CM_VWFeatureInPCD As ChangeManager_VWFeatureInPCD
+  Public Property CM_VWFeatureInPCD As ChangeManager_VWFeatureInPCD Implements IChangeManagerCommand.CM_VWFeatureInPCD
     Get
       Return _CM_VWFeatureInPCD
     End Get
@@ -463,6 +470,13 @@ End Class
       _CM_VWFeatureInPCD = value
     End Set
   End Property
+  ''' <summary>A rotate-offset alignment group has no nominals: nothing is read or restored, the result is False.</summary>
+  Public Function ReadNominals() As Boolean Implements IChangeManagerCommand.ReadNominals
+      Return False
+  End Function
+  Public Function RestoreNominals() As Boolean Implements IChangeManagerCommand.RestoreNominals
+      Return False
+  End Function
 
   Public ReadOnly Property LastItem() As ChangeManager_RotateOffset_AlignCmd
     Get
@@ -529,8 +543,15 @@ End Class
 
   End Sub
 
-  <NonSerialized()>
+  <NonSerialized()> Private _TRANSOFF_ALIGN As PCDLRN.AlignCmnd
   Public Property TRANSOFF_ALIGN As PCDLRN.AlignCmnd
+      Get
+          Return _TRANSOFF_ALIGN
+      End Get
+      Set(value As PCDLRN.AlignCmnd)
+          _TRANSOFF_ALIGN = value
+      End Set
+  End Property
 
 End Class
 

@@ -27,6 +27,7 @@ Public Interface ICSVFeature
 
     Property CSVFileName As String
     Property CSVFullFileName As String
+    Property ID As String
 
     ''' <summary>
     ''' The default of ENUM_ARMASSIGNMENT is ARM1, not NOTDEFINED.
@@ -49,6 +50,7 @@ Public Interface ICSVFeature
     Property IsWrittenAlready As Boolean
     Property IsSymmetrical As Boolean
     Property IsReferencedByZZ As Boolean
+    Property ReferencedZZCSVFeatures As List(Of ICSVFeature)
     ReadOnly Property IsHole As Boolean
     Property IsFoundInPPButNotPresentInCSVList As Boolean
     Property IsDeletionCandidate As Boolean

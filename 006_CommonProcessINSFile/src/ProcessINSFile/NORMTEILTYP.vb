@@ -12,5 +12,11 @@ Public Enum NORMTEILTYP
     TBOLT
     HUTMUTTER
     MST_PARAMETER
+    PLANE
+    NEBENRPS
+    ACTILENO
+    BND
+    SPA
+    UNDEFINIERT
 End Enum
 End Namespace

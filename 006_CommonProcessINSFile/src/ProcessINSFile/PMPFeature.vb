@@ -221,7 +221,7 @@ Public Class PMPAlnAxis
     ''' the handler below swallows. Flags are only ever set to True and never cleared, so a second
     ''' call adds to the result of the first.
     ''' </summary>
-    Public Function ReadRPSInformationsFromCommentLines(ByVal CommentLines As Common.BasisKlassen.CSV_TXT) As Boolean
+    Public Function ReadRPSInformationsFromCommentLines(ByVal CommentLines As CSV_TXT) As Boolean
         'RPS(1)[FF]H
         Dim retVal As Boolean = False
         Try

@@ -66,6 +66,12 @@ Public Class PositionCursor
     Public Enum ENUM_FOR
         FEATURE
         DIMENSION
+        CosmeticAlloutputCommands
+        FRMFeatureForProfileDimension_IXVIVAN
+        GeoMeasFeatureFor_PIT
+        LABEL
+        TraceField
+        VALUE
     End Enum
 End Class
 End Namespace

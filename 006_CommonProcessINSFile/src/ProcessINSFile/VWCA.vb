@@ -75,7 +75,7 @@ Namespace ProcessINSFile
             FindByRole = Nothing
 
             Try
-                For Each Item In Me
+                For Each Item As IVWFeature In Me
                     Dim CurrentClsVW As ClsVWFeature = TryCast(Item, ClsVWFeature)
                     If Not CurrentClsVW Is Nothing Then
                         If CurrentClsVW.RoleName = RoleNameToFind Then
@@ -378,7 +378,6 @@ Namespace ProcessINSFile
                 End If
 
 
-                Write_VWCAFeature = True
 
             Catch ex As Exception
                 MessageBox.Show(ex.Message, "Write_VWCAFeature", MessageBoxButton.OK, MessageBoxImage.Exclamation)

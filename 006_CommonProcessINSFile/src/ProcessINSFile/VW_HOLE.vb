@@ -706,7 +706,7 @@ Namespace ProcessINSFile
 				' filled only for KUGEL and GEWINDESTIFT, and only when the matching sub-object
 				' exists. Other types leave the previous values unchanged.
 				Select Case Normteil.Typ
-					Case Common.PCDWrapper.Classes.NORMTEILTYP.KUGEL
+					Case NORMTEILTYP.KUGEL
 						If Normteil.Kugel IsNot Nothing Then
 							' The nominal diameter is used for both the theoretical and the
 							' measured value.
@@ -717,7 +717,7 @@ Namespace ProcessINSFile
 							' ArtifactBaseRadius of 6.
 							ArtifactBaseRadius = Normteil.Kugel.DA / 2
 						End If
-					Case Common.PCDWrapper.Classes.NORMTEILTYP.GEWINDESTIFT
+					Case NORMTEILTYP.GEWINDESTIFT
 						If Normteil.Gewindestift IsNot Nothing Then
 							ArtifactTheoDiameter = Normteil.Gewindestift.D
 							ArtifactMeasDiameter = Normteil.Gewindestift.D

@@ -349,7 +349,7 @@ Public Class VerifyIf
                 Dim _ClsCSVFeature As ClsCSVFeature = CType(_ICSVFeature, ClsCSVFeature)
                 Dim sFeatureIDRPS As String
                 If _ClsCSVFeature.IsMeasuredAsFeatureInsideAContourPoint Then
-                    sFeatureIDRPS = _ClsCSVFeature.OPR.IPE.GetCSVFeatureForAlignment.GetCSVFeature.CSVFeatureName
+                    sFeatureIDRPS = _ClsCSVFeature.OPR.GetCSVFeatureForAlignment.GetCSVFeature.CSVFeatureName
                 Else
                     sFeatureIDRPS = .ID
                 End If

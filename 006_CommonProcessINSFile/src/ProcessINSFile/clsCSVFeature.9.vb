@@ -11,7 +11,6 @@ Namespace ProcessINSFile
 
 #Region "Fields"
 
-        Private Const ConstClassName As String = "ClsCSVFeature"
 #End Region ' Fields
 
 

@@ -1593,6 +1593,7 @@ Namespace ProcessINSFile
 			PRESSWERK = 0
 			PRODUKTION = 1
 
+			WERKZEUGBAU
 		End Enum
 
 		<Serializable()>
@@ -1654,6 +1655,15 @@ Namespace ProcessINSFile
 			LOCAL_CAD = 0
 			LOCAL_PLANE = 1
 			LOCAL_PLANE_AND_FEATURE = 2
+			ALIGNFEATUREKS
+			CAD
+			FK
+			GESCHWENKT
+			IXVIVAN_Trailer_Coordinate
+			PLANEKS
+			PPS
+			TK
+			WEAR
 		End Enum
 
 		''' <summary>
@@ -1672,6 +1682,8 @@ Namespace ProcessINSFile
 			BOTH = 1
 			REPORT = 2
 			STATISTICS = 3
+			PRINTER
+			TEXT_FILE
 		End Enum
 
 		''' <summary>
@@ -1687,6 +1699,8 @@ Namespace ProcessINSFile
 			OFF = 0
 			MANUAL = 1
 			SHANK = 2
+			NO = OFF
+			YES
 		End Enum
 
 		Public Enum ENUM_SUCHLAUFKRITERIUM

@@ -26,6 +26,11 @@ Namespace ProcessINSFile
             TIEFLOCHBOHRUNG = 4   'eigentlich 2
             GEWINDE = 5          'eigentlich 2
             MESSBARETIEFLOCHBOHRUNG = 6
+            MESSBARETIEFSENKUNG
+            MESSBARESENKUNG
+            MESSBAREDURCHGANGSBOHRUNG
+            MESSBAREBLINDLOCHBOHRUNG
+            KZI1
         End Enum
 
         ''' <summary>
@@ -41,6 +46,10 @@ Namespace ProcessINSFile
             TIEFLOCHBOHRUNG_S1H
             TIEFLOCHBOHRUNG_S2H_GEWINDE
             MESSBARE_TIEFLOCHBOHRUNG
+            CapSphere
+            Circle
+            ZylinderElement
+            ZylinderStift
         End Enum
 
         ''' <summary>

@@ -435,14 +435,14 @@ Public Class ClsHK
 
             ' Needs at least one surface hit, so GetSurfaceHits must have run first. The first hit
             ' is projected onto the plane at pierce distance.
-            Dim PointOnPlaneInPierceDistance As Point = VWLochmessung.SurfHits.Item(0).Point.ProjectToPlane(VWLochmessung.FeaturePlaneInPierceDistance)
+            Dim PointOnPlaneInPierceDistance As Common.Math.WAI.Point = VWLochmessung.SurfHits.Item(0).Point.ProjectToPlane(VWLochmessung.FeaturePlaneInPierceDistance)
 
             ' This is the unit direction from the plane's reference point to the projected hit. It
             ' has zero length if the hit projects exactly onto that point.
-            Dim DurchzugRichtung As Vektor3 = CType(PointOnPlaneInPierceDistance - VWLochmessung.FeaturePlaneInPierceDistance.Point, Vektor3).ToNormalizedVector
+            Dim DurchzugRichtung As Common.Math.WAI.Vektor3 = (PointOnPlaneInPierceDistance - VWLochmessung.FeaturePlaneInPierceDistance.Point).ToNormalizedVector
             ' Moves 2.0 further along that direction. For example, a projected point 5 from the
             ' plane point gives a point 7 from it.
-            Dim PointInDistance As Point = PointOnPlaneInPierceDistance + 2.0 * DurchzugRichtung
+            Dim PointInDistance As Common.Math.WAI.Point = PointOnPlaneInPierceDistance + 2.0 * DurchzugRichtung
             ' The new VAP normal is the reversed feature plane normal.
             Dim NeueNormale As Vektor3 = VWLochmessung.FeaturePlane.Vector * -1
             ' Keeps the ID of the current VapHit, so VapHit must already be set before this call.

@@ -32,7 +32,7 @@ Namespace VWLochmessung
         ''' Erzeuge die ID für jeden MELLETOR Hit
         ''' 
         ''' </summary>
-        Public Function CreateVWSurfaceHitIds(ByVal CSVFeature As ProcessINSFile.ProcessINSFile.ClsCSVFeature) As Boolean
+        Public Function CreateVWSurfaceHitIds(ByVal CSVFeature As ProcessINSFile.ClsCSVFeature) As Boolean
             ' SubName is only used as the caption of the error dialog.
             Dim SubName = String.Format(CultureInfo.CurrentCulture, "{0} - {1}", "clsVWEdgePointsHits", "CreateVWSurfaceHitIds")
 
@@ -122,7 +122,7 @@ Namespace VWLochmessung
 
         End Sub
 
-        Public Sub New(_CSVFeature As ProcessINSFile.ProcessINSFile.ClsCSVFeature)
+        Public Sub New(_CSVFeature As ProcessINSFile.ClsCSVFeature)
 
             Try
 

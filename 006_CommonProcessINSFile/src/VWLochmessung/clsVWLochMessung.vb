@@ -928,7 +928,7 @@ Namespace VWLochmessung
     Public Function GetProjectedFeatureHits() As List(Of String)
       Dim result As New List(Of String)
 
-      For Each ID In Me.ProjectedPointsOnPlaneID
+      For Each ID As String In Me.ProjectedPointsOnPlaneID
         result.Add(ID)
       Next
 

@@ -117,7 +117,7 @@ Namespace Global.IppDMSServiceLibraryNS.IppDMSwh
                 If IPESingle IsNot Nothing Then
                     IsIPESingle = True
                     IPEGeometric = TryCast(IPESingle, IPE_Geometric)
-                    If IPEGeometric Is Nothing Then
+                    If IPEGeometric IsNot Nothing Then
                         IsIPEGeometric = True
                     End If
                 End If
