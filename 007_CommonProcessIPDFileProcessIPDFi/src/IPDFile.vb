@@ -592,7 +592,7 @@ Public Class IPDFile
                             End Select
                         ElseIf SplitStr(1) = "2=1" Then
                             If sVersionPart = "AUTO_EDGE_FEATURE" Then
-                                oDefAutoEdge.EdgeThickness_type = SplitStr(5 + StepPart)
+                                oDefAutoEdge.EdgeThickness_type = CInt(SplitStr(5 + StepPart)) + 1
                             ElseIf sVersionPart = "AUTO_ROUND_SLOT" Then
                                 ' A round slot gets this property from both "1=1" and "2=1"
                                 ' lines, so the one later in the file wins.

@@ -33,6 +33,11 @@ Namespace PcdmisSettingsWrapped
 
         Private Shared Sub SaveList(fileName As String, list As List(Of Setting))
             If list Is Nothing OrElse String.IsNullOrEmpty(fileName) Then Return
+            ' Settings that PcdmisSettingsWriter added to the file after the list was read are kept.
+            If File.Exists(fileName) Then
+                Dim onDisk = JsonConvert.DeserializeObject(Of List(Of Setting))(File.ReadAllText(fileName), PcdmisSettingsManager.GetSerializerSettings())
+                If onDisk IsNot Nothing Then list.AddRange(onDisk.Where(Function(s) Not list.Exists(Function(x) String.Equals(x.SearchKey, s.SearchKey, StringComparison.InvariantCultureIgnoreCase))).ToList())
+            End If
             File.WriteAllText(fileName, JsonConvert.SerializeObject(list, PcdmisSettingsManager.GetSerializerSettings()))
         End Sub
     End Class
