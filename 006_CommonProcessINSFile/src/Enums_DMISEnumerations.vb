@@ -132,6 +132,12 @@ Public Enum ENUM_ARMASSIGNMENT
     KUPPEL
     ENUM_ARM_ACTIVE
     ENUM_ARM_MOBIL
+    A_Arm = ARM1
+    B_Arm = ARM2
+    C_Arm = BOTHARMS
+    AutomaticSwitch
+    AiP_AT
+    armNeutral
 End Enum
 
 Public Enum ENUM_VWMP
@@ -294,6 +300,16 @@ Public Enum ENUM_VWMP
     VWMP_STND_MSSNG
     VWRECHTECKLOCH
     VWRUNDLOCH
+    DG_x
+    OPTIMIZED_VECTOR
+    VW_Fensterkante_Nut_VL
+    VW_Fensterkante_loch_oval_VL
+    VW_HIT
+    VW_HandMessuhr_zylinder3Punkt
+    VW_LSR_KST
+    VW_Messuhr
+    VW_Messuhr_HA
+    VW_Messuhr_LB
 End Enum
 
 ''' <summary>
@@ -349,6 +365,7 @@ Public Enum ENUM_IMPORT_FROM
     BMWIPP
     IPPDMS
     NORRALOR_CSV
+    TXT_EXCEL_FILE
 End Enum
 
 
@@ -495,6 +512,18 @@ Public Enum ENUM_SCHRITT
     Schritt9 = SCHRITT_09
     STP_29_Messung_Drehschrauben_Langloch = SCHRITT_29
     VERSCHIEBEN_IN_DEN_SOLL_MITTELPUNKT_DES_FEATURES = SCHRITT_02
+    Schritt4 = SCHRITT_04
+    Schritt5 = SCHRITT_05
+    Schritt45 = SCHRITT_45
+    Schritt46 = SCHRITT_46
+    Schritt47 = SCHRITT_47
+    Schritt48 = SCHRITT_48
+    Schritt49 = SCHRITT_49
+    Schritt50 = SCHRITT_50
+    Schritt_6 = SCHRITT_06
+    Schritt_7 = SCHRITT_07
+    Schritt_8 = SCHRITT_08
+    Schritt_9 = SCHRITT_09
 End Enum
 
 ''' <summary>

@@ -84,4 +84,48 @@ Public Class ProcessINSFileTests
         End Try
     End Sub
 
+    ' Strips every control character (tab included) from an inspection file in place and keeps
+    ' its lines.
+    <Fact>
+    Public Sub CleaningAFileDropsControlCharactersAndKeepsTheLines()
+        Dim file As String = Path.GetTempFileName()
+        Try
+            IO.File.WriteAllText(file, "PT,P1" & vbTab & ",1.0" & ChrW(1) & vbCrLf & "CIR,H1,2.0" & vbCrLf)
+            Call New ClsCSVFeatures().SubCleanCSVDatei(file)
+            Assert.Equal({"PT,P1,1.0", "CIR,H1,2.0"}, IO.File.ReadAllLines(file))
+            Assert.False(IO.File.Exists(file & "_tmp"))
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
+    ' The direction-of-check letter of a Lanromex ID names the axes its level and K-field columns
+    ' belong to: P is X and Y, F is Y and Z, a single letter only its own axis.
+    <Fact>
+    Public Sub LanromexDirectionOfCheckNamesTheCheckedAxes()
+        Dim axes = Function(letter As String)
+                       Dim id As New ClsLanromexIDAttributes() With {.DirectionOfCheck = letter}
+                       Return {id.IsXInDirectionOfCheck(), id.IsYInDirectionOfCheck(), id.IsZInDirectionOfCheck()}
+                   End Function
+        Assert.Equal({True, True, False}, axes("P"))
+        Assert.Equal({False, True, True}, axes("F"))
+        Assert.Equal({True, True, True}, axes("A"))
+        Assert.Equal({False, False, True}, axes("Z"))
+    End Sub
+
+    ' The settings are saved as XML with the company by name (the converter's settings file).
+    <Fact>
+    Public Sub SettingsAreSavedAsXmlWithTheCompanyByName()
+        Dim file As String = Path.GetTempFileName()
+        Try
+            Dim settings As New oCSVSettings With {.Firma = Common.CommonEnumerations.ENUM_COMPANIES.CATIA}
+            settings.XMLSerialize(file)
+            Dim xml = XDocument.Load(file)
+            Assert.Equal("oCSVSettings", xml.Root.Name.LocalName)
+            Assert.Equal("CATIA", xml.Root.Element("Firma").Value)
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
 End Class

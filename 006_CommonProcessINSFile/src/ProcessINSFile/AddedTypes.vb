@@ -214,6 +214,11 @@ Namespace ProcessINSFile
         Public Property DA As Double
         Public Property H As Double
         Public Property IsMeasureBasePlane As Boolean
+        ' Head diameters and the heights of the two parts (008's cap-nut writers read them).
+        Public Property D1 As Double
+        Public Property D2 As Double
+        Public Property H1 As Double
+        Public Property H2 As Double
     End Class
 
     ''' <summary>A thread: core diameter D and outer diameter DA.</summary>

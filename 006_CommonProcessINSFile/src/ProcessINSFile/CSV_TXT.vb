@@ -77,7 +77,7 @@ Namespace ProcessINSFile
             If arr.Length >= 5 Then
                 If Not String.IsNullOrEmpty(arr(4)) Then
                     If arr(4).StartsWith("+-") Then
-                        Me.Upper = ClsCSVFeatures.ToMTAFormattedString(arr(4).Replace("+", ""), 3)
+                        Me.Upper = ClsCSVFeatures.ToMTAFormattedString(arr(4).Replace("+-", ""), 3)
                     Else
                         Me.Upper = ClsCSVFeatures.ToMTAFormattedString(arr(4), 3)
                     End If

@@ -372,9 +372,9 @@ Namespace ProcessINSFile
                         End Select
 
 
-                        ' The comment is optional. Each call appends to TXT.Items, so reading the
-                        ' same row twice adds it twice.
-                        If ImportDictionary.ContainsKey("IPE.Comment.Text") Then
+                        ' The comment is optional. The reader reads ABS/DIST/SPT/FRM rows twice, so
+                        ' a comment already taken from this row is not added again.
+                        If ImportDictionary.ContainsKey("IPE.Comment.Text") AndAlso Not TXT.Items.Contains(ImportDictionary("IPE.Comment.Text")) Then
 
                             Dim str = ImportDictionary("IPE.Comment.Text")
 

@@ -59,6 +59,9 @@ Namespace ProcessINSFile
         ''' MathAttibutesMTA stay Nothing.
         ''' </summary>
         Public Sub New(ByVal CSVFeature As ClsCSVFeature)
+            ' The default block of the other constructors first: the setters below write into
+            ' FeatureData, and mirroring into UnflippedSurfaceVector.
+            Me.New()
             Try
                 If CSVFeature.TorlaRiaIDAttributes IsNot Nothing Then
                     Me.TorlaRiaIDAttributes = CSVFeature.TorlaRiaIDAttributes.Clone

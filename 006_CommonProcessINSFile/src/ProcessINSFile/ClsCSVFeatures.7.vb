@@ -324,10 +324,10 @@ Partial Public Class ClsCSVFeatures
             End Select
 
             'hier gehts auf dem Thread los; nachdem der String aufgebaut ist
-            Einlesen_VonStringList(insFileInfo, ImportLinesFromCSVFileList, locAllCSVFeatures, Operation, i_AsyncWorker, e)
+            If Not Einlesen_VonStringList(insFileInfo, ImportLinesFromCSVFileList, locAllCSVFeatures, Operation, i_AsyncWorker, e) Then Return False
 
-            ' Reached only when nothing threw into this method's Catch. Otherwise the method
-            ' returns False.
+            ' Reached only when the lines were read and nothing threw into this method's Catch.
+            ' Otherwise the method returns False.
             Status = True
         Catch ex As Exception
             MessageBox.Show(ex.Message & ControlChars.NewLine & ControlChars.NewLine & "Zeile " & (CurrentLine + 1).ToString, strMessage, MessageBoxButton.OK, MessageBoxImage.Exclamation)

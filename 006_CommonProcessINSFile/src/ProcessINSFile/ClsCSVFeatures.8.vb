@@ -30,8 +30,8 @@ Partial Public Class ClsCSVFeatures
             Dim _Firma As ENUM_COMPANIES = CSVSettings.Firma
             Select Case CSVSettings.Firma
                 Case ENUM_COMPANIES.GM
-                    ' These three Firma values go to their own readers, and all others go through
-                    ' the command parser below. The generic reader's result is returned as is. The
+                    ' These Firma values go to their own readers, and all others go through
+                    ' the command parser below. The generic and NORRALOR results are returned as is. The
                     ' other two return True once their call completes without throwing.
                     GM_CSV.Einlesen(FI, al, CSVSettings.SelectedLanguage, locAllCSVFeatures, i_AsyncWorker)
                     b_ReturnValue = True
@@ -41,6 +41,8 @@ Partial Public Class ClsCSVFeatures
                     b_ReturnValue = True
                 Case ENUM_COMPANIES.Generisch
                     b_ReturnValue = Generic_CSV.Einlesen(FI, al, CSVSettings.SelectedLanguage, locAllCSVFeatures, i_AsyncWorker)
+                Case ENUM_COMPANIES.ENUM_NORRALOR
+                    b_ReturnValue = NORRALOR_CSV.Einlesen(FI, al, CSVSettings.SelectedLanguage, locAllCSVFeatures, i_AsyncWorker)
                 Case Else
                     Dim strLanguage As String = CSVSettings.SelectedLanguage
                     ' GMT_XL1

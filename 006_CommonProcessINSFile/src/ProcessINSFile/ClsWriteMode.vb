@@ -21,6 +21,10 @@ Namespace ProcessINSFile
         PCDAutoFEATURE
         PCDConstruction
         PCDFeature
+        CSVType
+        FDATAOrRMESSFormat
+        POP_GridReturnPlaneList
+        VCFilz_PublicStructure
     End Enum
 
 #End Region ' Regions ================================================================================

@@ -1664,6 +1664,7 @@ Namespace ProcessINSFile
 			PPS
 			TK
 			WEAR
+			LOCHKOORDINATENSYSTEM
 		End Enum
 
 		''' <summary>
@@ -1693,6 +1694,8 @@ Namespace ProcessINSFile
 		Public Enum ENUM_POINTTYP
 			SURFACE
 			VECTOR
+			SURFACEPOINT = SURFACE
+			VECTORPOINT = VECTOR
 		End Enum
 
 		Public Enum ENUM_SUCHLAUF
