@@ -1266,6 +1266,8 @@ Public Class IXVIVANIppExport
                                     Dim Feature As ClsFeature = ImportCSVFileFromComment.FeatureList(FeatureID)
 
                                     Feature.GetMeasuredFeature(Me, ImportCSVFileFromComment, cmds.Application)
+                                    ' Measuring resets the operand's Delta; the ranges below are taken over the deltas.
+                                    Feature.Delta = Feature.MeasuredPoint - Feature.NominalPoint
 
                                     FeatureLineList.Add(Feature)
 

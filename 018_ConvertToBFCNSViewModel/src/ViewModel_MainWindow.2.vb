@@ -43,6 +43,8 @@ Partial Public Class ViewModel_MainWindow
             End If
             If e.Cancel Then Return
         Next
+        ' The readers leave Operation unset; only FBHE_AW/FBHL_AW put a file's features in execution order.
+        I_AllCSVFeatures.Operation = ENUM_OPERATION.FBHE_AW
         I_AllCSVFeatures.Create_TheExecutionOrderedLists(I_AsyncWorker, e)
         If e.Cancel Then Return
         Me.FeaturesInExecutionOrder = I_AllCSVFeatures.AllCSVFeaturesAndOperationsInExecutionOrder

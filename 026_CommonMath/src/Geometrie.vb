@@ -52,6 +52,7 @@ Partial Public MustInherit Class Geometrie(Of TP As {Geometrie(Of TP, TV, TPl, T
 #Region "Vektor3"
 
     ''' <summary>A direction or free vector (I, J, K).</summary>
+    <Serializable>
     Partial Public MustInherit Class Vektor3B
 
         Private _I As Double
@@ -247,6 +248,7 @@ Partial Public MustInherit Class Geometrie(Of TP As {Geometrie(Of TP, TV, TPl, T
 #Region "Point"
 
     ''' <summary>A position (X, Y, Z).</summary>
+    <Serializable>
     Partial Public MustInherit Class PointB
 
         Private _X As Double
@@ -365,6 +367,7 @@ Partial Public MustInherit Class Geometrie(Of TP As {Geometrie(Of TP, TV, TPl, T
 #Region "VectorPoint, Plane, Line"
 
     ''' <summary>What VectorPoint, Plane and Line share: a point, a vector, and X..K of the two.</summary>
+    <Serializable>
     Public MustInherit Class PunktRichtungB
 
         Public Property Point As TP = New TP
@@ -427,6 +430,7 @@ Partial Public MustInherit Class Geometrie(Of TP As {Geometrie(Of TP, TV, TPl, T
     End Class
 
     ''' <summary>A point with a direction (a hit with its normal).</summary>
+    <Serializable>
     Partial Public MustInherit Class VectorPointB
         Inherits PunktRichtungB
 
@@ -452,6 +456,7 @@ Partial Public MustInherit Class Geometrie(Of TP As {Geometrie(Of TP, TV, TPl, T
     End Class
 
     ''' <summary>A plane given by a point in it and its normal.</summary>
+    <Serializable>
     Partial Public MustInherit Class PlaneB
         Inherits PunktRichtungB
 
@@ -463,6 +468,7 @@ Partial Public MustInherit Class Geometrie(Of TP As {Geometrie(Of TP, TV, TPl, T
     End Class
 
     ''' <summary>A line given by a point on it and its direction; Length and Name for writing it.</summary>
+    <Serializable>
     Partial Public MustInherit Class LineB
         Inherits PunktRichtungB
 

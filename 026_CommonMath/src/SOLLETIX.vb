@@ -9,6 +9,7 @@ Namespace SOLLETIX
     ''' </summary>
     Public Module Structures
 
+        <Serializable>
         Public Class Vektor3
             Inherits Geometrie(Of Point, Vektor3, Plane, Line, VectorPoint).Vektor3B
 
@@ -32,6 +33,7 @@ Namespace SOLLETIX
             End Operator
         End Class
 
+        <Serializable>
         Public Class Point
             Inherits Geometrie(Of Point, Vektor3, Plane, Line, VectorPoint).PointB
 
@@ -60,6 +62,7 @@ Namespace SOLLETIX
             End Operator
         End Class
 
+        <Serializable>
         Public Class VectorPoint
             Inherits Geometrie(Of Point, Vektor3, Plane, Line, VectorPoint).VectorPointB
 
@@ -80,6 +83,7 @@ Namespace SOLLETIX
             End Operator
         End Class
 
+        <Serializable>
         Public Class Plane
             Inherits Geometrie(Of Point, Vektor3, Plane, Line, VectorPoint).PlaneB
 
@@ -100,6 +104,7 @@ Namespace SOLLETIX
             End Operator
         End Class
 
+        <Serializable>
         Public Class Line
             Inherits Geometrie(Of Point, Vektor3, Plane, Line, VectorPoint).LineB
 

@@ -9,6 +9,7 @@ Namespace WAI
     ''' </summary>
     Public Module Structures
 
+        <Serializable>
         Public Class Vektor3
             Inherits Geometrie(Of Point, Vektor3, Plane, Line, VectorPoint).Vektor3B
 
@@ -28,6 +29,7 @@ Namespace WAI
             End Sub
         End Class
 
+        <Serializable>
         Public Class Point
             Inherits Geometrie(Of Point, Vektor3, Plane, Line, VectorPoint).PointB
 
@@ -52,6 +54,7 @@ Namespace WAI
             End Sub
         End Class
 
+        <Serializable>
         Public Class VectorPoint
             Inherits Geometrie(Of Point, Vektor3, Plane, Line, VectorPoint).VectorPointB
 
@@ -68,6 +71,7 @@ Namespace WAI
             End Sub
         End Class
 
+        <Serializable>
         Public Class Plane
             Inherits Geometrie(Of Point, Vektor3, Plane, Line, VectorPoint).PlaneB
 
@@ -80,6 +84,7 @@ Namespace WAI
             End Sub
         End Class
 
+        <Serializable>
         Public Class Line
             Inherits Geometrie(Of Point, Vektor3, Plane, Line, VectorPoint).LineB
 
@@ -207,11 +212,11 @@ Namespace WAI
             Dim wp As Vektor3 = w.GetOrthoganalProjectedVectorToPlane(a, False)
             Dim r As Double = Diameter / 2.0
             Dim qa As Double = dp.I * dp.I + dp.J * dp.J + dp.K * dp.K
-            If qa < 0.000000001 Then Return result
+            If qa < 0.000000001 Then Return Nothing
             Dim qb As Double = 2.0 * (dp.I * wp.I + dp.J * wp.J + dp.K * wp.K)
             Dim qc As Double = wp.I * wp.I + wp.J * wp.J + wp.K * wp.K - r * r
             Dim disc As Double = qb * qb - 4.0 * qa * qc
-            If disc < 0 Then Return result
+            If disc < 0 Then Return Nothing
             Dim sq As Double = System.Math.Sqrt(disc)
             Dim ts As New List(Of Double) From {(-qb - sq) / (2.0 * qa)}
             If sq > 0.000000001 Then ts.Add((-qb + sq) / (2.0 * qa))
@@ -221,7 +226,8 @@ Namespace WAI
                 Dim h As Double = hv.I * a.I + hv.J * a.J + hv.K * a.K
                 If h >= System.Math.Min(0.0, Depth) - 0.000001 AndAlso h <= System.Math.Max(0.0, Depth) + 0.000001 Then result.Add(p)
             Next
-            Return result
+            ' Nothing when the line misses the mantle: the callers test for Nothing.
+            Return If(result.Count > 0, result, Nothing)
         End Function
 
     End Class

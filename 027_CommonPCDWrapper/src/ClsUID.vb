@@ -5,11 +5,21 @@ Imports PCDLRN
 ''' in. Ids stay valid while commands are inserted or removed around the command, so a writer keeps
 ''' ClsUIDs instead of command positions and finds the command again with FindCommandFromUid.
 ''' </summary>
+<Serializable>
 Public Class ClsUidBase
 
     Public Property Hi As Integer
     Public Property Lo As Integer
+    ' The live part program is not copied with a feature (ADObjectCloner.DeepCopy): a copy keeps Hi and Lo.
+    <NonSerialized> Private _Cmds As Commands
     Public Property Cmds As Commands
+        Get
+            Return _Cmds
+        End Get
+        Set(value As Commands)
+            _Cmds = value
+        End Set
+    End Property
 
     Public Sub New()
     End Sub
@@ -121,6 +131,7 @@ End Class
 ''' ClsUidBase with the structure helpers the writers use: the group that starts at the command,
 ''' the ESP dimension block behind a dimension, the moves of a contour point.
 ''' </summary>
+<Serializable>
 Public Class ClsUID
     Inherits ClsUidBase
 
@@ -273,6 +284,7 @@ End Class
 ''' <summary>
 ''' The ids of several commands, e.g. all commands written into one group.
 ''' </summary>
+<Serializable>
 Public Class ClsUIDs
     Inherits List(Of ClsUID)
 End Class
