@@ -348,13 +348,3 @@ Public Interface IPlanConstFeature
     Inherits IPlanBasicFeature
 End Interface
 
-Namespace ProcessINSFile
-    Partial Public Class ClsCSVFeature
-        ''' <summary>The PC-DMIS type of the feature, as PCDFeatureFeatureType holds it.</summary>
-        Public ReadOnly Property PCDFeatureType As PCDLRN.OBTYPE
-            Get
-                Return PCDFeatureFeatureType
-            End Get
-        End Property
-    End Class
-End Namespace

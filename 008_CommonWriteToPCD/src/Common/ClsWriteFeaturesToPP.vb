@@ -15,19 +15,12 @@ Namespace Global.Common
 Namespace WriteToPCD
 Namespace WriteFeaturesToPP
 Partial Public Class ClsWriteFeaturesToPP
-    Dim myVALVIVIAPlanProperties As ProcessINSFile.AudiplanProperties
-
-    ''' <summary>
-    ''' This is the target of every write except the coordinate and vector writes in
-    ''' UpdateAutoElementKoordinatenUndVektor, and it must be set before those methods run.
-    ''' </summary>
-    Dim cmd As PCDLRN.Command
 
     ''' <summary>
     ''' Writes point, surface vector and secondary vector into curCmd. DCC features also get their
     ''' type parameters, and constructed features get the vector in three field sets.
     ''' </summary>
-    Public Sub UpdateAutoElementKoordinatenUndVektor(ByVal curEl As ProcessINSFile.PMPFeature, ByVal curCmd As PCDLRN.Command)
+    Public Sub UpdateAutoElementKoordinatenUndVektor(ByVal curEl As ProcessINSFile.ProcessINSFile.PMPFeature, ByVal curCmd As PCDLRN.Command)
         Try
             If curCmd.IsDCCFeature Then
                 Dim myPointData As PCDLRN.PointData = CType(CreateObject("PCDLRN.PointData"), PCDLRN.PointData)
@@ -97,7 +90,7 @@ Partial Public Class ClsWriteFeaturesToPP
     ''' Writes only the secondary vector into cmd, using dataset 2 where the other methods use 100.
     ''' Types other than edge, slot and stud are left unchanged.
     ''' </summary>
-    Public Sub UpdateAutoElement_NebenVektor(ByVal curEl As ProcessINSFile.PMPFeature)
+    Public Sub UpdateAutoElement_NebenVektor(ByVal curEl As ProcessINSFile.ProcessINSFile.PMPFeature)
         Try
             Dim myPointData As PCDLRN.PointData = CType(CreateObject("PCDLRN.PointData"), PCDLRN.PointData)
             Dim myFeatCmd As PCDLRN.FeatCmd = cmd.FeatureCommand
@@ -136,7 +129,7 @@ Partial Public Class ClsWriteFeaturesToPP
             If cmd.IsDCCFeature Then
                 Dim myFeatCmd As PCDLRN.FeatCmd = cmd.FeatureCommand
                 Dim myPointData As PCDLRN.PointData = TryCast(CreateObject("PCDLRN.PointData"), PCDLRN.PointData)
-                Select Case curCSVFeature.PCDFeatureType
+                Select Case curCSVFeature.PCDFeatureFeatureType
                     Case 650, 651
                         myFeatCmd.PutVector(CType(2002, PCDLRN.FVECTOR_TYPES), CType(100, PCDLRN.FDATA_DATASET),
                                             curCSVFeature.I1, curCSVFeature.J1, curCSVFeature.K1)
@@ -276,7 +269,7 @@ Partial Public Class ClsWriteFeaturesToPP
     ''' Applies the IPD defaults for the feature type to cmd, then overwrites size and secondary
     ''' vector from the plan feature.
     ''' </summary>
-    Public Sub SchreibeAutoElement_Parameter(ByVal elPMP As ProcessINSFile.PMPFeature)
+    Public Sub SchreibeAutoElement_Parameter(ByVal elPMP As ProcessINSFile.ProcessINSFile.PMPFeature)
         Dim myFunctionName As String = String.Format(CultureInfo.CurrentCulture, "{0} - {1}",
                                                      "WriteFeaturesToPP",
                                                      "SchreibeAutoElement_Parameter")
@@ -291,7 +284,7 @@ Partial Public Class ClsWriteFeaturesToPP
 
             ' Dialogwerte werden aus IPD-Datei gelesen
             Select Case elPMP.PCDFeaturetyp
-                Case ProcessINSFile.PCDObjektTyp.Bohrung_650, ProcessINSFile.PCDObjektTyp.Zapfen_651
+                Case PCDObjektTyp.Bohrung_650, PCDObjektTyp.Zapfen_651
                     ' The defaults come first so that the vector and size written after them are
                     ' the values that remain.
                     Auto_RoundslotMitIPDDefaultsFüllen()
@@ -314,7 +307,7 @@ Partial Public Class ClsWriteFeaturesToPP
                         myPointData.X = 20
                         myFeatCmd.PutData(myPointData, CType(14, PCDLRN.FDATA_TYPES), CType(100, PCDLRN.FDATA_DATASET), CType(13, PCDLRN.FDATA_COORDSYS), "", CType(0, PCDLRN.ENUM_PLANE_TYPE))
                     End If
-                Case ProcessINSFile.PCDObjektTyp.Kreis_648
+                Case PCDObjektTyp.Kreis_648
                     Auto_CircleMitIPDDefaultsFüllen()
                     myFeatCmd.PutVector(CType(29, PCDLRN.FVECTOR_TYPES), CType(100, PCDLRN.FDATA_DATASET), elPMP.XNebenachseVec, elPMP.YNebenachseVec, elPMP.ZNebenachseVec)
                     If elPMP.DVal > 0.0 Then
@@ -324,7 +317,7 @@ Partial Public Class ClsWriteFeaturesToPP
                         myPointData.X = 10
                         myFeatCmd.PutData(myPointData, CType(6, PCDLRN.FDATA_TYPES), CType(100, PCDLRN.FDATA_DATASET), CType(13, PCDLRN.FDATA_COORDSYS), "", CType(0, PCDLRN.ENUM_PLANE_TYPE))
                     End If
-                Case ProcessINSFile.PCDObjektTyp.Kugel_657
+                Case PCDObjektTyp.Kugel_657
                     Auto_SphereMitIPDDefaultsFüllen()
                     If elPMP.DVal > 0.0 Then
                         myPointData.X = elPMP.DVal

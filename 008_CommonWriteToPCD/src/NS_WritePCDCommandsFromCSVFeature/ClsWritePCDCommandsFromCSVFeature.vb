@@ -51,7 +51,7 @@ Namespace NS_WritePCDCommandsFromCSVFeature
         ''' because the settings are read from it. If any step throws, the message box is shown and
         ''' the remaining helpers stay Nothing.
         ''' </summary>
-        Public Sub New(ByVal CSVFeatureToBeWrittenToPP As ClsCSVFeature, ByVal AsyncBackgroundWorker As ComponentModel.BackgroundWorker)
+        Public Sub New(ByVal CSVFeatureToBeWrittenToPP As ClsCSVFeature, ByVal AsyncBackgroundWorker As System.ComponentModel.BackgroundWorker)
             Try
 
                 Me.CSVFeature = CSVFeatureToBeWrittenToPP
@@ -967,7 +967,7 @@ Namespace NS_WritePCDCommandsFromCSVFeature
         ''' writer instance. Returns Cmd unchanged when this feature has no NorralorAttributes or the
         ''' collection is Nothing.
         ''' </summary>
-        Public Function Schreibe_MessbareZylinderbohrungen(ByRef Cmd As PCDLRN.Command, ByVal MessbareTieflochbohrungCollection As ICSVFeatures, ByVal AsyncBackgroundWorker As ComponentModel.BackgroundWorker) As PCDLRN.Command
+        Public Function Schreibe_MessbareZylinderbohrungen(ByRef Cmd As PCDLRN.Command, ByVal MessbareTieflochbohrungCollection As ICSVFeatures, ByVal AsyncBackgroundWorker As System.ComponentModel.BackgroundWorker) As PCDLRN.Command
 
             Dim ClassName As String = String.Empty
 
@@ -1129,7 +1129,7 @@ Namespace NS_WritePCDCommandsFromCSVFeature
 
                 ' With an active laser probe the laser variant of the type is added, otherwise the
                 ' tactile one. The new command becomes Cmd.
-                Select Case CSVFeature.PCDFeatureType
+                Select Case CSVFeature.PCDFeatureFeatureType
                     Case OBTYPE.VECTORCMD, OBTYPE.MEASPTCMD
                         If VerifyIf.IsLaserProbeActive(Cmd) Then
                             Cmd = Cmds.Add(OBTYPE.MEASLASERSURFCMD, True)
@@ -1811,7 +1811,7 @@ Namespace NS_WritePCDCommandsFromCSVFeature
 
                 Dim tmpAlignmentName As String = Cmd.Parent.CurrentAlignment.ID.Split(":"c)(0)
 
-                Select Case CSVFeature.PCDFeatureType
+                Select Case CSVFeature.PCDFeatureFeatureType
                     Case OBTYPE.VECTORCMD, OBTYPE.MEASPTCMD
                         If VerifyIf.IsLaserProbeActive(Cmd) Then
                             Cmd = Cmds.Add(OBTYPE.MEASLASERSURFCMD, True)

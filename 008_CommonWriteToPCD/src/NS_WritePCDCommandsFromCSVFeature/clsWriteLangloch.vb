@@ -213,14 +213,14 @@ Namespace NS_WritePCDCommandsFromCSVFeature
                                                                      "Ausgabe Rechtecklochmittelpunkt, sowie optional Länge und Breite"
                                                                      },
                                                                      CSVFeature,
-                                                                     ProcessINSFile.ENUM_SCHRITT.Schritt38)
+                                                                     ProcessINSFile.ProcessINSFile.ENUM_SCHRITT.Schritt38)
                 Else
                     Schreibe_DMISLikeToPP.Schreibe_KommentarNoReport(cmd,
                                                                      {
                                                                      "Schritt 38: Projektion von Symmetriepunkt 6 auf die Istebene 1 und Ausgabe Rechtecklochmittelpunkt"
                                                                      },
                                                                      CSVFeature,
-                                                                     ProcessINSFile.ENUM_SCHRITT.Schritt38)
+                                                                     ProcessINSFile.ProcessINSFile.ENUM_SCHRITT.Schritt38)
                 End If
 
                 WritePCDCommandsFromCSVFeature.SchreibeProjection.LanglochInEbene(cmd,

@@ -44,7 +44,7 @@ Namespace PMPLocalization
             ' <ApplicationData>\<CompanyName>\<ProductName>\AudiplanPMPKonverter.de-DE.resx.
             ' Changing either attribute moves both files to a new folder, and files in the old
             ' folder are then neither read nor rewritten.
-            DI = New DirectoryInfo(System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData) + "\" + Application.CompanyName + "\" + Application.ProductName)
+            DI = New DirectoryInfo(System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData) + "\" + System.Windows.Forms.Application.CompanyName + "\" + System.Windows.Forms.Application.ProductName)
             ' The write paths are identical to the read paths set below, so Make_ResX overwrites
             ' exactly the files the readers open. The de-DE and en-GB suffixes are only part of
             ' the file names; the file is selected by the codes "de" and "gb", not by culture.
@@ -81,7 +81,7 @@ Namespace PMPLocalization
         ''' The whole file is parsed from its start on every call, so each lookup costs one full
         ''' read.
         ''' </summary>
-        Public Function Read_ResX_Image(ByVal language As String, ByVal key As String) As Image
+        Public Function Read_ResX_Image(ByVal language As String, ByVal key As String) As System.Drawing.Image
             Dim rr As System.Resources.ResXResourceReader
             ' Only "de" selects the German file. "gb", any other value, and Nothing all select the
             ' English file. Select Case compares under the file's Option Compare setting, so with
@@ -107,7 +107,7 @@ Namespace PMPLocalization
                 ' If the value stored under key is not an Image, this CType throws
                 ' InvalidCastException instead of returning Nothing.
                 If DictEntry.Key.ToString = key Then
-                    Return (CType(DictEntry.Value, Image))
+                    Return (CType(DictEntry.Value, System.Drawing.Image))
                 End If
             End While
             rr.Close()

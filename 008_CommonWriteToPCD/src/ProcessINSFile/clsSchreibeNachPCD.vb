@@ -1,6 +1,6 @@
 Imports Common.ProcessINSFile.ProcessINSFile
 
-Namespace ProcessINSFile
+Namespace NS_WritePCDCommandsFromOPR
 
     ''' <summary>
     ''' Serializable so instances can be serialized; both CSVFeature and PrehitRetract are then

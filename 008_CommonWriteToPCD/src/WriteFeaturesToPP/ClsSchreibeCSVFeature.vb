@@ -228,7 +228,6 @@ Namespace WriteFeaturesToPP
 
                         If _StatusBarInfo IsNot Nothing AndAlso _StatusBarInfo.AnyKindOfObject Is Nothing Then
                             _StatusBarInfo.AnyKindOfObject = CSVFeature
-                            Stop
                         End If
                     Else
                         ' Leaving here skips the group, the RPS logic and the update of
@@ -309,7 +308,6 @@ Namespace WriteFeaturesToPP
                 ' Cancellation is checked only after a whole feature has been written.
                 If AsyncWorker.CancellationPending = True Then
                     e.Cancel = True
-                    Stop
                 End If
 
 Schreibe_CSVFeature_Exit:

@@ -85,7 +85,7 @@ Public Class ClsSchreibeDmisLikeTELRILIN
             ' ID is passed along.
             Dim curZZFeature As ClsCSVFeature = TryCast(curCSVFeature.Clone, ClsCSVFeature)
             curZZFeature.CSVFeatureName = cmd.ID
-            Schreibe_DMISLikeToPP.Schreibe_ZugehörendesQualitätskriteriumFürCSVFeature(cmd, curZZFeature, , , curCSVFeature.ID)
+            Schreibe_DMISLikeToPP.Schreibe_ZugehörendesQualitätskriteriumFürCSVFeature(cmd, curZZFeature, Nothing, , curCSVFeature.ID)
 
         Catch ex As Exception
             MessageBox.Show(ex.Message, currentFunctionName, MessageBoxButton.OK, MessageBoxImage.Exclamation)

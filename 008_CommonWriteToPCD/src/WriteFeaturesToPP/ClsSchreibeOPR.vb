@@ -430,7 +430,6 @@ Public Class ClsSchreibeOPR
                 ' fully written.
                 If AsyncWorker.CancellationPending Then
                     e.Cancel = True
-                    System.Diagnostics.Debugger.Break()
                 End If
             End With 'CurCSVFeature
 

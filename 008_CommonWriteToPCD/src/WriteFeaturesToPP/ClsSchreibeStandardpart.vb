@@ -63,7 +63,7 @@ Namespace WriteFeaturesToPP
                         Case "TELRILIN_LC"
 
                         Case Else
-                            Module_OffsetAusrichtung.Schreibe_Ausrichtung_Offset_Thickness(cmd, curCSVFeature, True)
+                            Module_OffsetAusrichtung.Schreibe_Ausrichtung_Offset_Thickness(cmd, curCSVFeature, True, False, True)
                     End Select
                 End If
 
@@ -282,7 +282,7 @@ Namespace WriteFeaturesToPP
                     ' The thickness offset set before the strategy is taken back here. Both steps
                     ' skip TELRILIN_LC, so they always come in pairs.
                     If curCSVFeature.IsMarkedForFlipVector Then
-                        Module_OffsetAusrichtung.Schreibe_Ausrichtung_Offset_Thickness(cmd, curCSVFeature, False)
+                        Module_OffsetAusrichtung.Schreibe_Ausrichtung_Offset_Thickness(cmd, curCSVFeature, False, False, False)
                     End If
 
 

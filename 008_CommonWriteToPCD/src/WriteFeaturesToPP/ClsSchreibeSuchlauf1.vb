@@ -60,7 +60,7 @@ Namespace WriteFeaturesToPP
             Try
 
                 Dim PPCmds As PCDLRN.Commands = CType(cmd.Parent, PCDLRN.Commands)
-                Dim curPrePoint As Point = GetCurrentPrehit(cmd)
+                Dim curPrePoint As Double = GetCurrentPrehit(cmd)
 
                 ''--* read out generic measplan feature name
                 Dim MessStrategieName As String = curCSVFeature.GetMessStrategyName
@@ -402,7 +402,7 @@ Namespace WriteFeaturesToPP
 
             Try
                 Dim PPCmds As PCDLRN.Commands = CType(cmd.Parent, PCDLRN.Commands)
-                Dim curPrePoint As Point = GetCurrentPrehit(cmd)
+                Dim curPrePoint As Double = GetCurrentPrehit(cmd)
                 Dim NormalVector As New Vektor3
 
                 ' With IsRotateToPlaneKS the plane normal is used, otherwise the feature normal.

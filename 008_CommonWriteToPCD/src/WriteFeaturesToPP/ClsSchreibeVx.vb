@@ -53,10 +53,10 @@ Public Class ClsSchreibeVx
                     ' Midpoint between the two referenced features. Its tolerance check is written
                     ' next, after the construction.
                     ClsSharedSchreibeFeature.CONST_MID_POINT(cmd, curP, curV, feature1, feature2, curCSVFeature.CSVFeatureName, curCSVFeature.ArmAssignment)
-                    Schreibe_DMISLikeToPP.Schreibe_ZugehörendesQualitätskriteriumFürCSVFeature(cmd, curCSVFeature)
+                    Schreibe_DMISLikeToPP.Schreibe_ZugehörendesQualitätskriteriumFürCSVFeature(cmd, curCSVFeature, Nothing)
                 Case "PLN"
                     Schreibe_DMISLikeToPP.Schreibe_CONST_BF_PLANE(cmd, curOPR, curCSVFeature.ArmAssignment)
-                    Schreibe_DMISLikeToPP.Schreibe_ZugehörendesQualitätskriteriumFürCSVFeature(cmd, curCSVFeature)
+                    Schreibe_DMISLikeToPP.Schreibe_ZugehörendesQualitätskriteriumFürCSVFeature(cmd, curCSVFeature, Nothing)
 
 
                 ' These two delegate to VB and VE, which report their own errors under their own

@@ -162,7 +162,6 @@ Namespace WriteFeaturesToPP
                             Case ProcessINSFile.ProcessINSFile.NORMTEILTYP.TELRILIN_PRF_INS
                                 Select Case ClsWriteMode.IsWrittenAS
                                     Case ClsWriteMode.ENUM_WRITTEN_AS.CSVType, ClsWriteMode.ENUM_WRITTEN_AS.FDATAOrRMESSFormat
-                                        Stop
                                         If Localize IsNot Nothing Then
 
                                             ViewModelBase_Feature.ReasonWhyFeatureCouldNotBeWritten =

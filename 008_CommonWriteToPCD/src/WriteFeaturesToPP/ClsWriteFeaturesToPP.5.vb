@@ -202,7 +202,7 @@ Namespace WriteFeaturesToPP
                 cmds.InsertionPointAfter(cmd)
                 ' Type and arm are stored on the CSV feature itself, so they stay changed
                 ' after this call.
-                curPair.CSVFeature.PCDFeatureType = CType(641, PCDLRN.OBTYPE)
+                curPair.CSVFeature.PCDFeatureFeatureType = CType(641, PCDLRN.OBTYPE)
                 curPair.CSVFeature.ArmAssignment = ArmAssignment
                 ' An empty sRmeas marks the first point of the chain, which is then measured
                 ' against the current alignment.

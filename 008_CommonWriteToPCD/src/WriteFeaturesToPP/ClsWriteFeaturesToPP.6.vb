@@ -47,7 +47,7 @@ Partial Public Class ClsWriteFeaturesToPP
                     ' For IXVIVAN the dimension name also gets the label indicator in front. For
                     ' every other company the name stays prefix plus feature name, for example
                     ' "X_" and "P12" give "X_P12".
-                    sDim = IXVIVANIppFeatureLabelIndicator & sAxisPrefix & curCSVFeature.CSVFeatureName
+                    sDim = SharedStrings.IXVIVANIppFeatureLabelIndicator & sAxisPrefix & curCSVFeature.CSVFeatureName
             End Select
 
             Select Case sAxisPrefix
@@ -58,7 +58,7 @@ Partial Public Class ClsWriteFeaturesToPP
                             ' exists, both values stay empty and the function returns without
                             ' writing anything.
                             If Not curCSVFeature.TG Is Nothing AndAlso Not curCSVFeature.TG.TolItems Is Nothing Then
-                                Dim tmpTolItem As ProcessINSFile.CSV_TOL = curCSVFeature.TG.TolItems.FindByType("10")
+                                Dim tmpTolItem As ProcessINSFile.ProcessINSFile.CSV_TOL = curCSVFeature.TG.TolItems.FindByType("10")
                                 If Not tmpTolItem Is Nothing Then
                                     sMinCSVToleranceValue = tmpTolItem.Lower
                                     sMaxCSVToleranceValue = tmpTolItem.Upper
@@ -76,7 +76,7 @@ Partial Public Class ClsWriteFeaturesToPP
                     Select Case curCSVFeature.CSVSettings.Firma
                         Case ENUM_COMPANIES.Evlelix
                             If Not curCSVFeature.TG Is Nothing AndAlso Not curCSVFeature.TG.TolItems Is Nothing Then
-                                Dim tmpTolItem As ProcessINSFile.CSV_TOL = curCSVFeature.TG.TolItems.FindByType("11")
+                                Dim tmpTolItem As ProcessINSFile.ProcessINSFile.CSV_TOL = curCSVFeature.TG.TolItems.FindByType("11")
                                 If Not tmpTolItem Is Nothing Then
                                     sMinCSVToleranceValue = tmpTolItem.Lower
                                     sMaxCSVToleranceValue = tmpTolItem.Upper
@@ -90,7 +90,7 @@ Partial Public Class ClsWriteFeaturesToPP
                     Select Case curCSVFeature.CSVSettings.Firma
                         Case ENUM_COMPANIES.Evlelix
                             If Not curCSVFeature.TG Is Nothing AndAlso Not curCSVFeature.TG.TolItems Is Nothing Then
-                                Dim tmpTolItem As ProcessINSFile.CSV_TOL = curCSVFeature.TG.TolItems.FindByType("12")
+                                Dim tmpTolItem As ProcessINSFile.ProcessINSFile.CSV_TOL = curCSVFeature.TG.TolItems.FindByType("12")
                                 If Not tmpTolItem Is Nothing Then
                                     sMinCSVToleranceValue = tmpTolItem.Lower
                                     sMaxCSVToleranceValue = tmpTolItem.Upper
@@ -105,7 +105,7 @@ Partial Public Class ClsWriteFeaturesToPP
                     Select Case curCSVFeature.CSVSettings.Firma
                         Case ENUM_COMPANIES.Evlelix
                             If Not curCSVFeature.TG Is Nothing AndAlso Not curCSVFeature.TG.TolItems Is Nothing Then
-                                Dim tmpTolItem As ProcessINSFile.CSV_TOL = curCSVFeature.TG.TolItems.FindByType("4")
+                                Dim tmpTolItem As ProcessINSFile.ProcessINSFile.CSV_TOL = curCSVFeature.TG.TolItems.FindByType("4")
                                 If Not tmpTolItem Is Nothing Then
                                     sMinCSVToleranceValue = tmpTolItem.Lower
                                     sMaxCSVToleranceValue = tmpTolItem.Upper
@@ -226,7 +226,7 @@ Partial Public Class ClsWriteFeaturesToPP
     ''' features.
     ''' </summary>
     Public Shared Sub Schreibe_VA_AlsGenericFeature(ByRef cmd As PCDLRN.Command,
-                                                    curOPR As ProcessINSFile.CSV_OPR)
+                                                    curOPR As ProcessINSFile.ProcessINSFile.CSV_OPR)
         Try
 
             Dim curCSVOriginalFeature As ClsCSVFeature = curOPR.CSVFeature
@@ -261,7 +261,7 @@ Partial Public Class ClsWriteFeaturesToPP
     ''' Handles exactly two features. Other counts throw, and the error is shown.
     ''' </summary>
     Public Shared Sub Schreibe_VB(ByRef cmd As PCDLRN.Command,
-                                  curOPR As ProcessINSFile.CSV_OPR)
+                                  curOPR As ProcessINSFile.ProcessINSFile.CSV_OPR)
         Try
 
             Dim curCSVOriginalFeature As ClsCSVFeature = curOPR.CSVFeature
@@ -314,7 +314,7 @@ Partial Public Class ClsWriteFeaturesToPP
     ''' the criterion would evaluate the criterion in "WKS".
     ''' </summary>
     Public Shared Sub Schreibe_VE(ByRef cmd As PCDLRN.Command,
-                                  curOPR As ProcessINSFile.CSV_OPR)
+                                  curOPR As ProcessINSFile.ProcessINSFile.CSV_OPR)
         Try
 
             Dim curCSVOriginalFeature As ClsCSVFeature = curOPR.CSVFeature
@@ -367,7 +367,7 @@ Partial Public Class ClsWriteFeaturesToPP
     ''' the OPR name contains "_VB".
     ''' </summary>
     Public Shared Sub Schreibe_VH(ByRef cmd As PCDLRN.Command,
-                                  curOPR As ProcessINSFile.CSV_OPR)
+                                  curOPR As ProcessINSFile.ProcessINSFile.CSV_OPR)
         Try
 
             Dim curCSVOriginalFeature As ClsCSVFeature = curOPR.CSVFeature

@@ -167,7 +167,7 @@ Namespace WriteFeaturesToPP
                 cmds.InsertionPointAfter(cmd)
 
                 ' From here on, cmd refers to the new feature, so later writes continue after it.
-                cmd = cmds.Add(curCSVFeature.PCDFeatureType, True)
+                cmd = cmds.Add(curCSVFeature.PCDFeatureFeatureType, True)
 
                 ' The arm is assigned before the master arm is set below.
                 Sub_AssignArm(cmd, curCSVFeature.ArmAssignment, False)
@@ -192,7 +192,7 @@ Namespace WriteFeaturesToPP
                     'Mit Defaults aus IPD füllen
                     'Default in Tabelleneinstellungen
 
-                    Select Case curCSVFeature.PCDFeatureType
+                    Select Case curCSVFeature.PCDFeatureFeatureType
                         Case PCDLRN.OBTYPE.ot_DCC_Circle
                             Auto_CircleMitIPDDefaultsFüllen()
 
@@ -321,7 +321,7 @@ Namespace WriteFeaturesToPP
                     'Variante "Feste Vektoren" vs "Variable Vektoren"
                     curCmd.SetToggleString(1, PCDLRN.ENUM_FIELD_TYPES.ft_SuppRad2)
 
-                    Select Case curCSVFeature.PCDFeatureType()
+                    Select Case curCSVFeature.PCDFeatureFeatureType
                         ' Surface features take their support normal from I1, J1, K1. All other
                         ' DCC types use the same I, J, K for both the normal and the end normal.
                         Case PCDLRN.OBTYPE.ot_DCCSurface

@@ -362,7 +362,7 @@ Namespace WriteFeaturesToPP
             .XVec = CDbl(CurCSVFeature.I),
             .YVec = CDbl(CurCSVFeature.J),
             .ZVec = CDbl(CurCSVFeature.K),
-            .PCDFeaturetyp = CurCSVFeature.PCDFeatureType
+            .PCDFeaturetyp = CurCSVFeature.PCDFeatureFeatureType
             }
       Catch ex As Exception
         MessageBox.Show(ex.Message, "ConvertCSVToPMPFeatures", MessageBoxButtons.OK, MessageBoxIcon.Warning)

@@ -2,8 +2,8 @@ Imports Common.WriteToPCD.WriteFeaturesToPP.Schreibe_DMISLikeToPP
 Imports PCDLRN
 
 Namespace WriteFeaturesToPP
-Public Class GetNextID
-    Public Shared ReadOnly Property GetNextPointID(curCSVFeature As ProcessINSFile.ProcessINSFile.ClsCSVFeature, Cmd As Command) As String
+Partial Public Module GetID
+    Public ReadOnly Property GetNextPointID(curCSVFeature As ProcessINSFile.ProcessINSFile.ClsCSVFeature, Cmd As Command) As String
         Get
             GetNextPointID = String.Empty
             Try
@@ -40,7 +40,7 @@ Public Class GetNextID
     'Return     Nächste freie ID(sLR+sConstCmdID+iCounterID)-->"LPZ5", etc.
     '           ""               := Sonst (Fehler)
     '                *******************************************************************
-    Public Shared Function Get_NextAvailableCmdIDInPartProgram(sLR As String, sConstCmdID As String, ByRef iCounterID As Integer, Cmd As Command) As String
+    Public Function Get_NextAvailableCmdIDInPartProgram(sLR As String, sConstCmdID As String, ByRef iCounterID As Integer, Cmd As Command) As String
 
         Get_NextAvailableCmdIDInPartProgram = "" 'Default
 
@@ -87,5 +87,5 @@ Public Class GetNextID
         End Try
     End Function
 
-End Class
+End Module
 End Namespace

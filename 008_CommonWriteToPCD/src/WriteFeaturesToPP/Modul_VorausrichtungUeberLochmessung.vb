@@ -32,7 +32,7 @@ Namespace WriteFeaturesToPP
     ''' is handed back through cmd, and the number of hits in LageBestHits (3, 4 or 6) selects the
     ''' measuring method.
     ''' </summary>
-    Public Function Schreibe_Ausrichtung_VorausrichtungÜberLochmessung(ByRef cmd As PCDLRN.Command, curCSVFeature As ProcessINSFile.ClsCSVFeature, ByRef LageBestHits As clsVWHits) As String
+    Public Function Schreibe_Ausrichtung_VorausrichtungÜberLochmessung(ByRef cmd As PCDLRN.Command, curCSVFeature As ProcessINSFile.ProcessINSFile.ClsCSVFeature, ByRef LageBestHits As clsVWHits) As String
       Dim strTmp As String = String.Empty
       Dim cmds As PCDLRN.Commands
 
@@ -44,12 +44,12 @@ Namespace WriteFeaturesToPP
           Select Case curCSVFeature.EnumVWMP
             ' These measuring methods get no "LAGEBESTIMMUNG" heading comment, and all other
             ' methods do.
-            Case ProcessINSFile.ENUM_VWMP.VW_Messuhr,
-                 ProcessINSFile.ENUM_VWMP.VW_HIT,
-                 ProcessINSFile.ENUM_VWMP.VW_LSR_KST,
-                 ProcessINSFile.ENUM_VWMP.VW_Messuhr_HA,
-                 ProcessINSFile.ENUM_VWMP.VW_Messuhr_LB,
-                 ProcessINSFile.ENUM_VWMP.VW_HandMessuhr_zylinder3Punkt
+            Case ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr,
+                 ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_HIT,
+                 ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_LSR_KST,
+                 ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr_HA,
+                 ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr_LB,
+                 ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_HandMessuhr_zylinder3Punkt
             Case Else
               Schreibe_DMISLikeToPP.Schreibe_KommentarNoReport(cmd, "$$ LAGEBESTIMMUNG FUER " & curCSVFeature.CSVFeatureName, curCSVFeature.ArmAssignment)
           End Select
@@ -85,8 +85,8 @@ Namespace WriteFeaturesToPP
               Select Case curCSVFeature.MST.StrategyName
                 Case "TELRILIN_CA", "TELRILIN_CB", "TELRILIN_GA"
                   Select Case curCSVFeature.EnumVWMP
-                    Case ProcessINSFile.ENUM_VWMP.VW_HIT, ProcessINSFile.ENUM_VWMP.VW_LSR_KST
-                      Schreibe_DMISLikeToPP.Schreibe_KommentarNoReport(cmd, New String() {"Schritt 16: Messung des Rundloches als Kreis mit 3 Punkten bei einer Eintauchtiefe von", "0,3 mm bei Stahl, 0,5 mm bei Aluminium "}, curCSVFeature, ProcessINSFile.ENUM_SCHRITT.Schritt_16)
+                    Case ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_HIT, ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_LSR_KST
+                      Schreibe_DMISLikeToPP.Schreibe_KommentarNoReport(cmd, New String() {"Schritt 16: Messung des Rundloches als Kreis mit 3 Punkten bei einer Eintauchtiefe von", "0,3 mm bei Stahl, 0,5 mm bei Aluminium "}, curCSVFeature, ProcessINSFile.ProcessINSFile.ENUM_SCHRITT.Schritt_16)
                   End Select
 
                   ' These strategies probe at the hole search depth.
@@ -124,9 +124,9 @@ Namespace WriteFeaturesToPP
               Dim strTmpSystemName = GetID.GetNextID(curCSVFeature, GetID.ENUM_GETNEXTID_TYPE.AUSRICHTUNG)
 
               Select Case curCSVFeature.EnumVWMP
-                Case ProcessINSFile.ENUM_VWMP.VW_HIT, ProcessINSFile.ENUM_VWMP.VW_LSR_KST
+                Case ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_HIT, ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_LSR_KST
                   Schreibe_DMISLikeToPP.Schreibe_KommentarNoReport(cmd, New String() {"Schritt 17: Verschiebung des aktuellen KS in den Mittelpunkt des Istkreises 1 in Richtung",
-                                                                                      "der beiden relevanten Ebenenachsen "}, curCSVFeature, ProcessINSFile.ENUM_SCHRITT.Schritt_17)
+                                                                                      "der beiden relevanten Ebenenachsen "}, curCSVFeature, ProcessINSFile.ProcessINSFile.ENUM_SCHRITT.Schritt_17)
               End Select
 
               'Neues Koordinatensystem erzeugen
@@ -193,13 +193,13 @@ Namespace WriteFeaturesToPP
 
               'Step 6
               Select Case curCSVFeature.EnumVWMP
-                Case ProcessINSFile.ENUM_VWMP.VW_Messuhr,
-                     ProcessINSFile.ENUM_VWMP.VW_HIT,
-                     ProcessINSFile.ENUM_VWMP.VW_LSR_KST,
-                     ProcessINSFile.ENUM_VWMP.VW_Messuhr_HA,
-                     ProcessINSFile.ENUM_VWMP.VW_Messuhr_LB,
-                     ProcessINSFile.ENUM_VWMP.VW_HandMessuhr_zylinder3Punkt
-                  Schreibe_DMISLikeToPP.Schreibe_KommentarNoReport(cmd, New String() {"Schritt 6: Messung Punkt 2 bei einer Eintauchtiefe von 0,3 mm bei Stahl, 0,5 mm bei Aluminium"}, curCSVFeature, ProcessINSFile.ENUM_SCHRITT.Schritt_6)
+                Case ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_HIT,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_LSR_KST,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr_HA,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr_LB,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_HandMessuhr_zylinder3Punkt
+                  Schreibe_DMISLikeToPP.Schreibe_KommentarNoReport(cmd, New String() {"Schritt 6: Messung Punkt 2 bei einer Eintauchtiefe von 0,3 mm bei Stahl, 0,5 mm bei Aluminium"}, curCSVFeature, ProcessINSFile.ProcessINSFile.ENUM_SCHRITT.Schritt_6)
               End Select
 
               'Message Point 2
@@ -207,11 +207,11 @@ Namespace WriteFeaturesToPP
                   .VP = Schreibe_DMISLikeToPP.Transform_VectorPointForward_CADToPart(dmTmpCadToPartMatrix, LageBestHits(0).VP)
               }
               Select Case curCSVFeature.EnumVWMP
-                Case ProcessINSFile.ENUM_VWMP.VW_Messuhr,
-                     ProcessINSFile.ENUM_VWMP.VW_HIT,
-                     ProcessINSFile.ENUM_VWMP.VW_LSR_KST,
-                     ProcessINSFile.ENUM_VWMP.VW_Messuhr_HA,
-                     ProcessINSFile.ENUM_VWMP.VW_HandMessuhr_zylinder3Punkt
+                Case ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_HIT,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_LSR_KST,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr_HA,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_HandMessuhr_zylinder3Punkt
                   ' For these methods the point is the raw hit in the current local system, and
                   ' the CAD-to-part transform above is discarded. VW_Messuhr_LB keeps the
                   ' transformed point, although it still gets the operator comment.
@@ -228,24 +228,24 @@ Namespace WriteFeaturesToPP
 
               'Step 7
               Select Case curCSVFeature.EnumVWMP
-                Case ProcessINSFile.ENUM_VWMP.VW_Messuhr,
-                     ProcessINSFile.ENUM_VWMP.VW_HIT,
-                     ProcessINSFile.ENUM_VWMP.VW_LSR_KST,
-                     ProcessINSFile.ENUM_VWMP.VW_Messuhr_HA,
-                     ProcessINSFile.ENUM_VWMP.VW_Messuhr_LB,
-                     ProcessINSFile.ENUM_VWMP.VW_HandMessuhr_zylinder3Punkt
-                  Schreibe_DMISLikeToPP.Schreibe_KommentarNoReport(cmd, New String() {"Schritt 7: Verschiebung des aktuellen KS in den Istpunkt 2 in Richtung der relevanten Ebenenachse "}, curCSVFeature, ProcessINSFile.ENUM_SCHRITT.Schritt_7)
+                Case ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_HIT,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_LSR_KST,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr_HA,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr_LB,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_HandMessuhr_zylinder3Punkt
+                  Schreibe_DMISLikeToPP.Schreibe_KommentarNoReport(cmd, New String() {"Schritt 7: Verschiebung des aktuellen KS in den Istpunkt 2 in Richtung der relevanten Ebenenachse "}, curCSVFeature, ProcessINSFile.ProcessINSFile.ENUM_SCHRITT.Schritt_7)
               End Select
               'verschiebe KS in P2
               Select Case curCSVFeature.EnumVWMP
-                Case ProcessINSFile.ENUM_VWMP.VW_Messuhr,
-                     ProcessINSFile.ENUM_VWMP.VW_HIT,
-                     ProcessINSFile.ENUM_VWMP.VW_LSR_KST,
-                     ProcessINSFile.ENUM_VWMP.VW_Messuhr_HA,
-                     ProcessINSFile.ENUM_VWMP.VW_Messuhr_LB,
-                     ProcessINSFile.ENUM_VWMP.VW_HandMessuhr_zylinder3Punkt,
-                     ProcessINSFile.ENUM_VWMP.VW_Fensterkante_loch_oval_VL,
-                     ProcessINSFile.ENUM_VWMP.VW_Fensterkante_Nut_VL
+                Case ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_HIT,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_LSR_KST,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr_HA,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr_LB,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_HandMessuhr_zylinder3Punkt,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Fensterkante_loch_oval_VL,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Fensterkante_Nut_VL
                   ' The two Fensterkante methods get this shift but none of the operator step
                   ' comments around it.
                   Schreibe_AusrichtungTransOffset_VW_HIT(cmd, curCSVFeature, clsVWHitTmpPoint2, TRANS_OFFSET_MODE.POINT_MODE)
@@ -253,15 +253,15 @@ Namespace WriteFeaturesToPP
 
               'Step 8
               Select Case curCSVFeature.EnumVWMP
-                Case ProcessINSFile.ENUM_VWMP.VW_Messuhr,
-                     ProcessINSFile.ENUM_VWMP.VW_HIT,
-                     ProcessINSFile.ENUM_VWMP.VW_LSR_KST,
-                     ProcessINSFile.ENUM_VWMP.VW_Messuhr_HA,
-                     ProcessINSFile.ENUM_VWMP.VW_Messuhr_LB
-                  Schreibe_DMISLikeToPP.Schreibe_KommentarNoReport(cmd, New String() {"Schritt 8: Messung Punkt 3 bei einer Eintauchtiefe von 0,3 mm bei Stahl, 0,5 mm bei Aluminium"}, curCSVFeature, ProcessINSFile.ENUM_SCHRITT.Schritt_8)
-                Case ProcessINSFile.ENUM_VWMP.VW_HandMessuhr_zylinder3Punkt
+                Case ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_HIT,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_LSR_KST,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr_HA,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr_LB
+                  Schreibe_DMISLikeToPP.Schreibe_KommentarNoReport(cmd, New String() {"Schritt 8: Messung Punkt 3 bei einer Eintauchtiefe von 0,3 mm bei Stahl, 0,5 mm bei Aluminium"}, curCSVFeature, ProcessINSFile.ProcessINSFile.ENUM_SCHRITT.Schritt_8)
+                Case ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_HandMessuhr_zylinder3Punkt
                   Schreibe_DMISLikeToPP.Schreibe_KommentarNoReport(cmd, New String() {"Schritt 8: Messung Punkt 3 in der Mitte der zweiten langen Seite,",
-                                                                                      "bei einer Eintauchtiefe von 0,3 mm bei Stahl, 0,5 mm bei Aluminium"}, curCSVFeature, ProcessINSFile.ENUM_SCHRITT.Schritt_8)
+                                                                                      "bei einer Eintauchtiefe von 0,3 mm bei Stahl, 0,5 mm bei Aluminium"}, curCSVFeature, ProcessINSFile.ProcessINSFile.ENUM_SCHRITT.Schritt_8)
               End Select
 
               'messe Punkt 3
@@ -269,11 +269,11 @@ Namespace WriteFeaturesToPP
                   .VP = Schreibe_DMISLikeToPP.Transform_VectorPointForward_CADToPart(dmTmpCadToPartMatrix, LageBestHits(2).VP)
               }
               Select Case curCSVFeature.EnumVWMP
-                Case ProcessINSFile.ENUM_VWMP.VW_Messuhr,
-                     ProcessINSFile.ENUM_VWMP.VW_HIT,
-                     ProcessINSFile.ENUM_VWMP.VW_LSR_KST,
-                     ProcessINSFile.ENUM_VWMP.VW_Messuhr_HA,
-                     ProcessINSFile.ENUM_VWMP.VW_HandMessuhr_zylinder3Punkt
+                Case ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_HIT,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_LSR_KST,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr_HA,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_HandMessuhr_zylinder3Punkt
                   clsVWHitTmpPoint3.VP = LageBestHits(2).VP.ToLocalCoordinates(cmd)
               End Select
               clsVWHitTmpPoint3.ID = GetID.GetNextID(curCSVFeature, GetID.ENUM_GETNEXTID_TYPE.POINT)
@@ -285,13 +285,13 @@ Namespace WriteFeaturesToPP
               Dim strTmsVWHitMid1UID As String = GetID.GetNextID(curCSVFeature, GetID.ENUM_GETNEXTID_TYPE.POINT)
               'Construct Point with use of the relevant VL Feature Points 2-3
               Select Case curCSVFeature.EnumVWMP
-                Case ProcessINSFile.ENUM_VWMP.VW_Messuhr,
-                     ProcessINSFile.ENUM_VWMP.VW_HIT,
-                     ProcessINSFile.ENUM_VWMP.VW_LSR_KST,
-                     ProcessINSFile.ENUM_VWMP.VW_Messuhr_HA,
-                     ProcessINSFile.ENUM_VWMP.VW_Messuhr_LB,
-                     ProcessINSFile.ENUM_VWMP.VW_HandMessuhr_zylinder3Punkt
-                  Schreibe_DMISLikeToPP.Schreibe_KommentarNoReport(cmd, New String() {"Schritt 9: Erzeugung Symmetriepunkt 1 aus den Istpunkten 2 und 3"}, curCSVFeature, ProcessINSFile.ENUM_SCHRITT.Schritt_9)
+                Case ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_HIT,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_LSR_KST,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr_HA,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr_LB,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_HandMessuhr_zylinder3Punkt
+                  Schreibe_DMISLikeToPP.Schreibe_KommentarNoReport(cmd, New String() {"Schritt 9: Erzeugung Symmetriepunkt 1 aus den Istpunkten 2 und 3"}, curCSVFeature, ProcessINSFile.ProcessINSFile.ENUM_SCHRITT.Schritt_9)
               End Select
 
               ' The tilt vector is converted to local coordinates once, at this point in the
@@ -302,13 +302,13 @@ Namespace WriteFeaturesToPP
 
               'Verschiebe KS in den Mittelpunkt
               Select Case curCSVFeature.EnumVWMP
-                Case ProcessINSFile.ENUM_VWMP.VW_Messuhr,
-                     ProcessINSFile.ENUM_VWMP.VW_HIT,
-                     ProcessINSFile.ENUM_VWMP.VW_LSR_KST,
-                     ProcessINSFile.ENUM_VWMP.VW_Messuhr_HA,
-                     ProcessINSFile.ENUM_VWMP.VW_Messuhr_LB,
-                     ProcessINSFile.ENUM_VWMP.VW_HandMessuhr_zylinder3Punkt
-                  Schreibe_DMISLikeToPP.Schreibe_KommentarNoReport(cmd, New String() {"Schritt 10: Verschiebung des aktuellen KS in den Symmetriepunkt 1 in Richtung der relevanten Ebenenachse"}, curCSVFeature, ProcessINSFile.ENUM_SCHRITT.Schritt_10)
+                Case ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_HIT,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_LSR_KST,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr_HA,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr_LB,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_HandMessuhr_zylinder3Punkt
+                  Schreibe_DMISLikeToPP.Schreibe_KommentarNoReport(cmd, New String() {"Schritt 10: Verschiebung des aktuellen KS in den Symmetriepunkt 1 in Richtung der relevanten Ebenenachse"}, curCSVFeature, ProcessINSFile.ProcessINSFile.ENUM_SCHRITT.Schritt_10)
               End Select
               'Construct Point with use of the relevant VL Feature Points 2-3
               Dim clsVWHitMid1 As New clsVWHit(P23Mid, clsVWHitTmpPoint3.VP.Vector, strTmsVWHitMid1UID)
@@ -318,18 +318,18 @@ Namespace WriteFeaturesToPP
 
               'Schritt 11
               Select Case curCSVFeature.EnumVWMP
-                Case ProcessINSFile.ENUM_VWMP.VW_Messuhr,
-                     ProcessINSFile.ENUM_VWMP.VW_HIT,
-                     ProcessINSFile.ENUM_VWMP.VW_LSR_KST,
-                     ProcessINSFile.ENUM_VWMP.VW_Messuhr_HA,
-                     ProcessINSFile.ENUM_VWMP.VW_Messuhr_LB
-                  Schreibe_DMISLikeToPP.Schreibe_KommentarNoReport(cmd, New String() {"Schritt 11: Messung Punkt 4 bei einer Eintauchtiefe von 0,3 mm bei Stahl, 0,5 mm bei Aluminium"}, curCSVFeature, ProcessINSFile.ENUM_SCHRITT.Schritt_11)
+                Case ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_HIT,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_LSR_KST,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr_HA,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr_LB
+                  Schreibe_DMISLikeToPP.Schreibe_KommentarNoReport(cmd, New String() {"Schritt 11: Messung Punkt 4 bei einer Eintauchtiefe von 0,3 mm bei Stahl, 0,5 mm bei Aluminium"}, curCSVFeature, ProcessINSFile.ProcessINSFile.ENUM_SCHRITT.Schritt_11)
                 ' For the hand-held cylinder method the operator steps continue as 18 to 22
                 ' (points 6 and 7, symmetry point 3) instead of 11 to 15. Step 18 is shown only
                 ' when the hole is not a long rectangular hole.
-                Case ProcessINSFile.ENUM_VWMP.VW_HandMessuhr_zylinder3Punkt
+                Case ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_HandMessuhr_zylinder3Punkt
                   If curCSVFeature.IsLangesRechteckloch = False Then
-                    Schreibe_DMISLikeToPP.Schreibe_KommentarNoReport(cmd, New String() {"Schritt 18: Messung Punkt 6 bei einer Eintauchtiefe von 0,3 mm bei Stahl, 0,5 mm bei Aluminium"}, curCSVFeature, ProcessINSFile.ENUM_SCHRITT.Schritt_18)
+                    Schreibe_DMISLikeToPP.Schreibe_KommentarNoReport(cmd, New String() {"Schritt 18: Messung Punkt 6 bei einer Eintauchtiefe von 0,3 mm bei Stahl, 0,5 mm bei Aluminium"}, curCSVFeature, ProcessINSFile.ProcessINSFile.ENUM_SCHRITT.Schritt_18)
                   End If
               End Select
               ' Hits are used in the order 0, 2, 1, 3. The pairs (0, 2) and (1, 3) therefore form
@@ -339,11 +339,11 @@ Namespace WriteFeaturesToPP
                   .VP = Schreibe_DMISLikeToPP.Transform_VectorPointForward_CADToPart(dmTmpCadToPartMatrix, LageBestHits(1).VP)
               }
               Select Case curCSVFeature.EnumVWMP
-                Case ProcessINSFile.ENUM_VWMP.VW_Messuhr,
-                     ProcessINSFile.ENUM_VWMP.VW_HIT,
-                     ProcessINSFile.ENUM_VWMP.VW_LSR_KST,
-                     ProcessINSFile.ENUM_VWMP.VW_Messuhr_HA,
-                     ProcessINSFile.ENUM_VWMP.VW_HandMessuhr_zylinder3Punkt
+                Case ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_HIT,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_LSR_KST,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr_HA,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_HandMessuhr_zylinder3Punkt
                   clsVWHitTmpPoint4.VP = LageBestHits(1).VP.ToLocalCoordinates(cmd)
               End Select
               clsVWHitTmpPoint4.ID = GetID.GetNextID(curCSVFeature, GetID.ENUM_GETNEXTID_TYPE.POINT)
@@ -356,38 +356,38 @@ Namespace WriteFeaturesToPP
               Select Case curCSVFeature.EnumVWMP
                 ' For the hand-held cylinder method this comment reads step 19 and point 6, but it
                 ' still refers to the hit stored as point 4.
-                Case ProcessINSFile.ENUM_VWMP.VW_Messuhr,
-                     ProcessINSFile.ENUM_VWMP.VW_HIT,
-                     ProcessINSFile.ENUM_VWMP.VW_LSR_KST,
-                     ProcessINSFile.ENUM_VWMP.VW_Messuhr_HA,
-                     ProcessINSFile.ENUM_VWMP.VW_Messuhr_LB
-                  Schreibe_DMISLikeToPP.Schreibe_KommentarNoReport(cmd, New String() {"Schritt 12: Verschiebung des aktuellen KS in den Istpunkt 4 in Richtung der relevanten Ebenenachse"}, curCSVFeature, ProcessINSFile.ENUM_SCHRITT.Schritt_12)
-                Case ProcessINSFile.ENUM_VWMP.VW_HandMessuhr_zylinder3Punkt
-                  Schreibe_DMISLikeToPP.Schreibe_KommentarNoReport(cmd, New String() {"Schritt 19: Verschiebung des aktuellen KS in den Istpunkt 6 in Richtung der relevanten Ebenenachse"}, curCSVFeature, ProcessINSFile.ENUM_SCHRITT.Schritt_19)
+                Case ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_HIT,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_LSR_KST,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr_HA,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr_LB
+                  Schreibe_DMISLikeToPP.Schreibe_KommentarNoReport(cmd, New String() {"Schritt 12: Verschiebung des aktuellen KS in den Istpunkt 4 in Richtung der relevanten Ebenenachse"}, curCSVFeature, ProcessINSFile.ProcessINSFile.ENUM_SCHRITT.Schritt_12)
+                Case ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_HandMessuhr_zylinder3Punkt
+                  Schreibe_DMISLikeToPP.Schreibe_KommentarNoReport(cmd, New String() {"Schritt 19: Verschiebung des aktuellen KS in den Istpunkt 6 in Richtung der relevanten Ebenenachse"}, curCSVFeature, ProcessINSFile.ProcessINSFile.ENUM_SCHRITT.Schritt_19)
               End Select
 
               Select Case curCSVFeature.EnumVWMP
-                Case ProcessINSFile.ENUM_VWMP.VW_Messuhr,
-                     ProcessINSFile.ENUM_VWMP.VW_HIT,
-                     ProcessINSFile.ENUM_VWMP.VW_LSR_KST,
-                     ProcessINSFile.ENUM_VWMP.VW_Messuhr_HA,
-                     ProcessINSFile.ENUM_VWMP.VW_Messuhr_LB,
-                     ProcessINSFile.ENUM_VWMP.VW_HandMessuhr_zylinder3Punkt,
-                     ProcessINSFile.ENUM_VWMP.VW_Fensterkante_loch_oval_VL,
-                     ProcessINSFile.ENUM_VWMP.VW_Fensterkante_Nut_VL
+                Case ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_HIT,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_LSR_KST,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr_HA,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr_LB,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_HandMessuhr_zylinder3Punkt,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Fensterkante_loch_oval_VL,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Fensterkante_Nut_VL
                   Schreibe_AusrichtungTransOffset_VW_HIT(cmd, curCSVFeature, clsVWHitTmpPoint4, TRANS_OFFSET_MODE.POINT_MODE)
               End Select
 
               'step 13
               Select Case curCSVFeature.EnumVWMP
-                Case ProcessINSFile.ENUM_VWMP.VW_Messuhr,
-                     ProcessINSFile.ENUM_VWMP.VW_HIT,
-                     ProcessINSFile.ENUM_VWMP.VW_LSR_KST,
-                     ProcessINSFile.ENUM_VWMP.VW_Messuhr_HA,
-                     ProcessINSFile.ENUM_VWMP.VW_Messuhr_LB
-                  Schreibe_DMISLikeToPP.Schreibe_KommentarNoReport(cmd, New String() {"Schritt 13: Messung Punkt 5 bei einer Eintauchtiefe von 0,3 mm bei Stahl, 0,5 mm bei Aluminium"}, curCSVFeature, ProcessINSFile.ENUM_SCHRITT.Schritt_13)
-                Case ProcessINSFile.ENUM_VWMP.VW_HandMessuhr_zylinder3Punkt
-                  Schreibe_DMISLikeToPP.Schreibe_KommentarNoReport(cmd, New String() {"Schritt 20: Messung Punkt 7 bei einer Eintauchtiefe von 0,3 mm bei Stahl, 0,5 mm bei Aluminium"}, curCSVFeature, ProcessINSFile.ENUM_SCHRITT.Schritt_20)
+                Case ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_HIT,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_LSR_KST,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr_HA,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr_LB
+                  Schreibe_DMISLikeToPP.Schreibe_KommentarNoReport(cmd, New String() {"Schritt 13: Messung Punkt 5 bei einer Eintauchtiefe von 0,3 mm bei Stahl, 0,5 mm bei Aluminium"}, curCSVFeature, ProcessINSFile.ProcessINSFile.ENUM_SCHRITT.Schritt_13)
+                Case ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_HandMessuhr_zylinder3Punkt
+                  Schreibe_DMISLikeToPP.Schreibe_KommentarNoReport(cmd, New String() {"Schritt 20: Messung Punkt 7 bei einer Eintauchtiefe von 0,3 mm bei Stahl, 0,5 mm bei Aluminium"}, curCSVFeature, ProcessINSFile.ProcessINSFile.ENUM_SCHRITT.Schritt_20)
               End Select
 
               'messe Punkt 5
@@ -395,11 +395,11 @@ Namespace WriteFeaturesToPP
                   .VP = Schreibe_DMISLikeToPP.Transform_VectorPointForward_CADToPart(dmTmpCadToPartMatrix, LageBestHits(3).VP)
               }
               Select Case curCSVFeature.EnumVWMP
-                Case ProcessINSFile.ENUM_VWMP.VW_Messuhr,
-                     ProcessINSFile.ENUM_VWMP.VW_HIT,
-                     ProcessINSFile.ENUM_VWMP.VW_LSR_KST,
-                     ProcessINSFile.ENUM_VWMP.VW_Messuhr_HA,
-                     ProcessINSFile.ENUM_VWMP.VW_HandMessuhr_zylinder3Punkt
+                Case ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_HIT,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_LSR_KST,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr_HA,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_HandMessuhr_zylinder3Punkt
                   clsVWHitTmpPoint5.VP = LageBestHits(3).VP.ToLocalCoordinates(cmd)
               End Select
               clsVWHitTmpPoint5.ID = GetID.GetNextID(curCSVFeature, GetID.ENUM_GETNEXTID_TYPE.POINT)
@@ -408,14 +408,14 @@ Namespace WriteFeaturesToPP
               P23Mid = 0.5 * (clsVWHitTmpPoint4.VP.Point + clsVWHitTmpPoint5.VP.Point)
               Dim strTmsVWHitMid2UID As String = GetID.GetNextID(curCSVFeature, GetID.ENUM_GETNEXTID_TYPE.POINT)
               Select Case curCSVFeature.EnumVWMP
-                Case ProcessINSFile.ENUM_VWMP.VW_Messuhr,
-                     ProcessINSFile.ENUM_VWMP.VW_HIT,
-                     ProcessINSFile.ENUM_VWMP.VW_LSR_KST,
-                     ProcessINSFile.ENUM_VWMP.VW_Messuhr_HA,
-                     ProcessINSFile.ENUM_VWMP.VW_Messuhr_LB
-                  Schreibe_DMISLikeToPP.Schreibe_KommentarNoReport(cmd, New String() {"Schritt 14: Erzeugung Symmetriepunkt 2 aus den Istpunkten 4 und 5"}, curCSVFeature, ProcessINSFile.ENUM_SCHRITT.Schritt_14)
-                Case ProcessINSFile.ENUM_VWMP.VW_HandMessuhr_zylinder3Punkt
-                  Schreibe_DMISLikeToPP.Schreibe_KommentarNoReport(cmd, New String() {"Schritt 21: Erzeugung Symmetriepunkt 3 aus den Istpunkten 6 und 7"}, curCSVFeature, ProcessINSFile.ENUM_SCHRITT.Schritt_21)
+                Case ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_HIT,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_LSR_KST,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr_HA,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr_LB
+                  Schreibe_DMISLikeToPP.Schreibe_KommentarNoReport(cmd, New String() {"Schritt 14: Erzeugung Symmetriepunkt 2 aus den Istpunkten 4 und 5"}, curCSVFeature, ProcessINSFile.ProcessINSFile.ENUM_SCHRITT.Schritt_14)
+                Case ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_HandMessuhr_zylinder3Punkt
+                  Schreibe_DMISLikeToPP.Schreibe_KommentarNoReport(cmd, New String() {"Schritt 21: Erzeugung Symmetriepunkt 3 aus den Istpunkten 6 und 7"}, curCSVFeature, ProcessINSFile.ProcessINSFile.ENUM_SCHRITT.Schritt_21)
               End Select
 
               'Construct Point with use of the relevant VL Feature Points 4-5
@@ -423,14 +423,14 @@ Namespace WriteFeaturesToPP
 
               'Verschiebe KS in den Mittelpunkt
               Select Case curCSVFeature.EnumVWMP
-                Case ProcessINSFile.ENUM_VWMP.VW_Messuhr,
-                     ProcessINSFile.ENUM_VWMP.VW_HIT,
-                     ProcessINSFile.ENUM_VWMP.VW_LSR_KST,
-                     ProcessINSFile.ENUM_VWMP.VW_Messuhr_HA,
-                     ProcessINSFile.ENUM_VWMP.VW_Messuhr_LB
-                  Schreibe_DMISLikeToPP.Schreibe_KommentarNoReport(cmd, New String() {"Schritt 15: Verschiebung des aktuellen KS in den Symmetriepunkt 2 in Richtung der relevanten Ebenenachse"}, curCSVFeature, ProcessINSFile.ENUM_SCHRITT.Schritt_15)
-                Case ProcessINSFile.ENUM_VWMP.VW_HandMessuhr_zylinder3Punkt
-                  Schreibe_DMISLikeToPP.Schreibe_KommentarNoReport(cmd, New String() {"Schritt 22: Verschiebung des aktuellen KS in den Symmetriepunkt 3 in Richtung der relevanten Ebenenachse"}, curCSVFeature, ProcessINSFile.ENUM_SCHRITT.Schritt_22)
+                Case ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_HIT,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_LSR_KST,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr_HA,
+                     ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_Messuhr_LB
+                  Schreibe_DMISLikeToPP.Schreibe_KommentarNoReport(cmd, New String() {"Schritt 15: Verschiebung des aktuellen KS in den Symmetriepunkt 2 in Richtung der relevanten Ebenenachse"}, curCSVFeature, ProcessINSFile.ProcessINSFile.ENUM_SCHRITT.Schritt_15)
+                Case ProcessINSFile.ProcessINSFile.ENUM_VWMP.VW_HandMessuhr_zylinder3Punkt
+                  Schreibe_DMISLikeToPP.Schreibe_KommentarNoReport(cmd, New String() {"Schritt 22: Verschiebung des aktuellen KS in den Symmetriepunkt 3 in Richtung der relevanten Ebenenachse"}, curCSVFeature, ProcessINSFile.ProcessINSFile.ENUM_SCHRITT.Schritt_22)
               End Select
               Dim clsVWHitTmpMid2 As New clsVWHit(P23Mid, clsVWHitTmpPoint5.VP.Vector, strTmsVWHitMid2UID)
 

@@ -107,7 +107,7 @@ Module Module_HitPattern_LochBlau
                         localHitpattern.SurfHits.Clear()
 
                         Dim _oPRClass As CSV_OPR = curCSVFeature.OPR
-                        Dim _ClsCSVFeature1 As ClsCSVFeature = curCSVFeature.Parent()
+                        Dim _ClsCSVFeature1 As ClsCSVFeatures = curCSVFeature.Parent()
                         For Each op As oPair In _oPRClass.Pairs
                             If op.RoleName.StartsWith("TELRILIN_SUR_PT") Then
                                 localHitpattern.SurfHits.Add(New clsVWHit(op.CSVFeature))

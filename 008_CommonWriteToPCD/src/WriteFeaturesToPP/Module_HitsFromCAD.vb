@@ -19,7 +19,7 @@ Module Module_HitsFromCAD
     Public Function Get_HitOnFeatureFromCAD(ByVal VectorPoint As Math.WAI.VectorPoint,
                                             ByVal i_FeatureNormalVector As Math.WAI.Vektor3,
                                             ByVal cmd As Command,
-                                            ByVal curCSVFeature As ProcessINSFile.ClsCSVFeature) As Math.WAI.VectorPoint
+                                            ByVal curCSVFeature As ProcessINSFile.ProcessINSFile.ClsCSVFeature) As Math.WAI.VectorPoint
         ' Every failure below is caught and shown to the user, so the caller gets Nothing and must
         ' check for it.
         Get_HitOnFeatureFromCAD = Nothing

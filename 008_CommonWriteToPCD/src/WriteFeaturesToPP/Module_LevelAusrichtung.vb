@@ -60,9 +60,9 @@ Public Module Module_LevelAusrichtung
 			' The XML export records only the level step. No commands are added, and
 			' m_CadToPartDMISMatrix keeps its value.
 			If m_IsXMLFileAskedFor = True Then
-				XMLSchreibe_StartAlignment(m_XMLTextWriter, strCurAlignmentID, New String() {strAr.StringValue}, m_OffsetXML)
-				XMLSchreibe_LevelAlignment(m_XMLTextWriter, m_FeaturePCDLevelAxis, sFeatID)
-				XMLSchreibe_EndAlignment(m_XMLTextWriter)
+				Schreibe_PCDCommandsInXMLDatei.XMLSchreibe_StartAlignment(m_XMLTextWriter, strCurAlignmentID, New String() {strAr.StringValue}, m_OffsetXML)
+				Schreibe_PCDCommandsInXMLDatei.XMLSchreibe_LevelAlignment(m_XMLTextWriter, m_FeaturePCDLevelAxis, sFeatID)
+				Schreibe_PCDCommandsInXMLDatei.XMLSchreibe_EndAlignment(m_XMLTextWriter)
 			Else
 
 				cmd = actCMDs.Add(OBTYPE.OB_TYPE_ALIGNIT, True)

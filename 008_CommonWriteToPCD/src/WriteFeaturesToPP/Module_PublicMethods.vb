@@ -8,7 +8,7 @@ Imports Common.ProcessINSFile
 Namespace WriteFeaturesToPP
 Module Module_PublicMethods
     '
-    Public Function Move_InsertionPointBehindReferenceFeature(ByVal curCSVFeature As ProcessINSFile.ClsCSVFeature, ByVal allCSVFeatures As ProcessINSFile.ClsCSVFeatures, ByRef Cmds As Commands) As Boolean
+    Public Function Move_InsertionPointBehindReferenceFeature(ByVal curCSVFeature As ProcessINSFile.ProcessINSFile.ClsCSVFeature, ByVal allCSVFeatures As ProcessINSFile.ProcessINSFile.ClsCSVFeatures, ByRef Cmds As Commands) As Boolean
         ' Returns True only when an insertion point was set without an exception; an error is
         ' shown and gives False.
         Move_InsertionPointBehindReferenceFeature = False

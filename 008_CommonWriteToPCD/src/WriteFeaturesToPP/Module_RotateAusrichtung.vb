@@ -131,7 +131,7 @@ Public Module Module_RotateAusrichtung
             cmd.PutText(tstr(0), ENUM_FIELD_TYPES.ENUM_FT_REF_ID, 1)
             cmd.PutText(tstr(1), ENUM_FIELD_TYPES.ENUM_FT_REF_ID, 2)
 
-            Dim uidCommandAlign1 As New ProcessThePPCommands.oCmdUid
+            Dim uidCommandAlign1 As New ProcessThePPCommands.ProcessThePPCommands.oCmdUid
             cmd.GetUniqueID(uidCommandAlign1.Hi, uidCommandAlign1.Lo)
 
             cmd = prn.Add(OBTYPE.ENUM_OBTYPE_AXISROTATION_OFFSET, True)
@@ -144,7 +144,7 @@ Public Module Module_RotateAusrichtung
 
             cmd = prn.Add(OBTYPE.ENUM_OBTYPE_AUTO_ALIGNMENT, True)
             Schreibe_DMISLikeToPP.Sub_AssignArm(cmd, curCSVFeature.ArmAssignment, False)
-            Dim uidAuotAlign As New ProcessThePPCommands.oCmdUid
+            Dim uidAuotAlign As New ProcessThePPCommands.ProcessThePPCommands.oCmdUid
             ' Saved so the auto-alignment can be found again after ReDraw executes the program.
             cmd.GetUniqueID(uidAuotAlign.Hi, uidAuotAlign.Lo)
 
@@ -157,7 +157,7 @@ Public Module Module_RotateAusrichtung
             Return True
 
         Catch ex As Exception
-            GenericExeptionMessage(ex, NameOf(Schreibe_RotationDesAchsensytems))
+            GenericExeptionMessage(ex, NameOf(Schreibe_RotationDesAchsensytemsAufTastspitze))
         End Try
 
     End Function

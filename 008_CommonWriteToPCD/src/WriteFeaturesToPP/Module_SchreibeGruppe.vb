@@ -17,7 +17,7 @@ Public Module Module_SchreibeGruppe
     Public Const CONST_GROUPSTART_LABEL As String = "TMP_GROUPSTART"
     Public Const CONST_GROUPEND_LABEL As String = "TMP_GROUPEND"
     '
-    Public Sub Schreibe_GruppenLabel(ByRef CmdToInsertAt As Command, ByVal IsWrittenAs As ClsWriteMode, ByVal ArmAssignment As ProcessINSFile.ENUM_ARMASSIGNMENT)
+    Public Sub Schreibe_GruppenLabel(ByRef CmdToInsertAt As Command, ByVal IsWrittenAs As ClsWriteMode, ByVal ArmAssignment As ProcessINSFile.ProcessINSFile.ENUM_ARMASSIGNMENT)
         Try
             ' These two write modes get no labels. Schreibe_Gruppe skips the same modes, so both
             ' lists must stay alike.
@@ -48,8 +48,8 @@ Public Module Module_SchreibeGruppe
         End Try
     End Sub
     '
-    Public Sub Schreibe_Gruppe(ByRef CmdToInsertAt As Command, ByVal ArmAssignment As ProcessINSFile.ENUM_ARMASSIGNMENT, ByVal GroupID As String, _
-                                ByVal IsWriteMode As ProcessINSFile.ClsWriteMode, ByVal Firma As CommonEnumerations.ENUM_COMPANIES)
+    Public Sub Schreibe_Gruppe(ByRef CmdToInsertAt As Command, ByVal ArmAssignment As ProcessINSFile.ProcessINSFile.ENUM_ARMASSIGNMENT, ByVal GroupID As String, _
+                                ByVal IsWriteMode As ProcessINSFile.ProcessINSFile.ClsWriteMode, ByVal Firma As CommonEnumerations.ENUM_COMPANIES)
         '
         Dim StartCmd As Command
         Dim EndCmd As Command

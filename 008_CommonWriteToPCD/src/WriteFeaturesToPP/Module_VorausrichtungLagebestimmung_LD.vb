@@ -131,8 +131,8 @@ Public Module Module_VorausrichtungLagebestimmung_LD
             Dim curAxis = Vektor3.GetPCDOriginAxisForVW(tmpLHBH0.VP.Vector)
             Dim tmp As ENUM_AXIS_TYPE = CType(curAxis, ENUM_AXIS_TYPE)
 
-            Dim uidAuotAligntoInsertMatrix As ProcessThePPCommands.oCmdUid
-            uidAuotAligntoInsertMatrix = New ProcessThePPCommands.oCmdUid
+            Dim uidAuotAligntoInsertMatrix As ProcessThePPCommands.ProcessThePPCommands.oCmdUid
+            uidAuotAligntoInsertMatrix = New ProcessThePPCommands.ProcessThePPCommands.oCmdUid
             ' Saved so cmd can return to the midpoint feature after the alignments are inserted.
             ' The third point is then written from there.
             cmd.GetUniqueID(uidAuotAligntoInsertMatrix.Hi, uidAuotAligntoInsertMatrix.Lo)

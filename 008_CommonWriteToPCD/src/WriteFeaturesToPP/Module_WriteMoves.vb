@@ -10,7 +10,7 @@ Namespace WriteFeaturesToPP
 Module Module_WriteMoves
     '
     Public Sub Move_ToApproachHit_ByOffset(ByRef cmd As Command,
-                                           ByVal curCSVFeature As ProcessINSFile.ClsCSVFeature,
+                                           ByVal curCSVFeature As ProcessINSFile.ProcessINSFile.ClsCSVFeature,
                                            ByVal HitOnFeature As Math.WAI.VectorPoint,
                                            ByVal dOffset As Double)
         '

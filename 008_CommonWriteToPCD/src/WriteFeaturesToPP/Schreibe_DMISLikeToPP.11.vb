@@ -16,7 +16,6 @@ Imports Common.SerializableCommentClasses
 
 Namespace WriteFeaturesToPP
     Partial Public Module Schreibe_DMISLikeToPP
-        Private Const ConstClassName As String = NameOf(Schreibe_DMISLikeToPP)
 
 
         ''' <summary>

@@ -17,7 +17,6 @@ Imports Common.CommonEnumerations.Common
 
 Namespace WriteFeaturesToPP
     Partial Public Module Schreibe_DMISLikeToPP
-        Private Const ConstClassName As String = NameOf(Schreibe_DMISLikeToPP)
 
 
         ''' <summary>
@@ -31,7 +30,7 @@ Namespace WriteFeaturesToPP
                                                    ByVal Center As WAI.Point,
                                                    ByVal Vector As WAI.Vektor3,
                                                    ByVal ExpressionDictionary As Dictionary(Of String, String),
-                                                   ByVal ArmAssignment As ProcessINSFile.ENUM_ARMASSIGNMENT) As PCDLRN.Command
+                                                   ByVal ArmAssignment As ProcessINSFile.ProcessINSFile.ENUM_ARMASSIGNMENT) As PCDLRN.Command
 
 
 
@@ -274,7 +273,7 @@ Namespace WriteFeaturesToPP
                 Select Case curCSVFeature.EnumVWMP
                     ' Here the optimized surface vector is the same I, J, K that was used for the
                     ' nominal and actual directions.
-                    Case ProcessINSFile.ENUM_VWMP.OPTIMIZED_VECTOR
+                    Case ProcessINSFile.ProcessINSFile.ENUM_VWMP.OPTIMIZED_VECTOR
 
                         'PutData schreibt das Optimized... bei StemVector flipval rein aber er hat bereits die Riochtigen OPT TELRILIN drin!
 

@@ -139,7 +139,7 @@ Namespace WriteFeaturesToPP
 
                 If m_IsXMLFileAskedFor = True Then
                     Dim curVect As New Common.Math.WAI.VectorPoint(X, Y, Z, I, J, K)
-                    XMLSchreibe_AutoVectorFeature(m_XMLTextWriter, curCSVFeature, curVect, FeatureID, MeasFeature)
+                    Schreibe_PCDCommandsInXMLDatei.XMLSchreibe_AutoVectorFeature(m_XMLTextWriter, curCSVFeature, curVect, FeatureID, MeasFeature)
                 Else
                     Dim commands As PCDLRN.Commands = cmd.Parent
                     ' Always use the regular vector feature. It will not matter with a laser but any will accept a vector feature without a thickness

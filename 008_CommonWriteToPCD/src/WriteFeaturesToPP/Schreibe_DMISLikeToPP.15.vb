@@ -103,7 +103,7 @@ Partial Public Module Schreibe_DMISLikeToPP
             Dim curDimNummer As String = ""
             ' Keeps only the non-digit characters of the generated ID: LOC12 yields LOC, giving
             ' LOC_ followed by the feature name.
-            For Each chr In curDimCmd.ID
+            For Each chr As Char In curDimCmd.ID
                 If Char.IsDigit(chr) = False Then
                     curDimNummer &= chr
                 End If
@@ -183,7 +183,7 @@ Partial Public Module Schreibe_DMISLikeToPP
                             cmd = parent.Add(OBTYPE.DIMENSION_X_LOCATION, True)
                             Call Sub_AssignArm(cmd, curCSVFeature.ArmAssignment, False)
                             curDimCmd = cmd.DimensionCommand
-                            Select Case curCSVFeature.PCDFeatureType
+                            Select Case curCSVFeature.PCDFeatureFeatureType
                                 Case OBTYPE.C_GRP
                                     ' For C_GRP the nominal is the unsigned distance: X = 105.0
                                     ' and I = 100.0 give 5.0, and so do X = 95.0 and I = 100.0.
@@ -214,7 +214,7 @@ Partial Public Module Schreibe_DMISLikeToPP
                             cmd = parent.Add(OBTYPE.DIMENSION_Y_LOCATION, True)
                             Call Sub_AssignArm(cmd, curCSVFeature.ArmAssignment, False)
                             curDimCmd = cmd.DimensionCommand
-                            Select Case curCSVFeature.PCDFeatureType
+                            Select Case curCSVFeature.PCDFeatureFeatureType
                                 Case OBTYPE.C_GRP
                                     curDimCmd.NOMINAL = System.Math.Abs(curCSVFeature.Y - curCSVFeature.J)
                                 Case Else
@@ -242,7 +242,7 @@ Partial Public Module Schreibe_DMISLikeToPP
                             cmd = parent.Add(OBTYPE.DIMENSION_Z_LOCATION, True)
                             Call Sub_AssignArm(cmd, curCSVFeature.ArmAssignment, False)
                             curDimCmd = cmd.DimensionCommand
-                            Select Case curCSVFeature.PCDFeatureType
+                            Select Case curCSVFeature.PCDFeatureFeatureType
                                 Case OBTYPE.C_GRP
                                     curDimCmd.NOMINAL = System.Math.Abs(curCSVFeature.Z - curCSVFeature.K)
                                 Case Else
@@ -309,7 +309,7 @@ Partial Public Module Schreibe_DMISLikeToPP
                                     'D-Dimension nicht bei Ersatzgew. ausgeben
                                     If curCSVFeature.Normteil Is Nothing Then
                                         parent.InsertionPointAfter(cmd)
-                                        Select Case curCSVFeature.PCDFeatureType
+                                        Select Case curCSVFeature.PCDFeatureFeatureType
                                             Case OBTYPE.C_CIRC, OBTYPE.C_ELPS, OBTYPE.C_RECT, OBTYPE.C_SLOT, OBTYPE.C_TRAP
                                                 cmd = parent.Add(OBTYPE.DIMENSION_D_LOCATION, True)
                                                 Call Sub_AssignArm(cmd, curCSVFeature.ArmAssignment, False)

@@ -102,7 +102,7 @@ Namespace WriteFeaturesToPP
 
                 With VW_Feature.CM_VWFeatureInPCD
                     changeManagerAlign = .CM_AlignCmds
-                    Dim changeManagerPCDCmd As ChangeManager_PCDCmds = .CM_PPCmds
+                    Dim changeManagerPCDCmd As PCDCommandClass = .CM_PPCmds
                 End With
 
                 curCSVFeature = VW_Feature.CSVFeature

@@ -13,7 +13,7 @@ Partial Public Module Schreibe_DMISLikeToPP
     ''' Writes an MTA start/end hook pair with the jump labels _CSV_S and _CSV_E between them. No
     ''' CSV comment lines are written between the labels here.
     ''' </summary>
-    Public Sub Schreibe_CSVInputLinesForFeature_2(ByRef cmd As PCDLRN.Command, ByVal curCSVFeature As ProcessINSFile.ClsCSVFeature)
+    Public Sub Schreibe_CSVInputLinesForFeature_2(ByRef cmd As PCDLRN.Command, ByVal curCSVFeature As ProcessINSFile.ProcessINSFile.ClsCSVFeature)
 
         Try
 
@@ -88,7 +88,7 @@ Partial Public Module Schreibe_DMISLikeToPP
     ''' Same block as Schreibe_CSVInputLinesForFeature_2, but the operation's CSV input line goes
     ''' between the two jump labels as a comment.
     ''' </summary>
-    Public Sub Schreibe_CSVInputLinesForOperation(ByRef cmd As PCDLRN.Command, ByVal curOPR As ProcessINSFile.CSV_OPR)
+    Public Sub Schreibe_CSVInputLinesForOperation(ByRef cmd As PCDLRN.Command, ByVal curOPR As ProcessINSFile.ProcessINSFile.CSV_OPR)
 
         Try
 
@@ -162,7 +162,7 @@ Partial Public Module Schreibe_DMISLikeToPP
     ''' thickness. Thick must already hold the adjusted value.
     ''' </summary>
     Public Sub Schreibe_Ausrichtung_Offset(ByRef cmd As PCDLRN.Command,
-                                                                       ByVal curCSVFeature As ProcessINSFile.ClsCSVFeature,
+                                                                       ByVal curCSVFeature As ProcessINSFile.ProcessINSFile.ClsCSVFeature,
                                                                        ByVal IsNegative As Boolean)
         Try
 
@@ -250,7 +250,7 @@ Partial Public Module Schreibe_DMISLikeToPP
             Sub_AssignArm(cmd, curCSVFeature.ArmAssignment)
             cmd.Marked = True
 
-            Dim LocalCMD As New ProcessThePPCommands.oCmdUid
+            Dim LocalCMD As New ProcessThePPCommands.ProcessThePPCommands.oCmdUid
             ' The end command's ID is kept because cmd is reassigned for the redraw. cmd finally
             ' returns to END_CHECK_ALIGNMENT so the caller continues after the block.
             cmd.GetUniqueID(LocalCMD.Hi, LocalCMD.Lo)
@@ -273,7 +273,7 @@ Partial Public Module Schreibe_DMISLikeToPP
     ''' Writes a check-alignment block whose coordinate change refers to sMeasFeatureID on the level
     ''' axis. It redraws its own start command, not m_LastAlignmentUID.
     ''' </summary>
-    Public Sub Schreibe_Ausrichtung_Trans(ByRef cmd As PCDLRN.Command, ByVal curCSVFeature As ProcessINSFile.ClsCSVFeature, ByVal sMeasFeatureID As String)
+    Public Sub Schreibe_Ausrichtung_Trans(ByRef cmd As PCDLRN.Command, ByVal curCSVFeature As ProcessINSFile.ProcessINSFile.ClsCSVFeature, ByVal sMeasFeatureID As String)
 
         Try
 
@@ -310,7 +310,7 @@ Partial Public Module Schreibe_DMISLikeToPP
 
             'Ausrichtung wird bei Lanvizo-Like-Richtung speziell gesetzt
 
-            Dim CMDCopyUID As New ProcessThePPCommands.oCmdUid
+            Dim CMDCopyUID As New ProcessThePPCommands.ProcessThePPCommands.oCmdUid
             cmd.GetUniqueID(CMDCopyUID.Hi, CMDCopyUID.Lo)
 
             'Arm zuweisen
@@ -336,7 +336,7 @@ Partial Public Module Schreibe_DMISLikeToPP
             Sub_AssignArm(cmd, curCSVFeature.ArmAssignment)
 
             cmd.Marked = True
-            Dim LocalCMD As New ProcessThePPCommands.oCmdUid
+            Dim LocalCMD As New ProcessThePPCommands.ProcessThePPCommands.oCmdUid
             cmd.GetUniqueID(LocalCMD.Hi, LocalCMD.Lo)
 
             cmd = oCmds.FindByUniqueID(CMDCopyUID.Hi, CMDCopyUID.Lo)
@@ -351,7 +351,7 @@ Partial Public Module Schreibe_DMISLikeToPP
 
     End Sub
 
-    Public Sub Schreibe_VariableFlipMessungGegenlaeufig_DMISLike(ByRef cmd As PCDLRN.Command, ByVal curCSVFeature As ProcessINSFile.ClsCSVFeature)
+    Public Sub Schreibe_VariableFlipMessungGegenlaeufig_DMISLike(ByRef cmd As PCDLRN.Command, ByVal curCSVFeature As ProcessINSFile.ProcessINSFile.ClsCSVFeature)
 
         Try
 
@@ -395,7 +395,7 @@ Partial Public Module Schreibe_DMISLikeToPP
 
     End Sub
 
-    Public Sub Schreibe_Variable_TELRILINStandardPart(ByRef cmd As PCDLRN.Command, ByVal CurCSVFeature As ProcessINSFile.ClsCSVFeature)
+    Public Sub Schreibe_Variable_TELRILINStandardPart(ByRef cmd As PCDLRN.Command, ByVal CurCSVFeature As ProcessINSFile.ProcessINSFile.ClsCSVFeature)
         Try
 
             'Sonderfall:
@@ -438,7 +438,7 @@ Partial Public Module Schreibe_DMISLikeToPP
 
 #Region "Sub_AssignArm"
     Public Function Sub_AssignArm(ByRef curCmd As PCDLRN.Command,
-                                         ByVal ArmAssignment As ProcessINSFile.ENUM_ARMASSIGNMENT,
+                                         ByVal ArmAssignment As ProcessINSFile.ProcessINSFile.ENUM_ARMASSIGNMENT,
                                          Optional ByVal IsArmAssignmentUnconditioned As Boolean = False) As Boolean
 
         ' True only when every step ran; on an exception a message box is shown and the result
@@ -455,7 +455,7 @@ Partial Public Module Schreibe_DMISLikeToPP
             Dim l_Chg_Arm As Boolean = False
 
             Select Case ArmAssignment
-                Case ProcessINSFile.ENUM_ARMASSIGNMENT.A_Arm
+                Case ProcessINSFile.ProcessINSFile.ENUM_ARMASSIGNMENT.A_Arm
                     ' Only A and B update i_ActArm, and CurrentArm is switched only when the
                     ' requested arm differs from the last A or B request. A C or automatic command
                     ' in between does not reset it, so returning to the same arm sets no new
@@ -465,7 +465,7 @@ Partial Public Module Schreibe_DMISLikeToPP
                         l_Chg_Arm = True
                     End If
 
-                Case ProcessINSFile.ENUM_ARMASSIGNMENT.B_Arm
+                Case ProcessINSFile.ProcessINSFile.ENUM_ARMASSIGNMENT.B_Arm
                     If i_ActArm <> ArmAssignment Then
                         i_ActArm = ArmAssignment
                         l_Chg_Arm = True
@@ -474,12 +474,12 @@ Partial Public Module Schreibe_DMISLikeToPP
             End Select
 
             Select Case ArmAssignment
-                Case ProcessINSFile.ENUM_ARMASSIGNMENT.A_Arm
+                Case ProcessINSFile.ProcessINSFile.ENUM_ARMASSIGNMENT.A_Arm
 
                     If l_Chg_Arm = True Then oParentPP.CurrentArm = 1
                     curCmd.SetMasterArm()
 
-                Case ProcessINSFile.ENUM_ARMASSIGNMENT.B_Arm
+                Case ProcessINSFile.ProcessINSFile.ENUM_ARMASSIGNMENT.B_Arm
 
                     ' The mode is toggled only while the program reports no slave connection, so
                     ' later B commands skip this.
@@ -493,13 +493,13 @@ Partial Public Module Schreibe_DMISLikeToPP
                     If l_Chg_Arm = True Then oParentPP.CurrentArm = 2
                     curCmd.SetSlaveArm()
 
-                Case ProcessINSFile.ENUM_ARMASSIGNMENT.C_Arm
+                Case ProcessINSFile.ProcessINSFile.ENUM_ARMASSIGNMENT.C_Arm
                     curCmd.SetBothArms()
 
                 ' Follows the part program's current arm; any value other than 1 or 2 leaves the
                 ' command's arm as it was. Other assignment values set no arm, but the command is
                 ' still redrawn and True returned.
-                Case ProcessINSFile.ENUM_ARMASSIGNMENT.AutomaticSwitch
+                Case ProcessINSFile.ProcessINSFile.ENUM_ARMASSIGNMENT.AutomaticSwitch
                     Select Case oPP.CurrentArm
                         Case 1
                             curCmd.SetMasterArm()

@@ -23,7 +23,7 @@ Partial Public Module Schreibe_DMISLikeToPP
     ''' Builds a four-step feature coordinate system after cmd and stores its CAD-to-part matrix in
     ''' m_CadToPartDMISMatrix. The returned string is always empty.
     ''' </summary>
-    Private Function Schreibe_Ausrichtung_FürFeatureMessung(ByVal cmd As PCDLRN.Command, ByVal curCSVFeature As ProcessINSFile.ClsCSVFeature) As String
+    Private Function Schreibe_Ausrichtung_FürFeatureMessung(ByVal cmd As PCDLRN.Command, ByVal curCSVFeature As ProcessINSFile.ProcessINSFile.ClsCSVFeature) As String
         Dim funcReturn As String
         funcReturn = String.Empty
 
@@ -69,7 +69,7 @@ Partial Public Module Schreibe_DMISLikeToPP
             Sub_AssignArm(cmd, curCSVFeature.ArmAssignment, False)
             cmd.Marked = True
 
-            Dim PositionFeatureKS As New ProcessThePPCommands.oCmdUid
+            Dim PositionFeatureKS As New ProcessThePPCommands.ProcessThePPCommands.oCmdUid
             ' The ID of the closing command is kept so cmd can be placed on it at the end.
             cmd.GetUniqueID(PositionFeatureKS.Hi, PositionFeatureKS.Lo)
 
@@ -97,7 +97,7 @@ Partial Public Module Schreibe_DMISLikeToPP
     ''' <summary>
     ''' Erstelle neues Ausrichtungskommando, z. B: Rund-/Arm-KS für Flächenausrichtung oder Relative-KS-Verzerrung
     ''' </summary>
-    Public Function Schreibe_Ausrichtung_ErstellePlaneKS_DMISLike(ByRef cmd As PCDLRN.Command, ByVal sLevelFeature As String, ByVal curCSVFeature As ProcessINSFile.ClsCSVFeature) As Boolean
+    Public Function Schreibe_Ausrichtung_ErstellePlaneKS_DMISLike(ByRef cmd As PCDLRN.Command, ByVal sLevelFeature As String, ByVal curCSVFeature As ProcessINSFile.ProcessINSFile.ClsCSVFeature) As Boolean
         '---------------------------------------------------------
         Dim funcReturn As Boolean = False
         '---------------------------------------------------------
@@ -143,7 +143,7 @@ Partial Public Module Schreibe_DMISLikeToPP
             Sub_AssignArm(cmd, curCSVFeature.ArmAssignment, False)
             cmd.Marked = True
 
-            Dim PositionFeatureKS As New ProcessThePPCommands.oCmdUid
+            Dim PositionFeatureKS As New ProcessThePPCommands.ProcessThePPCommands.oCmdUid
             cmd.GetUniqueID(PositionFeatureKS.Hi, PositionFeatureKS.Lo)
             cmd = oColCmds.FindByUniqueID(m_LastAlignmentUID.Hi, m_LastAlignmentUID.Lo)
 
@@ -173,7 +173,7 @@ Partial Public Module Schreibe_DMISLikeToPP
     ''' Builds the feature coordinate system from the generic feature normal and orientation IDs and
     ''' stores its matrix in m_CadToPartDMISMatrix.
     ''' </summary>
-    Public Function Schreibe_Ausrichtung_ErstelleFeatureKS_DMISLike(ByRef cmd As PCDLRN.Command, ByVal curCSVFeature As ProcessINSFile.ClsCSVFeature) As Boolean
+    Public Function Schreibe_Ausrichtung_ErstelleFeatureKS_DMISLike(ByRef cmd As PCDLRN.Command, ByVal curCSVFeature As ProcessINSFile.ProcessINSFile.ClsCSVFeature) As Boolean
         '---------------------------------------------------------
         Dim funcReturn As Boolean = False
         '---------------------------------------------------------
@@ -222,7 +222,7 @@ Partial Public Module Schreibe_DMISLikeToPP
             Sub_AssignArm(cmd, curCSVFeature.ArmAssignment, False)
             cmd.Marked = True
 
-            Dim PositionFeatureKS As New ProcessThePPCommands.oCmdUid
+            Dim PositionFeatureKS As New ProcessThePPCommands.ProcessThePPCommands.oCmdUid
             cmd.GetUniqueID(PositionFeatureKS.Hi, PositionFeatureKS.Lo)
             cmd = oColCmds.FindByUniqueID(m_LastAlignmentUID.Hi, m_LastAlignmentUID.Lo)
 
@@ -250,7 +250,7 @@ Partial Public Module Schreibe_DMISLikeToPP
 
     '------------------------------------------------------------------------------------------
     Public Function Schreibe_RecallAlignment(ByRef cmd As PCDLRN.Command,
-                                              ByRef CSVFeature As ProcessINSFile.ClsCSVFeature,
+                                              ByRef CSVFeature As ProcessINSFile.ProcessINSFile.ClsCSVFeature,
                                               ByVal sAlignmentID As String) As PCDLRN.Command
         '------------------------
         Dim funcReturn As PCDLRN.Command
@@ -294,7 +294,7 @@ Partial Public Module Schreibe_DMISLikeToPP
     ''' Adds a recall of the feature's alignment, or of "WKS_" inside an alignment loop, runs it,
     ''' and stores the resulting matrix.
     ''' </summary>
-    Public Function Schreibe_RecallAlignment_RücksprungInsAKS_DMISLike(ByRef cmd As PCDLRN.Command, ByRef CSVFeature As ProcessINSFile.ClsCSVFeature) As Boolean
+    Public Function Schreibe_RecallAlignment_RücksprungInsAKS_DMISLike(ByRef cmd As PCDLRN.Command, ByRef CSVFeature As ProcessINSFile.ProcessINSFile.ClsCSVFeature) As Boolean
         '------------------------
         Dim funcReturn As Boolean = False
         '----------------------------------------------
@@ -382,7 +382,7 @@ Partial Public Module Schreibe_DMISLikeToPP
             cmd.SetToggleString(2, CType(150, ENUM_FIELD_TYPES), 0)
             cmd.PutText("External", CType(3, ENUM_FIELD_TYPES), 0)
             cmd.PutText(OColCmdsItem, CType(152, ENUM_FIELD_TYPES), 0)
-            Sub_AssignArm(cmd, ProcessINSFile.ENUM_ARMASSIGNMENT.armNeutral, True)
+            Sub_AssignArm(cmd, ProcessINSFile.ProcessINSFile.ENUM_ARMASSIGNMENT.armNeutral, True)
             ' After an exception the result is Nothing, and the message is shown in a dialog
             ' instead of going through GenericExeptionMessage.
             funcReturn = cmd
@@ -419,7 +419,7 @@ Partial Public Module Schreibe_DMISLikeToPP
             cmd.SetToggleString(2, CType(150, ENUM_FIELD_TYPES), 0)
             cmd.PutText("External", CType(3, ENUM_FIELD_TYPES), 0)
             cmd.PutText(sFileName, CType(152, ENUM_FIELD_TYPES), 0)
-            Sub_AssignArm(cmd, ProcessINSFile.ENUM_ARMASSIGNMENT.armNeutral, True)
+            Sub_AssignArm(cmd, ProcessINSFile.ProcessINSFile.ENUM_ARMASSIGNMENT.armNeutral, True)
             ' After an exception the result is Nothing.
             funcReturn = cmd
             oColCmds.InsertionPointAfter(cmd)
@@ -458,7 +458,7 @@ Partial Public Module Schreibe_DMISLikeToPP
             cmd.SetToggleString(1, CType(150, ENUM_FIELD_TYPES), 0)
             cmd.PutText("Internal", CType(3, ENUM_FIELD_TYPES), 0)
             cmd.PutText(OColCmdsItem, CType(152, ENUM_FIELD_TYPES), 0)
-            Sub_AssignArm(cmd, ProcessINSFile.ENUM_ARMASSIGNMENT.armNeutral, True)
+            Sub_AssignArm(cmd, ProcessINSFile.ProcessINSFile.ENUM_ARMASSIGNMENT.armNeutral, True)
             funcReturn = cmd
             oColCmds.InsertionPointAfter(cmd)
 
@@ -487,7 +487,7 @@ Partial Public Module Schreibe_DMISLikeToPP
             cmd.Marked = True
             cmd.SetToggleString(1, CType(150, ENUM_FIELD_TYPES), 0)
             cmd.PutText(sRefId, CType(3, ENUM_FIELD_TYPES), 0)
-            Sub_AssignArm(cmd, ProcessINSFile.ENUM_ARMASSIGNMENT.armNeutral, True)
+            Sub_AssignArm(cmd, ProcessINSFile.ProcessINSFile.ENUM_ARMASSIGNMENT.armNeutral, True)
             funcReturn = cmd
 
         Catch ex As Exception
@@ -504,7 +504,7 @@ Partial Public Module Schreibe_DMISLikeToPP
     ''' out.
     ''' </summary>
     Public Function Schreibe_RecallAlignmentInternal(ByRef cmd As PCDLRN.Command, ByVal sRefId As String,
-                                                     Optional _CSVFeature As ProcessINSFile.ClsCSVFeature = Nothing) As PCDLRN.Command
+                                                     Optional _CSVFeature As ProcessINSFile.ProcessINSFile.ClsCSVFeature = Nothing) As PCDLRN.Command
         '------------------------
         Dim funcReturn As PCDLRN.Command = Nothing
         '----------------------------------------------
@@ -523,7 +523,7 @@ Partial Public Module Schreibe_DMISLikeToPP
             ' Without a feature the recall goes to the neutral arm, just as in the two-argument
             ' overload.
             If _CSVFeature Is Nothing Then
-                Sub_AssignArm(cmd, ProcessINSFile.ENUM_ARMASSIGNMENT.armNeutral, True)
+                Sub_AssignArm(cmd, ProcessINSFile.ProcessINSFile.ENUM_ARMASSIGNMENT.armNeutral, True)
             Else
                 Sub_AssignArm(cmd, _CSVFeature.ArmAssignment, True)
             End If
@@ -555,7 +555,7 @@ Partial Public Module Schreibe_DMISLikeToPP
             cmd.Marked = True
             cmd.PutText(sFileName, CType(152, ENUM_FIELD_TYPES), 0)
             cmd.SetToggleString(1, CType(151, ENUM_FIELD_TYPES), 0)
-            Sub_AssignArm(cmd, ProcessINSFile.ENUM_ARMASSIGNMENT.armNeutral, True)
+            Sub_AssignArm(cmd, ProcessINSFile.ProcessINSFile.ENUM_ARMASSIGNMENT.armNeutral, True)
             funcReturn = cmd
 
         Catch ex As Exception
@@ -570,7 +570,7 @@ Partial Public Module Schreibe_DMISLikeToPP
     ''' Adds a command that sets the active working plane for the given arm.
     ''' </summary>
     Public Function Schreibe_ActiveWorkplane(ByRef cmd As PCDLRN.Command,
-                               ByVal ActiveWorkplane As PCDLRN.ENUM_AXIS_TYPE, ByVal ArmAssiginment As ProcessINSFile.ENUM_ARMASSIGNMENT) As Boolean
+                               ByVal ActiveWorkplane As PCDLRN.ENUM_AXIS_TYPE, ByVal ArmAssiginment As ProcessINSFile.ProcessINSFile.ENUM_ARMASSIGNMENT) As Boolean
         '---------------------------------------------------------
         Dim funcReturn As Boolean = False
         '---------------------------------------------------------

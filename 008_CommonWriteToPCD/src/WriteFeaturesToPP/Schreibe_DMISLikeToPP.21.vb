@@ -371,7 +371,7 @@ Partial Public Module Schreibe_DMISLikeToPP
             ' pointing at the command passed in.
             If m_IsXMLFileAskedFor Then
                 'Schreibedaten zu PreAssignment in die XML-Datei
-                XMLSchreibe_PrehitDistance(m_XMLTextWriter, Value.ToString(F))
+                Schreibe_PCDCommandsInXMLDatei.XMLSchreibe_PrehitDistance(m_XMLTextWriter, Value.ToString(F))
             Else
                 'Neues Kommando schreiben
                 Cmd = Parent.Add(CMD_TypeConstants.CMD_PREHIT_DISTANCE, True)
@@ -406,7 +406,7 @@ Partial Public Module Schreibe_DMISLikeToPP
 
             If m_IsXMLFileAskedFor Then
                 'Schreibedaten zu PreAssignment in die XML-Datei
-                XMLSchreibe_RetractDistance(m_XMLTextWriter, Value.ToString(F))
+                Schreibe_PCDCommandsInXMLDatei.XMLSchreibe_RetractDistance(m_XMLTextWriter, Value.ToString(F))
             Else
                 'Neues Kommando schreiben
                 Parent.InsertionPointAfter(Cmd)

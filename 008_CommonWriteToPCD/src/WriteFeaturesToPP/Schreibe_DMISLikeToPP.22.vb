@@ -124,7 +124,7 @@ Partial Public Module Schreibe_DMISLikeToPP
         Catch ex As Exception
             ' On any exception the message is shown and the function returns Nothing. Cmd keeps
             ' whatever was last assigned to it.
-            GenericExeptionMessage(ex, "Schreibe_MoveCommand")
+            GenericExeptionMessage(ex, "Schreibe_FeatureCommand")
         Finally
         End Try
 

@@ -56,7 +56,7 @@ Partial Public Module Schreibe_DMISLikeToPP
                 GetNextID(curCSVFeature, GetID.ENUM_GETNEXTID_TYPE.PLANE)
 
             If (m_IsXMLFileAskedFor) Then
-                XMLSchreibe_GenericPlaneFeature(m_XMLTextWriter,
+                Schreibe_PCDCommandsInXMLDatei.XMLSchreibe_GenericPlaneFeature(m_XMLTextWriter,
                                       partPlane.Point,
                                       partPlane.Vector,
                                        PE_Plane_ID_Feature)
@@ -107,7 +107,7 @@ Partial Public Module Schreibe_DMISLikeToPP
 
 
                 If (m_IsXMLFileAskedFor) Then
-                    Call XMLSchreibe_ConstructedProjectionPoint(m_XMLTextWriter, point,
+                    Call Schreibe_PCDCommandsInXMLDatei.XMLSchreibe_ConstructedProjectionPoint(m_XMLTextWriter, point,
                                            partPlane.Vector,
                                            PlaneID_To_ProjectPoint, PE_Plane_ID_Feature,
                                            PE_EDGEPOINT_ID_Feature)

@@ -56,7 +56,7 @@ Partial Public Module Schreibe_DMISLikeToPP
 				curPoint = New WAI.Point(CDbl(curCSVFeature.X), CDbl(curCSVFeature.Y), CDbl(curCSVFeature.Z))
 				curVectI = New Vektor3(CDbl(curCSVFeature.I), CDbl(curCSVFeature.J), CDbl(curCSVFeature.K))
 				curVectI1 = New Vektor3(CDbl(curCSVFeature.I1), CDbl(curCSVFeature.J1), CDbl(curCSVFeature.K1))
-				XMLSchreibe_ConstructedBestFitRoundSlot(m_XMLTextWriter, curPoint, curVectI, curVectI1,
+				Schreibe_PCDCommandsInXMLDatei.XMLSchreibe_ConstructedBestFitRoundSlot(m_XMLTextWriter, curPoint, curVectI, curVectI1,
 														curCSVFeature.Var2,
 														curCSVFeature.Var1, REF_ID.ToArray, curSlotID)
 
@@ -327,7 +327,7 @@ Partial Public Module Schreibe_DMISLikeToPP
 					' The XML entry is written in addition to the plane command, not instead of
 					' it.
 					If m_IsXMLFileAskedFor Then
-						XMLSchreibe_ConstructedParallelPlane(m_XMLTextWriter, curPoint, curIJKVektor,
+						Schreibe_PCDCommandsInXMLDatei.XMLSchreibe_ConstructedParallelPlane(m_XMLTextWriter, curPoint, curIJKVektor,
 															 New String() {sTheoPlaneID, IDConstructedPointOnIDTheoPlane2},
 															 IDConstructedParallelPlane2)
 					End If

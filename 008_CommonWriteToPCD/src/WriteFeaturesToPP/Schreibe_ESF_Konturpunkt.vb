@@ -19,7 +19,7 @@ Public Module Schreibe_ESF_Konturpunkt
    ''' Writes a VWBA contour point from two pre-probing points (TELRILIN_PRE_PROBING_PT1/PT2) and two
    ''' form points (TELRILIN_FORM_PT1/PT2), each with its own MST distance, then assigns the arm.
    ''' </summary>
-   Public Sub Schreibe_TELRILIN_BA_ESF(ByRef curOPR As CSV_OPR, ByRef cmd As PCDLRN.Command, CSVSettings As ProcessINSFile.oCSVSettings, Optional ByVal ArmAssignment As ENUM_ARMASSIGNMENT = ENUM_ARMASSIGNMENT.AiP_AT)
+   Public Sub Schreibe_TELRILIN_BA_ESF(ByRef curOPR As CSV_OPR, ByRef cmd As PCDLRN.Command, CSVSettings As ProcessINSFile.ProcessINSFile.oCSVSettings, Optional ByVal ArmAssignment As ENUM_ARMASSIGNMENT = ENUM_ARMASSIGNMENT.AiP_AT)
       Try
          ' Commands written below are inserted after cmd, so this must run before anything is
          ' written.
@@ -34,7 +34,7 @@ Public Module Schreibe_ESF_Konturpunkt
          ' empty distance.
          distPPP1 = String.Empty : distPPP2 = String.Empty : distDP1 = String.Empty : distDP2 = String.Empty
          If curOPR.CSVFeature.MST IsNot Nothing Then
-            Dim MST As ProcessINSFile.oCSV_MST
+            Dim MST As ProcessINSFile.ProcessINSFile.oCSV_MST
             MST = curOPR.CSVFeature.MST
             distPPP1 = MST.FindParamValueByRolename("TELRILIN_DIST_PRE_PROBING_PT1")
             distPPP2 = MST.FindParamValueByRolename("TELRILIN_DIST_PRE_PROBING_PT2")
@@ -43,7 +43,7 @@ Public Module Schreibe_ESF_Konturpunkt
          End If
          ' The same type code goes to the constructor and to Write_VWContourPoint, so keep both in
          ' step.
-         Dim VWBA As New VWContourPoint("VWBA", curOPR)
+         Dim VWBA As New ProcessINSFile.ProcessINSFile.VWContourPoint("VWBA", curOPR)
          Dim ContourPointName As String = String.Empty
          'Preprobing Points
 
@@ -94,7 +94,7 @@ Public Module Schreibe_ESF_Konturpunkt
    ''' <summary>
    ''' Writes a VWBD contour point like VWBA, plus a third contour point from TELRILIN_CORNER_PT.
    ''' </summary>
-   Public Sub Schreibe_TELRILIN_BD_ESF(ByRef curOPR As CSV_OPR, ByRef cmd As PCDLRN.Command, CSVSettings As ProcessINSFile.oCSVSettings, Optional ByVal ArmAssignment As ENUM_ARMASSIGNMENT = ENUM_ARMASSIGNMENT.AiP_AT)
+   Public Sub Schreibe_TELRILIN_BD_ESF(ByRef curOPR As CSV_OPR, ByRef cmd As PCDLRN.Command, CSVSettings As ProcessINSFile.ProcessINSFile.oCSVSettings, Optional ByVal ArmAssignment As ENUM_ARMASSIGNMENT = ENUM_ARMASSIGNMENT.AiP_AT)
       Try
          cmd.Parent.InsertionPointAfter(cmd)
 
@@ -105,14 +105,14 @@ Public Module Schreibe_ESF_Konturpunkt
          Dim distDP2 As String
          distPPP1 = String.Empty : distPPP2 = String.Empty : distDP1 = String.Empty : distDP2 = String.Empty
          If curOPR.CSVFeature.MST IsNot Nothing Then
-            Dim MST As ProcessINSFile.oCSV_MST
+            Dim MST As ProcessINSFile.ProcessINSFile.oCSV_MST
             MST = curOPR.CSVFeature.MST
             distPPP1 = MST.FindParamValueByRolename("TELRILIN_DIST_PRE_PROBING_PT1")
             distPPP2 = MST.FindParamValueByRolename("TELRILIN_DIST_PRE_PROBING_PT2")
             distDP1 = MST.FindParamValueByRolename("TELRILIN_DIST_FORM_PT1")
             distDP2 = MST.FindParamValueByRolename("TELRILIN_DIST_FORM_PT2")
          End If
-         Dim VWBD As New VWContourPoint("VWBD", curOPR)
+         Dim VWBD As New ProcessINSFile.ProcessINSFile.VWContourPoint("VWBD", curOPR)
          Dim ContourPointName As String = String.Empty
          'Preprobing Points
 
@@ -166,7 +166,7 @@ Public Module Schreibe_ESF_Konturpunkt
    ''' Writes a VWBF contour point whose pre-probing and contour points both come from TELRILIN_TNG_PT
    ''' and TELRILIN_FORM_PT1. Only PPP2 carries a probing distance.
    ''' </summary>
-   Public Sub Schreibe_TELRILIN_BF_ESF(ByRef curOPR As CSV_OPR, ByRef cmd As PCDLRN.Command, CSVSettings As ProcessINSFile.oCSVSettings, Optional ByVal ArmAssignment As ENUM_ARMASSIGNMENT = ENUM_ARMASSIGNMENT.AiP_AT)
+   Public Sub Schreibe_TELRILIN_BF_ESF(ByRef curOPR As CSV_OPR, ByRef cmd As PCDLRN.Command, CSVSettings As ProcessINSFile.ProcessINSFile.oCSVSettings, Optional ByVal ArmAssignment As ENUM_ARMASSIGNMENT = ENUM_ARMASSIGNMENT.AiP_AT)
       Try
          cmd.Parent.InsertionPointAfter(cmd)
 
@@ -175,12 +175,12 @@ Public Module Schreibe_ESF_Konturpunkt
          Dim distDP1 As String
          distPPP1 = String.Empty : distDP1 = String.Empty
          If curOPR.CSVFeature.MST IsNot Nothing Then
-            Dim MST As ProcessINSFile.oCSV_MST
+            Dim MST As ProcessINSFile.ProcessINSFile.oCSV_MST
             MST = curOPR.CSVFeature.MST
             distPPP1 = MST.FindParamValueByRolename("TELRILIN_DIST_PRE_PROBING_PT1")
             distDP1 = MST.FindParamValueByRolename("TELRILIN_DIST_FORM_PT1")
          End If
-         Dim VWBF As New VWContourPoint("VWBF", curOPR)
+         Dim VWBF As New ProcessINSFile.ProcessINSFile.VWContourPoint("VWBF", curOPR)
          Dim ContourPointName As String = String.Empty
          'Preprobing Points
 
@@ -230,7 +230,7 @@ Public Module Schreibe_ESF_Konturpunkt
    ''' Writes a VWBH contour point from six roles looked up with LINQ. Unlike the loop-based subs, a
    ''' duplicated role raises an error.
    ''' </summary>
-   Public Sub Schreibe_TELRILIN_BH_ESF(ByRef curOPR As CSV_OPR, ByRef cmd As PCDLRN.Command, CSVSettings As ProcessINSFile.oCSVSettings, Optional ByVal ArmAssignment As ENUM_ARMASSIGNMENT = ENUM_ARMASSIGNMENT.AiP_AT)
+   Public Sub Schreibe_TELRILIN_BH_ESF(ByRef curOPR As CSV_OPR, ByRef cmd As PCDLRN.Command, CSVSettings As ProcessINSFile.ProcessINSFile.oCSVSettings, Optional ByVal ArmAssignment As ENUM_ARMASSIGNMENT = ENUM_ARMASSIGNMENT.AiP_AT)
       Try
          cmd.Parent.InsertionPointAfter(cmd)
 
@@ -239,12 +239,12 @@ Public Module Schreibe_ESF_Konturpunkt
          Dim distDP As String
          distPPP = String.Empty : distDP = String.Empty
          If curOPR.CSVFeature.MST IsNot Nothing Then
-            Dim MST As ProcessINSFile.oCSV_MST
+            Dim MST As ProcessINSFile.ProcessINSFile.oCSV_MST
             MST = curOPR.CSVFeature.MST
             distPPP = MST.FindParamValueByRolename("TELRILIN_DIST_PRE_PROBING_PT1")
             distDP = MST.FindParamValueByRolename("TELRILIN_DIST_FORM_PT1")
          End If
-         Dim VWBH As New VWContourPoint("VWBH", curOPR)
+         Dim VWBH As New ProcessINSFile.ProcessINSFile.VWContourPoint("VWBH", curOPR)
          Dim ContourPointName As String = String.Empty
 
          'Read preprobing points
@@ -296,7 +296,7 @@ Public Module Schreibe_ESF_Konturpunkt
    ''' Writes a VWBK contour point using the BK-specific distance roles and the cut point pairs
    ''' TELRILIN_PRE_PROBING_CUT_PT and TELRILIN_CUT_PT.
    ''' </summary>
-   Public Sub Schreibe_TELRILIN_BK_ESF(ByRef curOPR As CSV_OPR, ByRef cmd As PCDLRN.Command, CSVSettings As ProcessINSFile.oCSVSettings, Optional ByVal ArmAssignment As ENUM_ARMASSIGNMENT = ENUM_ARMASSIGNMENT.AiP_AT)
+   Public Sub Schreibe_TELRILIN_BK_ESF(ByRef curOPR As CSV_OPR, ByRef cmd As PCDLRN.Command, CSVSettings As ProcessINSFile.ProcessINSFile.oCSVSettings, Optional ByVal ArmAssignment As ENUM_ARMASSIGNMENT = ENUM_ARMASSIGNMENT.AiP_AT)
       Try
          cmd.Parent.InsertionPointAfter(cmd)
 
@@ -306,7 +306,7 @@ Public Module Schreibe_ESF_Konturpunkt
          Dim distDP As String
          distPPP = String.Empty : distPPP2 = String.Empty : distDP = String.Empty
          If curOPR.CSVFeature.MST IsNot Nothing Then
-            Dim MST As ProcessINSFile.oCSV_MST
+            Dim MST As ProcessINSFile.ProcessINSFile.oCSV_MST
             MST = curOPR.CSVFeature.MST
             distPPP = MST.FindParamValueByRolename("TELRILIN_DIST_PRE_PROBING_PT_BK")
             ' TELRILIN_OFFSET_PROBING_PT feeds both the cut pre-probing point PPP2 and the cut contour
@@ -315,7 +315,7 @@ Public Module Schreibe_ESF_Konturpunkt
 
             distDP = MST.FindParamValueByRolename("TELRILIN_DIST_FORM_PT_BK")
          End If
-         Dim VWBK As New VWContourPoint("VWBK", curOPR)
+         Dim VWBK As New ProcessINSFile.ProcessINSFile.VWContourPoint("VWBK", curOPR)
          Dim ContourPointName As String = String.Empty
          'Preprobing Points
 
@@ -366,7 +366,7 @@ Public Module Schreibe_ESF_Konturpunkt
    ''' Writes a VWBM contour point like VWBA, plus TELRILIN_TNG_PT as a third contour point without a
    ''' distance.
    ''' </summary>
-   Public Sub Schreibe_TELRILIN_BM_ESF(ByRef curOPR As CSV_OPR, ByRef cmd As PCDLRN.Command, CSVSettings As ProcessINSFile.oCSVSettings, Optional ByVal ArmAssignment As ENUM_ARMASSIGNMENT = ENUM_ARMASSIGNMENT.AiP_AT)
+   Public Sub Schreibe_TELRILIN_BM_ESF(ByRef curOPR As CSV_OPR, ByRef cmd As PCDLRN.Command, CSVSettings As ProcessINSFile.ProcessINSFile.oCSVSettings, Optional ByVal ArmAssignment As ENUM_ARMASSIGNMENT = ENUM_ARMASSIGNMENT.AiP_AT)
       Try
          cmd.Parent.InsertionPointAfter(cmd)
 
@@ -377,14 +377,14 @@ Public Module Schreibe_ESF_Konturpunkt
          Dim distDP2 As String
          distPPP1 = String.Empty : distPPP2 = String.Empty : distDP1 = String.Empty : distDP2 = String.Empty
          If curOPR.CSVFeature.MST IsNot Nothing Then
-            Dim MST As ProcessINSFile.oCSV_MST
+            Dim MST As ProcessINSFile.ProcessINSFile.oCSV_MST
             MST = curOPR.CSVFeature.MST
             distPPP1 = MST.FindParamValueByRolename("TELRILIN_DIST_PRE_PROBING_PT1")
             distPPP2 = MST.FindParamValueByRolename("TELRILIN_DIST_PRE_PROBING_PT2")
             distDP1 = MST.FindParamValueByRolename("TELRILIN_DIST_FORM_PT1")
             distDP2 = MST.FindParamValueByRolename("TELRILIN_DIST_FORM_PT2")
          End If
-         Dim VWBM As New VWContourPoint("VWBM", curOPR)
+         Dim VWBM As New ProcessINSFile.ProcessINSFile.VWContourPoint("VWBM", curOPR)
          Dim ContourPointName As String = String.Empty
          'Preprobing Points
 
@@ -436,7 +436,7 @@ Public Module Schreibe_ESF_Konturpunkt
    ''' Writes a VWBN contour point, looking up each role once and setting only the points whose pair
    ''' was found.
    ''' </summary>
-   Public Sub Schreibe_TELRILIN_BN_ESF(ByRef curOPR As CSV_OPR, ByRef cmd As PCDLRN.Command, CSVSettings As ProcessINSFile.oCSVSettings, Optional ByVal ArmAssignment As ENUM_ARMASSIGNMENT = ENUM_ARMASSIGNMENT.AiP_AT)
+   Public Sub Schreibe_TELRILIN_BN_ESF(ByRef curOPR As CSV_OPR, ByRef cmd As PCDLRN.Command, CSVSettings As ProcessINSFile.ProcessINSFile.oCSVSettings, Optional ByVal ArmAssignment As ENUM_ARMASSIGNMENT = ENUM_ARMASSIGNMENT.AiP_AT)
       Try
          cmd.Parent.InsertionPointAfter(cmd)
 
@@ -447,14 +447,14 @@ Public Module Schreibe_ESF_Konturpunkt
          Dim distDP2 As String
          distPPP1 = String.Empty : distPPP2 = String.Empty : distDP1 = String.Empty : distDP2 = String.Empty
          If curOPR.CSVFeature.MST IsNot Nothing Then
-            Dim MST As ProcessINSFile.oCSV_MST
+            Dim MST As ProcessINSFile.ProcessINSFile.oCSV_MST
             MST = curOPR.CSVFeature.MST
             distPPP1 = MST.FindParamValueByRolename("TELRILIN_DIST_PRE_PROBING_PT1")
             distPPP2 = MST.FindParamValueByRolename("TELRILIN_DIST_PRE_PROBING_PT2")
             distDP1 = MST.FindParamValueByRolename("TELRILIN_DIST_FORM_PT1")
             distDP2 = MST.FindParamValueByRolename("TELRILIN_DIST_FORM_PT2")
          End If
-         Dim VWBN As New VWContourPoint("VWBN", curOPR)
+         Dim VWBN As New ProcessINSFile.ProcessINSFile.VWContourPoint("VWBN", curOPR)
          Dim ContourPointName As String = String.Empty
 
          ' Every result is checked for Nothing before use, and a Nothing result leaves that point
@@ -506,7 +506,7 @@ Public Module Schreibe_ESF_Konturpunkt
    ''' Writes a VWBP contour point, falling back between alternative roles for PPP2, DP2 and DP5.
    ''' Only PPP1 and DP1 carry a distance.
    ''' </summary>
-   Public Sub Schreibe_TELRILIN_BP_ESF(ByRef curOPR As CSV_OPR, ByRef cmd As PCDLRN.Command, CSVSettings As ProcessINSFile.oCSVSettings, Optional ByVal ArmAssignment As ENUM_ARMASSIGNMENT = ENUM_ARMASSIGNMENT.AiP_AT)
+   Public Sub Schreibe_TELRILIN_BP_ESF(ByRef curOPR As CSV_OPR, ByRef cmd As PCDLRN.Command, CSVSettings As ProcessINSFile.ProcessINSFile.oCSVSettings, Optional ByVal ArmAssignment As ENUM_ARMASSIGNMENT = ENUM_ARMASSIGNMENT.AiP_AT)
       Try
          cmd.Parent.InsertionPointAfter(cmd)
 
@@ -515,12 +515,12 @@ Public Module Schreibe_ESF_Konturpunkt
          Dim distDP As String
          distPPP = String.Empty : distDP = String.Empty
          If curOPR.CSVFeature.MST IsNot Nothing Then
-            Dim MST As ProcessINSFile.oCSV_MST
+            Dim MST As ProcessINSFile.ProcessINSFile.oCSV_MST
             MST = curOPR.CSVFeature.MST
             distPPP = MST.FindParamValueByRolename("TELRILIN_DIST_PRE_PROBING_PT1")
             distDP = MST.FindParamValueByRolename("TELRILIN_DIST_FORM_PT1")
          End If
-         Dim VWBP As New VWContourPoint("VWBP", curOPR)
+         Dim VWBP As New ProcessINSFile.ProcessINSFile.VWContourPoint("VWBP", curOPR)
          Dim ContourPointName As String = String.Empty
          Dim CurPair As oPair
          'PreProbing points

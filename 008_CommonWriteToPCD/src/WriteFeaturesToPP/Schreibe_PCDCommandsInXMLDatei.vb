@@ -1290,7 +1290,7 @@ Public Class Schreibe_PCDCommandsInXMLDatei
                         Case "4"
                             ' For type 4, feature types 648, 654, 656 and 657 take Var1 as a
                             ' diameter axis. All others take Var2 as a length axis (1012).
-                            Select Case CInt(curCSVFeature.PCDFeatureType)
+                            Select Case CInt(curCSVFeature.PCDFeatureFeatureType)
                                 Case 648, 654, 656, 657
                                     XMLSchreibe_DimensionAxis(m_XMLTextWriter, curCSVFeature.Var1, curTOL.Upper, curTOL.Lower, CType(1005, OBTYPE)) 'Locatbefehl
                                 Case Else

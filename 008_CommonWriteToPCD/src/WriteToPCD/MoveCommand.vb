@@ -1,4 +1,4 @@
-Namespace WriteToPCD
+Namespace Global.Common.WriteToPCD
 
     Public Class MoveCommand
         ''' <summary>

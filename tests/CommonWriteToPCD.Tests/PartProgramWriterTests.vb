@@ -1,0 +1,129 @@
+Imports Common.ProcessINSFile.ProcessINSFile
+Imports Common.WriteToPCD
+Imports Common.WriteToPCD.WriteFeaturesToPP
+Imports PCDLRN
+Imports Xunit
+
+' The writers that add commands to a part program (the stand-in PCDLRN holds it in memory).
+Public Class PartProgramWriterTests
+
+    Private Shared Function NeuesProgramm() As Commands
+        Return New Application().ActivePartProgram.Commands
+    End Function
+
+    ' ClsCSVFeature's constructor and its Y setter reach constructors whose bodies name WPF types
+    ' (not loadable under Mono), so the feature is made without them; the writers read only the
+    ' members set here.
+    Private Shared Function Merkmal(y As String, cmds As Commands) As ClsCSVFeature
+        Dim f = CType(Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(ClsCSVFeature)), ClsCSVFeature)
+        GetType(ClsCSVFeature).GetField("_Y", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, y)
+        f.Cmds = cmds
+        Return f
+    End Function
+
+    ' Every generated ID is new in the program: taken numbers are skipped, and the side follows Y.
+    <Fact>
+    Public Sub NextIDSkipsTheIDsTheProgramAlreadyHolds()
+        Dim cmds = NeuesProgramm()
+        Dim cmd = cmds.Add(OBTYPE.START_ALIGN, True)
+        Dim f = Merkmal("-5", cmds)
+        Common.WriteToPCD.My.MySettings.Default.CounterPoint_L = 0
+        cmds.Add(OBTYPE.kPoint, True).ID = "LPZ1"
+        cmds.Add(OBTYPE.kPoint, True).ID = "LPZ2"
+        Assert.Equal("LPZ3", GetID.GetNextID(f, GetID.ENUM_GETNEXTID_TYPE.POINT))
+        Assert.Equal(3, Common.WriteToPCD.My.MySettings.Default.CounterPoint_L)
+        f = Merkmal("5", cmds)
+        Common.WriteToPCD.My.MySettings.Default.CounterPlane_R = 0
+        Assert.Equal("RFZ1", GetID.GetNextID(f, GetID.ENUM_GETNEXTID_TYPE.PLANE))
+    End Sub
+
+    ' J4: a toolkit's alignment is copied under a new ID, and a later alignment that refers to the
+    ' toolkit's temporary ID refers to the new one.
+    <Fact>
+    Public Sub CopiedAlignmentTakesANewIDThatLaterReferencesFollow()
+        Dim toolkit = NeuesProgramm()
+        Dim inner1 = toolkit.Add(OBTYPE.START_ALIGN, True)
+        inner1.ID = "AUTO040"
+        Dim inner2 = toolkit.Add(OBTYPE.START_ALIGN, True)
+        inner2.ID = "AUTO070"
+        inner2.PutText("AUTO040", ENUM_FIELD_TYPES.REF_ID, 2)
+
+        Dim cmds = NeuesProgramm()
+        Dim cmd = cmds.Add(OBTYPE.START_ALIGN, True)
+        cmd.ID = "STARTUP"
+        Module_GlobalDeclarations.m_AlignmentID = Nothing
+        Module_PublicProperties._ListAliasesForTempIDs.Clear()
+        Dim first = Schreibe_DMISLikeToPP.Schreibe_AlignmentCommand(cmd, inner1, ENUM_ARMASSIGNMENT.ARM_L)
+        Dim second = Schreibe_DMISLikeToPP.Schreibe_AlignmentCommand(cmd, inner2, ENUM_ARMASSIGNMENT.ARM_L)
+
+        Assert.Equal(OBTYPE.START_ALIGN, first.Type)
+        Assert.StartsWith("LDZ", first.ID)
+        Assert.NotEqual(first.ID, second.ID)
+        Assert.Equal("STARTUP", first.GetText(ENUM_FIELD_TYPES.REF_ID, 2))
+        Assert.Equal(first.ID, second.GetText(ENUM_FIELD_TYPES.REF_ID, 2))
+        Assert.Equal({"STARTUP", first.ID, second.ID}, cmds.Cast(Of Command).Select(Function(c) c.ID).ToArray())
+    End Sub
+
+    ' J2: a constructed offset point refers to its feature, gets the arm's next point ID and keeps
+    ' the offset as its X, Y and Z components.
+    <Fact>
+    Public Sub OffsetPointTakesTheNextPointIDAndTheOffset()
+        Dim cmds = NeuesProgramm()
+        Dim cmd = cmds.Add(OBTYPE.kPoint, True)
+        cmd.ID = "LPZ1"
+        Dim f = Merkmal("-5", cmds)
+        f.ArmAssignment = ENUM_ARMASSIGNMENT.Left
+        Common.WriteToPCD.My.MySettings.Default.CounterPoint_L = 0
+        Dim offset As New Common.Math.WAI.Point(1.5, 0, -2)
+        Dim pt = Schreibe_DMISLikeToPP.Schreibe_CONST_OFFSET_POINT(cmd, New List(Of String) From {"LPZ1"}, ENUM_ARMASSIGNMENT.Left, "", f, offset, New List(Of PutTextItem))
+        Assert.Same(pt, cmd)
+        Assert.Equal(OBTYPE.kPoint, pt.Type)
+        Assert.Equal("LPZ2", pt.GetText(ENUM_FIELD_TYPES.dhyphstr01))
+        Assert.Equal("LPZ1", pt.GetText(ENUM_FIELD_TYPES.dhypstr01, 1))
+        Assert.Equal({1.5, 0.0, -2.0}, {1, 2, 3}.Select(Function(i) CDbl(pt.GetText(ENUM_FIELD_TYPES.dpointcomp_sx1, i))).ToArray())
+        Assert.Equal(2, cmds.Count)
+    End Sub
+
+    ' J2: the feature comment carries the plan line behind the marker the comment readers look for.
+    <Fact>
+    Public Sub FeatureCommentCarriesThePlanLine()
+        Dim cmds = NeuesProgramm()
+        Dim cmd = cmds.Add(OBTYPE.kPoint, True)
+        Dim f = Merkmal("-5", cmds)
+        Dim plan = CType(Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(ClsCSVFeatures)), ClsCSVFeatures)
+        plan.CSVSettings = CType(Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(oCSVSettings)), oCSVSettings)
+        plan.CSVSettings.Firma = Common.CommonEnumerations.ENUM_COMPANIES.VW
+        f.Parent = plan
+        f.CSVInputLine = "P1;10;20;30"
+        Dim writer As New Common.WriteToPCD.NS_WritePCDCommandsFromCSVFeature.ClsWritePCDCommandsFromCSVFeature(f, Nothing)
+        Dim comment = writer.Schreibe_FeatureComment(cmd)
+        Assert.Equal(OBTYPE.COMMENTCMD, comment.Type)
+        Assert.Equal("FIDES P1;10;20;30", comment.CommentCommand.GetLine(1))
+    End Sub
+
+    ' J9: the German and English texts are written as resource files and read back by key; an
+    ' unknown language reads the English ones.
+    <Fact>
+    Public Sub ResourceTextsAreWrittenAndReadBackPerLanguage()
+        Dim res As New Common.WriteToPCD.PMPLocalization.StringRes()
+        Assert.Equal("AUDIPLAN/PMP Konverter", res.Read_ResX("de", "frmMainText"))
+        Assert.Equal("AUDIPLAN/PMP Converter", res.Read_ResX("gb", "frmMainText"))
+        Assert.Equal("AUDIPLAN/PMP Converter", res.Read_ResX("fr", "frmMainText"))
+    End Sub
+
+    ' J8: a hit vector is turned about the level axis in the local frame, and the frame is handed
+    ' back unturned for the next hit.
+    <Fact>
+    Public Sub HitVectorIsTurnedAboutTheLevelAxisAndTheFrameIsLeftAsItWas()
+        Module_GlobalDeclarations.m_FeaturePCDLevelAxis = CType(0, ENUM_AXIS_TYPE)
+        Dim ks As New DmisMatrix()
+        Dim v = Module_HitPatternCaluclated.Get_RotatedVectorInCADRefernce(ks, New Common.Math.WAI.Vektor3(1, 0, 0), 90)
+        Assert.Equal(0.0, v.I, 9)
+        Assert.Equal(1.0, System.Math.Abs(v.J), 9)
+        Assert.Equal(0.0, v.K, 9)
+        Dim probe As New PointData With {.I = 1, .J = 0, .K = 0}
+        ks.TransformDataForward(probe, ENUM_TRANSFORMATION_TYPES.TV_VECTOR)
+        Assert.Equal({1.0, 0.0, 0.0}, {probe.I, probe.J, probe.K})
+    End Sub
+
+End Class
