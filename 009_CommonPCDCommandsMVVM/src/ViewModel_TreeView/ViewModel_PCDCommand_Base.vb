@@ -1,4 +1,5 @@
 Imports System.Windows
+Imports Application = System.Windows.Application ' PCDLRN names an Application too
 Imports System.Windows.Media
 Imports PCDLRN
 Imports Common.PCDWrapper

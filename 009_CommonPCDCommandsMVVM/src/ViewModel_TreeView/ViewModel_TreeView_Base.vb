@@ -5,6 +5,7 @@ Imports Common.PCDWrapper
 Imports Common.PCDWrapper.ClsCommandWrapper
 Imports Common.BasisKlassen
 Imports System.Windows
+Imports Application = System.Windows.Application ' PCDLRN names an Application too
 Imports System.Windows.Input
 
 Namespace ViewModel_TreeView
