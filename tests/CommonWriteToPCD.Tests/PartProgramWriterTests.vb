@@ -126,4 +126,27 @@ Public Class PartProgramWriterTests
         Assert.Equal({1.0, 0.0, 0.0}, {probe.I, probe.J, probe.K})
     End Sub
 
+    ' J6: the workpiece alignment is written once after the cursor, as an alignment with a zero
+    ' offset in each of the three axes; a second call finds it and writes nothing.
+    <Fact>
+    Public Sub WorkpieceAlignmentIsWrittenOnceWithZeroOffsets()
+        Dim cmds = NeuesProgramm()
+        cmds.Add(OBTYPE.START_ALIGN, True).ID = "STARTUP"
+        Dim cmd = cmds.Add(OBTYPE.END_ALIGN, True)
+        Dim writer As New Common.WriteToPCD.NS_WritePCDCommandsFromOPR.ClsWriteAlignment()
+        writer.WKSIfNotYetPresent(cmd, "WKS", Common.CommonEnumerations.ENUM_COMPANIES.GM)
+
+        Dim wks = cmds.Item("WKS")
+        Assert.True(wks.IsAlignment)
+        Dim offsets = Enumerable.Range(cmds.IndexOf(wks) + 1, 3).Select(Function(i) cmds.Item(i)).ToList()
+        Assert.All(offsets, Sub(o) Assert.Equal(5, CInt(o.Type)))
+        Assert.Equal({2, 3, 1}, offsets.Select(Function(o) o.GetToggleValue(CType(132, ENUM_FIELD_TYPES))).ToArray())
+        Assert.All(offsets, Sub(o) Assert.Equal("0", o.GetText(CType(74, ENUM_FIELD_TYPES))))
+        Assert.Equal(19, CInt(cmds.Item(cmds.IndexOf(wks) + 4).Type))
+
+        Dim count = cmds.Count
+        writer.WKSIfNotYetPresent(cmds.LastCommand, "WKS", Common.CommonEnumerations.ENUM_COMPANIES.GM)
+        Assert.Equal(count, cmds.Count)
+    End Sub
+
 End Class

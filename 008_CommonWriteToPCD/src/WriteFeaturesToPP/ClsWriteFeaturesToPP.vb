@@ -249,6 +249,7 @@ Namespace WriteFeaturesToPP
           m_IsXMLFileAskedFor = curIsXMLFileAskedFor
           My.Settings.Suchlauf1 = Suchlauf1
           m_AllCSVFeatures = curallCSVFeatures
+          m_AsyncWorker = AsyncWorker
           ' Counters are reset only by the CSV constructors; the PMP constructor never touches
           ' them.
           If m_AllCSVFeatures.CSVSettings.IsResetTheFeatureCounters = True Then
@@ -267,6 +268,9 @@ Namespace WriteFeaturesToPP
           End If
         End If
 
+        ' Schreibe_CSVFeaturesInsMessprogramm writes through these two, as with the short constructor.
+        SchreibeCSVFeature = New ClsSchreibeCSVFeature()
+        SchreibeOprFeature = New ClsSchreibeOPR()
       Catch ex As Exception
         GenericExeptionMessage(ex, "ClsWriteFeaturesToPP sub New() For CSV Features")
         If m_XMLTextWriter IsNot Nothing Then
@@ -334,8 +338,8 @@ Namespace WriteFeaturesToPP
             End With
           End If
         End If
-        ' Only this constructor creates the two writers, and it does so even when AssignObjects
-        ' returned False. The other constructors leave them Nothing.
+        ' The two writers are created even when AssignObjects returned False (the PMP constructor
+        ' leaves them Nothing).
         SchreibeCSVFeature = New ClsSchreibeCSVFeature()
         SchreibeOprFeature = New ClsSchreibeOPR()
       Catch ex As Exception
