@@ -224,9 +224,11 @@ Namespace PCDLRN
         Function ReDraw() As Boolean
     End Interface
 
+    ''' Serializable so that lists of commands can be deep-copied; a copy refers to no entry (Data is not copied).
+    <Serializable>
     Partial Public Class Command
         Implements ICommand
-        Friend Data As CommandData
+        <NonSerialized> Friend Data As CommandData
 
         Friend Sub New(d As CommandData)
             Data = d
@@ -308,7 +310,7 @@ Namespace PCDLRN
         ' --- field values
         Private Function IdField(FieldType As ENUM_FIELD_TYPES) As Boolean
             Select Case [Enum].GetName(GetType(ENUM_FIELD_TYPES), FieldType)
-                Case "ID", "ENUM_FT_ID", "PCDFLD_ID", "fidID", "ftID"
+                Case "ID", "ENUM_FT_ID", "PCDFLD_ID", "fidID", "ftID", "dhyphstr01"
                     Return True
             End Select
             Return False
