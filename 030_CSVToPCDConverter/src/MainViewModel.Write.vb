@@ -54,6 +54,9 @@ Partial Public Class MainViewModel
             Dim dialog As New Microsoft.Win32.SaveFileDialog With {.Filter = "XML|*.xml", .DefaultExt = ".xml"}
             If dialog.ShowDialog() <> True Then Return
             m_XMLTextWriter = New Xml.XmlTextWriter(dialog.FileName, Text.Encoding.UTF8) With {.Formatting = Xml.Formatting.Indented}
+            ' 008 writes one <Command> element per command: they stand in one root element.
+            m_XMLTextWriter.WriteStartDocument()
+            m_XMLTextWriter.WriteStartElement("Commands")
         End If
 
         RunInBackground(Sub(worker, e)
@@ -68,6 +71,8 @@ Partial Public Class MainViewModel
                                                                            IsUseMarkedIndexOrder, RecentAddedCommandsList, e)
                             Finally
                                 If m_XMLTextWriter IsNot Nothing Then
+                                    ' 008 closes the writer itself when its constructor fails.
+                                    If m_XMLTextWriter.WriteState <> Xml.WriteState.Closed Then m_XMLTextWriter.WriteEndDocument()
                                     m_XMLTextWriter.Flush()
                                     m_XMLTextWriter.Close()
                                     m_XMLTextWriter = Nothing
