@@ -109,15 +109,20 @@ Namespace PCDLRN
             End Get
         End Property
 
-        ''' The alignment in force at the insertion point: the last alignment start (START_ALIGN or RECALL_ALIGN) up to it.
+        ''' The alignment in force at the insertion point: the last START_ALIGN whose block is closed by its END_ALIGN
+        ''' up to there, or a RECALL_ALIGN outside an open block, whichever comes later.
         Public ReadOnly Property CurrentAlignment As Command
             Get
                 Dim last As Integer = If(m_Insert Is Nothing, -1, Nodes.IndexOf(m_Insert))
-                For i As Integer = last To 0 Step -1
-                    Dim t As Integer = CInt(Nodes(i).Type)
-                    If t = 1 OrElse t = 10 Then Return New Command(Nodes(i))
+                Dim inForce As CommandData = Nothing, openStart As CommandData = Nothing
+                For i As Integer = 0 To last
+                    Select Case CInt(Nodes(i).Type)
+                        Case 1 : openStart = Nodes(i)
+                        Case 19 : If openStart IsNot Nothing Then inForce = openStart : openStart = Nothing
+                        Case 10 : If openStart Is Nothing Then inForce = Nodes(i)
+                    End Select
                 Next
-                Return Nothing
+                Return If(inForce Is Nothing, Nothing, New Command(inForce))
             End Get
         End Property
 
@@ -308,20 +313,23 @@ Namespace PCDLRN
         End Sub
 
         ' --- field values
-        Private Function IdField(FieldType As ENUM_FIELD_TYPES) As Boolean
+        ' The fields that hold the command's ID (field 2 and its names; the ID text of constructions and alignment starts).
+        Private Function IdField(FieldType As ENUM_FIELD_TYPES, TypeIndex As Integer) As Boolean
             Select Case [Enum].GetName(GetType(ENUM_FIELD_TYPES), FieldType)
-                Case "ID", "ENUM_FT_ID", "PCDFLD_ID", "fidID", "ftID", "dhyphstr01"
+                Case "ID", "ENUM_FT_ID", "PCDFLD_ID", "fidID", "ftID"
                     Return True
+                Case "dhyphstr01", "SN_TEXT1"
+                    Return TypeIndex = 0
             End Select
             Return False
         End Function
         Public Function PutText(Text As String, FieldType As ENUM_FIELD_TYPES, Optional TypeIndex As Integer = 0) As Boolean Implements ICommand.PutText
-            If IdField(FieldType) Then Data.ID = If(Text, "") : Return True
+            If IdField(FieldType, TypeIndex) Then Data.ID = If(Text, "") : Return True
             Data.Texts(CommandData.Key(FieldType, TypeIndex)) = If(Text, "")
             Return True
         End Function
         Public Function GetText(FieldType As ENUM_FIELD_TYPES, Optional TypeIndex As Integer = 0) As String Implements ICommand.GetText
-            If IdField(FieldType) Then Return Data.ID
+            If IdField(FieldType, TypeIndex) Then Return Data.ID
             Dim k As Long = CommandData.Key(FieldType, TypeIndex)
             If Data.Texts.ContainsKey(k) Then Return Data.Texts(k)
             If Data.Expressions.ContainsKey(k) Then Return Data.Expressions(k)
