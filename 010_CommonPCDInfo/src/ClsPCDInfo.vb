@@ -1,11 +1,9 @@
 ''' <summary>
 ''' Version of the PC-DMIS in use and the registry keys that belong to it. PcdVersionString starts
 ''' with the four digit year (e.g. "2023.1"); PcdRegistryVersionSubkey is the version's subkey name
-''' (the version string unless set otherwise).
+''' (the version string unless set otherwise). The keys' roots are ClsSettingsHandler's.
 ''' </summary>
 Public Class ClsPCDInfo
-    Private Const pcdmisRegistryKeyFromLocalMachine As String = "SOFTWARE\WOW6432Node\Hexagon\PC-DMIS\"
-    Private Const pcdmisRegistryKeyFromCurrentUser As String = "SOFTWARE\Hexagon\PC-DMIS\"
     Private _PcdRegistryVersionSubkey As String
 
     Public Sub New()
@@ -27,13 +25,13 @@ Public Class ClsPCDInfo
 
     Public ReadOnly Property PCDRunningVersion_HKCURegistrySubkey As String
         Get
-            Return pcdmisRegistryKeyFromCurrentUser & PcdRegistryVersionSubkey
+            Return PcdmisSettingsWrapped.ClsSettingsHandler.pcdmisRegistryKeyFromCurrentUser & PcdRegistryVersionSubkey
         End Get
     End Property
 
     Public ReadOnly Property PCDRunningVersion_HKLMRegistrySubkey As String
         Get
-            Return pcdmisRegistryKeyFromLocalMachine & PcdRegistryVersionSubkey
+            Return PcdmisSettingsWrapped.ClsSettingsHandler.pcdmisRegistryKeyFromLocalMachine & PcdRegistryVersionSubkey
         End Get
     End Property
 End Class

@@ -17,8 +17,8 @@ Namespace PcdmisSettingsWrapped
 
         Private Const companyName As String = "Hexagon"
         Private Const applicationName As String = "PC-DMIS"
-        Private Const pcdmisRegistryKeyFromLocalMachine = "SOFTWARE\WOW6432Node\" & companyName & "\" & applicationName & "\"
-        Private Const pcdmisRegistryKeyFromCurrentUser = "SOFTWARE\" & companyName & "\" & applicationName & "\"
+        Friend Const pcdmisRegistryKeyFromLocalMachine = "SOFTWARE\WOW6432Node\" & companyName & "\" & applicationName & "\"
+        Friend Const pcdmisRegistryKeyFromCurrentUser = "SOFTWARE\" & companyName & "\" & applicationName & "\"
         Private ReadOnly versionYear As Integer
 
         '  Fields
