@@ -1043,11 +1043,10 @@ Partial Public Class ClsCSVFeatures
                             If sr_ActualTXTText.Items.Count > 3 Then
                                 UpperLimit = sr_ActualTXTText.Items.Count - 3
                             End If
-                            ' Copies at most three items in reverse order, starting from index
-                            ' (Count - 1) - UpperLimit. That index is 2 whenever Count > 3, so
-                            ' items a,b,c,d,e yield c,b,a, and items a,b yield b,a. With no items
-                            ' nothing is added. The loop never reads past index 2.
-                            For Iii As Integer = (sr_ActualTXTText.Items.Count - 1) - UpperLimit To 0 Step -1
+                            ' Copies the last three items (the measuring strategy) in reverse
+                            ' order: items a,b,c,d,e yield e,d,c, and items a,b yield b,a. With no
+                            ' items nothing is added.
+                            For Iii As Integer = sr_ActualTXTText.Items.Count - 1 To UpperLimit Step -1
                                 sr_RevertedTXTText.Items.Add(sr_ActualTXTText.Items(Iii))
                             Next
 
