@@ -28,8 +28,8 @@ Partial Public Class MainViewModel
 
     Private _Command_OpenSettings As RelayCommand(Of Object)
     ''' <summary>
-    ''' The settings dialog: a property grid on the converter settings; OK saves them, Cancel reads
-    ''' the saved ones again.
+    ''' The settings dialog: a property grid on the converter settings; OK saves them, Cancel puts
+    ''' the saved values back into them.
     ''' </summary>
     Public ReadOnly Property Command_OpenSettings As ICommand
         Get
@@ -49,7 +49,11 @@ Partial Public Class MainViewModel
                                                                             If dialog.ShowDialog() = Forms.DialogResult.OK Then
                                                                                 SaveConverterSettings()
                                                                             Else
-                                                                                ReadConverterSettings()
+                                                                                ' The open inspection file holds this same object: the saved values go back into it.
+                                                                                Dim saved As oCSVSettings = New XMLSettingsReader().GetSettings()
+                                                                                For Each prop In GetType(oCSVSettings).GetProperties().Where(Function(pi) pi.CanWrite)
+                                                                                    prop.SetValue(CSVSettings, prop.GetValue(saved))
+                                                                                Next
                                                                             End If
                                                                         End Using
                                                                     End Sub,
