@@ -261,7 +261,7 @@ Partial Public Class MainViewModel
         AddHandler worker.DoWork, Sub(s, e) work(worker, e)
         AddHandler worker.ProgressChanged, Sub(s, e)
                                                Dim info = TryCast(e.UserState, ClsStatusBarInfo)
-                                               If info IsNot Nothing Then StatusText = $"{info.MessageFix}{info.Message} {info.Value}/{info.PGBMaximum}"
+                                               If info IsNot Nothing Then StatusText = $"{info.Message} {info.Value}/{info.PGBMaximum}"
                                            End Sub
         AddHandler worker.RunWorkerCompleted, Sub(s, e)
                                                   IsBusy = False
