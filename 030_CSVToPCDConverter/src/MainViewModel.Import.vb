@@ -41,7 +41,7 @@ Partial Public Class MainViewModel
                                                                                              e.Result = True
                                                                                          End If
                                                                                      End Sub,
-                                                                                     Sub(r) If r.Result IsNot Nothing Then ShowFeatures(features))
+                                                                                     Sub(r) If True.Equals(r.Result) Then ShowFeatures(features))
                                                                  End Sub,
                                                                  Function() CSVSettings IsNot Nothing AndAlso Not IsBusy)
             End If

@@ -40,7 +40,7 @@ Partial Public Class MainViewModel
                                                                                                     Sub(r)
                                                                                                         If TypeOf r.Result Is String Then
                                                                                                             StatusText = CStr(r.Result)
-                                                                                                        ElseIf r.Result IsNot Nothing Then
+                                                                                                        ElseIf True.Equals(r.Result) Then
                                                                                                             ShowFeatures(features)
                                                                                                         End If
                                                                                                     End Sub)
