@@ -24,7 +24,7 @@ Partial Public Class MainViewModel
                                                                                            End Sub,
                                                                                            Sub(r) PartProgramView = New UserControl_PCDCommands With {.DataContext = r.Result})
                                                                        End Sub,
-                                                                       Function() IsPCDConnected AndAlso Not IsBusy)
+                                                                       Function() IsPCDConnected AndAlso PcdApp.ActivePartProgram IsNot Nothing AndAlso Not IsBusy)
             End If
             Return _Command_ReadPartProgram
         End Get

@@ -36,7 +36,7 @@ Partial Public Class MainViewModel
         Get
             If _Command_WriteToPP Is Nothing Then
                 _Command_WriteToPP = New RelayCommand(Of Object)(Sub(p) WriteToPP(),
-                                                                 Function() AllCSVFeatures IsNot Nothing AndAlso IsPCDConnected AndAlso Not IsBusy)
+                                                                 Function() AllCSVFeatures IsNot Nothing AndAlso IsPCDConnected AndAlso PcdApp.ActivePartProgram IsNot Nothing AndAlso Not IsBusy)
             End If
             Return _Command_WriteToPP
         End Get
@@ -97,7 +97,7 @@ Partial Public Class MainViewModel
                                                                                                     Me.Features = FeaturePresenters.ToList()
                                                                                                 End Sub)
                                                                             End Sub,
-                                                                            Function() AllCSVFeatures IsNot Nothing AndAlso IsPCDConnected AndAlso Not IsBusy)
+                                                                            Function() AllCSVFeatures IsNot Nothing AndAlso IsPCDConnected AndAlso PcdApp.ActivePartProgram IsNot Nothing AndAlso Not IsBusy)
             End If
             Return _Command_VerifyMarkedFeatures
         End Get
