@@ -471,8 +471,8 @@ namespace Common.ExportToIGES
                 int num = _HeaderList.Count - 1;
                 for (int i = 0; i <= num; i++)
                 {
-                    // This is the sequence number for any record added in this pass. It is one
-                    // more than the records already made, so the first record ends in "G      1".
+                    // This is the sequence number for a record cut in this pass. It is one more
+                    // than the records already made, so the first record ends in "G      1".
                     int num2 = GreateHeaderLines.Count + 1;
                     string str3 = _HeaderList[i];
                     // The i+1 converts the 0-based list index to the 1-based positions in the
@@ -517,7 +517,7 @@ namespace Common.ExportToIGES
                     // and given its sequence number, so the final record is also 80 characters.
                     if (i == (_HeaderList.Count - 1))
                     {
-                        string str6 = string.Format("{0}", aLine).PadRight(0x48) + string.Format("G{0}", num2.ToString().PadLeft(7));
+                        string str6 = string.Format("{0}", aLine).PadRight(0x48) + string.Format("G{0}", (GreateHeaderLines.Count + 1).ToString().PadLeft(7));
                         GreateHeaderLines.Add(str6);
                     }
                 }
