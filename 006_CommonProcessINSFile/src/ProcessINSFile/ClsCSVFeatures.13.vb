@@ -389,8 +389,6 @@ Namespace ProcessINSFile
                     Verify_ThatFeaturesThatWereMarkedToMirrorDidntExists = True
                 End If
 
-                Verify_ThatFeaturesThatWereMarkedToMirrorDidntExists = False
-
             Catch ex As Exception
                 ' On an exception the message is shown instead of being rethrown, and the function
                 ' returns False.
