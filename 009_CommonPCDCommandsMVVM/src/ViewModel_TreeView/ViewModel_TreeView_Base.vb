@@ -96,9 +96,6 @@ Public Class ViewModel_TreeView_Base
         Dim strMethodeName As String = $"{NameOf(ViewModel_TreeView_Base)} - {NameOf(Create_Children)}"
         Try
             AsyncWorker = AsyncWorker
-            If String.Equals(_wcmd.ID, "CIR1") Then
-                Stop
-            End If
 
             ' When a group node is current, new nodes go under it rather than under the given
             ' parent. The ByRef parameter itself is never reassigned.
