@@ -45,8 +45,12 @@ Public Enum ENUM_COMPANIES
     IXMETRA
     IXTENEX
     IXVIVAN
-    IXVIVAN_5AXIS
-    IXVIVAN_IPP
+    ''' <summary>
+    ''' An IXVIVAN IPP CSV is read by Firma IXVIVAN, written with the embedded file and header of
+    ''' the IPP export by IXVIVAN_5AXIS and with its labels and tolerances by IXVIVAN_IPP: one company.
+    ''' </summary>
+    IXVIVAN_5AXIS = IXVIVAN
+    IXVIVAN_IPP = IXVIVAN
     IXVIVAN_Muenchen
     IXVIVAN_Wolfsburg
     Jaguar

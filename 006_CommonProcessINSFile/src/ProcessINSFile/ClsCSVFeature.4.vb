@@ -350,9 +350,20 @@ Namespace ProcessINSFile
                 If (Parent IsNot Nothing) Then
                     Select Case Parent.CSVSettings.Firma
                         Case ENUM_COMPANIES.IXVIVAN, ENUM_COMPANIES.PSA, ENUM_COMPANIES.Volkswagen
-                            ' Auxiliary points get no label, and the Nothing is returned before
-                            ' the cache is filled.
-                            If (Me.IsHilfspunkt) Then
+                            ' IXVIVAN_IPP is IXVIVAN: a feature read from an IPP CSV gets the IPP label.
+                            If Me.ImportType = ENUM_IMPORT_FROM.BMWIPP Then
+                                'Die Merkmalsbezeichnung BMWIPP0012-01F01D01 mit der Emulation IXVIVAN Iad Iae Iaz
+                                'Die Merkmalsbezeichnung BMWIPPL0014-01F01K01 mit der Emulation IXVIVAN Lad Lae Laz
+                                'Die Merkmalsbezeichnung BMWIPPL0020-01F01M01 mit der Emulation IXVIVAN Lad Lae Laz
+                                ' The IXVIVAN-IPL and IXVIVAN-IPH features shall be emulated ALWAYS as GROUP features in Inspection Plan
+                                If (Me.IppDmsFeature IsNot Nothing) Then
+                                End If
+                                ' IXVIVAN_IPP features always get a GROUP label with the "BMWIPP" prefix,
+                                ' whatever IppDmsFeature returns.
+                                _FeatureLabel = New ClsFeatureLabel("BMWIPP", Me.CSVFeatureName, "GROUP")
+                            ElseIf (Me.IsHilfspunkt) Then
+                                ' Auxiliary points get no label, and the Nothing is returned before
+                                ' the cache is filled.
                                 Return (Nothing)
                             Else
                                 Dim Len As Integer = Me.CSVFeatureName.Length
@@ -361,17 +372,6 @@ Namespace ProcessINSFile
                                 _FeatureLabel = New ClsFeatureLabel("", Me.CSVFeatureName, "TELRILIN")
 
                             End If
-
-                        Case ENUM_COMPANIES.IXVIVAN_IPP
-                            'Die Merkmalsbezeichnung BMWIPP0012-01F01D01 mit der Emulation IXVIVAN Iad Iae Iaz
-                            'Die Merkmalsbezeichnung BMWIPPL0014-01F01K01 mit der Emulation IXVIVAN Lad Lae Laz
-                            'Die Merkmalsbezeichnung BMWIPPL0020-01F01M01 mit der Emulation IXVIVAN Lad Lae Laz
-                            ' The IXVIVAN-IPL and IXVIVAN-IPH features shall be emulated ALWAYS as GROUP features in Inspection Plan
-                            If (Me.IppDmsFeature IsNot Nothing) Then
-                            End If
-                            ' IXVIVAN_IPP features always get a GROUP label with the "BMWIPP" prefix,
-                            ' whatever IppDmsFeature returns.
-                            _FeatureLabel = New ClsFeatureLabel("BMWIPP", Me.CSVFeatureName, "GROUP")
                     End Select
                 End If
 

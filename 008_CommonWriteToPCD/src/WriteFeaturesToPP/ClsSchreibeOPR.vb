@@ -784,8 +784,9 @@ Public Class ClsSchreibeOPR
             End Select
 
             ' Tolerance sources by prefix. For IXVIVAN they come from TolItems of type "10" (X), "11"
-            ' (Y), "12" (Z) and "4" (3D). For IXVIVAN_IPP they come from import keys
-            ' TolCharacteristic2 (X), 3 (Y), 4 (Z), 1 (3D) and 5 (DA). Other companies get none.
+            ' (Y), "12" (Z) and "4" (3D). For IXVIVAN_IPP, the same company, a feature read from the
+            ' IPP CSV takes them from import keys TolCharacteristic2 (X), 3 (Y), 4 (Z), 1 (3D) and 5
+            ' (DA). Other companies get none.
             Select Case sAxisPrefix
 
                 Case "X_"
@@ -794,7 +795,11 @@ Public Class ClsSchreibeOPR
 
 
                         Case Common.CommonEnumerations.ENUM_COMPANIES.IXVIVAN
-
+                            If curCSVFeature.ImportType = ENUM_IMPORT_FROM.BMWIPP Then
+                                sLowerTolerance = curCSVFeature.ImportDictionary("TolCharacteristic2.LowerToleranceValue")
+                                sUpperTolerance = curCSVFeature.ImportDictionary("TolCharacteristic2.UpperToleranceValue")
+                                Exit Select
+                            End If
                             If curCSVFeature.TG Is Nothing Then Exit Select
                             If curCSVFeature.TG.TolItems Is Nothing Then Exit Select
 
@@ -804,10 +809,6 @@ Public Class ClsSchreibeOPR
                             sLowerTolerance = curTol.Lower
                             sUpperTolerance = curTol.Upper
 
-                        Case Common.CommonEnumerations.ENUM_COMPANIES.IXVIVAN_IPP
-                            sLowerTolerance = curCSVFeature.ImportDictionary("TolCharacteristic2.LowerToleranceValue")
-                            sUpperTolerance = curCSVFeature.ImportDictionary("TolCharacteristic2.UpperToleranceValue")
-
                     End Select
 
                 Case "Y_"
@@ -815,7 +816,11 @@ Public Class ClsSchreibeOPR
                     Select Case curFirma
 
                         Case Common.CommonEnumerations.ENUM_COMPANIES.IXVIVAN
-
+                            If curCSVFeature.ImportType = ENUM_IMPORT_FROM.BMWIPP Then
+                                sLowerTolerance = curCSVFeature.ImportDictionary("TolCharacteristic3.LowerToleranceValue")
+                                sUpperTolerance = curCSVFeature.ImportDictionary("TolCharacteristic3.UpperToleranceValue")
+                                Exit Select
+                            End If
                             If curCSVFeature.TG Is Nothing Then Exit Select
                             If curCSVFeature.TG.TolItems Is Nothing Then Exit Select
 
@@ -823,10 +828,6 @@ Public Class ClsSchreibeOPR
                             If curTolItem Is Nothing Then Exit Select
                             sLowerTolerance = curTolItem.Lower
                             sUpperTolerance = curTolItem.Upper
-
-                        Case Common.CommonEnumerations.ENUM_COMPANIES.IXVIVAN_IPP
-                            sLowerTolerance = curCSVFeature.ImportDictionary("TolCharacteristic3.LowerToleranceValue")
-                            sUpperTolerance = curCSVFeature.ImportDictionary("TolCharacteristic3.UpperToleranceValue")
 
                     End Select
 
@@ -837,8 +838,11 @@ Public Class ClsSchreibeOPR
 
 
                         Case Common.CommonEnumerations.ENUM_COMPANIES.IXVIVAN
-
-
+                            If curCSVFeature.ImportType = ENUM_IMPORT_FROM.BMWIPP Then
+                                sLowerTolerance = curCSVFeature.ImportDictionary("TolCharacteristic4.LowerToleranceValue")
+                                sUpperTolerance = curCSVFeature.ImportDictionary("TolCharacteristic4.UpperToleranceValue")
+                                Exit Select
+                            End If
                             If curCSVFeature.TG Is Nothing Then Exit Select
                             If curCSVFeature.TG.TolItems Is Nothing Then Exit Select
 
@@ -848,10 +852,6 @@ Public Class ClsSchreibeOPR
                             sLowerTolerance = curTol.Lower
                             sUpperTolerance = curTol.Upper
 
-                        Case Common.CommonEnumerations.ENUM_COMPANIES.IXVIVAN_IPP
-                            sLowerTolerance = curCSVFeature.ImportDictionary("TolCharacteristic4.LowerToleranceValue")
-                            sUpperTolerance = curCSVFeature.ImportDictionary("TolCharacteristic4.UpperToleranceValue")
-
                     End Select
 
                 Case "3D_"
@@ -859,7 +859,11 @@ Public Class ClsSchreibeOPR
                     Select Case curFirma
 
                         Case Common.CommonEnumerations.ENUM_COMPANIES.IXVIVAN
-
+                            If curCSVFeature.ImportType = ENUM_IMPORT_FROM.BMWIPP Then
+                                sLowerTolerance = curCSVFeature.ImportDictionary("TolCharacteristic1.LowerToleranceValue")
+                                sUpperTolerance = curCSVFeature.ImportDictionary("TolCharacteristic1.UpperToleranceValue")
+                                Exit Select
+                            End If
                             If curCSVFeature.TG Is Nothing Then Exit Select
                             If curCSVFeature.TG.TolItems Is Nothing Then Exit Select
 
@@ -868,10 +872,6 @@ Public Class ClsSchreibeOPR
 
                             sLowerTolerance = curTol.Lower
                             sUpperTolerance = curTol.Upper
-
-                        Case Common.CommonEnumerations.ENUM_COMPANIES.IXVIVAN_IPP
-                            sLowerTolerance = curCSVFeature.ImportDictionary("TolCharacteristic1.LowerToleranceValue")
-                            sUpperTolerance = curCSVFeature.ImportDictionary("TolCharacteristic1.UpperToleranceValue")
 
                     End Select
 
@@ -904,8 +904,7 @@ Public Class ClsSchreibeOPR
             End If
 
             ' With no tolerance for this prefix and company, nothing is written and an empty label
-            ' is returned. For IXVIVAN, "DA_" has no tolerance source, so the delta-A distance is
-            ' always skipped.
+            ' is returned.
             If bContinue = False Then
                 Return String.Empty
             End If
