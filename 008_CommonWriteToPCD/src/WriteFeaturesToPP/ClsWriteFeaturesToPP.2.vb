@@ -123,6 +123,11 @@ Namespace WriteFeaturesToPP
                 ' make WKS.ALN present first
                 Call Schreibe_DMISLikeToPP.SchreibeAusrichtung.WKSIfNotYetPresent(cmd, "WKS", CSVFeaturesToWrite.CSVSettings.Firma)
 
+                ' The IXVIVAN Ipp export reads the plan's file embedded in comments and the header behind it;
+                ' each writer checks the company and the features itself, and a write holds no inspection files.
+                Call Schreibe_DMISLikeToPP.Schreibe_IXVIVANIppImportComments(cmds, CSVFeaturesToWrite, m_ArmAssignment, i_AsyncWorker, Nothing)
+                Call Schreibe_DMISLikeToPP.Schreibe_IXVIVANIppHeaderAssignments(cmd, FeaturesList.FirstOrDefault, Nothing)
+
                 If AddFeaturesInMarkedIndexOrder Then
                     FeaturesList = FeaturesList.OrderBy(Of Integer)(Function(x) x.IndexInMarkedItems).ToList
                 End If
