@@ -4,7 +4,7 @@ Imports Common.EllaVel
 
 ''' <summary>
 ''' IXVIVAN Ipp CSV export: 002's IXVIVANIppExport reads the measured results of the active part
-''' program; its CSV lines are written to the file the user names.
+''' program; when it reports no error, its CSV lines are written to the file the user names.
 ''' </summary>
 Partial Public Class MainViewModel
 
@@ -22,7 +22,7 @@ Partial Public Class MainViewModel
                                                                                                   ' part program's BMWIPP header itself.
                                                                                                   Dim export As New IXVIVANIppExport(fileName, PcdApp, True, worker)
                                                                                                   e.Result = export.ExportToIXVIVANIpp(worker, e)
-                                                                                                  File.WriteAllLines(fileName, export.CSVLinesForExport)
+                                                                                                  If CType(e.Result, List(Of IXVIVANIppExport.ENUM_ERROR)).Count = 0 Then File.WriteAllLines(fileName, export.CSVLinesForExport)
                                                                                               End Sub,
                                                                                               Sub(r)
                                                                                                   If r.Result IsNot Nothing Then StatusText = String.Join(", ", CType(r.Result, IEnumerable(Of IXVIVANIppExport.ENUM_ERROR)))
