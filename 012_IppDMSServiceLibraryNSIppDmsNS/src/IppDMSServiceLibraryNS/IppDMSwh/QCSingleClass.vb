@@ -98,6 +98,9 @@ Namespace Global.IppDMSServiceLibraryNS.IppDMSwh
                 End If
 
                 SystemID = _QC_Single.SystemID
+                ' The name of the characteristic is the name of the dimension it is written in
+                ' (QCSingles.QCSingleSortedByDimensionDictionary).
+                name = _QC_Single.name
                 If _QC_Single.GeoObjectDetail IsNot Nothing Then
                     ' Only the first detail is kept. An empty array throws and skips the remaining
                     ' steps.

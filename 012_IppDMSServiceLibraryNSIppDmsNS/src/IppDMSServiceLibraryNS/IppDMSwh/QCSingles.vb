@@ -6,7 +6,8 @@ Namespace Global.IppDMSServiceLibraryNS.IppDMSwh
 
     ''' <summary>
     ''' Collection of QCSingle that, on every insert, collects the tolerances of location, diameter,
-    ''' profile, circularity and distance characteristics into one list.
+    ''' profile, circularity and distance characteristics into one list, and sorts those
+    ''' characteristics by name into the dimensions the writer makes of them.
     ''' </summary>
     Public Class QCSingles
         Inherits ObjectModel.Collection(Of QCSingle)
@@ -41,37 +42,37 @@ Namespace Global.IppDMSServiceLibraryNS.IppDMSwh
                     bRet = True
                 ElseIf TypeOf _QCSingle.Tolerance Is IppDmsNS.Tol_AxisPos_X Then
                     Dim Tol_AxisPos_X As IppDmsNS.Tol_AxisPos_X = _QCSingle.Tolerance
-                    Call CollectPCDLocationDimensionAxis(Tol_AxisPos_X)
+                    Call CollectPCDLocationDimensionAxis(Tol_AxisPos_X, _QCSingle)
                     bRet = True
 
                 ElseIf TypeOf _QCSingle.Tolerance Is IppDmsNS.Tol_AxisPos_Y Then
                     Dim Tol_AxisPos_Y As IppDmsNS.Tol_AxisPos_Y = _QCSingle.Tolerance
-                    Call CollectPCDLocationDimensionAxis(Tol_AxisPos_Y)
+                    Call CollectPCDLocationDimensionAxis(Tol_AxisPos_Y, _QCSingle)
                     bRet = True
 
                 ElseIf TypeOf _QCSingle.Tolerance Is IppDmsNS.Tol_AxisPos_Z Then
                     Dim Tol_AxisPos_Z As IppDmsNS.Tol_AxisPos_Z = _QCSingle.Tolerance
-                    Call CollectPCDLocationDimensionAxis(Tol_AxisPos_Z)
+                    Call CollectPCDLocationDimensionAxis(Tol_AxisPos_Z, _QCSingle)
                     bRet = True
 
                 ElseIf TypeOf _QCSingle.Tolerance Is IppDmsNS.Tol_Diameter Then
                     Dim Tol_Diameter As IppDmsNS.Tol_Diameter = _QCSingle.Tolerance
-                    Call CollectPCDLocationDimensionAxis(Tol_Diameter)
+                    Call CollectPCDLocationDimensionAxis(Tol_Diameter, _QCSingle)
                     bRet = True
 
                 ElseIf TypeOf _QCSingle.Tolerance Is IppDmsNS.Tol_ProfileOfPoint Then
                     Dim Tol_ProfileOfPoint As IppDmsNS.Tol_ProfileOfPoint = _QCSingle.Tolerance
-                    Call CollectPCDLocationDimensionAxis(Tol_ProfileOfPoint)
+                    Call CollectPCDLocationDimensionAxis(Tol_ProfileOfPoint, _QCSingle)
                     bRet = True
 
                 ElseIf TypeOf _QCSingle.Tolerance Is IppDmsNS.Tol_Circularity Then
                     Dim Tol_Circularity As IppDmsNS.Tol_Circularity = _QCSingle.Tolerance
-                    Call CollectPCDLocationDimensionAxis(Tol_Circularity)
+                    Call CollectPCDLocationDimensionAxis(Tol_Circularity, _QCSingle)
                     bRet = True
 
                 ElseIf TypeOf _QCSingle.Tolerance Is IppDmsNS.Tol_Distance Then
                     Dim Tol_Distance As IppDmsNS.Tol_Distance = _QCSingle.Tolerance
-                    Call CollectPCDLocationDimensionAxis(Tol_Distance)
+                    Call CollectPCDLocationDimensionAxis(Tol_Distance, _QCSingle)
                     bRet = True
 
                 Else
@@ -89,13 +90,21 @@ Namespace Global.IppDMSServiceLibraryNS.IppDMSwh
         ''' matching tolerance arrives, the flag stays False and the list stays Nothing. A tolerance
         ''' shared by two items is added twice.
         ''' </summary>
-        Private Sub CollectPCDLocationDimensionAxis(_Tolerance As IppDmsNS.Tolerance)
+        Private Sub CollectPCDLocationDimensionAxis(_Tolerance As IppDmsNS.Tolerance, _QCSingle As QCSingle)
             Try
                 If _PCDLocationDimensionAxisList Is Nothing Then
                     _PCDLocationDimensionAxisList = New List(Of Tolerance)
                     IsPCDLocationDimension = True
                 End If
                 PCDDimensionLocationAxisList.Add(_Tolerance)
+
+                ' The characteristics of one name form one dimension, with an axis each; those
+                ' without a name form one dimension together.
+                Dim sDimensionName As String = If(_QCSingle.name, String.Empty)
+                If Not QCSingleSortedByDimensionDictionary.ContainsKey(sDimensionName) Then
+                    QCSingleSortedByDimensionDictionary.Add(sDimensionName, New List(Of QCSingle))
+                End If
+                QCSingleSortedByDimensionDictionary(sDimensionName).Add(_QCSingle)
             Catch ex As Exception
                 MessageBox.Show(ex.Message, "QCSingles - Sub CollectPCDLocationDimensionAxis()", MessageBoxButton.OK, MessageBoxImage.Exclamation)
             End Try
