@@ -157,6 +157,15 @@ Class ClsEinlesenIppDMS
                     ' Elements that Read_DataFromIppDmsPlan rejects are skipped and added to
                     ' no collection.
                     If .Read_DataFromIppDmsPlan(ipe, IppDMSPlan.InspectionPlan) Then
+                        ' Each characteristic of the plan that refers to this element becomes a
+                        ' QCSingle of its feature, which looks its tolerance up in ToleranceDict.
+                        .IppDmsFeature.QCSingles = New IppDMSwh.QCSingles
+                        For Each QCSingle As QC_Single In IppDMSPlan.QCSingleDict.Values
+                            If QCSingle.IPE_ref?.Any(Function(r) r.uuid = ipe.SystemID.uuid) Then
+                                .IppDmsFeature.QCSingles.Add(New IppDMSwh.QCSingle(QCSingle, IppDMSPlan))
+                            End If
+                        Next
+
                         Select Case ImportFeature.CSVFeatureType
                             ' These types become operations. The operation is added to both
                             ' allOPRCommands and AllCSVFeaturesAndOperations, and
