@@ -22,18 +22,12 @@ Public Enum ENUM_COMPANIES
     ENUM_BRADAZA
     ENUM_FIAT
     ENUM_FORDHE
-    ENUM_IXVIVAN
-    ENUM_LANROMEX
     ENUM_NORMAL
     ENUM_NORRALOR
     ENUM_TORDAVIK_ZC
-    eSEAT
-    eSKODA
     Evlelix
-    eVW
     Faro_PCSM
     GALVATEC
-    Generic
     Generisch
     GM
     GMT_DCA_XL1
@@ -114,6 +108,29 @@ Public Enum ENUM_COMPANIES
     ''' IPE.* column mapping by IXVIVAN_ROSSENDORF: one company under two names.
     ''' </summary>
     IXVIVAN_ROSSENDORF = IXVIVAN
+    ''' <summary>
+    ''' The generic CSV reader (Einlesen_VonStringList, Read_DataFromDictionary) is chosen by
+    ''' Firma Generisch, its features are judged by IsFeatureSupported under Generic: one company
+    ''' under two names.
+    ''' </summary>
+    Generic = Generisch
+    ''' <summary>
+    ''' The IXVIVAN readers and rules go by Firma IXVIVAN, the measured state of an operation
+    ''' (CSV_OPR.IsMeasuredFeature) by ENUM_IXVIVAN: one company under two names.
+    ''' </summary>
+    ENUM_IXVIVAN = IXVIVAN
+    ''' <summary>
+    ''' The LANROMEX readers go by Firma LANROMEX, the report vector of its tasks A and W (008)
+    ''' by ENUM_LANROMEX: one company under two names.
+    ''' </summary>
+    ENUM_LANROMEX = LANROMEX
+    ''' <summary>
+    ''' VW, SEAT and SKODA are set by Initialize_GlobalObjects and the readers, the VW group's
+    ''' measuring strategies (008) go by eVW, eSEAT and eSKODA: each one company under two names.
+    ''' </summary>
+    eVW = VW
+    eSEAT = SEAT
+    eSKODA = SKODA
 End Enum
 
 ''' <summary>
