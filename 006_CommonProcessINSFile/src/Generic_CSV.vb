@@ -99,6 +99,7 @@ Module Generic_CSV
                             CSVFeature.CSVFullFileName = FI.FullName
                             CSVFeature.CSVFileName = FI.Name
                             CSVFeature.Read_DataFromDictionary()
+                            AllCSVFeatures.FindPCDTypeAndAssignAssociatedImage(CSVFeature)
 
                             AllCSVFeatures.AllCSVFeaturesAndOperations.Add(CSVFeature)
                         End If
