@@ -5,20 +5,43 @@ Imports System.Runtime.InteropServices
 
 Namespace PCDLRN
 
+    ''' One triple of values: the callers fill it with XYZ and read it as I J K, or the other way round,
+    ''' so I, J and K are the same values as X, Y and Z.
     <ProgId("PCDLRN.PointData")>
     Partial Public Class PointData
         Public Property X As Double
         Public Property Y As Double
         Public Property Z As Double
         Public Property I As Double
+            Get
+                Return X
+            End Get
+            Set(value As Double)
+                X = value
+            End Set
+        End Property
         Public Property J As Double
+            Get
+                Return Y
+            End Get
+            Set(value As Double)
+                Y = value
+            End Set
+        End Property
         Public Property K As Double
+            Get
+                Return Z
+            End Get
+            Set(value As Double)
+                Z = value
+            End Set
+        End Property
 
         Public Sub XYZ(X As Object, Y As Object, Z As Object)
             Me.X = CDbl(X) : Me.Y = CDbl(Y) : Me.Z = CDbl(Z)
         End Sub
         Public Sub IJK(I As Object, J As Object, K As Object)
-            Me.I = CDbl(I) : Me.J = CDbl(J) : Me.K = CDbl(K)
+            XYZ(I, J, K)
         End Sub
 
         Friend Function Clone() As PointData
@@ -27,7 +50,7 @@ Namespace PCDLRN
             Return p
         End Function
         Friend Sub CopyFrom(p As PointData)
-            X = p.X : Y = p.Y : Z = p.Z : I = p.I : J = p.J : K = p.K
+            X = p.X : Y = p.Y : Z = p.Z
         End Sub
     End Class
 
@@ -42,8 +65,8 @@ Namespace PCDLRN
     End Interface
 
     ''' Axes are unit vectors given in the outer system, Offset is the origin there. Forward maps outer to inner
-    ''' coordinates (e.g. CAD to part for CadToPartMatrix), Back maps inner to outer. XYZ is moved by the offset unless
-    ''' TV_VECTOR is asked for; IJK is always turned as a direction.
+    ''' coordinates (e.g. CAD to part for CadToPartMatrix), Back maps inner to outer. The triple is moved by the offset
+    ''' unless TV_VECTOR is asked for, which turns it as a direction only.
     <ProgId("PCDLRN.DmisMatrix")>
     Partial Public Class DmisMatrix
         Implements IDmisMatrix
@@ -103,9 +126,7 @@ Namespace PCDLRN
             If Data Is Nothing Then Return False
             Dim o As Double() = If(IsVector(TransformType), {0.0, 0.0, 0.0}, m_Offset)
             Dim p As Double() = {Data.X - o(0), Data.Y - o(1), Data.Z - o(2)}
-            Dim v As Double() = {Data.I, Data.J, Data.K}
             Data.X = Dot(0, p) : Data.Y = Dot(1, p) : Data.Z = Dot(2, p)
-            Data.I = Dot(0, v) : Data.J = Dot(1, v) : Data.K = Dot(2, v)
             Return True
         End Function
 
@@ -113,9 +134,7 @@ Namespace PCDLRN
             If Data Is Nothing Then Return False
             Dim o As Double() = If(IsVector(TransformType), {0.0, 0.0, 0.0}, m_Offset)
             Dim p As Double() = {Data.X, Data.Y, Data.Z}
-            Dim v As Double() = {Data.I, Data.J, Data.K}
             Data.X = o(0) + Back(0, p) : Data.Y = o(1) + Back(1, p) : Data.Z = o(2) + Back(2, p)
-            Data.I = Back(0, v) : Data.J = Back(1, v) : Data.K = Back(2, v)
             Return True
         End Function
 
