@@ -224,7 +224,7 @@ Namespace PCDLRN
         Function GetText(FieldType As ENUM_FIELD_TYPES, Optional TypeIndex As Integer = 0) As String
         Function PutText(Text As String, FieldType As ENUM_FIELD_TYPES, Optional TypeIndex As Integer = 0) As Boolean
         Function GetToggleValue(FieldType As ENUM_FIELD_TYPES, Optional TypeIndex As Integer = 0) As Integer
-        Function SetToggleString(Optional Value As Integer = 0, Optional FieldType As ENUM_FIELD_TYPES = 0, Optional idx As Integer = 0) As Boolean
+        Function SetToggleString(Optional idx As Integer = 0, Optional FieldType As ENUM_FIELD_TYPES = 0, Optional TypeIndex As Integer = 0) As Boolean
         Function SolveExpression(Expression As String) As Variable
         Function ReDraw() As Boolean
     End Interface
@@ -336,8 +336,9 @@ Namespace PCDLRN
             If Data.Toggles.ContainsKey(k) Then Return CStr(Data.Toggles(k))
             Return ""
         End Function
-        Public Function SetToggleString(Optional Value As Integer = 0, Optional FieldType As ENUM_FIELD_TYPES = 0, Optional idx As Integer = 0) As Boolean Implements ICommand.SetToggleString
-            Data.Toggles(CommandData.Key(FieldType, idx)) = Value
+        ''' The value comes first; the callers name it idx (SetToggleString(idx:=1, FieldType:=...)).
+        Public Function SetToggleString(Optional idx As Integer = 0, Optional FieldType As ENUM_FIELD_TYPES = 0, Optional TypeIndex As Integer = 0) As Boolean Implements ICommand.SetToggleString
+            Data.Toggles(CommandData.Key(FieldType, TypeIndex)) = idx
             Return True
         End Function
         Public Function GetToggleValue(FieldType As ENUM_FIELD_TYPES, Optional TypeIndex As Integer = 0) As Integer Implements ICommand.GetToggleValue
