@@ -42,9 +42,9 @@ Namespace PCDLRN
             Return New Command(Insert(New CommandData(Me, Type)))
         End Function
 
-        ''' A toolkit (custom) command, identified by its creation GUID.
+        ''' A toolkit (custom) command, identified by its creation GUID; its type is 32000, as the callers look for it.
         Public Function AddByCreationGuid(CreationGuid As String, Optional InsAfterMarked As Boolean = True) As Command
-            Dim d As New CommandData(Me, CType(0, OBTYPE)) With {.IsToolkit = True, .CreationGuid = CreationGuid}
+            Dim d As New CommandData(Me, CType(32000, OBTYPE)) With {.IsToolkit = True, .CreationGuid = CreationGuid}
             Return New Command(Insert(d))
         End Function
 
@@ -530,9 +530,10 @@ Namespace PCDLRN
                 Return T >= 1000 AndAlso T < 1200
             End Get
         End Property
+        ' Measured and auto (contact, laser) features as 015's VerifyType has them.
         Public ReadOnly Property IsMeasuredFeature As Boolean
             Get
-                Return (T >= 192 AndAlso T <= 213) OrElse T = 548
+                Return (T >= 200 AndAlso T <= 210) OrElse T = 548
             End Get
         End Property
         Public ReadOnly Property IsConstructedFeature As Boolean
@@ -542,7 +543,11 @@ Namespace PCDLRN
         End Property
         Public ReadOnly Property IsDCCFeature As Boolean
             Get
-                Return (T >= 600 AndAlso T < 700) OrElse (T >= 270 AndAlso T <= 281)
+                Select Case T
+                    Case 602 To 607, 612 To 619, 621, 622, 627, 270 To 281
+                        Return True
+                End Select
+                Return False
             End Get
         End Property
         Public ReadOnly Property IsFeature As Boolean
