@@ -1,7 +1,9 @@
 ' PCDLRN stand-in: a plain in-memory stand-in for PC-DMIS's automation library, written from the project's callers.
 ' Its enums, with the members the project's files use.
-' Numeric values are kept where the callers compare or convert numbers (command type codes, axis and plane codes 0-5,
-' field numbers 2 = ID and 3 = reference IDs); the other members have numbers of their own.
+' Numeric values are kept where the callers compare or convert numbers or name a number in a comment (command type
+' codes, axis and plane codes 0-5, field numbers 2 = ID and 3 = reference IDs, data types 0 = nominal point and
+' 1 = nominal vector in the one numbering of FDATA_TYPES, FPOINT_TYPES and FVECTOR_TYPES); the auto features the
+' writers add have types that 015's VerifyType counts as contact features; the other members have numbers of their own.
 
 Namespace PCDLRN
 
@@ -1189,7 +1191,7 @@ Namespace PCDLRN
         ID_STRING = 5588
         ID_USE_MI_NOMINAL = 5589
         ID_USE_PARENT_NOMINAL = 5590
-        INPUT_BOX = 5591
+        INPUT_BOX = 3
         LABEL_EDT_VAR = 5592
         LINE_TYPE_COMMENT = 5593
         MEAS_X = 5594
@@ -1331,8 +1333,8 @@ Namespace PCDLRN
     End Enum
 
     Public Enum FDATA_TYPES
-        AFDATA_ACTUAL_DIRECTIONAL_VECTOR = 0
-        AFDATA_NOMINAL_DIRECTIONAL_VECTOR = 1
+        AFDATA_ACTUAL_DIRECTIONAL_VECTOR = 77
+        AFDATA_NOMINAL_DIRECTIONAL_VECTOR = 78
         AFDATA_NPOINT = 2
         AFDATA_OPTIMIZED_SURFACE_VECTOR = 3
         [Both] = 4
@@ -1345,10 +1347,10 @@ Namespace PCDLRN
         dtNormMean = 11
         FD_ATYPE_CATYPE = 12
         FD_NOMINALVALUE = 13
-        FD_NOML = 14
+        FD_NOML = 0
         FD_RADIUS = 15
         FD_SLONG = 16
-        FD_SNOM = 17
+        FD_SNOM = 1
         FD_SOMG = 18
         FD_SVEC_I = 19
         FD_SVEC_J = 20
@@ -1399,14 +1401,14 @@ Namespace PCDLRN
         ftypMo1 = 65
         ftypNominal = 66
         FUNITVEC = 67
-        GDT_IJK = 68
-        GDT_XYZ = 69
+        GDT_IJK = 1
+        GDT_XYZ = 0
         HNOM = 70
         LAU_ANGLE_NOM_DIR = 71
         LAU_NOM_DIR_Y = 72
         LAU_NOM_DIR_Z = 73
-        POINT_XYZ = 74
-        VECTOR_IJK = 75
+        POINT_XYZ = 0
+        VECTOR_IJK = 1
         VECTOR_KOSINUSVEKTOR_IJK = 76
     End Enum
 
@@ -1452,15 +1454,15 @@ Namespace PCDLRN
     End Enum
 
     Public Enum FVECTOR_TYPES
-        FDESIGN_VECTOR = 0
+        FDESIGN_VECTOR = 1
         FT_VECTOR_1 = 1
-        FTYPE_IJK = 2
-        fv_EndNormal = 3
-        fv_Normal = 4
-        fv_SupportNormal = 5
-        fvtD1Z = 6
-        UNIT_VECTOR = 7
-        VECTOR_IJK = 8
+        FTYPE_IJK = 1
+        fv_EndNormal = 79
+        fv_Normal = 1
+        fv_SupportNormal = 80
+        fvtD1Z = 1
+        UNIT_VECTOR = 1
+        VECTOR_IJK = 1
     End Enum
 
     Public Enum EVALUATION_TYPES
@@ -1517,10 +1519,10 @@ Namespace PCDLRN
 
     Public Enum FPOINT_TYPES
         FDESIGN_POINT = 0
-        fptOrigin = 1
-        FT_POINT_0 = 2
-        FTYPE_3DPNT = 3
-        POINT_XYZ = 4
+        fptOrigin = 0
+        FT_POINT_0 = 0
+        FTYPE_3DPNT = 0
+        POINT_XYZ = 0
     End Enum
 
     Public Enum ENUM_CAD_VECTOR_OPTION

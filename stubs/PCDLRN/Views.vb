@@ -34,7 +34,6 @@ Namespace PCDLRN
         Implements IFeatCmd
         Private ReadOnly m_Data As New Dictionary(Of String, PointData)
         Private ReadOnly m_Hits As New Dictionary(Of String, PointData)
-        Private ReadOnly m_Inputs As New List(Of String)
 
         Friend Sub New(d As CommandData)
             MyBase.New(d)
@@ -83,15 +82,17 @@ Namespace PCDLRN
             Return True
         End Function
 
+        ''' The inputs of a feature are its reference IDs (field INPUT_BOX, from index 1), added here or written with PutText.
         Public Function AddInputFeat(FeatID As String) As Boolean
-            m_Inputs.Add(FeatID)
-            Return True
+            Return Parent.PutText(FeatID, ENUM_FIELD_TYPES.INPUT_BOX, Parent.GetDataTypeCount(ENUM_FIELD_TYPES.INPUT_BOX) + 1)
         End Function
         Public Function GetInputID(Index As Integer) As String
-            Return If(Index >= 1 AndAlso Index <= m_Inputs.Count, m_Inputs(Index - 1), "")
+            Return Parent.GetText(ENUM_FIELD_TYPES.INPUT_BOX, Index)
         End Function
 
         ' Data are kept per data type and data set; a read of a set never written falls back to the type's last write.
+        ' PutPoint/PutVector and PutData share the callers' one numbering of data types (0 the nominal point, 1 the
+        ' nominal vector), so a value is read back through any of them.
         Private Sub Keep(dict As Dictionary(Of String, PointData), kind As Integer, dataSet As Integer, p As PointData)
             Dim c As PointData = p.Clone()
             dict(kind & "|" & dataSet) = c
@@ -117,21 +118,21 @@ Namespace PCDLRN
             Return True
         End Function
         Public Function PutPoint(PointType As FPOINT_TYPES, DataSet As FDATA_DATASET, X As Double, Y As Double, Z As Double) As Boolean
-            Keep(m_Data, -1000 - CInt(PointType), DataSet, New PointData With {.X = X, .Y = Y, .Z = Z})
+            Keep(m_Data, PointType, DataSet, New PointData With {.X = X, .Y = Y, .Z = Z})
             Return True
         End Function
         Public Function GetPoint(PointType As FPOINT_TYPES, DataSet As FDATA_DATASET, ByRef X As Double, ByRef Y As Double, ByRef Z As Double) As Boolean
-            Dim p As PointData = Find(m_Data, -1000 - CInt(PointType), DataSet)
+            Dim p As PointData = Find(m_Data, PointType, DataSet)
             If p Is Nothing Then Return False
             X = p.X : Y = p.Y : Z = p.Z
             Return True
         End Function
         Public Function PutVector(VectorType As FVECTOR_TYPES, DataSet As FDATA_DATASET, I As Double, J As Double, K As Double) As Boolean
-            Keep(m_Data, -2000 - CInt(VectorType), DataSet, New PointData With {.I = I, .J = J, .K = K})
+            Keep(m_Data, VectorType, DataSet, New PointData With {.I = I, .J = J, .K = K})
             Return True
         End Function
         Public Function GetVector(VectorType As FVECTOR_TYPES, DataSet As FDATA_DATASET, ByRef I As Double, ByRef J As Double, ByRef K As Double) As Boolean
-            Dim p As PointData = Find(m_Data, -2000 - CInt(VectorType), DataSet)
+            Dim p As PointData = Find(m_Data, VectorType, DataSet)
             If p Is Nothing Then Return False
             I = p.I : J = p.J : K = p.K
             Return True
