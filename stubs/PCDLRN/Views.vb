@@ -409,7 +409,15 @@ Namespace PCDLRN
             MyBase.New(d)
         End Sub
         Public Property Expression As String = ""
-        Public Property Label As String = ""
+        ''' A label's name is the command's ID (Commands.Item finds it by that name).
+        Public Property Label As String
+            Get
+                Return ID
+            End Get
+            Set(value As String)
+                ID = value
+            End Set
+        End Property
         Public Property ErrorMode As ENUM_ERROR_MODES
         Public Property ErrorType As ENUM_ERROR_TYPES
         Public Property FileName As String = ""
