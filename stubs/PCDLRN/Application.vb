@@ -7,10 +7,19 @@ Namespace PCDLRN
     Partial Public Class Application
         Private ReadOnly m_PartPrograms As PartPrograms
 
-        ''' Starts with one empty part program, which is the active one.
+        ''' Starts with one part program, the active one, holding what a new part program starts with: the startup
+        ''' alignment, the mode, the loaded probe (type 61, a tactile probe with tips of 4 mm) and its active tip; the
+        ''' insertion point is after them.
         Public Sub New()
             m_PartPrograms = New PartPrograms(Me)
             ActivePartProgram = m_PartPrograms.Add("Part1")
+            With ActivePartProgram.Commands
+                .Add(OBTYPE.START_ALIGN).ID = "STARTUP"
+                .Add(OBTYPE.END_ALIGN)
+                .Add(OBTYPE.MAN_DCC_MODE)
+                .Add(CType(61, OBTYPE)).Data.TipDiam = 4
+                .Add(OBTYPE.ob_tip).ActiveTipCommand.TipID = "T1A0B0"
+            End With
         End Sub
 
         Public Property ActivePartProgram As PartProgram

@@ -195,6 +195,7 @@ Namespace PCDLRN
         Friend Arm As Integer = 1 ' 1 master, 2 slave, 3 both
         Friend IsToolkit As Boolean
         Friend CreationGuid As String = ""
+        Friend TipDiam As Double ' of a load-probe command: the tip diameter of its probe
         Friend ReadOnly Texts As New Dictionary(Of Long, String)
         Friend ReadOnly Toggles As New Dictionary(Of Long, Integer)
         Friend ReadOnly Expressions As New Dictionary(Of Long, String)
@@ -420,13 +421,16 @@ Namespace PCDLRN
                 End While
                 Return New Variable()
             End If
-            ' PROBEDATA("ID"): the tip of the last load-tip command above; other probe data are not known here.
-            If String.Equals(e.Replace(" ", ""), "PROBEDATA(""ID"")", StringComparison.OrdinalIgnoreCase) Then
+            ' PROBEDATA("ID") / ("TDIAM"): the tip of the last load-tip command, and the tip diameter of the probe of the
+            ' last load-probe command, at or above this command.
+            Dim key As String = e.Replace(" ", "").ToUpperInvariant(), isID As Boolean = key = "PROBEDATA(""ID"")"
+            If isID OrElse key = "PROBEDATA(""TDIAM"")" Then
                 Dim nodes = Data.Owner.Nodes
-                For i As Integer = nodes.IndexOf(Data) - 1 To 0 Step -1
-                    If CInt(nodes(i).Type) = 60 AndAlso nodes(i).Tip IsNot Nothing Then
+                For i As Integer = nodes.IndexOf(Data) To 0 Step -1
+                    If isID AndAlso CInt(nodes(i).Type) = 60 AndAlso nodes(i).Tip IsNot Nothing Then
                         Return New Variable With {.StringValue = nodes(i).Tip.TipID, .VariableType = VARIABLE_TYPE_TYPES.VARIABLE_TYPE_STRING}
                     End If
+                    If Not isID AndAlso CInt(nodes(i).Type) = 61 Then Return Variable.FromText(nodes(i).TipDiam.ToString(Globalization.CultureInfo.InvariantCulture))
                 Next
                 Return New Variable()
             End If
@@ -518,6 +522,11 @@ Namespace PCDLRN
         Public ReadOnly Property IsActiveTip As Boolean
             Get
                 Return T = 60
+            End Get
+        End Property
+        Public ReadOnly Property IsLoadProbe As Boolean
+            Get
+                Return T = 61
             End Get
         End Property
         Public ReadOnly Property IsHit As Boolean

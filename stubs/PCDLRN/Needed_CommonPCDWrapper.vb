@@ -33,7 +33,6 @@ Namespace PCDLRN
         Public ReadOnly Property IsFileIOCommand As Boolean
         Public ReadOnly Property IsLeapfrog As Boolean
         Public ReadOnly Property IsLoadMachine As Boolean
-        Public ReadOnly Property IsLoadProbe As Boolean
         Public ReadOnly Property IsOptMotion As Boolean
         Public ReadOnly Property IsOptionProbe As Boolean
         Public ReadOnly Property IsScan As Boolean

@@ -49,8 +49,7 @@ Public Class PartProgramWriterTests
         inner2.PutText("AUTO040", ENUM_FIELD_TYPES.REF_ID, 2)
 
         Dim cmds = NeuesProgramm()
-        Dim cmd = cmds.Add(OBTYPE.START_ALIGN, True)
-        cmd.ID = "STARTUP"
+        Dim cmd = cmds.Item("STARTUP")
         Module_GlobalDeclarations.m_AlignmentID = Nothing
         Module_PublicProperties._ListAliasesForTempIDs.Clear()
         Dim first = Schreibe_DMISLikeToPP.Schreibe_AlignmentCommand(cmd, inner1, ENUM_ARMASSIGNMENT.ARM_L)
@@ -61,7 +60,7 @@ Public Class PartProgramWriterTests
         Assert.NotEqual(first.ID, second.ID)
         Assert.Equal("STARTUP", first.GetText(ENUM_FIELD_TYPES.REF_ID, 2))
         Assert.Equal(first.ID, second.GetText(ENUM_FIELD_TYPES.REF_ID, 2))
-        Assert.Equal({"STARTUP", first.ID, second.ID}, cmds.Cast(Of Command).Select(Function(c) c.ID).ToArray())
+        Assert.Equal({"STARTUP", first.ID, second.ID}, cmds.Cast(Of Command).Take(3).Select(Function(c) c.ID).ToArray())
     End Sub
 
     ' J2: a constructed offset point refers to its feature, gets the arm's next point ID and keeps
@@ -71,6 +70,7 @@ Public Class PartProgramWriterTests
         Dim cmds = NeuesProgramm()
         Dim cmd = cmds.Add(OBTYPE.kPoint, True)
         cmd.ID = "LPZ1"
+        Dim count = cmds.Count
         Dim f = Merkmal("-5", cmds)
         f.ArmAssignment = ENUM_ARMASSIGNMENT.Left
         Common.WriteToPCD.My.MySettings.Default.CounterPoint_L = 0
@@ -81,7 +81,7 @@ Public Class PartProgramWriterTests
         Assert.Equal("LPZ2", pt.GetText(ENUM_FIELD_TYPES.dhyphstr01))
         Assert.Equal("LPZ1", pt.GetText(ENUM_FIELD_TYPES.dhypstr01, 1))
         Assert.Equal({1.5, 0.0, -2.0}, {1, 2, 3}.Select(Function(i) CDbl(pt.GetText(ENUM_FIELD_TYPES.dpointcomp_sx1, i))).ToArray())
-        Assert.Equal(2, cmds.Count)
+        Assert.Equal(count + 1, cmds.Count)
     End Sub
 
     ' J2: the feature comment carries the plan line behind the marker the comment readers look for.
