@@ -42,9 +42,9 @@ Namespace PCDLRN
             Return New Command(Insert(New CommandData(Me, Type)))
         End Function
 
-        ''' A toolkit (custom) command, identified by its creation GUID.
+        ''' A toolkit (custom) command, identified by its creation GUID; its type is 32000, as the callers look for it.
         Public Function AddByCreationGuid(CreationGuid As String, Optional InsAfterMarked As Boolean = True) As Command
-            Dim d As New CommandData(Me, CType(0, OBTYPE)) With {.IsToolkit = True, .CreationGuid = CreationGuid}
+            Dim d As New CommandData(Me, CType(32000, OBTYPE)) With {.IsToolkit = True, .CreationGuid = CreationGuid}
             Return New Command(Insert(d))
         End Function
 
@@ -195,6 +195,7 @@ Namespace PCDLRN
         Friend Arm As Integer = 1 ' 1 master, 2 slave, 3 both
         Friend IsToolkit As Boolean
         Friend CreationGuid As String = ""
+        Friend TipDiam As Double ' of a load-probe command: the tip diameter of its probe
         Friend ReadOnly Texts As New Dictionary(Of Long, String)
         Friend ReadOnly Toggles As New Dictionary(Of Long, Integer)
         Friend ReadOnly Expressions As New Dictionary(Of Long, String)
@@ -224,7 +225,7 @@ Namespace PCDLRN
         Function GetText(FieldType As ENUM_FIELD_TYPES, Optional TypeIndex As Integer = 0) As String
         Function PutText(Text As String, FieldType As ENUM_FIELD_TYPES, Optional TypeIndex As Integer = 0) As Boolean
         Function GetToggleValue(FieldType As ENUM_FIELD_TYPES, Optional TypeIndex As Integer = 0) As Integer
-        Function SetToggleString(Optional Value As Integer = 0, Optional FieldType As ENUM_FIELD_TYPES = 0, Optional idx As Integer = 0) As Boolean
+        Function SetToggleString(Optional idx As Integer = 0, Optional FieldType As ENUM_FIELD_TYPES = 0, Optional TypeIndex As Integer = 0) As Boolean
         Function SolveExpression(Expression As String) As Variable
         Function ReDraw() As Boolean
     End Interface
@@ -336,8 +337,9 @@ Namespace PCDLRN
             If Data.Toggles.ContainsKey(k) Then Return CStr(Data.Toggles(k))
             Return ""
         End Function
-        Public Function SetToggleString(Optional Value As Integer = 0, Optional FieldType As ENUM_FIELD_TYPES = 0, Optional idx As Integer = 0) As Boolean Implements ICommand.SetToggleString
-            Data.Toggles(CommandData.Key(FieldType, idx)) = Value
+        ''' The value comes first; the callers name it idx (SetToggleString(idx:=1, FieldType:=...)).
+        Public Function SetToggleString(Optional idx As Integer = 0, Optional FieldType As ENUM_FIELD_TYPES = 0, Optional TypeIndex As Integer = 0) As Boolean Implements ICommand.SetToggleString
+            Data.Toggles(CommandData.Key(FieldType, TypeIndex)) = idx
             Return True
         End Function
         Public Function GetToggleValue(FieldType As ENUM_FIELD_TYPES, Optional TypeIndex As Integer = 0) As Integer Implements ICommand.GetToggleValue
@@ -419,13 +421,16 @@ Namespace PCDLRN
                 End While
                 Return New Variable()
             End If
-            ' PROBEDATA("ID"): the tip of the last load-tip command above; other probe data are not known here.
-            If String.Equals(e.Replace(" ", ""), "PROBEDATA(""ID"")", StringComparison.OrdinalIgnoreCase) Then
+            ' PROBEDATA("ID") / ("TDIAM"): the tip of the last load-tip command, and the tip diameter of the probe of the
+            ' last load-probe command, at or above this command.
+            Dim key As String = e.Replace(" ", "").ToUpperInvariant(), isID As Boolean = key = "PROBEDATA(""ID"")"
+            If isID OrElse key = "PROBEDATA(""TDIAM"")" Then
                 Dim nodes = Data.Owner.Nodes
-                For i As Integer = nodes.IndexOf(Data) - 1 To 0 Step -1
-                    If CInt(nodes(i).Type) = 60 AndAlso nodes(i).Tip IsNot Nothing Then
+                For i As Integer = nodes.IndexOf(Data) To 0 Step -1
+                    If isID AndAlso CInt(nodes(i).Type) = 60 AndAlso nodes(i).Tip IsNot Nothing Then
                         Return New Variable With {.StringValue = nodes(i).Tip.TipID, .VariableType = VARIABLE_TYPE_TYPES.VARIABLE_TYPE_STRING}
                     End If
+                    If Not isID AndAlso CInt(nodes(i).Type) = 61 Then Return Variable.FromText(nodes(i).TipDiam.ToString(Globalization.CultureInfo.InvariantCulture))
                 Next
                 Return New Variable()
             End If
@@ -519,6 +524,11 @@ Namespace PCDLRN
                 Return T = 60
             End Get
         End Property
+        Public ReadOnly Property IsLoadProbe As Boolean
+            Get
+                Return T = 61
+            End Get
+        End Property
         Public ReadOnly Property IsHit As Boolean
             Get
                 Return T = 104
@@ -529,9 +539,10 @@ Namespace PCDLRN
                 Return T >= 1000 AndAlso T < 1200
             End Get
         End Property
+        ' Measured and auto (contact, laser) features as 015's VerifyType has them.
         Public ReadOnly Property IsMeasuredFeature As Boolean
             Get
-                Return (T >= 192 AndAlso T <= 213) OrElse T = 548
+                Return (T >= 200 AndAlso T <= 210) OrElse T = 548
             End Get
         End Property
         Public ReadOnly Property IsConstructedFeature As Boolean
@@ -541,7 +552,11 @@ Namespace PCDLRN
         End Property
         Public ReadOnly Property IsDCCFeature As Boolean
             Get
-                Return (T >= 600 AndAlso T < 700) OrElse (T >= 270 AndAlso T <= 281)
+                Select Case T
+                    Case 602 To 607, 612 To 619, 621, 622, 627, 270 To 281
+                        Return True
+                End Select
+                Return False
             End Get
         End Property
         Public ReadOnly Property IsFeature As Boolean
