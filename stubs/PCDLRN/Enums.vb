@@ -68,7 +68,7 @@ Namespace PCDLRN
         CMD_GENERIC_ELEMENT_ADV = 3012
         CMD_LRN_GROUP_END = 753
         CMD_LRN_GROUP_START = 752
-        cmdFlowControl = 3013
+        cmdFlowControl = 72
         cmdOffPoint = 3014
         cmdOrigin = 4
         cmdParTrans = 3015

@@ -409,13 +409,15 @@ Namespace PCDLRN
             MyBase.New(d)
         End Sub
         Public Property Expression As String = ""
-        ''' A label's name is the command's ID (Commands.Item finds it by that name).
+        Private m_Label As String = ""
+        ''' A label command's (type 72) name is its ID (Commands.Item finds it by that name); a GOTO or ON_ERROR keeps its
+        ''' jump label.
         Public Property Label As String
             Get
-                Return ID
+                Return If(CInt(Data.Type) = 72, ID, m_Label)
             End Get
             Set(value As String)
-                ID = value
+                If CInt(Data.Type) = 72 Then ID = value Else m_Label = If(value, "")
             End Set
         End Property
         Public Property ErrorMode As ENUM_ERROR_MODES
