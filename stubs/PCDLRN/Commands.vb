@@ -324,13 +324,16 @@ Namespace PCDLRN
             End Select
             Return False
         End Function
+        ' A comment's line n is its field F_LINE, index n (one store, the comment's lines).
         Public Function PutText(Text As String, FieldType As ENUM_FIELD_TYPES, Optional TypeIndex As Integer = 0) As Boolean Implements ICommand.PutText
             If IdField(FieldType, TypeIndex) Then Data.ID = If(Text, "") : Return True
+            If IsComment AndAlso FieldType = ENUM_FIELD_TYPES.F_LINE Then Return CommentCommand.SetLine(TypeIndex, Text)
             Data.Texts(CommandData.Key(FieldType, TypeIndex)) = If(Text, "")
             Return True
         End Function
         Public Function GetText(FieldType As ENUM_FIELD_TYPES, Optional TypeIndex As Integer = 0) As String Implements ICommand.GetText
             If IdField(FieldType, TypeIndex) Then Return Data.ID
+            If IsComment AndAlso FieldType = ENUM_FIELD_TYPES.F_LINE Then Return CommentCommand.GetLine(TypeIndex)
             Dim k As Long = CommandData.Key(FieldType, TypeIndex)
             If Data.Texts.ContainsKey(k) Then Return Data.Texts(k)
             If Data.Expressions.ContainsKey(k) Then Return Data.Expressions(k)

@@ -149,4 +149,19 @@ Public Class PartProgramWriterTests
         Assert.Equal(count, cmds.Count)
     End Sub
 
+    ' A GOTO keeps its target; the jump mark written after it is the label (type 72, as 002's import
+    ' checks its marker) that its name finds; a comment line written as field F_LINE is the comment's line 1.
+    <Fact>
+    Public Sub JumpMarkIsTheLabelItsNameFindsAndTheCommentLineReadsBack()
+        Dim cmds = NeuesProgramm()
+        Dim cmd = cmds.CurrentCommand
+        Dim jump = Write_FlowControlCommands.Schreibe_GOTO_COMMAND(cmd, "L1", "Goto")
+        Schreibe_DMISLikeToPP.Schreibe_Sprungmarke(cmd, "L1", ENUM_ARMASSIGNMENT.NOTDEFINED)
+        Schreibe_DMISLikeToPP.Schreibe_KommentarNoReport(cmd, "Name;Ticks", ENUM_ARMASSIGNMENT.NOTDEFINED)
+
+        Assert.Equal("L1", jump.FlowControlCommand.Label)
+        Assert.Equal(CType(72, OBTYPE), cmds.Item("L1").Type)
+        Assert.Equal("Name;Ticks", cmd.CommentCommand.GetLine(1))
+    End Sub
+
 End Class
