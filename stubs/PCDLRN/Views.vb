@@ -174,7 +174,27 @@ Namespace PCDLRN
         Public Property Feat1 As String = "" Implements IDimensionCmd.Feat1
         Public Property Feat2 As String = ""
         Public Property Feat3 As String = ""
+        Private m_Nominal As Double?
+        ''' A location axis X, Y, Z or D with no nominal written has its feature's: the Feat1 of the begin-dimension command
+        ''' above it, its theoretical point, and its diameter (TheoDiam, or the diameter the writers put in FD_RADIUS).
         Public Property NOMINAL As Double Implements IDimensionCmd.NOMINAL
+            Get
+                If m_Nominal.HasValue OrElse CInt(Data.Type) < 1002 OrElse CInt(Data.Type) > 1005 Then Return m_Nominal.GetValueOrDefault()
+                Dim nodes As List(Of CommandData) = Data.Owner.Nodes, i As Integer = nodes.IndexOf(Data) - 1
+                While i >= 0 AndAlso CInt(nodes(i).Type) <> 1000 AndAlso CInt(nodes(i).Type) <> 1001
+                    i -= 1
+                End While
+                Dim feat As Command = If(i < 0 OrElse CInt(nodes(i).Type) <> 1000, Nothing, Data.Owner.Item(New Command(nodes(i)).DimensionCommand.Feat1))
+                If feat Is Nothing Then Return 0
+                Dim p As New PointData()
+                If CInt(Data.Type) = 1005 AndAlso feat.FeatureCommand.TheoDiam <> 0 Then Return feat.FeatureCommand.TheoDiam
+                feat.FeatureCommand.GetData(p, If(CInt(Data.Type) = 1005, FDATA_TYPES.FD_RADIUS, FDATA_TYPES.FD_NOML))
+                Return {p.X, p.Y, p.Z, p.X}(CInt(Data.Type) - 1002)
+            End Get
+            Set(value As Double)
+                m_Nominal = value
+            End Set
+        End Property
         Public Property Plus As Double Implements IDimensionCmd.Plus
         Public Property Minus As Double Implements IDimensionCmd.Minus
         Public Property AXIS As ENUM_DIM_AXISTYPE
