@@ -4,6 +4,9 @@ Imports Common.WriteToPCD.WriteFeaturesToPP
 Imports PCDLRN
 Imports Xunit
 
+' The writers share My.Settings, whose first load under Mono is not thread-safe: the classes run one after another.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ' The writers that add commands to a part program (the stand-in PCDLRN holds it in memory).
 Public Class PartProgramWriterTests
 
