@@ -591,7 +591,7 @@ Public Class ClsSchreibeOPR
                         cWriteOPR.Schreibe_FeatureLabel(cmd)
                         cWriteOPR.Schreibe_Comment(cmd)
 
-                        Dim curCmd As ClsCommandWrapper = cWriteOPR.Schreibe_MidPointFeature(cmd)
+                        Dim curCmd As Command = cWriteOPR.Schreibe_MidPointFeature(cmd)
                         If curCmd IsNot Nothing Then
                             If curCSVFeature.CSVSettings.CreateDimensions = True Then
                                 If curCSVFeature.TG Is Nothing = False Then
