@@ -1,8 +1,23 @@
+Imports Common.CommonEnumerations
+Imports Common.Localization.CSVConverterView.ViewModel
 Imports Common.ProcessINSFile
 Imports Common.ProcessINSFile.ProcessINSFile
 Imports Common.WriteToPCD.WriteFeaturesToPP
 Imports PCDLRN
 Imports Xunit
+
+''' <summary>
+''' For a test whose path names WPF types, which Mono cannot load: it runs where WPF loads
+''' (Windows) and is skipped elsewhere.
+''' </summary>
+Public NotInheritable Class WhereWpfLoadsFactAttribute
+    Inherits FactAttribute
+    Public Sub New()
+        If Type.GetType("System.Windows.MessageBox, PresentationFramework, Version=4.0.0.0, Culture=neutral, PublicKeyToken=31bf3856ad364e35") Is Nothing Then
+            Skip = "WPF (PresentationFramework) does not load here"
+        End If
+    End Sub
+End Class
 
 ' IXVIVAN IPP plans: the company that reads them is the one their write rules name.
 Public Class IXVIVANIppTests
@@ -59,6 +74,34 @@ Public Class IXVIVANIppTests
         Assert.Equal({"FPT1", "KRE1", "SYP1"}, cmds.Cast(Of Command).SkipWhile(Function(c) c.ID <> "FPT1").Select(Function(c) c.ID).ToArray())
         Assert.Equal(OBTYPE.PCD_CMD_MODULMIDDLE, cmd.Type)
         Assert.Equal("SYP1", cmd.ID)
+    End Sub
+
+    ' A keyword file whose SYM operation SYP1 of FPT1 and KRE1 refers to the tolerance group TG1,
+    ' read through 006 as the converter opens a file: 008 writes SYP1 as the midpoint of the written
+    ' FPT1 and KRE1 and its dimension behind it, with no message box. The reader, the cursor
+    ' placement and the dimension lists name WPF, so the test runs where WPF loads.
+    <WhereWpfLoadsFact>
+    Public Sub SymmetryPointOfAKeywordFileIsWrittenWithItsDimension()
+        Dim file = IO.Path.GetTempFileName()
+        IO.File.WriteAllLines(file, {"PT,FPT1,10,0,0,0,0,1", "CIR,KRE1,20,0,0,0,0,1", "OPR,SYP1,SYM,2,FPT1,KRE1",
+                                     "PT,SYP1,15,0,0,0,0,1,,,,,,,,TG1", "TG,TG1,1,T1", "TOL,T1,10,-0.5,0.5"})
+        Dim settings As New oCSVSettings With {.Firma = ENUM_COMPANIES.AUDI, .CreateDimensions = True, .IsMirrorDuringImport = False}
+        Dim features As New ClsCSVFeatures(settings, New Localize("gb"))
+        Assert.True(features.Einlesen_CSVDatei(file, features, settings, ENUM_OPERATION.ViewFromNativeImportFile, Nothing, Nothing))
+        IO.File.Delete(file)
+        features.Operation = ENUM_OPERATION.FBHE_AW
+        features.Create_TheExecutionOrderedLists(Nothing, Nothing)
+        Dim cmds = New Application().ActivePartProgram.Commands
+        cmds.Add(OBTYPE.AUTO_VECTOR_POINT, True).ID = "FPT1"
+        Dim cmd = cmds.Add(OBTYPE.AUTO_CIRCLE, True)
+        cmd.ID = "KRE1"
+
+        Call New ClsSchreibeOPR().Schreibe_PitchPunkt(cmd, features.AllCSVFeaturesAndOperationsInExecutionOrder.OfType(Of CSV_OPR).Single())
+
+        Dim written = cmds.Cast(Of Command).SkipWhile(Function(c) c.ID <> "SYP1").ToArray()
+        Assert.Equal({OBTYPE.PCD_CMD_MODULMIDDLE, OBTYPE.BEGINDIMENSION, OBTYPE.DIMENSIONXLOCATION, OBTYPE.ENDDIMENSION}, written.Select(Function(c) c.Type).ToArray())
+        Assert.Equal("SYP1", written(1).DimensionCommand.Feat1)
+        Assert.Equal(0.5, written(2).DimensionCommand.Plus)
     End Sub
 
 End Class
