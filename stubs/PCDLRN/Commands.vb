@@ -63,7 +63,7 @@ Namespace PCDLRN
             Return True
         End Function
 
-        ''' 1-based index or the command's ID; Nothing if there is none.
+        ''' 1-based index or the command's ID; Nothing if there is none (no command is found by an empty name).
         Public Function Item(NameOrNum As Object) As Command
             Dim d As CommandData
             If TypeOf NameOrNum Is Command Then
@@ -71,7 +71,7 @@ Namespace PCDLRN
                 If Not Nodes.Contains(d) Then d = Nothing
             ElseIf TypeOf NameOrNum Is String Then
                 Dim s As String = CStr(NameOrNum)
-                d = Nodes.FirstOrDefault(Function(n) String.Equals(n.ID, s, StringComparison.OrdinalIgnoreCase))
+                d = Nodes.FirstOrDefault(Function(n) s <> "" AndAlso String.Equals(n.ID, s, StringComparison.OrdinalIgnoreCase))
                 If d Is Nothing AndAlso Integer.TryParse(s, Nothing) Then d = NodeAt(CInt(s))
             Else
                 d = NodeAt(CInt(NameOrNum))
@@ -436,6 +436,15 @@ Namespace PCDLRN
                     If Not isID AndAlso CInt(nodes(i).Type) = 61 Then Return Variable.FromText(nodes(i).TipDiam.ToString(Globalization.CultureInfo.InvariantCulture))
                 Next
                 Return New Variable()
+            End If
+            ' GetSetting("Prehit") / ("Retract") / ("Check Distance"): the DISTANCE of the last prehit (100), retract (101)
+            ' or check-distance (102) command at or above this command.
+            Dim setting As Integer = Array.IndexOf({"GETSETTING(""PREHIT"")", "GETSETTING(""RETRACT"")", "GETSETTING(""CHECKDISTANCE"")"}, key)
+            If setting >= 0 Then
+                Dim nodes = Data.Owner.Nodes
+                For i As Integer = nodes.IndexOf(Data) To 0 Step -1
+                    If CInt(nodes(i).Type) = 100 + setting Then Return Variable.FromText(New Command(nodes(i)).GetText(ENUM_FIELD_TYPES.DISTANCE))
+                Next
             End If
             If depth < 20 Then
                 Dim nodes = Data.Owner.Nodes

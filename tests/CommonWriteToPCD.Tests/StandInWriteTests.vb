@@ -34,4 +34,20 @@ Public Class StandInWriteTests
         Assert.Equal(1.5 - 2.0, CDbl(cmd.GetText(ENUM_FIELD_TYPES.FLD_VALUE)))
     End Sub
 
+    ' A prehit of 2 in the part program is the current prehit at a command below it; a hole of 6 mm is too small for it
+    ' with the 2 mm radius of the loaded tip, and gets the largest prehit that fits, 3 - 2 = 1.
+    <Fact>
+    Public Sub PrehitOfTheProgramAboveTheCursorIsShortenedForASmallHole()
+        Dim cmds = New Application().ActivePartProgram.Commands
+        cmds.Add(OBTYPE.PREHIT_DISTANCE).PutText("2", ENUM_FIELD_TYPES.DISTANCE)
+        Dim cmd = cmds.Add(OBTYPE.COMMENTCMD)
+        Dim f = CType(Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(ClsCSVFeature)), ClsCSVFeature)
+        f.Var1 = "6"
+        Assert.Equal(2.0, Schreibe_DMISLikeToPP.GetCurrentPrehit(cmd))
+
+        Assert.True(Schreibe_DMISLikeToPP.Schreibe_PrehitToItsMaximumPossibleValueIfNeeded(cmd, f))
+        Assert.Equal(OBTYPE.PREHIT_DISTANCE, cmd.Type)
+        Assert.Equal(1.0, CDbl(cmd.GetText(ENUM_FIELD_TYPES.FLD_VALUE)))
+    End Sub
+
 End Class
