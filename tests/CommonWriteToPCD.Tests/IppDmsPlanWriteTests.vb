@@ -8,19 +8,6 @@ Imports IppDMSServiceLibraryNS.IppDMSwh
 Imports PCDLRN
 Imports Xunit
 
-''' <summary>
-''' 006's readers and 008's writer name System.Windows.MessageBox, which Mono cannot load: the test
-''' runs where WPF loads (Windows) and is skipped elsewhere.
-''' </summary>
-Public NotInheritable Class WhereWpfLoadsFactAttribute
-    Inherits FactAttribute
-    Public Sub New()
-        If Type.GetType("System.Windows.MessageBox, PresentationFramework, Version=4.0.0.0, Culture=neutral, PublicKeyToken=31bf3856ad364e35") Is Nothing Then
-            Skip = "WPF (PresentationFramework) does not load here"
-        End If
-    End Sub
-End Class
-
 ' An I++ DMS plan (IppDmsPlanWrite.xml: round holes H1 and H2, surface points SP1 and SP2, characteristics on H1 and
 ' SP1) opened as 030's Command_ImportIppDms does, all marked, and written as its WriteToPP does, with the company the
 ' settings start with (none).
