@@ -6,19 +6,6 @@ Imports Common.WriteToPCD.WriteFeaturesToPP
 Imports PCDLRN
 Imports Xunit
 
-''' <summary>
-''' For a test whose path names WPF types, which Mono cannot load: it runs where WPF loads
-''' (Windows) and is skipped elsewhere.
-''' </summary>
-Public NotInheritable Class WhereWpfLoadsFactAttribute
-    Inherits FactAttribute
-    Public Sub New()
-        If Type.GetType("System.Windows.MessageBox, PresentationFramework, Version=4.0.0.0, Culture=neutral, PublicKeyToken=31bf3856ad364e35") Is Nothing Then
-            Skip = "WPF (PresentationFramework) does not load here"
-        End If
-    End Sub
-End Class
-
 ' IXVIVAN IPP plans: the company that reads them is the one their write rules name.
 Public Class IXVIVANIppTests
 
