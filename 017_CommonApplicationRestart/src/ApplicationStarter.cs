@@ -107,9 +107,12 @@ namespace Common.ApplicationRestart
                     FIFileToLaunch = new FileInfo(text3);
                     if (Enumerable.Count(array) > 1)
                     {
-                        // On a parse failure TryParse sets SleepInterval to 0, not back to the
-                        // 3000 default, so a bad second argument means no wait at all.
-                        int.TryParse(array[1], out SleepInterval);
+                        // On a parse failure SleepInterval keeps its 3000 default.
+                        int parsedInterval;
+                        if (int.TryParse(array[1], out parsedInterval))
+                        {
+                            SleepInterval = parsedInterval;
+                        }
                     }
                     string.Format("{0}  Sleepinterval : {1}", text, SleepInterval);
                 }
