@@ -170,12 +170,11 @@ Partial Public Class EMSIPlan
             Dim sType As String = Nothing
 
             For Each pnCmd As IPlanCommand In LocPlan
-                Dim pnFeatCmd As IPlanCommand = pnCmd
                 Select Case pnCmd.IType
                     Case CIRCLE, SQSLOT, RDSLOT, POLYGON
                         ' Labels shorter than 14 characters throw here, and the catch ends the
                         ' whole pass.
-                        sType = pnFeatCmd.ILabel.Substring(12, 2)
+                        sType = pnCmd.ILabel.Substring(12, 2)
                         ' Feature data comes from the shared i_Features list, not from the plan
                         ' command itself.
                         Dim pnFeat As EMSIPlanFeature = CType(i_Features.FindByID(pnCmd.ILabel), EMSIPlanFeature)
@@ -185,7 +184,7 @@ Partial Public Class EMSIPlan
                             ' points become VW_Point.
                             Case "CA", "CD"
                                 Dim mp As New VW_CA
-                                Dim objCircle As EMSIPlanFeatCIRCLE = LocPlan.FindCircleByID(pnFeatCmd.ILabel)
+                                Dim objCircle As EMSIPlanFeatCIRCLE = LocPlan.FindCircleByID(pnCmd.ILabel)
                                 Dim ix As Integer = LocPlan.IPCommands.IndexOf(objCircle)
                                 mp.Feature = Convert_EMSPlanFeature_To_VWFeature(pnFeat, LocPlan, objCircle)
                                 LocPlan.IPCommands.Insert(ix, mp)
@@ -194,11 +193,11 @@ Partial Public Class EMSIPlan
                                 ' "_PLANE_VECTOR_DATA"; without one the circle is left
                                 ' unconverted. The plane is removed, and its I, J, K become the
                                 ' feature's plane vector.
-                                Dim s As String = pnFeatCmd.ILabel & "_PLANE_VECTOR_DATA"
+                                Dim s As String = pnCmd.ILabel & "_PLANE_VECTOR_DATA"
                                 Dim pln As EMSIPlanFeatPLANE = CType(LocPlan.FindPlanCommandByID(s), EMSIPlanFeatPLANE)
                                 If pln Is Nothing Then Continue For
                                 Dim mp As New VW_CB
-                                Dim objCircle As EMSIPlanFeatCIRCLE = LocPlan.FindCircleByID(pnFeatCmd.ILabel)
+                                Dim objCircle As EMSIPlanFeatCIRCLE = LocPlan.FindCircleByID(pnCmd.ILabel)
                                 Dim ix As Integer = LocPlan.IPCommands.IndexOf(objCircle)
                                 mp.Feature = Convert_EMSPlanFeature_To_VWFeature(pnFeat, LocPlan, objCircle)
                                 LocPlan.IPCommands.Remove(pln)
@@ -210,13 +209,13 @@ Partial Public Class EMSIPlan
                             ' slots; both kinds become VW_DG.
                             Case "EG", "EH", "EI"
                                 Dim mp As New VW_DG
-                                Dim objCircle As EMSIPlanFeatSQSLOT = LocPlan.FindSQSlotByID(pnFeatCmd.ILabel)
+                                Dim objCircle As EMSIPlanFeatSQSLOT = LocPlan.FindSQSlotByID(pnCmd.ILabel)
                                 Dim ix As Integer = LocPlan.IPCommands.IndexOf(objCircle)
                                 mp.Feature = Convert_EMSPlanFeature_To_VWFeature(pnFeat, LocPlan, objCircle)
                                 LocPlan.IPCommands.Insert(ix, mp)
                             Case "DG", "DH", "DI"
                                 Dim mp As New VW_DG
-                                Dim objCircle As EMSIPlanFeatRDSLOT = LocPlan.FindRDSlotByID(pnFeatCmd.ILabel)
+                                Dim objCircle As EMSIPlanFeatRDSLOT = LocPlan.FindRDSlotByID(pnCmd.ILabel)
                                 Dim ix As Integer = LocPlan.IPCommands.IndexOf(objCircle)
                                 mp.Feature = Convert_EMSPlanFeature_To_VWFeature(pnFeat, LocPlan, objCircle)
                                 LocPlan.IPCommands.Insert(ix, mp)
@@ -224,7 +223,7 @@ Partial Public Class EMSIPlan
                                 Dim mp As New VW_GA
                                 ' A label that is not found as the expected feature type is left
                                 ' unchanged.
-                                Dim obj As EMSIPlanFeatPOLYGON = TryCast(LocPlan.FindFeatureByID(pnFeatCmd.ILabel), EMSIPlanFeatPOLYGON)
+                                Dim obj As EMSIPlanFeatPOLYGON = TryCast(LocPlan.FindFeatureByID(pnCmd.ILabel), EMSIPlanFeatPOLYGON)
                                 If obj IsNot Nothing Then
                                     Dim ix As Integer = LocPlan.IPCommands.IndexOf(obj)
                                     mp.Feature = Convert_EMSPlanFeature_To_VWFeature(pnFeat, LocPlan, obj)
@@ -235,12 +234,12 @@ Partial Public Class EMSIPlan
                                 Continue For
                         End Select
                     Case ENUM_TYPE.POINT
-                        sType = pnFeatCmd.ILabel.Substring(12, 2)
+                        sType = pnCmd.ILabel.Substring(12, 2)
                         Dim pnFeat As EMSIPlanFeature = CType(i_Features.FindByID(pnCmd.ILabel), EMSIPlanFeature)
                         Select Case sType
                             Case "AA", "AC"
                                 Dim mp As New VW_Point
-                                Dim obj As EMSIPlanFeatPOINT = TryCast(LocPlan.FindFeatureByID(pnFeatCmd.ILabel), EMSIPlanFeatPOINT)
+                                Dim obj As EMSIPlanFeatPOINT = TryCast(LocPlan.FindFeatureByID(pnCmd.ILabel), EMSIPlanFeatPOINT)
                                 If obj IsNot Nothing Then
                                     Dim ix As Integer = LocPlan.IPCommands.IndexOf(obj)
                                     mp.Feature = Convert_EMSPlanFeature_To_VWFeature(pnFeat, LocPlan, obj)
