@@ -220,7 +220,7 @@ Public Class ChangeManager_FeatCmd
                                 retPCD = ENUM_VWCMD_TYPE.VARIABLE
                             Case Else
                                 ' The type name is only used in the message text.
-                                Dim strcmd As String = CType(CType([Enum].Parse(GetType(OBTYPE), cmd.Type), OBTYPE).ToString(), String)
+                                Dim strcmd As String = CType([Enum].Parse(GetType(OBTYPE), cmd.Type), OBTYPE).ToString()
                                 Dim res As MessageBoxResult = MessageBox.Show("FeatureType not supported: " & strcmd, "ChangeManager_FeatCmd - New()", MessageBoxButton.OKCancel, MessageBoxImage.Exclamation)
                                 ' Either answer leaves the result UNKNOWN; Cancel only skips the
                                 ' rest of the method.
