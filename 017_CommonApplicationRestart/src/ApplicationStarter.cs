@@ -26,27 +26,27 @@ namespace Common.ApplicationRestart
         {
             // Stays -1 even after a successful start, so the exit code does not tell success from
             // failure.
-            int num = -1;
-            string text = string.Format("{0} - {1}", "ApplicationStarter", "Main");
+            int exitCode = -1;
+            string methodName = string.Format("{0} - {1}", "ApplicationStarter", "Main");
             try
             {
-                string.Format("{0}", text);
+                string.Format("{0}", methodName);
                 // The return value is ignored; ParseArgument reports its own errors and Main
                 // carries on with whatever state was set.
                 ApplicationStarter.ParseArgument(args);
                 // The wait happens before any deletion, which gives the program being restarted
                 // time to exit and release the files it holds.
                 Thread.Sleep(SleepInterval);
-                string.Format("{0}  Sleepinterval : {1}", text, SleepInterval);
+                string.Format("{0}  Sleepinterval : {1}", methodName, SleepInterval);
                 List<FileInfo>.Enumerator enumerator = FIListOfFilesToDelete.GetEnumerator();
                 try
                 {
                     while (enumerator.MoveNext())
                     {
-                        FileInfo current = enumerator.Current;
+                        FileInfo file = enumerator.Current;
                         // A failed delete jumps to the catch and skips the launch, so a locked
                         // file stops the restart.
-                        current.Delete();
+                        file.Delete();
                     }
                 }
                 finally
@@ -60,13 +60,13 @@ namespace Common.ApplicationRestart
                 // Assumes the name ends in a four-character extension such as ".exe": "App.exe"
                 // gives "App", the name GetProcessesByName expects. A name shorter than four
                 // characters throws and lands in the catch below.
-                string text2 = FIFileToLaunch.Name.Substring(0, FIFileToLaunch.Name.Length - 4);
+                string processName = FIFileToLaunch.Name.Substring(0, FIFileToLaunch.Name.Length - 4);
                 // A running copy blocks the launch and returns -1.
-                if (Process.GetProcessesByName(text2).Length != 0)
+                if (Process.GetProcessesByName(processName).Length != 0)
                 {
-                    MessageBox.Show(string.Format("Process.GetProcessesByName({0}).Length <> 0 {0}{1}\r\n                                {1}\r\n                                Can't launch : {2}", text2, Environment.NewLine, FIFileToLaunch.Name), "ApplicationStarter", MessageBoxButton.OK, MessageBoxImage.Hand);
-                    num = -1;
-                    return num;
+                    MessageBox.Show(string.Format("Process.GetProcessesByName({0}).Length <> 0 {0}{1}\r\n                                {1}\r\n                                Can't launch : {2}", processName, Environment.NewLine, FIFileToLaunch.Name), "ApplicationStarter", MessageBoxButton.OK, MessageBoxImage.Hand);
+                    exitCode = -1;
+                    return exitCode;
                 }
                 Process process = new Process();
                 ProcessStartInfo startInfo = new ProcessStartInfo
@@ -80,47 +80,44 @@ namespace Common.ApplicationRestart
             catch (Exception ex)
             {
                 ProjectData.SetProjectError(ex);
-                Exception ex2 = ex;
-                MessageBox.Show(ex2.Message, text, MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                MessageBox.Show(ex.Message, methodName, MessageBoxButton.OK, MessageBoxImage.Exclamation);
                 ProjectData.ClearProjectError();
             }
-            return num;
+            return exitCode;
         }
 
         private static bool ParseArgument(string[] _args)
         {
             bool result = false;
-            string text = string.Format("{0} - {1}", "ApplicationStarter", "ParseArgument");
+            string methodName = string.Format("{0} - {1}", "ApplicationStarter", "ParseArgument");
             try
             {
-                string[] array = _args;
-                string text2 = default(string);
-                if (array != null && Enumerable.Any(array))
+                if (_args != null && Enumerable.Any(_args))
                 {
-                    string text3 = array[0];
-                    if (string.IsNullOrEmpty(text3))
+                    string fileName = _args[0];
+                    if (string.IsNullOrEmpty(fileName))
                     {
                         throw new Exception(string.Format("String.IsNullOrEmpty(sFileName)"));
                     }
                     // With no arguments this is never set, and Main then fails on a null
                     // FIFileToLaunch, which its catch reports.
-                    FIFileToLaunch = new FileInfo(text3);
-                    if (Enumerable.Count(array) > 1)
+                    FIFileToLaunch = new FileInfo(fileName);
+                    if (Enumerable.Count(_args) > 1)
                     {
                         // On a parse failure SleepInterval keeps its 3000 default.
                         int parsedInterval;
-                        if (int.TryParse(array[1], out parsedInterval))
+                        if (int.TryParse(_args[1], out parsedInterval))
                         {
                             SleepInterval = parsedInterval;
                         }
                     }
-                    string.Format("{0}  Sleepinterval : {1}", text, SleepInterval);
+                    string.Format("{0}  Sleepinterval : {1}", methodName, SleepInterval);
                 }
                 // SingleOrDefault throws if two arguments start with "-delete"; that exception is
                 // caught here, so the launch still goes ahead but nothing is deleted. If args is
                 // null, Where throws and no deletion list is read either.
-                text2 = Enumerable.SingleOrDefault(Enumerable.Where(array, (string x) => x.StartsWith("-delete")));
-                if (text2 != null)
+                string deleteArgument = Enumerable.SingleOrDefault(Enumerable.Where(_args, (string x) => x.StartsWith("-delete")));
+                if (deleteArgument != null)
                 {
                     if (Debugger.IsAttached)
                     {
@@ -129,10 +126,10 @@ namespace Common.ApplicationRestart
                     // Expects a form like "-delete{a.txt,b.log}": splitting on the braces gives
                     // exactly three parts, with the list in the middle. Any other shape is
                     // silently ignored.
-                    string[] array2 = text2.Split('{', '}');
-                    if (Enumerable.Count(array2) == 3)
+                    string[] deleteParts = deleteArgument.Split('{', '}');
+                    if (Enumerable.Count(deleteParts) == 3)
                     {
-                        FIListOfFilesToDelete = ApplicationStarter.GetFilesToDelete(array2[1]);
+                        FIListOfFilesToDelete = ApplicationStarter.GetFilesToDelete(deleteParts[1]);
                     }
                 }
                 result = true;
@@ -140,8 +137,7 @@ namespace Common.ApplicationRestart
             catch (Exception ex)
             {
                 ProjectData.SetProjectError(ex);
-                Exception ex2 = ex;
-                MessageBox.Show(ex2.Message, text, MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                MessageBox.Show(ex.Message, methodName, MessageBoxButton.OK, MessageBoxImage.Exclamation);
                 ProjectData.ClearProjectError();
             }
             return result;
@@ -153,25 +149,25 @@ namespace Common.ApplicationRestart
         /// </summary>
         private static List<FileInfo> GetFilesToDelete(string _sFilesToDelete)
         {
-            List<FileInfo> list = new List<FileInfo>();
-            string text = string.Format("{0} - {1}", "ApplicationStarter", "GetFilesToDelete");
+            List<FileInfo> filesToDelete = new List<FileInfo>();
+            string methodName = string.Format("{0} - {1}", "ApplicationStarter", "GetFilesToDelete");
             try
             {
-                string[] array = _sFilesToDelete.Split(new char[1]
+                string[] fileNames = _sFilesToDelete.Split(new char[1]
                 {
                 ','
                 }, StringSplitOptions.RemoveEmptyEntries);
-                List<string>.Enumerator enumerator = array.ToList().GetEnumerator();
+                List<string>.Enumerator enumerator = fileNames.ToList().GetEnumerator();
                 try
                 {
                     while (enumerator.MoveNext())
                     {
-                        string current = enumerator.Current;
-                        current = current.Trim();
-                        FileInfo fileInfo = new FileInfo(current);
+                        string fileName = enumerator.Current;
+                        fileName = fileName.Trim();
+                        FileInfo fileInfo = new FileInfo(fileName);
                         if (fileInfo.Exists)
                         {
-                            list.Add(fileInfo);
+                            filesToDelete.Add(fileInfo);
                         }
                     }
                 }
@@ -183,11 +179,10 @@ namespace Common.ApplicationRestart
             catch (Exception ex)
             {
                 ProjectData.SetProjectError(ex);
-                Exception ex2 = ex;
-                MessageBox.Show(ex2.Message, text, MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                MessageBox.Show(ex.Message, methodName, MessageBoxButton.OK, MessageBoxImage.Exclamation);
                 ProjectData.ClearProjectError();
             }
-            return list;
+            return filesToDelete;
         }
     }
 
