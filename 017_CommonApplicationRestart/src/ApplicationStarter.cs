@@ -30,14 +30,12 @@ namespace Common.ApplicationRestart
             string methodName = string.Format("{0} - {1}", "ApplicationStarter", "Main");
             try
             {
-                string.Format("{0}", methodName);
                 // The return value is ignored; ParseArgument reports its own errors and Main
                 // carries on with whatever state was set.
                 ApplicationStarter.ParseArgument(args);
                 // The wait happens before any deletion, which gives the program being restarted
                 // time to exit and release the files it holds.
                 Thread.Sleep(SleepInterval);
-                string.Format("{0}  Sleepinterval : {1}", methodName, SleepInterval);
                 List<FileInfo>.Enumerator enumerator = FIListOfFilesToDelete.GetEnumerator();
                 try
                 {
@@ -111,7 +109,6 @@ namespace Common.ApplicationRestart
                             SleepInterval = parsedInterval;
                         }
                     }
-                    string.Format("{0}  Sleepinterval : {1}", methodName, SleepInterval);
                 }
                 // SingleOrDefault throws if two arguments start with "-delete"; that exception is
                 // caught here, so the launch still goes ahead but nothing is deleted. If args is
