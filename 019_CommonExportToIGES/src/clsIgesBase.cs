@@ -21,29 +21,28 @@ namespace Common.ExportToIGES
         /// </summary>
         public string GetHollerithString(string sValue)
         {
-            string GetHollerithString = sValue;
-            string text = string.Format("{0} - {1}", "clsIgesBase", "GetHollerithString");
+            string hollerithString = sValue;
+            string methodName = string.Format("{0} - {1}", "clsIgesBase", "GetHollerithString");
             try
             {
                 // Null or empty input is returned unchanged, so an unset text field becomes an
                 // empty slot between two delimiters.
                 if (string.IsNullOrEmpty(sValue))
                 {
-                    GetHollerithString = sValue;
+                    hollerithString = sValue;
                 }
                 else
                 {
-                    GetHollerithString = string.Format("{0}H{1}", sValue.Length, sValue);
+                    hollerithString = string.Format("{0}H{1}", sValue.Length, sValue);
                 }
             }
-            catch (Exception exception1)
+            catch (Exception ex)
             {
-                ProjectData.SetProjectError(exception1);
-                Exception exception = exception1;
-                MessageBox.Show(exception.Message, text, MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                ProjectData.SetProjectError(ex);
+                MessageBox.Show(ex.Message, methodName, MessageBoxButton.OK, MessageBoxImage.Exclamation);
                 ProjectData.ClearProjectError();
             }
-            return GetHollerithString;
+            return hollerithString;
         }
     }
 }
