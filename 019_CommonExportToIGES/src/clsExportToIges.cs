@@ -21,16 +21,15 @@ namespace Common.ExportToIGES
         /// </summary>
         public clsExportToIges()
         {
-            string text = string.Format("{0} - {1}", "clsExportToIges", "Sub New()");
+            string methodName = string.Format("{0} - {1}", "clsExportToIges", "Sub New()");
             try
             {
                 this.Header = new clsIgesHeader();
             }
-            catch (Exception exception1)
+            catch (Exception ex)
             {
-                ProjectData.SetProjectError(exception1);
-                Exception exception = exception1;
-                MessageBox.Show(exception.Message, text, MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                ProjectData.SetProjectError(ex);
+                MessageBox.Show(ex.Message, methodName, MessageBoxButton.OK, MessageBoxImage.Exclamation);
                 ProjectData.ClearProjectError();
             }
         }
@@ -53,23 +52,22 @@ namespace Common.ExportToIGES
         /// </summary>
         public List<string> CreateIGESFormattedHeaderLines()
         {
-            List<string> GreateHeaderLines = null;
-            string text = string.Format("{0} - {1}", "clsExportToIges", "CreateIGESFormattedHeaderLines");
+            List<string> headerLines = null;
+            string methodName = string.Format("{0} - {1}", "clsExportToIges", "CreateIGESFormattedHeaderLines");
             try
             {
                 // The field list must be built first, because GreateHeaderLines relies on its
                 // fixed 26-field order to look up each field's type by position.
                 List<string> ArrayHeader = this.Header.CreateHeaderList();
-                GreateHeaderLines = this.Header.GreateHeaderLines(ArrayHeader);
+                headerLines = this.Header.GreateHeaderLines(ArrayHeader);
             }
-            catch (Exception exception1)
+            catch (Exception ex)
             {
-                ProjectData.SetProjectError(exception1);
-                Exception exception = exception1;
-                MessageBox.Show(exception.Message, text, MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                ProjectData.SetProjectError(ex);
+                MessageBox.Show(ex.Message, methodName, MessageBoxButton.OK, MessageBoxImage.Exclamation);
                 ProjectData.ClearProjectError();
             }
-            return GreateHeaderLines;
+            return headerLines;
         }
     }
 }
