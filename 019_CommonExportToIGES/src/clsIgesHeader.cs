@@ -405,53 +405,52 @@ namespace Common.ExportToIGES
         /// </summary>
         public List<string> CreateHeaderList()
         {
-            List<string> CreateHeaderList = new List<string>();
-            string text = string.Format("{0} - {1}", "clsExportToIges", "CreateHeaderList");
+            List<string> headerList = new List<string>();
+            string methodName = string.Format("{0} - {1}", "clsExportToIges", "CreateHeaderList");
             try
             {
                 // Text fields go through GetHollerithString. Integers are written as plain digits,
                 // and reals are written with six decimals, so 1.0 becomes "1.000000" and 0.01
                 // becomes "0.010000".
-                CreateHeaderList.Add(base.GetHollerithString(this.ParameterDelimiterCharacter));
-                CreateHeaderList.Add(base.GetHollerithString(this.RecordDelimiterCharacter));
-                CreateHeaderList.Add(base.GetHollerithString(this.ProductIdentificationFromSendingSystem));
-                CreateHeaderList.Add(base.GetHollerithString(this.FileName));
-                CreateHeaderList.Add(base.GetHollerithString(this.NativeSystemID));
-                CreateHeaderList.Add(base.GetHollerithString(this.PreprocessorVersion));
-                CreateHeaderList.Add(Conversions.ToString(this.NumberOfBinaryBitsForIntegerPepresentation));
-                CreateHeaderList.Add(Conversions.ToString(this.MaxPowerRepresentableInASinglePrecisionFloatingPointNumber));
-                CreateHeaderList.Add(Conversions.ToString(this.NumberOfSignificantDigitsInASinglePrecisionFloatingPointNumber));
-                CreateHeaderList.Add(Conversions.ToString(this.MaxPowerRepresentableInADoublePrecisionFloatingPointNumber));
-                CreateHeaderList.Add(Conversions.ToString(this.NumberOfSignificantDigitsInADoublePrecisionFloatingPointNumber));
-                CreateHeaderList.Add(base.GetHollerithString(this.ProductIdentificationForTheReceivingSystem));
+                headerList.Add(base.GetHollerithString(this.ParameterDelimiterCharacter));
+                headerList.Add(base.GetHollerithString(this.RecordDelimiterCharacter));
+                headerList.Add(base.GetHollerithString(this.ProductIdentificationFromSendingSystem));
+                headerList.Add(base.GetHollerithString(this.FileName));
+                headerList.Add(base.GetHollerithString(this.NativeSystemID));
+                headerList.Add(base.GetHollerithString(this.PreprocessorVersion));
+                headerList.Add(Conversions.ToString(this.NumberOfBinaryBitsForIntegerPepresentation));
+                headerList.Add(Conversions.ToString(this.MaxPowerRepresentableInASinglePrecisionFloatingPointNumber));
+                headerList.Add(Conversions.ToString(this.NumberOfSignificantDigitsInASinglePrecisionFloatingPointNumber));
+                headerList.Add(Conversions.ToString(this.MaxPowerRepresentableInADoublePrecisionFloatingPointNumber));
+                headerList.Add(Conversions.ToString(this.NumberOfSignificantDigitsInADoublePrecisionFloatingPointNumber));
+                headerList.Add(base.GetHollerithString(this.ProductIdentificationForTheReceivingSystem));
                 // The F6 format in string.Format follows the current culture's decimal separator.
-                CreateHeaderList.Add(string.Format("{0:F6}", this.ModelSpaceScale));
-                CreateHeaderList.Add(Conversions.ToString(this.UnitFlags));
-                CreateHeaderList.Add(base.GetHollerithString(this.UnitString));
+                headerList.Add(string.Format("{0:F6}", this.ModelSpaceScale));
+                headerList.Add(Conversions.ToString(this.UnitFlags));
+                headerList.Add(base.GetHollerithString(this.UnitString));
                 // When null, these add an empty string, which leaves an empty field between the
                 // commas.
-                CreateHeaderList.Add(this.MaximumNumberOfLineWeightGradations.ToString());
-                CreateHeaderList.Add(this.WidthOfMaximumLineWeightInUnits.ToString());
-                CreateHeaderList.Add(base.GetHollerithString(this.DateAndTimeOfExchangeFileGeneration));
-                CreateHeaderList.Add(string.Format("{0:F6}", this.MinimumResolutionOrGranularityOfTheModel));
+                headerList.Add(this.MaximumNumberOfLineWeightGradations.ToString());
+                headerList.Add(this.WidthOfMaximumLineWeightInUnits.ToString());
+                headerList.Add(base.GetHollerithString(this.DateAndTimeOfExchangeFileGeneration));
+                headerList.Add(string.Format("{0:F6}", this.MinimumResolutionOrGranularityOfTheModel));
                 // This has no constructor default, so it is written as "0.000000" unless it is
                 // set.
-                CreateHeaderList.Add(string.Format("{0:F6}", this.ApproximateMaximumCoordinateValueOccurringInTheModel));
-                CreateHeaderList.Add(base.GetHollerithString(this.NameOfAuthor));
-                CreateHeaderList.Add(base.GetHollerithString(this.AuthorsOrganization));
-                CreateHeaderList.Add(Conversions.ToString(this.FlagValueCorrespondingToTheVersionOfTheSpecification));
-                CreateHeaderList.Add(Conversions.ToString(this.FlagValueCorrespondingToTheDraftingStandard));
-                CreateHeaderList.Add(base.GetHollerithString(this.DateAndTimeTheModelWasCreatedOrLastModified));
-                CreateHeaderList.Add(base.GetHollerithString(this.DescriptorIndicatingApplicationProtocol));
+                headerList.Add(string.Format("{0:F6}", this.ApproximateMaximumCoordinateValueOccurringInTheModel));
+                headerList.Add(base.GetHollerithString(this.NameOfAuthor));
+                headerList.Add(base.GetHollerithString(this.AuthorsOrganization));
+                headerList.Add(Conversions.ToString(this.FlagValueCorrespondingToTheVersionOfTheSpecification));
+                headerList.Add(Conversions.ToString(this.FlagValueCorrespondingToTheDraftingStandard));
+                headerList.Add(base.GetHollerithString(this.DateAndTimeTheModelWasCreatedOrLastModified));
+                headerList.Add(base.GetHollerithString(this.DescriptorIndicatingApplicationProtocol));
             }
-            catch (Exception exception1)
+            catch (Exception ex)
             {
-                ProjectData.SetProjectError(exception1);
-                Exception exception = exception1;
-                MessageBox.Show(exception.Message, text, MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                ProjectData.SetProjectError(ex);
+                MessageBox.Show(ex.Message, methodName, MessageBoxButton.OK, MessageBoxImage.Exclamation);
                 ProjectData.ClearProjectError();
             }
-            return CreateHeaderList;
+            return headerList;
         }
 
         /// <summary>
@@ -462,52 +461,51 @@ namespace Common.ExportToIGES
         /// </summary>
         public List<string> GreateHeaderLines(List<string> _HeaderList)
         {
-            List<string> GreateHeaderLines = new List<string>();
-            string text = string.Format("{0} - {1}", "clsExportToIges", "GreateHeaderLines");
+            List<string> headerLines = new List<string>();
+            string methodName = string.Format("{0} - {1}", "clsExportToIges", "GreateHeaderLines");
             try
             {
                 string aLine = string.Empty;
                 // The bound is inclusive, so with 26 fields i runs from 0 to 25.
-                int num = _HeaderList.Count - 1;
-                for (int i = 0; i <= num; i++)
+                int lastIndex = _HeaderList.Count - 1;
+                for (int i = 0; i <= lastIndex; i++)
                 {
                     // This is the sequence number for a record cut in this pass. It is one more
                     // than the records already made, so the first record ends in "G      1".
-                    int num2 = GreateHeaderLines.Count + 1;
-                    string str3 = _HeaderList[i];
+                    int sequenceNumber = headerLines.Count + 1;
+                    string field = _HeaderList[i];
                     // The i+1 converts the 0-based list index to the 1-based positions in the
                     // index tables.
-                    object obj2 = RuntimeHelpers.GetObjectValue(Interaction.IIf(StringIndex.Contains<int>(i + 1), true, false));
-                    object obj3 = RuntimeHelpers.GetObjectValue(Interaction.IIf(IntegerIndex.Contains<int>(i + 1), true, false));
-                    object obj4 = RuntimeHelpers.GetObjectValue(Interaction.IIf(RealIndex.Contains<int>(i + 1), true, false));
-                    int num3 = i;
+                    object isStringField = RuntimeHelpers.GetObjectValue(Interaction.IIf(StringIndex.Contains<int>(i + 1), true, false));
+                    object isIntegerField = RuntimeHelpers.GetObjectValue(Interaction.IIf(IntegerIndex.Contains<int>(i + 1), true, false));
+                    object isRealField = RuntimeHelpers.GetObjectValue(Interaction.IIf(RealIndex.Contains<int>(i + 1), true, false));
                     // The first field has no leading comma, the last one gets a closing ";" and
                     // the rest are preceded by ",". For example, fields "1H," and "1H," start the
                     // line as "1H,,1H,".
-                    if (num3 == 0)
+                    if (i == 0)
                     {
-                        aLine = str3;
+                        aLine = field;
                     }
-                    else if (num3 == (_HeaderList.Count - 1))
+                    else if (i == (_HeaderList.Count - 1))
                     {
-                        aLine = aLine + string.Format(",{0};", str3);
+                        aLine = aLine + string.Format(",{0};", field);
                     }
                     else
                     {
-                        aLine = aLine + string.Format(",{0}", str3);
+                        aLine = aLine + string.Format(",{0}", field);
                     }
                     // A record is cut only after the stream passes 72 characters. A field may
                     // therefore be split across two records.
                     if (aLine.Length > 0x48)
                     {
-                        if (Conversions.ToBoolean(obj2) || Conversions.ToBoolean(obj3) || Conversions.ToBoolean(obj4))
+                        if (Conversions.ToBoolean(isStringField) || Conversions.ToBoolean(isIntegerField) || Conversions.ToBoolean(isRealField))
                         {
                             // At most one 72-column cut is made per field. Any leftover text
                             // longer than 72 is cut again only when the next field is appended.
                             string LeftHandSide = aLine.Substring(0, 0x48);
                             string RightHandSide = aLine.Substring(0x48, aLine.Length - 0x48);
-                            string item = string.Format("{0}G{1}", LeftHandSide, num2.ToString().PadLeft(7));
-                            GreateHeaderLines.Add(item);
+                            string record = string.Format("{0}G{1}", LeftHandSide, sequenceNumber.ToString().PadLeft(7));
+                            headerLines.Add(record);
                             // The text past column 72 is carried into the next record, so no
                             // characters are lost between records.
                             aLine = RightHandSide;
@@ -517,19 +515,18 @@ namespace Common.ExportToIGES
                     // and given its sequence number, so the final record is also 80 characters.
                     if (i == (_HeaderList.Count - 1))
                     {
-                        string str6 = string.Format("{0}", aLine).PadRight(0x48) + string.Format("G{0}", (GreateHeaderLines.Count + 1).ToString().PadLeft(7));
-                        GreateHeaderLines.Add(str6);
+                        string lastRecord = string.Format("{0}", aLine).PadRight(0x48) + string.Format("G{0}", (headerLines.Count + 1).ToString().PadLeft(7));
+                        headerLines.Add(lastRecord);
                     }
                 }
             }
-            catch (Exception exception1)
+            catch (Exception ex)
             {
-                ProjectData.SetProjectError(exception1);
-                Exception exception = exception1;
-                MessageBox.Show(exception.Message, text, MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                ProjectData.SetProjectError(ex);
+                MessageBox.Show(ex.Message, methodName, MessageBoxButton.OK, MessageBoxImage.Exclamation);
                 ProjectData.ClearProjectError();
             }
-            return GreateHeaderLines;
+            return headerLines;
         }
     }
 }
