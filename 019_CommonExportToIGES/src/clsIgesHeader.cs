@@ -1,12 +1,10 @@
 namespace Common.ExportToIGES
 {
-    using Microsoft.VisualBasic;
     using Microsoft.VisualBasic.CompilerServices;
     using System;
     using System.Collections.Generic;
     using System.Linq;
     using System.Runtime;
-    using System.Runtime.CompilerServices;
     using System.Windows;
 
     /// <summary>
@@ -476,9 +474,9 @@ namespace Common.ExportToIGES
                     string field = _HeaderList[i];
                     // The i+1 converts the 0-based list index to the 1-based positions in the
                     // index tables.
-                    object isStringField = RuntimeHelpers.GetObjectValue(Interaction.IIf(StringIndex.Contains<int>(i + 1), true, false));
-                    object isIntegerField = RuntimeHelpers.GetObjectValue(Interaction.IIf(IntegerIndex.Contains<int>(i + 1), true, false));
-                    object isRealField = RuntimeHelpers.GetObjectValue(Interaction.IIf(RealIndex.Contains<int>(i + 1), true, false));
+                    bool isStringField = StringIndex.Contains<int>(i + 1);
+                    bool isIntegerField = IntegerIndex.Contains<int>(i + 1);
+                    bool isRealField = RealIndex.Contains<int>(i + 1);
                     // The first field has no leading comma, the last one gets a closing ";" and
                     // the rest are preceded by ",". For example, fields "1H," and "1H," start the
                     // line as "1H,,1H,".
@@ -498,7 +496,7 @@ namespace Common.ExportToIGES
                     // therefore be split across two records.
                     if (aLine.Length > 0x48)
                     {
-                        if (Conversions.ToBoolean(isStringField) || Conversions.ToBoolean(isIntegerField) || Conversions.ToBoolean(isRealField))
+                        if (isStringField || isIntegerField || isRealField)
                         {
                             // At most one 72-column cut is made per field. Any leftover text
                             // longer than 72 is cut again only when the next field is appended.
