@@ -81,7 +81,6 @@ namespace Common.ExportToIGES
             this.FlagValueCorrespondingToTheDraftingStandard = 0;
             this.DateAndTimeTheModelWasCreatedOrLastModified = string.Empty;
             this.DescriptorIndicatingApplicationProtocol = string.Empty;
-            string.Format("{0} - {1}", "clsExportToIges", "Sub New()");
         }
 
         public string ParameterDelimiterCharacter
