@@ -52,8 +52,8 @@ namespace Common.ExportToIGES
             // If a field is added, removed or moved in CreateHeaderList, these positions must be
             // renumbered to match.
             this.StringIndex = new int[] { 1, 2, 3, 4, 5, 6, 12, 15, 18, 21, 22, 25, 26 };
-            this.IntegerIndex = new int[] { 7, 8, 9, 10, 11, 14, 0x10, 0x17, 0x18 };
-            this.RealIndex = new int[] { 13, 0x11, 0x13, 20 };
+            this.IntegerIndex = new int[] { 7, 8, 9, 10, 11, 14, 16, 23, 24 };
+            this.RealIndex = new int[] { 13, 17, 19, 20 };
             // Both delimiters are written as Hollerith strings (1H,), so they are fields 1 and 2.
             // The joining code below always uses a literal comma and semicolon, whatever these
             // hold.
@@ -64,9 +64,9 @@ namespace Common.ExportToIGES
             this.NativeSystemID = string.Empty;
             this.PreprocessorVersion = string.Empty;
             this.NumberOfBinaryBitsForIntegerPepresentation = 7;
-            this.MaxPowerRepresentableInASinglePrecisionFloatingPointNumber = 0x26;
+            this.MaxPowerRepresentableInASinglePrecisionFloatingPointNumber = 38;
             this.NumberOfSignificantDigitsInASinglePrecisionFloatingPointNumber = 7;
-            this.MaxPowerRepresentableInADoublePrecisionFloatingPointNumber = 0x26;
+            this.MaxPowerRepresentableInADoublePrecisionFloatingPointNumber = 38;
             this.NumberOfSignificantDigitsInADoublePrecisionFloatingPointNumber = 14;
             this.ProductIdentificationForTheReceivingSystem = string.Empty;
             this.ModelSpaceScale = 1.0;
@@ -493,14 +493,14 @@ namespace Common.ExportToIGES
                     }
                     // A record is cut only after the stream passes 72 characters. A field may
                     // therefore be split across two records.
-                    if (aLine.Length > 0x48)
+                    if (aLine.Length > 72)
                     {
                         if (isStringField || isIntegerField || isRealField)
                         {
                             // At most one 72-column cut is made per field. Any leftover text
                             // longer than 72 is cut again only when the next field is appended.
-                            string LeftHandSide = aLine.Substring(0, 0x48);
-                            string RightHandSide = aLine.Substring(0x48, aLine.Length - 0x48);
+                            string LeftHandSide = aLine.Substring(0, 72);
+                            string RightHandSide = aLine.Substring(72, aLine.Length - 72);
                             string record = string.Format("{0}G{1}", LeftHandSide, sequenceNumber.ToString().PadLeft(7));
                             headerLines.Add(record);
                             // The text past column 72 is carried into the next record, so no
@@ -512,7 +512,7 @@ namespace Common.ExportToIGES
                     // and given its sequence number, so the final record is also 80 characters.
                     if (i == (_HeaderList.Count - 1))
                     {
-                        string lastRecord = string.Format("{0}", aLine).PadRight(0x48) + string.Format("G{0}", (headerLines.Count + 1).ToString().PadLeft(7));
+                        string lastRecord = string.Format("{0}", aLine).PadRight(72) + string.Format("G{0}", (headerLines.Count + 1).ToString().PadLeft(7));
                         headerLines.Add(lastRecord);
                     }
                 }
