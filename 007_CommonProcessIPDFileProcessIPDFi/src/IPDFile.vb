@@ -242,14 +242,14 @@ Public Class IPDFile
 
                 row += 1
 
-                Dim Goofy As String = str.ReadLine()
+                Dim sLine As String = str.ReadLine()
 
-                Console.WriteLine(Goofy)         ' Print out the row
+                Console.WriteLine(sLine)         ' Print out the row
 
                 ' Plain split with no quoting, so a value containing a comma shifts all later
                 ' columns. An empty line gives a single empty field, which matches no case and
                 ' is skipped.
-                SplitStr = Goofy.Split(","c)  'new delimited array
+                SplitStr = sLine.Split(","c)  'new delimited array
 
                 ' A setting line with fewer than 6 fields (7 under VERSION 2) throws
                 ' IndexOutOfRangeException. That ends the whole import at the catch, and
