@@ -338,11 +338,11 @@ Partial Public Class ViewModel_PCDCommands
             ' both are set, the slave check runs last and wins. If neither is set, the nominal arm
             ' keeps the enum default and CurrentArm is left unchanged.
             If Me.ToolkitCmd.MasterArm Then
-                _NominalArmNumber = 0
+                _NominalArmNumber = Common.ProcessINSFile.ProcessINSFile.ENUM_ARMASSIGNMENT.ARM1
                 Me.Pp.CurrentArm = 1
             End If
             If Me.ToolkitCmd.SlaveArm Then
-                _NominalArmNumber = 1
+                _NominalArmNumber = Common.ProcessINSFile.ProcessINSFile.ENUM_ARMASSIGNMENT.ARM2
                 Me.Pp.CurrentArm = 2
             End If
 
