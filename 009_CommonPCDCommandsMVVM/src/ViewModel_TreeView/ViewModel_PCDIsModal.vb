@@ -71,8 +71,8 @@ Namespace ViewModel_TreeView
     <DisplayName("PREHIT")>
     Public Class ViewModel_PREHIT
         Private ReadOnly _PCDModalCmd As PCDLRN.ModalCmd
-        Sub New(PCDFlowControlCmd As PCDLRN.ModalCmd)
-            _PCDModalCmd = PCDFlowControlCmd
+        Sub New(PCDModalCmd As PCDLRN.ModalCmd)
+            _PCDModalCmd = PCDModalCmd
         End Sub
 
         <Category("Prehit")>
@@ -91,8 +91,8 @@ Namespace ViewModel_TreeView
     Public Class ViewModel_RETRACT
 
         Private ReadOnly _PCDModalCmd As PCDLRN.ModalCmd
-        Sub New(PCDFlowControlCmd As PCDLRN.ModalCmd)
-            _PCDModalCmd = PCDFlowControlCmd
+        Sub New(PCDModalCmd As PCDLRN.ModalCmd)
+            _PCDModalCmd = PCDModalCmd
         End Sub
 
         <Category("Prehit")>
@@ -107,8 +107,8 @@ Namespace ViewModel_TreeView
     <DisplayName("MAN_DCC_MODE")>
     Public Class ViewModel_MAN_DCC_MODE
         Private ReadOnly _PCDModalCmd As PCDLRN.ModalCmd
-        Sub New(PCDFlowControlCmd As PCDLRN.ModalCmd)
-            _PCDModalCmd = PCDFlowControlCmd
+        Sub New(PCDModalCmd As PCDLRN.ModalCmd)
+            _PCDModalCmd = PCDModalCmd
         End Sub
 
         <Category("ManDCCMode")>
@@ -123,8 +123,8 @@ Namespace ViewModel_TreeView
     <DisplayName("CHECK_DISTANCE")>
     Public Class ViewModel_CHECK_DISTANCE
         Private ReadOnly _PCDModalCmd As PCDLRN.ModalCmd
-        Sub New(PCDFlowControlCmd As PCDLRN.ModalCmd)
-            _PCDModalCmd = PCDFlowControlCmd
+        Sub New(PCDModalCmd As PCDLRN.ModalCmd)
+            _PCDModalCmd = PCDModalCmd
         End Sub
 
         <Category("CHECK_DISTANCE")>
@@ -143,8 +143,8 @@ Namespace ViewModel_TreeView
             Get
                 Dim aParent As Command = _PCDModalCmd.Parent
                 Const aFieldID As Short = 460
-                Dim aCylForce As String = aParent.GetText(CType(aFieldID, PCDLRN.ENUM_FIELD_TYPES), 0)
-                Return aCylForce
+                Dim aFindHolePercent As String = aParent.GetText(CType(aFieldID, PCDLRN.ENUM_FIELD_TYPES), 0)
+                Return aFindHolePercent
             End Get
         End Property
 
@@ -157,8 +157,8 @@ Namespace ViewModel_TreeView
     Public Class ViewModel_ALLMODALS
 
         Private ReadOnly _PCDModalCmd As PCDLRN.ModalCmd
-        Sub New(PCDFlowControlCmd As PCDLRN.ModalCmd)
-            _PCDModalCmd = PCDFlowControlCmd
+        Sub New(PCDModalCmd As PCDLRN.ModalCmd)
+            _PCDModalCmd = PCDModalCmd
         End Sub
 
         <Category("ALLMODALS")>
