@@ -121,10 +121,10 @@ Public Class TreeViewHelper
 
             view = view_
 
-            AddHandler view.SelectedItemChanged, AddressOf Test
+            AddHandler view.SelectedItemChanged, AddressOf View_SelectedItemChanged
         End Sub
 
-        Private Sub Test(sender As Object, e As RoutedPropertyChangedEventArgs(Of Object))
+        Private Sub View_SelectedItemChanged(sender As Object, e As RoutedPropertyChangedEventArgs(Of Object))
 
             ' Writing the property re-enters SelectedItemChanged, which selects the item that is
             ' already selected, so no loop follows.

@@ -38,53 +38,53 @@ Public Class ViewModel_TreeView_Base
         Try
 
         AsyncWorker = AsyncWorker
-            Dim newIsMove As ViewModel_PCDCommand_Base = Nothing
+            Dim newNode As ViewModel_PCDCommand_Base = Nothing
             ' The first matching flag wins. A command that is both modal and an alignment becomes
             ' an IsModal node.
             If Cmd.IsModal Then
-                newIsMove = New ViewModel_PCDIsModal(Cmd, LocParent)
+                newNode = New ViewModel_PCDIsModal(Cmd, LocParent)
             ElseIf Cmd.IsAlignment Then
-                newIsMove = New ViewModel_PCDAlignment(Cmd, LocParent)
+                newNode = New ViewModel_PCDAlignment(Cmd, LocParent)
             ElseIf Cmd.IsMove Then
                 Select Case Cmd.Type
                     Case CType(150, PCDLRN.OBTYPE)
-                        newIsMove = New ViewModel_PCDMoveCommand(Cmd, LocParent)
+                        newNode = New ViewModel_PCDMoveCommand(Cmd, LocParent)
                     Case Else
-                        newIsMove = New ViewModel_PCDCommand_Base(Cmd, LocParent)
+                        newNode = New ViewModel_PCDCommand_Base(Cmd, LocParent)
                 End Select
             ElseIf Cmd.IsFeature Then
-                newIsMove = New ViewModel_PCDIsFeature(Cmd, LocParent)
+                newNode = New ViewModel_PCDIsFeature(Cmd, LocParent)
             ElseIf Cmd.IsComment Then
-                newIsMove = New ViewModel_PCDIsComment(Cmd, LocParent)
+                newNode = New ViewModel_PCDIsComment(Cmd, LocParent)
             ElseIf Cmd.IsDimension Then
-                newIsMove = New ViewModel_PCDIsDimension(Cmd, LocParent)
+                newNode = New ViewModel_PCDIsDimension(Cmd, LocParent)
             ElseIf Cmd.IsFlowControl Then
-                newIsMove = New ViewModel_PCDIsFlowControl(Cmd, LocParent)
+                newNode = New ViewModel_PCDIsFlowControl(Cmd, LocParent)
             ElseIf Cmd.IsToolkitCommand Then
                 ' The toolkit data value under "VWMP" selects the node type. Any value not listed
                 ' falls back to a plain node with a child holding its internal commands.
                 Select Case Cmd.GetToolkitData("VWMP")
                     Case "VWBA", "VWBD", "VWBF", "VWBH", "VWBM", "VWBN", "VWBK", "VWBP" '8 Ok
-                        newIsMove = New ViewModel_VWContourPoint(Cmd, LocParent, _AsyncWorker) 'V_B_62. DeaktiviereKontur
+                        newNode = New ViewModel_VWContourPoint(Cmd, LocParent, _AsyncWorker) 'V_B_62. DeaktiviereKontur
                     Case "VWAA", "VWAC" 'Ok  2
-                        newIsMove = New ViewModel_VWPoint(Cmd, LocParent)
+                        newNode = New ViewModel_VWPoint(Cmd, LocParent)
                     Case "VWCA", "VWCB", "VWCD", "VWHA", "VWHB", "VWHD", "VWGA", "VWGB", "VWGD" 'Ok 9
-                        newIsMove = New ViewModel_VWCA(Cmd, LocParent) 'L_U_730. Drehe_Element
+                        newNode = New ViewModel_VWCA(Cmd, LocParent) 'L_U_730. Drehe_Element
                     Case "VWDG", "VWEG", "VWIG", "VWDH", "VWEH", "VWIH", "VWDI", "VWEI", "VWII"       '9
-                        newIsMove = New ViewModel_VWDx(Cmd, LocParent) 'D_S_102. PositioniereElement
+                        newNode = New ViewModel_VWDx(Cmd, LocParent) 'D_S_102. PositioniereElement
                     Case "VWLA", "VWLB", "VWLC", "VWLD", "VWLE", "VWLF", "VWLG"                        '7
-                        newIsMove = New ViewModel_VWLx(Cmd, LocParent)
+                        newNode = New ViewModel_VWLx(Cmd, LocParent)
                     Case Else
-                        newIsMove = New ViewModel_PCDCommand_Base(Cmd, LocParent)
-                        Dim InternalCommand As New ViewModel_PCDToolkitInternalCommands(Cmd.ToolkitInternalCommands, newIsMove)
-                        newIsMove.Children.Add(InternalCommand)
+                        newNode = New ViewModel_PCDCommand_Base(Cmd, LocParent)
+                        Dim InternalCommand As New ViewModel_PCDToolkitInternalCommands(Cmd.ToolkitInternalCommands, newNode)
+                        newNode.Children.Add(InternalCommand)
                 End Select
             Else
-                newIsMove = New ViewModel_PCDCommand_Base(Cmd, LocParent)
+                newNode = New ViewModel_PCDCommand_Base(Cmd, LocParent)
             End If
-            If Not newIsMove Is Nothing Then
-                newIsMove.StatusbarInfo = StatusbarInfo
-                LocParent.Children.Add(newIsMove)
+            If Not newNode Is Nothing Then
+                newNode.StatusbarInfo = StatusbarInfo
+                LocParent.Children.Add(newNode)
             End If
         Catch ex As Exception
             System.Windows.MessageBox.Show(ex.Message, strMethodeName, MessageBoxButton.OK, MessageBoxImage.Warning)
@@ -100,62 +100,62 @@ Public Class ViewModel_TreeView_Base
             ' When a group node is current, new nodes go under it rather than under the given
             ' parent. The ByRef parameter itself is never reassigned.
             Dim LocParent As ViewModel_TreeView_Base = CType(IIf(CurrentGroupView IsNot Nothing, CurrentGroupView, _LocParent), ViewModel_TreeView_Base)
-            Dim newIsMove As ViewModel_PCDCommand_Base = Nothing
+            Dim newNode As ViewModel_PCDCommand_Base = Nothing
             If _wcmd.IsModal Then
-                newIsMove = New ViewModel_PCDIsModal(_wcmd, LocParent)
+                newNode = New ViewModel_PCDIsModal(_wcmd, LocParent)
             ElseIf _wcmd.IsAlignment Then
-                newIsMove = New ViewModel_PCDAlignment(_wcmd, LocParent)
+                newNode = New ViewModel_PCDAlignment(_wcmd, LocParent)
             ElseIf _wcmd.IsMove Then
                 Select Case _wcmd.Type
                     Case CType(150, PCDLRN.OBTYPE)
-                        newIsMove = New ViewModel_PCDMoveCommand(_wcmd, LocParent)
+                        newNode = New ViewModel_PCDMoveCommand(_wcmd, LocParent)
                     Case Else
-                        newIsMove = New ViewModel_PCDCommand_Base(_wcmd, LocParent)
+                        newNode = New ViewModel_PCDCommand_Base(_wcmd, LocParent)
                 End Select
             ElseIf _wcmd.IsFeature Then
-                newIsMove = New ViewModel_PCDIsFeature(_wcmd, LocParent)
+                newNode = New ViewModel_PCDIsFeature(_wcmd, LocParent)
                 ' Unlike the PCDLRN.Command overload, a toolkit command that is also a feature
                 ' keeps its internal commands as a child node.
                 If _wcmd.IsToolkitCommand Then
-                    Dim InternalCommand As New ViewModel_PCDToolkitInternalCommands(_wcmd.ToolkitInternalCommands, newIsMove)
-                    newIsMove.Children.Add(InternalCommand)
+                    Dim InternalCommand As New ViewModel_PCDToolkitInternalCommands(_wcmd.ToolkitInternalCommands, newNode)
+                    newNode.Children.Add(InternalCommand)
                 End If
             ElseIf _wcmd.IsComment Then
-                newIsMove = New ViewModel_PCDIsComment(_wcmd, LocParent)
+                newNode = New ViewModel_PCDIsComment(_wcmd, LocParent)
             ElseIf _wcmd.IsDimension Then
-                newIsMove = New ViewModel_PCDIsDimension(_wcmd, LocParent)
+                newNode = New ViewModel_PCDIsDimension(_wcmd, LocParent)
             ElseIf _wcmd.IsFlowControl Then
-                newIsMove = New ViewModel_PCDIsFlowControl(_wcmd, LocParent)
+                newNode = New ViewModel_PCDIsFlowControl(_wcmd, LocParent)
             ElseIf _wcmd.IsToolkitCommand Then
                 Select Case _wcmd.GetToolkitData("VWMP")
                     Case "VWBA", "VWBD", "VWBF", "VWBH", "VWBM", "VWBN", "VWBK", "VWBP" '8 Ok
-                        newIsMove = New ViewModel_VWContourPoint(_wcmd, LocParent, _AsyncWorker) 'V_B_62. DeaktiviereKontur
+                        newNode = New ViewModel_VWContourPoint(_wcmd, LocParent, _AsyncWorker) 'V_B_62. DeaktiviereKontur
                     Case "VWAA", "VWAC" 'Ok  2
-                        newIsMove = New ViewModel_VWPoint(_wcmd, LocParent)
+                        newNode = New ViewModel_VWPoint(_wcmd, LocParent)
                     Case "VWCA", "VWCB", "VWCD", "VWHA", "VWHB", "VWHD", "VWGA", "VWGB", "VWGD" 'Ok 9
-                        newIsMove = New ViewModel_VWCA(_wcmd, LocParent) 'L_U_730. Drehe_Element
+                        newNode = New ViewModel_VWCA(_wcmd, LocParent) 'L_U_730. Drehe_Element
                     Case "VWDG", "VWEG", "VWIG", "VWDH", "VWEH", "VWIH", "VWDI", "VWEI", "VWII"       '9
-                        newIsMove = New ViewModel_VWDx(_wcmd, LocParent) 'D_S_102. PositioniereElement
+                        newNode = New ViewModel_VWDx(_wcmd, LocParent) 'D_S_102. PositioniereElement
                     Case "VWLA", "VWLB", "VWLC", "VWLD", "VWLE", "VWLF", "VWLG"                        '7
-                        newIsMove = New ViewModel_VWLx(_wcmd, LocParent)
+                        newNode = New ViewModel_VWLx(_wcmd, LocParent)
                     Case Else
-                        newIsMove = New ViewModel_PCDCommand_Base(_wcmd, LocParent)
-                        Dim InternalCommand As New ViewModel_PCDToolkitInternalCommands(_wcmd.ToolkitInternalCommands, newIsMove)
-                        newIsMove.Children.Add(InternalCommand)
+                        newNode = New ViewModel_PCDCommand_Base(_wcmd, LocParent)
+                        Dim InternalCommand As New ViewModel_PCDToolkitInternalCommands(_wcmd.ToolkitInternalCommands, newNode)
+                        newNode.Children.Add(InternalCommand)
                 End Select
             Else
                 ' Type 752 is the only case here that passes False as the third constructor
                 ' argument.
                 Select Case _wcmd.Type
                     Case CType(752, PCDLRN.OBTYPE)
-                        newIsMove = New ViewModel_PCDCommand_Base(_wcmd, LocParent, False)
+                        newNode = New ViewModel_PCDCommand_Base(_wcmd, LocParent, False)
                     Case Else
-                        newIsMove = New ViewModel_PCDCommand_Base(_wcmd, LocParent)
+                        newNode = New ViewModel_PCDCommand_Base(_wcmd, LocParent)
                 End Select
             End If
-            If Not newIsMove Is Nothing Then
-                newIsMove.StatusbarInfo = StatusbarInfo
-                LocParent.Children.Add(newIsMove)
+            If Not newNode Is Nothing Then
+                newNode.StatusbarInfo = StatusbarInfo
+                LocParent.Children.Add(newNode)
             End If
         Catch ex As Exception
             System.Windows.MessageBox.Show(ex.Message, strMethodeName, MessageBoxButton.OK, MessageBoxImage.Warning)
