@@ -263,8 +263,8 @@ Namespace ViewModel_TreeView
 
                 ' The single child lists the command's toolkit internal sub-commands. Throws if
                 ' _PCDCmd is Nothing, which the Catch below then reports.
-                Dim iTemp As ViewModel_PCDToolkitInternalCommands = New ViewModel_PCDToolkitInternalCommands(_PCDCmd.ToolkitInternalCommands, Me)
-                If iTemp IsNot Nothing Then MyBase.Children.Add(iTemp)
+                Dim vmToolkit As ViewModel_PCDToolkitInternalCommands = New ViewModel_PCDToolkitInternalCommands(_PCDCmd.ToolkitInternalCommands, Me)
+                If vmToolkit IsNot Nothing Then MyBase.Children.Add(vmToolkit)
             Catch ex As Exception
                 ' On failure the node keeps whatever children were added before the exception.
                 Dim sCaption As String = String.Format("{0} - {1}", "ViewModel_VWPoint", "LoadChildren")
