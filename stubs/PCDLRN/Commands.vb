@@ -116,10 +116,10 @@ Namespace PCDLRN
                 Dim last As Integer = If(m_Insert Is Nothing, -1, Nodes.IndexOf(m_Insert))
                 Dim inForce As CommandData = Nothing, openStart As CommandData = Nothing
                 For i As Integer = 0 To last
-                    Select Case CInt(Nodes(i).Type)
-                        Case 1 : openStart = Nodes(i)
-                        Case 19 : If openStart IsNot Nothing Then inForce = openStart : openStart = Nothing
-                        Case 10 : If openStart Is Nothing Then inForce = Nodes(i)
+                    Select Case Nodes(i).Type
+                        Case OBTYPE.START_ALIGN : openStart = Nodes(i)
+                        Case OBTYPE.END_ALIGN : If openStart IsNot Nothing Then inForce = openStart : openStart = Nothing
+                        Case OBTYPE.RECALL_ALIGN : If openStart Is Nothing Then inForce = Nodes(i)
                     End Select
                 Next
                 Return If(inForce Is Nothing, Nothing, New Command(inForce))
@@ -430,7 +430,7 @@ Namespace PCDLRN
             If isID OrElse key = "PROBEDATA(""TDIAM"")" Then
                 Dim nodes = Data.Owner.Nodes
                 For i As Integer = nodes.IndexOf(Data) To 0 Step -1
-                    If isID AndAlso CInt(nodes(i).Type) = 60 AndAlso nodes(i).Tip IsNot Nothing Then
+                    If isID AndAlso nodes(i).Type = OBTYPE.ob_tip AndAlso nodes(i).Tip IsNot Nothing Then
                         Return New Variable With {.StringValue = nodes(i).Tip.TipID, .VariableType = VARIABLE_TYPE_TYPES.VARIABLE_TYPE_STRING}
                     End If
                     If Not isID AndAlso CInt(nodes(i).Type) = 61 Then Return Variable.FromText(nodes(i).TipDiam.ToString(Globalization.CultureInfo.InvariantCulture))
