@@ -5,7 +5,7 @@
 
 Namespace PCDLRN
 
-    ''' Field codes of the constructions written by Schreibe_DMISLikeToPP.7 (PTA* text fields,
+    ''' Field codes of the constructions written by Schreibe_DMISLikeToPP (PTA* text fields,
     ''' PT* toggle fields), of the constructions of ClsWritePCDCommandsFromOPR (PCD_FIELD_*) and
     ''' the teach evaluation of constructed features.
     Partial Public Module WriteToPCDFieldCodes
@@ -76,7 +76,7 @@ Namespace PCDLRN
         Public Const FCMD_TEACH As EVALUATION_TYPES = EVALUATION_TYPES.EvalPlanFeatureMeasurePoint
     End Module
 
-    ''' Command types of the constructions written by Schreibe_DMISLikeToPP.7.
+    ''' Command types of the slots and planes written by Schreibe_DMISLikeToPP's Festfit3D and Sollebene2 writers.
     Partial Public NotInheritable Class COMNA
         Public Const CONRS As OBTYPE = OBTYPE.ROUND_SLOT_CONST_SLOT_FEAT
         Public Const CORBSL As OBTYPE = OBTYPE.RECT_SLOT_CONST_SLOT_FEAT
@@ -86,7 +86,7 @@ Namespace PCDLRN
         Public Const CONOPL As OBTYPE = OBTYPE.ob_cons_projpt
     End Class
 
-    ''' Toggle values of the auto-feature fields set by Schreibe_DMISLikeToPP.13.
+    ''' Toggle values of the auto-feature fields set by Schreibe_DMISLikeToPP's Schreibe_AutoVectorFeature writers.
     Partial Public NotInheritable Class Cmd_Toggles
         Public Const PCD_TOG_NO As Integer = 0
         Public Const PCD_SYMBOL_NO As Integer = 0
@@ -97,7 +97,7 @@ Namespace PCDLRN
         Public Const PCD_VECT_BASED_TWO_PTS As Integer = 2
     End Class
 
-    ''' Command types by which Schreibe_DMISLikeToPP.21 copies toolkit-internal commands.
+    ''' Command types by which Schreibe_DMISLikeToPP's Schreibe_*Command writers copy toolkit-internal commands.
     Partial Public NotInheritable Class CMD_TypeConstants
         Public Const CMD_START_ALIGN As OBTYPE = OBTYPE.START_ALIGN
         Public Const CMD_END_ALIGN As OBTYPE = OBTYPE.END_ALIGN
