@@ -40,7 +40,7 @@ Public Class PartProgramWriterTests
         Assert.Equal("RFZ1", GetID.GetNextID(f, GetID.ENUM_GETNEXTID_TYPE.PLANE))
     End Sub
 
-    ' J4: a toolkit's alignment is copied under a new ID, and a later alignment that refers to the
+    ' A toolkit's alignment is copied under a new ID, and a later alignment that refers to the
     ' toolkit's temporary ID refers to the new one.
     <Fact>
     Public Sub CopiedAlignmentTakesANewIDThatLaterReferencesFollow()
@@ -66,7 +66,7 @@ Public Class PartProgramWriterTests
         Assert.Equal({"STARTUP", first.ID, second.ID}, cmds.Cast(Of Command).Take(3).Select(Function(c) c.ID).ToArray())
     End Sub
 
-    ' J2: a constructed offset point refers to its feature, gets the arm's next point ID and keeps
+    ' A constructed offset point refers to its feature, gets the arm's next point ID and keeps
     ' the offset as its X, Y and Z components.
     <Fact>
     Public Sub OffsetPointTakesTheNextPointIDAndTheOffset()
@@ -87,7 +87,7 @@ Public Class PartProgramWriterTests
         Assert.Equal(count + 1, cmds.Count)
     End Sub
 
-    ' J2: the feature comment carries the plan line behind the marker the comment readers look for.
+    ' The feature comment carries the plan line behind the marker the comment readers look for.
     <Fact>
     Public Sub FeatureCommentCarriesThePlanLine()
         Dim cmds = NeuesProgramm()
@@ -104,7 +104,7 @@ Public Class PartProgramWriterTests
         Assert.Equal("FIDES P1;10;20;30", comment.CommentCommand.GetLine(1))
     End Sub
 
-    ' J9: the German and English texts are written as resource files and read back by key; an
+    ' The German and English texts are written as resource files and read back by key; an
     ' unknown language reads the English ones.
     <Fact>
     Public Sub ResourceTextsAreWrittenAndReadBackPerLanguage()
@@ -114,7 +114,7 @@ Public Class PartProgramWriterTests
         Assert.Equal("AUDIPLAN/PMP Converter", res.Read_ResX("fr", "frmMainText"))
     End Sub
 
-    ' J8: a hit vector is turned about the level axis in the local frame, and the frame is handed
+    ' A hit vector is turned about the level axis in the local frame, and the frame is handed
     ' back unturned for the next hit.
     <Fact>
     Public Sub HitVectorIsTurnedAboutTheLevelAxisAndTheFrameIsLeftAsItWas()
@@ -129,7 +129,7 @@ Public Class PartProgramWriterTests
         Assert.Equal({1.0, 0.0, 0.0}, {probe.I, probe.J, probe.K})
     End Sub
 
-    ' J6: the workpiece alignment is written once after the cursor, as an alignment with a zero
+    ' The workpiece alignment is written once after the cursor, as an alignment with a zero
     ' offset in each of the three axes; a second call finds it and writes nothing.
     <Fact>
     Public Sub WorkpieceAlignmentIsWrittenOnceWithZeroOffsets()

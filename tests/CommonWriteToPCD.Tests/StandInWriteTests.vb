@@ -8,7 +8,7 @@ Imports Xunit
 ' and tip), as the converter's write starts there.
 Public Class StandInWriteTests
 
-    ' J1: the feature comment is a message comment whose attribute is set to 1 (SetToggleString
+    ' The feature comment is a message comment whose attribute is set to 1 (SetToggleString
     ' with idx:=1), and a hole of 3 mm, too small for the prehit with the loaded 4 mm tip, gets a
     ' prehit shortened by the tip's radius (PROBEDATA("TDIAM")).
     <Fact>

@@ -5,7 +5,7 @@ Imports Common.WriteToPCD
 Imports Common.WriteToPCD.WriteFeaturesToPP
 Imports Xunit
 
-' J5: the part-program commands written as XML. Many fields go to the shared m_XMLTextWriter, so
+' The part-program commands written as XML. Many fields go to the shared m_XMLTextWriter, so
 ' the tests hand the same writer in both ways, as the writers do.
 Public Class XmlWriterTests
 
