@@ -21,22 +21,22 @@ Public Module Write_CommentCommands
         Schreibe_SET_COMMENT = Nothing
         Try
 
-            Dim Cmds As PCDLRN.Commands = CType(Cmd, PCDLRN.ICommand).Parent
+            Dim Cmds As PCDLRN.Commands = Cmd.Parent
 
-            Dim CommentCmnd As PCDLRN.Comment = CType(InnerCmd, PCDLRN.ICommand).CommentCommand
+            Dim CommentCmnd As PCDLRN.Comment = InnerCmd.CommentCommand
 
             ' Hat der Feature einen Kommentar, dann mit | einfügen, sonst eine NEW_COMMENT - befehl absetzen
 
 
-            If CType(Cmd, PCDLRN.ICommand).IsComment = True Then
-                CType(CType(Cmd, PCDLRN.ICommand).CommentCommand, PCDLRN.IComment).AddLine(CType(CommentCmnd, PCDLRN.IComment).Comment)
+            If Cmd.IsComment = True Then
+                Cmd.CommentCommand.AddLine(CommentCmnd.Comment)
             Else
-                CType(Cmds, PCDLRN.ICommands).InsertionPointAfter(Cmd)
-                Cmd = CType(Cmds, PCDLRN.ICommands).Add(PCDLRN.OBTYPE.SET_COMMENT, True)
-                Dim Comm As PCDLRN.Comment = CType(Cmd, PCDLRN.ICommand).CommentCommand
-                CType(Comm, PCDLRN.IComment).CommentType = CType(CommentCmnd, PCDLRN.IComment).CommentType
-                CType(Comm, PCDLRN.IComment).Comment = CType(CommentCmnd, PCDLRN.IComment).Comment
-                CType(Comm, PCDLRN.IComment).ID = CType(CommentCmnd, PCDLRN.IComment).ID
+                Cmds.InsertionPointAfter(Cmd)
+                Cmd = Cmds.Add(PCDLRN.OBTYPE.SET_COMMENT, True)
+                Dim Comm As PCDLRN.Comment = Cmd.CommentCommand
+                Comm.CommentType = CommentCmnd.CommentType
+                Comm.Comment = CommentCmnd.Comment
+                Comm.ID = CommentCmnd.ID
             End If
 
             Return Cmd
