@@ -18,19 +18,19 @@ Module Write_AlignmentCommands
         Schreibe_START_ALIGN2 = Nothing
         Try
 
-            Dim Cmds As PCDLRN.Commands = CType(Cmd, PCDLRN.ICommand).Parent
+            Dim Cmds As PCDLRN.Commands = Cmd.Parent
             Module_GlobalDeclarations.m_Cmds = Cmds
             ' Add places the command at the insertion point, so this must run before Add. The
             ' same applies in every writer below.
-            CType(Cmds, PCDLRN.ICommands).InsertionPointAfter(Cmd)
+            Cmds.InsertionPointAfter(Cmd)
 
-            Dim AlignCmd As AlignCmnd = CType(InnerCmd, PCDLRN.ICommand).AlignmentCommand
+            Dim AlignCmd As AlignCmnd = InnerCmd.AlignmentCommand
 
             ' Handle AlignmentID for the start of Aligning
 
-            Cmd = CType(Cmds, PCDLRN.ICommands).Add(PCDLRN.OBTYPE.START_ALIGN, True)
-            Dim AlignCmd_write As PCDLRN.AlignCmnd = CType(Cmd, PCDLRN.ICommand).AlignmentCommand
-            CType(Cmd, PCDLRN.ICommand).SetToggleString(2, PCDLRN.ENUM_FIELD_TYPES.ALIGN_LIST, 0)
+            Cmd = Cmds.Add(PCDLRN.OBTYPE.START_ALIGN, True)
+            Dim AlignCmd_write As PCDLRN.AlignCmnd = Cmd.AlignmentCommand
+            Cmd.SetToggleString(2, PCDLRN.ENUM_FIELD_TYPES.ALIGN_LIST, 0)
 
             Dim ID As String = String.Empty
             ' Arms L and R draw from separate counters. Any other arm value leaves ID empty,
@@ -44,35 +44,35 @@ Module Write_AlignmentCommands
 
 
             ' Set the Aligment_ID just created
-            CType(AlignCmd_write, PCDLRN.IAlignCommand).ID = ID
+            AlignCmd_write.ID = ID
             ' Maps the source command's temporary ID to the new ID, so later commands that
             ' reference the temporary ID get the final one.
-            Module_PublicProperties._ListAliasesForTempIDs.Add(CType(InnerCmd, PCDLRN.ICommand).ID, ID)
+            Module_PublicProperties._ListAliasesForTempIDs.Add(InnerCmd.ID, ID)
 
             ' Now set the Aligment_ID of the NextAlignment_ID
 
-            Dim AUTO_Temp_ID As String = CType(InnerCmd, PCDLRN.ICommand).GetText(PCDLRN.ENUM_FIELD_TYPES.REF_ID, 1) ' AUTO040
-            Dim NEXTAlignment_Temp_ID As String = CType(InnerCmd, PCDLRN.ICommand).GetText(PCDLRN.ENUM_FIELD_TYPES.REF_ID, 2) ' AUTO070
+            Dim AUTO_Temp_ID As String = InnerCmd.GetText(PCDLRN.ENUM_FIELD_TYPES.REF_ID, 1) ' AUTO040
+            Dim NEXTAlignment_Temp_ID As String = InnerCmd.GetText(PCDLRN.ENUM_FIELD_TYPES.REF_ID, 2) ' AUTO070
 
             ' A reference already written in this run is replaced by its new ID. Otherwise
             ' reference 1 takes the value returned by the GETSETTING expression.
             If Module_PublicProperties._ListAliasesForTempIDs.ContainsKey(AUTO_Temp_ID) = True Then
-                CType(Cmd, PCDLRN.ICommand).PutText(Module_PublicProperties._ListAliasesForTempIDs.Item(AUTO_Temp_ID), PCDLRN.ENUM_FIELD_TYPES.REF_ID, 1)
+                Cmd.PutText(Module_PublicProperties._ListAliasesForTempIDs.Item(AUTO_Temp_ID), PCDLRN.ENUM_FIELD_TYPES.REF_ID, 1)
             Else
                 Dim tc As PCDLRN.Variable
-                tc = CType(Cmd, PCDLRN.ICommand).SolveExpression("GETSETTING(""LangStr(57002)"")")
-                CType(Cmd, PCDLRN.ICommand).PutText(CType(tc, PCDLRN.IVariable).StringValue, PCDLRN.ENUM_FIELD_TYPES.REF_ID, 1)
+                tc = Cmd.SolveExpression("GETSETTING(""LangStr(57002)"")")
+                Cmd.PutText(tc.StringValue, PCDLRN.ENUM_FIELD_TYPES.REF_ID, 1)
             End If
 
             ' Without an alias, reference 2 chains to the previous alignment written here. It
             ' is STARTUP when none has been written yet.
             If Module_PublicProperties._ListAliasesForTempIDs.ContainsKey(NEXTAlignment_Temp_ID) = True Then
-                CType(Cmd, PCDLRN.ICommand).PutText(Module_PublicProperties._ListAliasesForTempIDs.Item(NEXTAlignment_Temp_ID), PCDLRN.ENUM_FIELD_TYPES.REF_ID, 2)
+                Cmd.PutText(Module_PublicProperties._ListAliasesForTempIDs.Item(NEXTAlignment_Temp_ID), PCDLRN.ENUM_FIELD_TYPES.REF_ID, 2)
             Else
                 If String.IsNullOrEmpty(m_AlignmentID) Then
-                    CType(Cmd, PCDLRN.ICommand).PutText("STARTUP", PCDLRN.ENUM_FIELD_TYPES.REF_ID, 2)
+                    Cmd.PutText("STARTUP", PCDLRN.ENUM_FIELD_TYPES.REF_ID, 2)
                 Else
-                    CType(Cmd, PCDLRN.ICommand).PutText(m_AlignmentID, PCDLRN.ENUM_FIELD_TYPES.REF_ID, 2)
+                    Cmd.PutText(m_AlignmentID, PCDLRN.ENUM_FIELD_TYPES.REF_ID, 2)
                 End If
             End If
 
@@ -96,20 +96,20 @@ Module Write_AlignmentCommands
         Schreibe_LEVEL_ALIGN = Nothing
         Try
 
-            Dim Cmds As PCDLRN.Commands = CType(Cmd, PCDLRN.ICommand).Parent
-            CType(Cmds, PCDLRN.ICommands).InsertionPointAfter(Cmd)
+            Dim Cmds As PCDLRN.Commands = Cmd.Parent
+            Cmds.InsertionPointAfter(Cmd)
 
-            Cmd = CType(Cmds, PCDLRN.ICommands).Add(PCDLRN.OBTYPE.LEVEL_ALIGN, True)
-            CType(Cmd, PCDLRN.ICommand).SetToggleString(iAXIS, PCDLRN.ENUM_FIELD_TYPES.AXIS, 0)
+            Cmd = Cmds.Add(PCDLRN.OBTYPE.LEVEL_ALIGN, True)
+            Cmd.SetToggleString(iAXIS, PCDLRN.ENUM_FIELD_TYPES.AXIS, 0)
 
             If Module_PublicProperties._ListAliasesForTempIDs.ContainsKey(sRef_ID) = True Then
-                CType(Cmd, PCDLRN.ICommand).PutText(Module_PublicProperties._ListAliasesForTempIDs.Item(sRef_ID), PCDLRN.ENUM_FIELD_TYPES.REF_ID, 0)
+                Cmd.PutText(Module_PublicProperties._ListAliasesForTempIDs.Item(sRef_ID), PCDLRN.ENUM_FIELD_TYPES.REF_ID, 0)
             Else
-                CType(Cmd, PCDLRN.ICommand).PutText(sRef_ID, PCDLRN.ENUM_FIELD_TYPES.REF_ID, 0)
+                Cmd.PutText(sRef_ID, PCDLRN.ENUM_FIELD_TYPES.REF_ID, 0)
             End If
 
 
-            CType(Cmd, PCDLRN.ICommand).ReDraw()
+            Cmd.ReDraw()
 
             Return Cmd
 
@@ -128,18 +128,18 @@ Module Write_AlignmentCommands
         Schreibe_RECALL_ALIGN2 = Nothing
         Try
 
-            Dim iAxis As Integer = CType(InnerCmd, PCDLRN.ICommand).GetToggleValue(PCDLRN.ENUM_FIELD_TYPES.AXIS, 0)
-            Dim AlignCmd As AlignCmnd = CType(InnerCmd, PCDLRN.ICommand).AlignmentCommand
+            Dim iAxis As Integer = InnerCmd.GetToggleValue(PCDLRN.ENUM_FIELD_TYPES.AXIS, 0)
+            Dim AlignCmd As AlignCmnd = InnerCmd.AlignmentCommand
 
-            Dim Cmds As PCDLRN.Commands = CType(Cmd, PCDLRN.ICommand).Parent
-            CType(Cmds, PCDLRN.ICommands).InsertionPointAfter(Cmd)
+            Dim Cmds As PCDLRN.Commands = Cmd.Parent
+            Cmds.InsertionPointAfter(Cmd)
 
-            Cmd = CType(Cmds, PCDLRN.ICommands).Add(PCDLRN.OBTYPE.RECALL_ALIGN, True)
-            CType(Cmd, PCDLRN.ICommand).SetToggleString(iAxis, PCDLRN.ENUM_FIELD_TYPES.AXIS, 0)
+            Cmd = Cmds.Add(PCDLRN.OBTYPE.RECALL_ALIGN, True)
+            Cmd.SetToggleString(iAxis, PCDLRN.ENUM_FIELD_TYPES.AXIS, 0)
 
             Call Common.WriteToPCD.Write_FeatureCommands.Write_FeatureCommands.Schreibe_Feature_RefIDs(Cmd, InnerCmd)
 
-            CType(Cmd, PCDLRN.ICommand).ReDraw()
+            Cmd.ReDraw()
 
             Return Cmd
 
@@ -157,14 +157,14 @@ Module Write_AlignmentCommands
         Schreibe_ROTATEOFF_ALIGN = Nothing
         Try
 
-            Dim Cmds As PCDLRN.Commands = CType(Cmd, PCDLRN.ICommand).Parent
-            CType(Cmds, PCDLRN.ICommands).InsertionPointAfter(Cmd)
+            Dim Cmds As PCDLRN.Commands = Cmd.Parent
+            Cmds.InsertionPointAfter(Cmd)
 
-            Cmd = CType(Cmds, PCDLRN.ICommands).Add(PCDLRN.OBTYPE.ROTATEOFF_ALIGN, True)
-            CType(Cmd, PCDLRN.ICommand).SetToggleString(iAXIS, PCDLRN.ENUM_FIELD_TYPES.AXIS, 0)
-            CType(Cmd, PCDLRN.ICommand).PutText(sOffset, PCDLRN.ENUM_FIELD_TYPES.OFFSET, 0)
+            Cmd = Cmds.Add(PCDLRN.OBTYPE.ROTATEOFF_ALIGN, True)
+            Cmd.SetToggleString(iAXIS, PCDLRN.ENUM_FIELD_TYPES.AXIS, 0)
+            Cmd.PutText(sOffset, PCDLRN.ENUM_FIELD_TYPES.OFFSET, 0)
 
-            CType(Cmd, PCDLRN.ICommand).ReDraw()
+            Cmd.ReDraw()
 
             Return Cmd
 
@@ -183,20 +183,20 @@ Module Write_AlignmentCommands
         Schreibe_TRANS_ALIGN = Nothing
         Try
 
-            Dim Cmds As PCDLRN.Commands = CType(Cmd, PCDLRN.ICommand).Parent
-            CType(Cmds, PCDLRN.ICommands).InsertionPointAfter(Cmd)
+            Dim Cmds As PCDLRN.Commands = Cmd.Parent
+            Cmds.InsertionPointAfter(Cmd)
 
-            Cmd = CType(Cmds, PCDLRN.ICommands).Add(PCDLRN.OBTYPE.TRANS_ALIGN, True)
+            Cmd = Cmds.Add(PCDLRN.OBTYPE.TRANS_ALIGN, True)
 
-            CType(Cmd, PCDLRN.ICommand).SetToggleString(iAXIS, PCDLRN.ENUM_FIELD_TYPES.AXIS, 0)
+            Cmd.SetToggleString(iAXIS, PCDLRN.ENUM_FIELD_TYPES.AXIS, 0)
 
             If Module_PublicProperties._ListAliasesForTempIDs.ContainsKey(sREF_ID) = True Then
-                CType(Cmd, PCDLRN.ICommand).PutText(Module_PublicProperties._ListAliasesForTempIDs(sREF_ID), PCDLRN.ENUM_FIELD_TYPES.REF_ID, 0)
+                Cmd.PutText(Module_PublicProperties._ListAliasesForTempIDs(sREF_ID), PCDLRN.ENUM_FIELD_TYPES.REF_ID, 0)
             Else
-                CType(Cmd, PCDLRN.ICommand).PutText(sREF_ID, PCDLRN.ENUM_FIELD_TYPES.REF_ID, 0)
+                Cmd.PutText(sREF_ID, PCDLRN.ENUM_FIELD_TYPES.REF_ID, 0)
             End If
 
-            CType(Cmd, PCDLRN.ICommand).ReDraw()
+            Cmd.ReDraw()
 
             Return Cmd
 
@@ -215,29 +215,29 @@ Module Write_AlignmentCommands
         Schreibe_ROTATE_ALIGN = Nothing
         Try
 
-            Dim Cmds As PCDLRN.Commands = CType(Cmd, PCDLRN.ICommand).Parent
-            CType(Cmds, PCDLRN.ICommands).InsertionPointAfter(Cmd)
+            Dim Cmds As PCDLRN.Commands = Cmd.Parent
+            Cmds.InsertionPointAfter(Cmd)
 
-            Dim AlignCmnd As AlignCmnd = CType(InnerCmd, PCDLRN.ICommand).AlignmentCommand
-            Dim ID As String = CType(AlignCmnd, PCDLRN.IAlignCommand).FeatID
+            Dim AlignCmnd As AlignCmnd = InnerCmd.AlignmentCommand
+            Dim ID As String = AlignCmnd.FeatID
 
-            Cmd = CType(Cmds, PCDLRN.ICommands).Add(PCDLRN.OBTYPE.ROTATE_ALIGN, True)
-            Dim AlignCmnd_write As AlignCmnd = CType(Cmd, PCDLRN.ICommand).AlignmentCommand
-            CType(AlignCmnd_write, PCDLRN.IAlignCommand).AXIS = CType(AlignCmnd, PCDLRN.IAlignCommand).AXIS
+            Cmd = Cmds.Add(PCDLRN.OBTYPE.ROTATE_ALIGN, True)
+            Dim AlignCmnd_write As AlignCmnd = Cmd.AlignmentCommand
+            AlignCmnd_write.AXIS = AlignCmnd.AXIS
 
-            If Module_PublicProperties._ListAliasesForTempIDs.ContainsKey(CType(AlignCmnd, PCDLRN.IAlignCommand).FeatID) = True Then
-                CType(AlignCmnd_write, PCDLRN.IAlignCommand).FeatID = Module_PublicProperties._ListAliasesForTempIDs.Item(CType(AlignCmnd, PCDLRN.IAlignCommand).FeatID)
+            If Module_PublicProperties._ListAliasesForTempIDs.ContainsKey(AlignCmnd.FeatID) = True Then
+                AlignCmnd_write.FeatID = Module_PublicProperties._ListAliasesForTempIDs.Item(AlignCmnd.FeatID)
             Else
-                CType(AlignCmnd_write, PCDLRN.IAlignCommand).FeatID = CType(AlignCmnd, PCDLRN.IAlignCommand).FeatID
+                AlignCmnd_write.FeatID = AlignCmnd.FeatID
             End If
 
             Dim iAxis As Integer
             ' Axis toggle 2 is read and written through each align command's Parent command,
             ' not through the align object itself.
-            iAxis = CType(CType(AlignCmnd, PCDLRN.IAlignCommand).Parent, PCDLRN.ICommand).GetToggleValue(PCDLRN.ENUM_FIELD_TYPES.AXIS, 2)
-            CType(CType(AlignCmnd_write, PCDLRN.IAlignCommand).Parent, PCDLRN.ICommand).SetToggleString(iAxis, PCDLRN.ENUM_FIELD_TYPES.AXIS, 2)
+            iAxis = AlignCmnd.Parent.GetToggleValue(PCDLRN.ENUM_FIELD_TYPES.AXIS, 2)
+            AlignCmnd_write.Parent.SetToggleString(iAxis, PCDLRN.ENUM_FIELD_TYPES.AXIS, 2)
 
-            CType(Cmd, PCDLRN.ICommand).ReDraw()
+            Cmd.ReDraw()
 
             Return Cmd
 
@@ -256,14 +256,14 @@ Module Write_AlignmentCommands
         Schreibe_TRANSOFF_ALIGN = Nothing
         Try
 
-            Dim Cmds As PCDLRN.Commands = CType(Cmd, PCDLRN.ICommand).Parent
-            CType(Cmds, PCDLRN.ICommands).InsertionPointAfter(Cmd)
+            Dim Cmds As PCDLRN.Commands = Cmd.Parent
+            Cmds.InsertionPointAfter(Cmd)
 
-            Cmd = CType(Cmds, PCDLRN.ICommands).Add(PCDLRN.OBTYPE.TRANSOFF_ALIGN, True)
-            CType(Cmd, PCDLRN.ICommand).SetToggleString(iAXIS, PCDLRN.ENUM_FIELD_TYPES.AXIS, 0)
-            CType(Cmd, PCDLRN.ICommand).PutText(sOffset, PCDLRN.ENUM_FIELD_TYPES.OFFSET, 0)
+            Cmd = Cmds.Add(PCDLRN.OBTYPE.TRANSOFF_ALIGN, True)
+            Cmd.SetToggleString(iAXIS, PCDLRN.ENUM_FIELD_TYPES.AXIS, 0)
+            Cmd.PutText(sOffset, PCDLRN.ENUM_FIELD_TYPES.OFFSET, 0)
 
-            CType(Cmd, PCDLRN.ICommand).ReDraw()
+            Cmd.ReDraw()
 
             Return Cmd
 
