@@ -14,19 +14,19 @@ Module Write_DimensionCommands
         Schreibe_DIMENSION_START_LOCATION = Nothing
         Try
 
-            Dim Cmds As PCDLRN.Commands = CType(Cmd, PCDLRN.ICommand).Parent
-            CType(Cmds, PCDLRN.ICommands).InsertionPointAfter(Cmd)
+            Dim Cmds As PCDLRN.Commands = Cmd.Parent
+            Cmds.InsertionPointAfter(Cmd)
 
             ' The source dimension is read before Add, while the insertion context still
             ' refers to the source position.
-            Dim DimensionCmd_Read As PCDLRN.DimensionCmd = CType(InnerCmd, PCDLRN.ICommand).DimensionCommand
-            Cmd = CType(Cmds, PCDLRN.ICommands).Add(PCDLRN.OBTYPE.DIMENSION_START_LOCATION, True)
-            Dim DimensionCmd_Write As PCDLRN.DimensionCmd = CType(Cmd, PCDLRN.ICommand).DimensionCommand
-            CType(DimensionCmd_Write, PCDLRN.IDimensionCmd).ID = CType(DimensionCmd_Read, PCDLRN.IDimensionCmd).ID
-            CType(DimensionCmd_Write, PCDLRN.IDimensionCmd).Feat1 = CType(DimensionCmd_Read, PCDLRN.IDimensionCmd).Feat1
+            Dim DimensionCmd_Read As PCDLRN.DimensionCmd = InnerCmd.DimensionCommand
+            Cmd = Cmds.Add(PCDLRN.OBTYPE.DIMENSION_START_LOCATION, True)
+            Dim DimensionCmd_Write As PCDLRN.DimensionCmd = Cmd.DimensionCommand
+            DimensionCmd_Write.ID = DimensionCmd_Read.ID
+            DimensionCmd_Write.Feat1 = DimensionCmd_Read.Feat1
             ' ReDraw comes after all fields are set, so the displayed command shows the copied
             ' values.
-            CType(Cmd, PCDLRN.ICommand).ReDraw()
+            Cmd.ReDraw()
 
             Return Cmd
 
@@ -47,17 +47,17 @@ Module Write_DimensionCommands
         Schreibe_DIMENSION_X_LOCATION = Nothing
         Try
 
-            Dim Cmds As PCDLRN.Commands = CType(Cmd, PCDLRN.ICommand).Parent
-            CType(Cmds, PCDLRN.ICommands).InsertionPointAfter(Cmd)
+            Dim Cmds As PCDLRN.Commands = Cmd.Parent
+            Cmds.InsertionPointAfter(Cmd)
 
-            Dim DimensionCmd_Read As PCDLRN.DimensionCmd = CType(InnerCmd, PCDLRN.ICommand).DimensionCommand
-            Cmd = CType(Cmds, PCDLRN.ICommands).Add(PCDLRN.OBTYPE.DIMENSION_X_LOCATION, True)
-            Dim DimensionCmd_Write As PCDLRN.DimensionCmd = CType(Cmd, PCDLRN.ICommand).DimensionCommand
+            Dim DimensionCmd_Read As PCDLRN.DimensionCmd = InnerCmd.DimensionCommand
+            Cmd = Cmds.Add(PCDLRN.OBTYPE.DIMENSION_X_LOCATION, True)
+            Dim DimensionCmd_Write As PCDLRN.DimensionCmd = Cmd.DimensionCommand
             ' Write_DimensionAxis reports its own errors and does not rethrow. This writer
             ' therefore still redraws and returns the new command when some values were not
             ' copied.
             Call Write_DimensionAxis(DimensionCmd_Write, DimensionCmd_Read)
-            CType(Cmd, PCDLRN.ICommand).ReDraw()
+            Cmd.ReDraw()
 
             Return Cmd
 
@@ -75,14 +75,14 @@ Module Write_DimensionCommands
         Schreibe_DIMENSION_Y_LOCATION = Nothing
         Try
 
-            Dim Cmds As PCDLRN.Commands = CType(Cmd, PCDLRN.ICommand).Parent
-            CType(Cmds, PCDLRN.ICommands).InsertionPointAfter(Cmd)
+            Dim Cmds As PCDLRN.Commands = Cmd.Parent
+            Cmds.InsertionPointAfter(Cmd)
 
-            Dim DimensionCmd_Read As PCDLRN.DimensionCmd = CType(InnerCmd, PCDLRN.ICommand).DimensionCommand
-            Cmd = CType(Cmds, PCDLRN.ICommands).Add(PCDLRN.OBTYPE.DIMENSION_Y_LOCATION, True)
-            Dim DimensionCmd_Write As PCDLRN.DimensionCmd = CType(Cmd, PCDLRN.ICommand).DimensionCommand
+            Dim DimensionCmd_Read As PCDLRN.DimensionCmd = InnerCmd.DimensionCommand
+            Cmd = Cmds.Add(PCDLRN.OBTYPE.DIMENSION_Y_LOCATION, True)
+            Dim DimensionCmd_Write As PCDLRN.DimensionCmd = Cmd.DimensionCommand
             Call Write_DimensionAxis(DimensionCmd_Write, DimensionCmd_Read)
-            CType(Cmd, PCDLRN.ICommand).ReDraw()
+            Cmd.ReDraw()
 
 
             Return Cmd
@@ -102,14 +102,14 @@ Module Write_DimensionCommands
         Schreibe_DIMENSION_Z_LOCATION = Nothing
         Try
 
-            Dim Cmds As PCDLRN.Commands = CType(Cmd, PCDLRN.ICommand).Parent
-            CType(Cmds, PCDLRN.ICommands).InsertionPointAfter(Cmd)
+            Dim Cmds As PCDLRN.Commands = Cmd.Parent
+            Cmds.InsertionPointAfter(Cmd)
 
-            Dim DimensionCmd_Read As PCDLRN.DimensionCmd = CType(InnerCmd, PCDLRN.ICommand).DimensionCommand
-            Cmd = CType(Cmds, PCDLRN.ICommands).Add(PCDLRN.OBTYPE.DIMENSION_Z_LOCATION, True)
-            Dim DimensionCmd_Write As PCDLRN.DimensionCmd = CType(Cmd, PCDLRN.ICommand).DimensionCommand
+            Dim DimensionCmd_Read As PCDLRN.DimensionCmd = InnerCmd.DimensionCommand
+            Cmd = Cmds.Add(PCDLRN.OBTYPE.DIMENSION_Z_LOCATION, True)
+            Dim DimensionCmd_Write As PCDLRN.DimensionCmd = Cmd.DimensionCommand
             Call Write_DimensionAxis(DimensionCmd_Write, DimensionCmd_Read)
-            CType(Cmd, PCDLRN.ICommand).ReDraw()
+            Cmd.ReDraw()
 
             Return Cmd
         Catch ex As Exception
@@ -126,14 +126,14 @@ Module Write_DimensionCommands
         Schreibe_DIMENSION_D_LOCATION = Nothing
         Try
 
-            Dim Cmds As PCDLRN.Commands = CType(Cmd, PCDLRN.ICommand).Parent
-            CType(Cmds, PCDLRN.ICommands).InsertionPointAfter(Cmd)
+            Dim Cmds As PCDLRN.Commands = Cmd.Parent
+            Cmds.InsertionPointAfter(Cmd)
 
-            Dim DimensionCmd_Read As PCDLRN.DimensionCmd = CType(InnerCmd, PCDLRN.ICommand).DimensionCommand
-            Cmd = CType(Cmds, PCDLRN.ICommands).Add(PCDLRN.OBTYPE.DIMENSION_D_LOCATION, True)
-            Dim DimensionCmd_Write As PCDLRN.DimensionCmd = CType(Cmd, PCDLRN.ICommand).DimensionCommand
+            Dim DimensionCmd_Read As PCDLRN.DimensionCmd = InnerCmd.DimensionCommand
+            Cmd = Cmds.Add(PCDLRN.OBTYPE.DIMENSION_D_LOCATION, True)
+            Dim DimensionCmd_Write As PCDLRN.DimensionCmd = Cmd.DimensionCommand
             Call Write_DimensionAxis(DimensionCmd_Write, DimensionCmd_Read)
-            CType(Cmd, PCDLRN.ICommand).ReDraw()
+            Cmd.ReDraw()
 
             Return Cmd
 
@@ -152,14 +152,14 @@ Module Write_DimensionCommands
         Schreibe_DIMENSION_L_LOCATION = Nothing
         Try
 
-            Dim Cmds As PCDLRN.Commands = CType(Cmd, PCDLRN.ICommand).Parent
-            CType(Cmds, PCDLRN.ICommands).InsertionPointAfter(Cmd)
+            Dim Cmds As PCDLRN.Commands = Cmd.Parent
+            Cmds.InsertionPointAfter(Cmd)
 
-            Dim DimensionCmd_Read As PCDLRN.DimensionCmd = CType(InnerCmd, PCDLRN.ICommand).DimensionCommand
-            Cmd = CType(Cmds, PCDLRN.ICommands).Add(PCDLRN.OBTYPE.DIMENSION_L_LOCATION, True)
-            Dim DimensionCmd_Write As PCDLRN.DimensionCmd = CType(Cmd, PCDLRN.ICommand).DimensionCommand
+            Dim DimensionCmd_Read As PCDLRN.DimensionCmd = InnerCmd.DimensionCommand
+            Cmd = Cmds.Add(PCDLRN.OBTYPE.DIMENSION_L_LOCATION, True)
+            Dim DimensionCmd_Write As PCDLRN.DimensionCmd = Cmd.DimensionCommand
             Call Write_DimensionAxis(DimensionCmd_Write, DimensionCmd_Read)
-            CType(Cmd, PCDLRN.ICommand).ReDraw()
+            Cmd.ReDraw()
 
             Return Cmd
 
@@ -178,14 +178,14 @@ Module Write_DimensionCommands
         Schreibe_DIMENSION_T_LOCATION = Nothing
         Try
 
-            Dim Cmds As PCDLRN.Commands = CType(Cmd, PCDLRN.ICommand).Parent
-            CType(Cmds, PCDLRN.ICommands).InsertionPointAfter(Cmd)
+            Dim Cmds As PCDLRN.Commands = Cmd.Parent
+            Cmds.InsertionPointAfter(Cmd)
 
-            Dim DimensionCmd_Read As PCDLRN.DimensionCmd = CType(InnerCmd, PCDLRN.ICommand).DimensionCommand
-            Cmd = CType(Cmds, PCDLRN.ICommands).Add(PCDLRN.OBTYPE.DIMENSION_T_LOCATION, True)
-            Dim DimensionCmd_Write As PCDLRN.DimensionCmd = CType(Cmd, PCDLRN.ICommand).DimensionCommand
+            Dim DimensionCmd_Read As PCDLRN.DimensionCmd = InnerCmd.DimensionCommand
+            Cmd = Cmds.Add(PCDLRN.OBTYPE.DIMENSION_T_LOCATION, True)
+            Dim DimensionCmd_Write As PCDLRN.DimensionCmd = Cmd.DimensionCommand
             Call Write_DimensionAxis(DimensionCmd_Write, DimensionCmd_Read)
-            CType(Cmd, PCDLRN.ICommand).ReDraw()
+            Cmd.ReDraw()
 
             Return Cmd
 
@@ -203,14 +203,14 @@ Module Write_DimensionCommands
         Schreibe_DIMENSION_RT_LOCATION = Nothing
         Try
 
-            Dim Cmds As PCDLRN.Commands = CType(Cmd, PCDLRN.ICommand).Parent
-            CType(Cmds, PCDLRN.ICommands).InsertionPointAfter(Cmd)
+            Dim Cmds As PCDLRN.Commands = Cmd.Parent
+            Cmds.InsertionPointAfter(Cmd)
 
-            Dim DimensionCmd_Read As PCDLRN.DimensionCmd = CType(InnerCmd, PCDLRN.ICommand).DimensionCommand
-            Cmd = CType(Cmds, PCDLRN.ICommands).Add(PCDLRN.OBTYPE.DIMENSION_RT_LOCATION, True)
-            Dim DimensionCmd_Write As PCDLRN.DimensionCmd = CType(Cmd, PCDLRN.ICommand).DimensionCommand
+            Dim DimensionCmd_Read As PCDLRN.DimensionCmd = InnerCmd.DimensionCommand
+            Cmd = Cmds.Add(PCDLRN.OBTYPE.DIMENSION_RT_LOCATION, True)
+            Dim DimensionCmd_Write As PCDLRN.DimensionCmd = Cmd.DimensionCommand
             Call Write_DimensionAxis(DimensionCmd_Write, DimensionCmd_Read)
-            CType(Cmd, PCDLRN.ICommand).ReDraw()
+            Cmd.ReDraw()
 
             Return Cmd
 
@@ -229,10 +229,10 @@ Module Write_DimensionCommands
         Schreibe_DIMENSION_END_LOCATION = Nothing
         Try
 
-            Dim Cmds As PCDLRN.Commands = CType(Cmd, PCDLRN.ICommand).Parent
-            CType(Cmds, PCDLRN.ICommands).InsertionPointAfter(Cmd)
+            Dim Cmds As PCDLRN.Commands = Cmd.Parent
+            Cmds.InsertionPointAfter(Cmd)
 
-            Cmd = CType(Cmds, PCDLRN.ICommands).Add(PCDLRN.OBTYPE.DIMENSION_END_LOCATION, True)
+            Cmd = Cmds.Add(PCDLRN.OBTYPE.DIMENSION_END_LOCATION, True)
 
             Return Cmd
 
@@ -252,10 +252,10 @@ Module Write_DimensionCommands
     Private Sub Write_DimensionAxis(ByRef DimensionCmd_Writ As PCDLRN.DimensionCmd, ByRef DimensionCmd_Read As PCDLRN.DimensionCmd)
 
         Try
-            CType(DimensionCmd_Writ, PCDLRN.IDimensionCmd).ID = CType(DimensionCmd_Read, PCDLRN.IDimensionCmd).ID
-            CType(DimensionCmd_Writ, PCDLRN.IDimensionCmd).NOMINAL = CType(DimensionCmd_Read, PCDLRN.IDimensionCmd).NOMINAL
-            CType(DimensionCmd_Writ, PCDLRN.IDimensionCmd).Plus = CType(DimensionCmd_Read, PCDLRN.IDimensionCmd).Plus
-            CType(DimensionCmd_Writ, PCDLRN.IDimensionCmd).Minus = CType(DimensionCmd_Read, PCDLRN.IDimensionCmd).Minus
+            DimensionCmd_Writ.ID = DimensionCmd_Read.ID
+            DimensionCmd_Writ.NOMINAL = DimensionCmd_Read.NOMINAL
+            DimensionCmd_Writ.Plus = DimensionCmd_Read.Plus
+            DimensionCmd_Writ.Minus = DimensionCmd_Read.Minus
         Catch ex As Exception
             GenericExeptionMessage(ex, "Write_DimensionAxis")
         End Try
