@@ -1268,7 +1268,7 @@ Public Class ClsSharedSchreibeFeature
             cmd.Marked = True
 
             With cmd.FeatureCommand
-                Dim strCurrentREFAlignment As String = CStr(DirectCast(cmds.CurrentAlignment, PCDLRN.Command).ID)
+                Dim strCurrentREFAlignment As String = cmds.CurrentAlignment.ID
                 Dim pt As PCDLRN.PointData = vecPlaneNormalVectorPCD.ToPCDPointData() 'Vektor
                 Dim vec As PCDLRN.PointData = ptFeatureCenterPCD.ToPCDPointData() 'Punkt 
 
@@ -1368,7 +1368,7 @@ Public Class ClsSharedSchreibeFeature
                 With cmd.FeatureCommand
                     Dim ptAutoSurface As PCDLRN.PointData = ptrIntPointLocal.ToPCDPointData()
                     Dim vecAutoSurface As PCDLRN.PointData = vecPlaneNormalVectorPCD.ToPCDPointData()
-                    Dim strCurrentREFAlignment As String = CStr(DirectCast(cmds.CurrentAlignment, PCDLRN.Command).ID)
+                    Dim strCurrentREFAlignment As String = cmds.CurrentAlignment.ID
 
                     .PutData(vecAutoSurface, PCDLRN.FDATA_TYPES.ftIJK_NO, PCDLRN.FDATA_DATASET.ldNOMDEVCENTER, PCDLRN.FDATA_COORDSYS.csMCS, strCurrentREFAlignment)
                     .PutData(ptAutoSurface, PCDLRN.FDATA_TYPES.ftNOMPOS, PCDLRN.FDATA_DATASET.ldNOMDEVCENTER, PCDLRN.FDATA_COORDSYS.csMCS, strCurrentREFAlignment)
@@ -1550,7 +1550,7 @@ Public Class ClsSharedSchreibeFeature
             cmd.Marked = True
             With cmd.FeatureCommand
 
-                Dim strCurrentREFAlignment As String = CStr(DirectCast(cmds.CurrentAlignment, PCDLRN.Command).ID)
+                Dim strCurrentREFAlignment As String = cmds.CurrentAlignment.ID
                 Dim pt As PCDLRN.PointData = vecPlaneNormalVectorPCD.ToPCDPointData() 'Vektor
                 Dim vec As PCDLRN.PointData = ptFeatureCenterPCD.ToPCDPointData() 'Punkt 
 
@@ -1613,7 +1613,7 @@ Public Class ClsSharedSchreibeFeature
                 With cmd.FeatureCommand
                     Dim ptAutoSurface As PCDLRN.PointData = ptrIntPointLocal.ToPCDPointData()
                     Dim vecAutoSurface As PCDLRN.PointData = vecPlaneNormalVectorPCD.ToPCDPointData()
-                    Dim strCurrentREFAlignment As String = CStr(DirectCast(cmds.CurrentAlignment, PCDLRN.Command).ID)
+                    Dim strCurrentREFAlignment As String = cmds.CurrentAlignment.ID
                     .PutData(vecAutoSurface, PCDLRN.FDATA_TYPES.ftIJK_NO, PCDLRN.FDATA_DATASET.ldNOMDEVCENTER, PCDLRN.FDATA_COORDSYS.csMCS, strCurrentREFAlignment)
                     .PutData(ptAutoSurface, PCDLRN.FDATA_TYPES.ftNOMPOS, PCDLRN.FDATA_DATASET.ldNOMDEVCENTER, PCDLRN.FDATA_COORDSYS.csMCS, strCurrentREFAlignment)
                 End With

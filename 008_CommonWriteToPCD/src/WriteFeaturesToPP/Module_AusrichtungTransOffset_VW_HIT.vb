@@ -43,7 +43,7 @@ Namespace WriteFeaturesToPP
                 Dim cmds As Commands = cmd.Parent
                 cmds.InsertionPointAfter(cmd)
 
-                Dim CadToPartrMatrix = CType(cmds.CurrentAlignment.AlignmentCommand, PCDLRN.IAlignCommand).CadToPartMatrix
+                Dim CadToPartrMatrix = cmds.CurrentAlignment.AlignmentCommand.CadToPartMatrix
 
                 Dim VP As Common.Math.WAI.VectorPoint = New Common.Math.WAI.VectorPoint
                 VP = _VWHit.VP

@@ -27,7 +27,7 @@ Partial Public Module Schreibe_DMISLikeToPP
             Dim oCmds As PCDLRN.Commands = cmd.Parent
 
             'MTA_START Block schreiben
-            cmd = DirectCast(oCmds.Add(PCDLRN.OBTYPE.T_TB_TCHOOK_EXTENSION, True), PCDLRN.Command)
+            cmd = oCmds.Add(PCDLRN.OBTYPE.T_TB_TCHOOK_EXTENSION, True)
             Sub_AssignArm(cmd, curCSVFeature.ArmAssignment)
             cmd.Marked = True
             cmd.PutText(curCSVFeature.CSVFeatureName & "_MTA_S", PCDLRN.ENUM_FIELD_TYPES.ENUM_FIELD_REMARK, 0)
@@ -41,7 +41,7 @@ Partial Public Module Schreibe_DMISLikeToPP
 
             oCmds.InsertionPointAfter(cmd)
 
-            cmd = DirectCast(oCmds.Add(PCDLRN.OBTYPE.T_TB_ENDHOOK_EXTENSION, True), PCDLRN.Command)
+            cmd = oCmds.Add(PCDLRN.OBTYPE.T_TB_ENDHOOK_EXTENSION, True)
             Sub_AssignArm(cmd, curCSVFeature.ArmAssignment)
             cmd.Marked = True
             cmd.ReDraw()
@@ -102,7 +102,7 @@ Partial Public Module Schreibe_DMISLikeToPP
             Dim oCmds As PCDLRN.Commands = cmd.Parent
 
             'MTA_START Block schreiben
-            cmd = DirectCast(oCmds.Add(PCDLRN.OBTYPE.T_TB_TCHOOK_EXTENSION, True), PCDLRN.Command)
+            cmd = oCmds.Add(PCDLRN.OBTYPE.T_TB_TCHOOK_EXTENSION, True)
             Sub_AssignArm(cmd, curOPR.ArmAssignment)
             cmd.Marked = True
             cmd.PutText(curOPR.Name & "_MTA_S", PCDLRN.ENUM_FIELD_TYPES.ENUM_FIELD_REMARK, 0)
@@ -114,7 +114,7 @@ Partial Public Module Schreibe_DMISLikeToPP
 
             oCmds.InsertionPointAfter(cmd)
 
-            cmd = DirectCast(oCmds.Add(PCDLRN.OBTYPE.T_TB_ENDHOOK_EXTENSION, True), PCDLRN.Command)
+            cmd = oCmds.Add(PCDLRN.OBTYPE.T_TB_ENDHOOK_EXTENSION, True)
             Sub_AssignArm(cmd, curOPR.ArmAssignment)
             cmd.Marked = True
             cmd.ReDraw()

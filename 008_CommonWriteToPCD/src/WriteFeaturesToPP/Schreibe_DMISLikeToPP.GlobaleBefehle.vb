@@ -216,7 +216,7 @@ Namespace WriteFeaturesToPP
                 If (curCSVFeature.IsMarkedForFlipVector) Then
                     ActMatrix = m_CadToPartDMISMatrix
                 Else
-                    ActMatrix = CType(TmpCmdCol.CurrentAlignment, PCDLRN.ICommand).AlignmentCommand.CadToPartMatrix
+                    ActMatrix = TmpCmdCol.CurrentAlignment.AlignmentCommand.CadToPartMatrix
                 End If
                 ' These module-level vectors and the center are always transformed with
                 ' m_CadToPartDMISMatrix, whatever IsMarkedForFlipVector says; ActMatrix only feeds
