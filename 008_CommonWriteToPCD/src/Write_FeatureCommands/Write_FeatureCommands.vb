@@ -455,7 +455,7 @@ Public Module Write_FeatureCommands
 
             ' Evaluated only after the ID, the references and both toggles are set, so the result
             ' reflects them.
-            DirectCast(Cmd.FeatureCommand, PCDLRN.IFeatCmd).Evaluate(3)
+            Cmd.FeatureCommand.Evaluate(3)
 
             ' Sets the insertion point again, now behind the new command, so the next Add lands
             ' after it.
