@@ -1,4 +1,4 @@
-' Stand-in of PC-DMIS's settings assembly (PcdmisSettings), written from the callers in 010_CommonPCDInfo only.
+' Stand-in of PC-DMIS's settings assembly (PcdmisSettings), written from the callers in Common.PCDInfo only.
 ' A settings file is a JSON array of Setting; a setting is found by its SearchKey (section & entry), case ignored.
 Imports System.IO
 Imports Newtonsoft.Json

@@ -1,5 +1,5 @@
 ' Stand-in of the ZalviRio geometry SDK (shipped as CsvRsh.dll), written from its callers in this
-' repository (018_ConvertToBFCNSViewModel, 021_ZalviRio). Only the types they name, in the namespaces
+' repository (ConvertToBFC_NS.ViewModel, ZalviRio). Only the types they name, in the namespaces
 ' they resolve them from; interfaces that 021 only names carry no members.
 
 ''' <summary>Base of the SDK's wrapper objects.</summary>
