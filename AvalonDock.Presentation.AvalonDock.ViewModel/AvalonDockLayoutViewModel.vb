@@ -90,7 +90,7 @@ Public Class AvalonDockLayoutViewModel
                                                                        Try
                                                                            mParent.IsBusy = True
 
-                                                                           Debugger.Break()
+                                                                           If Debugger.IsAttached Then Debugger.Break()
                                                                        Catch ex As Exception
                                                                            Dim mExMsg As String = ex.Message
 
@@ -169,7 +169,7 @@ Public Class AvalonDockLayoutViewModel
                                                                                                ' layout of Nothing writes nothing.
                                                                                                SaveDockingManagerLayout(msgLayout.LayoutXmlString, filename)
 
-                                                                                               Debugger.Break()
+                                                                                               If Debugger.IsAttached Then Debugger.Break()
                                                                                            End If
 
                                                                                            dialog = Nothing
@@ -204,6 +204,7 @@ Public Class AvalonDockLayoutViewModel
             If _Command_OpenWorkspaceLayoutFromFile Is Nothing Then
                 _Command_OpenWorkspaceLayoutFromFile = New RelayCommand(Of Object)(Sub(p)
                                                                                        Dim mName As String = $"{ConstClassName} - {NameOf(Command_OpenWorkspaceLayoutFromFile)}"
+                                                                                       Dim loadStarted As Boolean = False
 
                                                                                        Try
                                                                                            mParent.IsBusy = True
@@ -243,10 +244,11 @@ Public Class AvalonDockLayoutViewModel
                                                                                            If showDialog.GetValueOrDefault() Then
                                                                                                Dim filename As String = dialog.FileName
 
-                                                                                               ' The same applies here: LoadDockingManagerLayout
-                                                                                               ' returns at once, and the Finally below clears
-                                                                                               ' IsBusy before the file has been read.
+                                                                                               ' LoadDockingManagerLayout returns at once, and
+                                                                                               ' its continuation clears IsBusy once the read ends,
+                                                                                               ' so the Finally below leaves IsBusy set.
                                                                                                LoadDockingManagerLayout(filename)
+                                                                                               loadStarted = True
                                                                                            End If
 
                                                                                            dialog = Nothing
@@ -257,7 +259,7 @@ Public Class AvalonDockLayoutViewModel
                                                                                            MessageBox.Show(mExMsg, mName, MessageBoxButton.OK, MessageBoxImage.Warning)
 
                                                                                        Finally
-                                                                                           mParent.IsBusy = False
+                                                                                           If Not loadStarted Then mParent.IsBusy = False
                                                                                        End Try
                                                                                    End Sub,
                                                                                  Function()
@@ -334,7 +336,7 @@ Public Class AvalonDockLayoutViewModel
 
                                                                                              WeakReferenceMessenger.Default.Send(msgLayout)
 
-                                                                                             Debugger.Break()
+                                                                                             If Debugger.IsAttached Then Debugger.Break()
 
                                                                                          Catch ex As Exception
                                                                                              Throw ex
@@ -394,6 +396,8 @@ Public Class AvalonDockLayoutViewModel
             If _LoadLayoutCommand Is Nothing Then
                 _LoadLayoutCommand = New RelayCommand(Of Object)(Sub(_docManager)
                                                                      Dim mName As String = $"{ConstClassName} - {NameOf(LoadLayoutCommand)}"
+                                                                     Dim wasBusy As Boolean = mParent.IsBusy
+                                                                     Dim loadStarted As Boolean = False
 
                                                                      Try
                                                                          Trace.WriteLine(mName)
@@ -418,10 +422,10 @@ Public Class AvalonDockLayoutViewModel
                                                                          End If
 
                                                                          ' LoadDockingManagerLayout returns before its
-                                                                         ' background read ends, so the Finally below sets
-                                                                         ' IsBusy to False while the read may still be
-                                                                         ' pending.
+                                                                         ' background read ends, and its continuation
+                                                                         ' clears IsBusy, so the Finally below leaves it.
                                                                          LoadDockingManagerLayout(LayoutFI.FullName)
+                                                                         loadStarted = True
 
                                                                      Catch ex As Exception
                                                                          Dim mExMsg As String = ex.Message
@@ -429,7 +433,7 @@ Public Class AvalonDockLayoutViewModel
                                                                          MessageBox.Show(mExMsg, mName, MessageBoxButton.OK, MessageBoxImage.Warning)
 
                                                                      Finally
-                                                                         mParent.IsBusy = False
+                                                                         If Not wasBusy AndAlso Not loadStarted Then mParent.IsBusy = False
                                                                      End Try
                                                                  End Sub)
             End If
@@ -601,10 +605,9 @@ Public Class AvalonDockLayoutViewModel
                                                  ' Update UI thread (so that you're not doing it in the fault handler) 
                                                  Application.Current.Dispatcher.BeginInvoke(New Action(Sub()
                                                                                                            ' ant.Result is read only when this action runs on
-                                                                                                           ' the UI thread. If the read failed, the
-                                                                                                           ' AggregateException is raised there, outside the
-                                                                                                           ' Try around BeginInvoke.
-                                                                                                           SendLayoutLoadMessage(ant.Result, _layoutFileName)
+                                                                                                           ' the UI thread, and only if the read succeeded; a
+                                                                                                           ' failed read was already reported by the task.
+                                                                                                           If Not ant.IsFaulted AndAlso Not ant.IsCanceled Then SendLayoutLoadMessage(ant.Result, _layoutFileName)
                                                                                                        End Sub), Windows.Threading.DispatcherPriority.Background, New Object() {})
                                              Catch exAggregate As AggregateException
                                                  Throw New Exception("One or more errors have occured during load layout processing.", exAggregate)
