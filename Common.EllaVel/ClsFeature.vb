@@ -51,7 +51,7 @@ Public Class ClsFeature
     End Property
 
     ''' <summary>
-    ''' Item throws if "IPE.Name" is absent. The same applies to Type with "IPE.Type".
+    ''' Item throws if "IPE.Name" is absent. The same applies to Type when neither "IPE.Type" nor "IPE.TYPE" is present.
     ''' </summary>
     ReadOnly Property ID As String
         Get
@@ -61,7 +61,8 @@ Public Class ClsFeature
 
     ReadOnly Property Type As String
         Get
-            Return FeatureDictionary.Item("IPE.Type")
+            If FeatureDictionary.ContainsKey("IPE.Type") Then Return FeatureDictionary.Item("IPE.Type")
+            Return FeatureDictionary.Item("IPE.TYPE")
         End Get
     End Property
 
@@ -360,15 +361,15 @@ Public Class ClsFeature
             Select Case Me.Type
                 Case "KRE"
                     ' The scalar is returned in the X component of the PointData.
-                    FeatCmd.GetData(MeasPoint, FDATA_TYPES.FDATA_PCS_NOMINAL_DIAMETER, PCDLRN.FDATA_DATASET.FDATA_ACTUAL, PCDLRN.FDATA_COORDSYS.FDATA_WORKPIECE, BestFitAlignment, ENUM_PLANE_TYPE.PLANE_XY)
+                    If FeatCmd.GetData(MeasPoint, FDATA_TYPES.FDATA_PCS_NOMINAL_DIAMETER, PCDLRN.FDATA_DATASET.FDATA_ACTUAL, PCDLRN.FDATA_COORDSYS.FDATA_WORKPIECE, BestFitAlignment, ENUM_PLANE_TYPE.PLANE_XY) = False Then Return bOK
                     Dim MeasurePoint As New WAI.Point(MeasPoint)
                     Me.MeasuredDiameter = MeasurePoint.X
                 Case "LLO", "RLO"
-                    FeatCmd.GetData(MeasPoint, FDATA_TYPES.FDATA_PCS_SLOT_WIDTH, PCDLRN.FDATA_DATASET.FDATA_ACTUAL, PCDLRN.FDATA_COORDSYS.FDATA_WORKPIECE, BestFitAlignment, ENUM_PLANE_TYPE.PLANE_XY)
+                    If FeatCmd.GetData(MeasPoint, FDATA_TYPES.FDATA_PCS_SLOT_WIDTH, PCDLRN.FDATA_DATASET.FDATA_ACTUAL, PCDLRN.FDATA_COORDSYS.FDATA_WORKPIECE, BestFitAlignment, ENUM_PLANE_TYPE.PLANE_XY) = False Then Return bOK
                     Dim MeasurePoint As New WAI.Point(MeasPoint)
                     Me.MeasuredWidth = MeasurePoint.X
 
-                    FeatCmd.GetData(MeasPoint, FDATA_TYPES.FDATA_PCS_SLOT_LENGTH, PCDLRN.FDATA_DATASET.FDATA_ACTUAL, PCDLRN.FDATA_COORDSYS.FDATA_WORKPIECE, Commands.CurrentAlignment.ID, ENUM_PLANE_TYPE.PLANE_XY)
+                    If FeatCmd.GetData(MeasPoint, FDATA_TYPES.FDATA_PCS_SLOT_LENGTH, PCDLRN.FDATA_DATASET.FDATA_ACTUAL, PCDLRN.FDATA_COORDSYS.FDATA_WORKPIECE, BestFitAlignment, ENUM_PLANE_TYPE.PLANE_XY) = False Then Return bOK
                     MeasurePoint = New WAI.Point(MeasPoint)
                     Me.MeasuredLength = MeasurePoint.X
             End Select
@@ -448,6 +449,7 @@ Public Class ClsFeature
                     LLO_RLO_l = LLO_RLO_l.Replace(","c, "."c)
                     Me.NominalLength = Convert.ToDouble(LLO_RLO_l, CultureInfo.GetCultureInfo("en-US").NumberFormat)
             End Select
+            bOK = True
 
         Catch ex As Exception
             ' The error is not rethrown, so the constructor goes on to build the output flags.

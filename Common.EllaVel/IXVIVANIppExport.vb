@@ -1190,7 +1190,7 @@ Public Class IXVIVANIppExport
             Dim FeatureDictionary As Dictionary(Of String, String) = IXVIVANIppFeature.FeatureDictionary
 
 
-            Dim IXVIVANIppFeatureType As String = FeatureDictionary("IPE.Type")
+            Dim IXVIVANIppFeatureType As String = IXVIVANIppFeature.Type
 
             Dim HeaderOfCsvFileTrimmedList As List(Of String) = ImportCSVFileFromComment.HeaderFieldsTrimmedList
 
