@@ -88,6 +88,9 @@ Public Class ClsImportIXVIVANIppCSVFileFromComment
             CMD.Next()
             If (COMImport.Type <> 170) Then
                 ErrorList.Add(IXVIVANIppExport.ENUM_ERROR.COMMAND_OF_WRONG_COMMANDTYPE)
+                If (ImportGroup IsNot Nothing AndAlso GroupStateOpenClose = 1) Then
+                    ImportGroup.SetToggleString(1, CType(136, ENUM_FIELD_TYPES), 0)
+                End If
                 Exit Sub
             End If
 
