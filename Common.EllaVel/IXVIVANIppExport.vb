@@ -675,8 +675,8 @@ Public Class IXVIVANIppExport
             Next
 
             ' The errors returned are those collected on the import object while processing
-            ' features. EXCEPTION_FOUND is added only when this method itself catches an
-            ' exception.
+            ' features. EXCEPTION_FOUND is added here only when this method itself catches an
+            ' exception; a silent export returns the header's list above, which may hold it too.
             result = ImportCSVFileFromComment.ErrorList
 
         Catch ex As Exception
@@ -855,6 +855,9 @@ Public Class IXVIVANIppExport
             End If
 
         Catch ex As Exception
+            Me.IsExportToIXVIVANIppPossible = False
+            ReturnValue = False
+            ExportToIXVIVANIppErrorList.Add(ENUM_ERROR.EXCEPTION_FOUND)
             MessageBoxUtils.WPFMessageBox.Show(ex.Message,
                                                MethodeName,
                                                MessageBoxButton.OK,
@@ -1265,7 +1268,7 @@ Public Class IXVIVANIppExport
                                     ' below without a line.
                                     Dim Feature As ClsFeature = ImportCSVFileFromComment.FeatureList(FeatureID)
 
-                                    Feature.GetMeasuredFeature(Me, ImportCSVFileFromComment, cmds.Application)
+                                    If Not Feature.GetMeasuredFeature(Me, ImportCSVFileFromComment, cmds.Application) Then Exit Function
                                     ' Measuring resets the operand's Delta; the ranges below are taken over the deltas.
                                     Feature.Delta = Feature.MeasuredPoint - Feature.NominalPoint
 
@@ -1306,6 +1309,8 @@ Public Class IXVIVANIppExport
                     Dim IXVIVANIppFeatureLineForExport1 As String = IXVIVANIppFeature.CreateFeatureLineForCSVExport
 
                     Me.CSVLinesForExport.Add(IXVIVANIppFeatureLineForExport1)
+
+                    ReturnValue = True
 
 
                 ' A distance uses exactly two operands, and both must exist as commands in the
@@ -1360,8 +1365,16 @@ Public Class IXVIVANIppExport
 
                     ' Both operands must be measured before the distance is built from their
                     ' measured points.
-                    cls1.GetMeasuredFeature(Me, ImportCSVFileFromComment, PCD)
-                    cls2.GetMeasuredFeature(Me, ImportCSVFileFromComment, PCD)
+                    Dim IsMeasured1 As Boolean = cls1.GetMeasuredFeature(Me, ImportCSVFileFromComment, PCD)
+                    Dim IsMeasured2 As Boolean = cls2.GetMeasuredFeature(Me, ImportCSVFileFromComment, PCD)
+
+                    If Not IsMeasured1 OrElse Not IsMeasured2 Then
+
+                        ReturnValue = False
+
+                        Exit Function
+
+                    End If
 
                     ' auf die nach IXVIVAN Vogabe auszugebenden Werte rechnen
 
@@ -1417,6 +1430,8 @@ Public Class IXVIVANIppExport
                     IXVIVANIppFeatureLineForExport2 = IXVIVANIppFeature.CreateFeatureLineForCSVExport
 
                     Me.CSVLinesForExport.Add(IXVIVANIppFeatureLineForExport2)
+
+                    ReturnValue = True
 
                 Case "FPT",
                      "KPT",
@@ -1557,6 +1572,8 @@ Public Class IXVIVANIppExport
 
 
                         Me.CSVLinesForExport.Add(IXVIVANIppFeatureLineForExport3)
+
+                        ReturnValue = True
 
                     End If
 
