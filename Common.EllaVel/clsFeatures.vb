@@ -19,21 +19,21 @@ Public Class clsFeatures : Inherits Collection(Of ClsFeature)
     ''' </summary>
     Public ReadOnly Property RangeX() As Double
         Get
-            ' Adds the magnitudes of the two extremes instead of subtracting them. Min -0.2 and
-            ' max 0.3 give 0.5, but min 0.1 and max 0.3 give 0.4.
-            Dim _Range As Double = System.Math.Abs(MinX()) + System.Math.Abs(MaxX())
+            ' Subtracts the minimum from the maximum. Min -0.2 and
+            ' max 0.3 give 0.5, and min 0.1 and max 0.3 give 0.2.
+            Dim _Range As Double = MaxX() - MinX()
             Return _Range
         End Get
     End Property
     Public ReadOnly Property RangeY() As Double
         Get
-            Dim _Range As Double = System.Math.Abs(MinY()) + System.Math.Abs(MaxY())
+            Dim _Range As Double = MaxY() - MinY()
             Return _Range
         End Get
     End Property
     Public ReadOnly Property RangeZ() As Double
         Get
-            Dim _Range As Double = System.Math.Abs(MinZ()) + System.Math.Abs(MaxZ())
+            Dim _Range As Double = MaxZ() - MinZ()
             Return _Range
         End Get
     End Property
