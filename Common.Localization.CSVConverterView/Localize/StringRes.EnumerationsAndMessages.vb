@@ -132,6 +132,7 @@ Namespace Localize
 
 
                         .AddResource("ENUM_MERKMALACHSE_D3", "3D")
+                        .AddResource("ENUM_MERKMALACHSE_D2XY", "2D-XY")
                         .AddResource("ENUM_MERKMALACHSE_D2YZ", "2D-YZ")
                         .AddResource("ENUM_MERKMALACHSE_D2ZX", "2D-ZX")
 
