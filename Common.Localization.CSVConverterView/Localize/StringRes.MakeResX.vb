@@ -65,6 +65,7 @@ Namespace Localize
                     resxFileWriter.AddResource("DocumentContent_ESFMatchCAD.Title", "Abgleich mit CAD")
                     resxFileWriter.AddResource("DocumentContent_InListenSortiert.Title", "Sortiert in Listen")
                     resxFileWriter.AddResource("LayoutDocument_CSVFeatures.Title", "CSV Liste")
+                    resxFileWriter.AddResource("DocumentContent_ErrorWarningMessage.Title", "Fehlerliste")
                     resxFileWriter.AddResource("DocumentContent_Alignment.Title", "Ausrichtung")
                     resxFileWriter.AddResource("DocumentContent_Einstellpunkte.Title", "Einstellpunkte")
                     resxFileWriter.AddResource("DocumentContent_Normteile.Title", "Normteile")
