@@ -70,7 +70,7 @@ Partial Public Class StringRes
         w.AddResource("Activity_AssigningTGAndTOLStatements", "Zuweisen der TG und TOL Statements")
         w.AddResource("Activity_AssigningMSTStatements", "Zuweisen der MST Statements")
         w.AddResource("Activity_AssigningTXTStatements", "Zuweisen der TXT Statements")
-        w.AddResource("Activity_AssigningFeaturesToTheOperations", "Assigning the Features to the Operations")
+        w.AddResource("Activity_AssigningFeaturesToTheOperations", "Zuweisen der Elemente zu den Operations")
         w.AddResource("Activity_SortingFeaturesInsideOfOperations", "Sortieren der Elemente innerhalb der Operations")
         w.AddResource("Activity_AnalyzingSupportedFeaturesAndOperations", "Überprüfe ob Element unterstützt wird")
         w.AddResource("Activity_VerifiyingThatFeaturesAndOperationsExistsOnlyOnce", "Überprüfe ob Element mehr als einmal vorhanden ist")
@@ -210,8 +210,8 @@ Partial Public Class StringRes
         w.AddResource("Activity_AssigningTGAndTOLStatements", "Assigning TG and TOL statements")
         w.AddResource("Activity_AssigningMSTStatements", "Assigning MST statements")
         w.AddResource("Activity_AssigningTXTStatements", "Assigning TXT statements")
-        ' The English texts for these keys are the same as the German branch's text for
-        ' Activity_AssigningFeaturesToTheOperations.
+        ' The English text for Activity_AssigningFeaturesToTheOperations differs from the German
+        ' branch's text for the same key.
         w.AddResource("Activity_AssigningFeaturesToTheOperations", "Assigning the Features to the Operations")
         w.AddResource("Activity_SortingFeaturesInsideOfOperations", "Sorting the Features inside the Operations")
         w.AddResource("Activity_AnalyzingSupportedFeaturesAndOperations", "Analyzing supported Features and Operations")
@@ -243,7 +243,7 @@ Partial Public Class StringRes
         ' Activity_DerVorgangWurdeBeendet and Activity_OperationWasCancelled are separate keys
         ' even where their texts are the same. Each one can be changed without affecting the
         ' other.
-        w.AddResource("Activity_DerVorgangWurdeBeendet", "The operation was cancelled")
+        w.AddResource("Activity_DerVorgangWurdeBeendet", "The operation was finished")
         w.AddResource("Activity_UnterstützteElementeSuchen", "Find the supported features")
         w.AddResource("Activity_ErstelleListMitAnweisungenZumLöschen", "Create list with commands to delete")
         w.AddResource("Activity_DeleteAnweisungenFür", "Delete commands for")
@@ -305,7 +305,7 @@ Partial Public Class StringRes
         w.AddResource("Activity_CreateListWithMirroredFeatures", "Vytvořte seznam se zrcadlenými funkcemi")
         ' Each value is stored under the key on its own line. Lookups use only the key and do not
         ' compare texts across languages.
-        w.AddResource("Activity_ErstellenDerAnsicht", "Vytváření zabalených příkazů")
+        w.AddResource("Activity_ErstellenDerAnsicht", "Vytváření pohledu")
         w.AddResource("Activity_CreatingTheWrappedCommands", "Creating the wrapped commands")
         w.AddResource("Activity_SearchingForGroups", "Hledání příkazů seskupení v měřícím programu")
         w.AddResource("Activity_AddingWorkplanes", "Přidání příkazů pracovní roviny")
@@ -365,7 +365,7 @@ Partial Public Class StringRes
         w.AddResource("Activity_ExportMeasurementRoutineToBWMIppDMSFile", "Export výsledků měření do souboru I++DMS")
         w.AddResource("Activity_WritingFunktionsmassFor", "Zapisování funkčních rozměrů")
         w.AddResource("Activity_SucheKandidatenZumLöschen", "Procházení kandidátů pro smazání")
-        w.AddResource("Activity_DerVorgangWurdeBeendet", "Operace byla zrušena")
+        w.AddResource("Activity_DerVorgangWurdeBeendet", "Operace byla dokončena")
         w.AddResource("Activity_UnterstützteElementeSuchen", "Najděte podporované funkce")
         w.AddResource("Activity_ErstelleListMitAnweisungenZumLöschen", "Vytvořte seznam s příkazy k odstranění")
         w.AddResource("Activity_DeleteAnweisungenFür", "Smazat příkazy pro")
