@@ -179,7 +179,7 @@ Namespace Localize
 
                 ' The four menu keys here match those in the "de" and "cz" cases.
                 Case "gb"
-                    w.AddResource("MenuItem_MarkSelectedFile.Header", "Mark selected sFile")
+                    w.AddResource("MenuItem_MarkSelectedFile.Header", "Mark selected File")
                     w.AddResource("MenuItem_UnmarkSelectedFile.Header", "Unmark selected File")
                     w.AddResource("MenuItem_MarkSelectedLayer.Header", "Mark selected Layer")
                     w.AddResource("MenuItem_UnmarkSelectedLayer.Header", "Unmark selected Layer")
