@@ -615,8 +615,8 @@ Namespace Localize
                     w.AddResource("Description_SuchlauftiefeModus", "Zvolit režim hloubky pro hledání otvoru")
                     w.AddResource("Displayname_LangesLochAusrichten", "Zarovnání dlouhé díry")
                     w.AddResource("Description_LangesLochAusrichten", "Volitelné vyrovnání pro všechny dlouhé otvory")
-                    w.AddResource("Displayname_Suchlauftiefe", "Hloubka prvku")
-                    w.AddResource("Displayname_Elementtiefe", "Hloubka hledání")
+                    w.AddResource("Displayname_Suchlauftiefe", "Hloubka hledání")
+                    w.AddResource("Displayname_Elementtiefe", "Hloubka prvku")
                     w.AddResource("Description_Suchlauftiefe", "Zvolit hloubku hledání otvoru")
                     'Insert at
                     w.AddResource("Displayname_InsertAtMode", "Vložit v")
