@@ -283,7 +283,7 @@ Partial Public Class StringRes
                 w.AddResource("FzStrukturKz_On", "Ein")
                 w.AddResource("FzStrukturKz_Off", "Aus")
 
-                w.AddResource("Filter_Typ", "Type")
+                w.AddResource("Filter_Typ", "Typ")
 
                 ' Language names are written in the branch's own language, so the language menu in
                 ' each file lists all three languages in that language.
@@ -504,7 +504,7 @@ Partial Public Class StringRes
                 w.AddResource("DeleteFeatureBlock.ToolTip", "Delete feature block")
                 w.AddResource("DeletePartialFeatureBlock.ToolTip", "Delete partial feature block")
                 w.AddResource("SelectFeatureBlock.ToolTip", "Select feature block")
-                w.AddResource("SelectPartialFeatureBlock.ToolTip", "Select feature block")
+                w.AddResource("SelectPartialFeatureBlock.ToolTip", "Select partial feature block")
 
                 w.AddResource("DeleteAlignmentBlock.ToolTip", "Delete block with alignment")
                 w.AddResource("DeletePartialAlignmentBlock.ToolTip", "Delete block with partial alignment")
@@ -540,7 +540,7 @@ Partial Public Class StringRes
                 w.AddResource("FzStrukturKz_On", "On")
                 w.AddResource("FzStrukturKz_Off", "Off")
 
-                w.AddResource("Filter_Typ", "Typ")
+                w.AddResource("Filter_Typ", "Type")
 
                 w.AddResource("MenuItem_Language.Header", "Language")
                 w.AddResource("MenuItem_German.Header", "German")
@@ -613,7 +613,7 @@ Partial Public Class StringRes
                 w.AddResource("MenuItem_AusCM_Header.Header", "Správa změn Vyp")
                 w.AddResource("MenuItem_EinCM_Header.Header", "Správa změn Zap")
 
-                w.AddResource("MenuItem_UpdateXYZOn.Header", "Správa změn Zap")
+                w.AddResource("MenuItem_UpdateXYZOn.Header", "Správa změn XYZ Zap")
                 w.AddResource("MenuItem_UpdateXYZOff.Header", "Správa změn XYZ Vyp")
 
                 w.AddResource("UseMarkedIndexOrder.Header", "Použijte indexové pořadí označených prvků")
@@ -758,7 +758,7 @@ Partial Public Class StringRes
                 w.AddResource("DeleteFeatureBlock.ToolTip", "Delete feature block")
                 w.AddResource("DeletePartialFeatureBlock.ToolTip", "Delete partial feature block")
                 w.AddResource("SelectFeatureBlock.ToolTip", "Select feature block")
-                w.AddResource("SelectPartialFeatureBlock.ToolTip", "Select feature block")
+                w.AddResource("SelectPartialFeatureBlock.ToolTip", "Select partial feature block")
 
                 w.AddResource("DeleteAlignmentBlock.ToolTip", "Delete block with alignment")
                 w.AddResource("DeletePartialAlignmentBlock.ToolTip", "Delete block with partial alignment")
