@@ -65,7 +65,7 @@ Namespace Localize
                     'Button Standardteile speichern
                     w.AddResource("Button_NormteileSpeichern.ToolTip", "Uložit standardní díl")
                     'Button Standardteile als Standard speichern
-                    w.AddResource("Button_NormteileSpeichernAlsStandard.ToolTip", "Save standard parts as default")
+                    w.AddResource("Button_NormteileSpeichernAlsStandard.ToolTip", "Uložit standardní díly jako výchozí")
                     'Button Standardteile laden
                     w.AddResource("Button_NormteileLaden.ToolTip", "Otevřít standardní díly")
                     'Button Prüfe alle CSV Elemente nach Standardteilen
