@@ -94,9 +94,10 @@ Public Class ProbedatItem
                     End If
                 Next
             End If
-            ' A parent passed here needs a ConnectDictionary. Its address is inherited only
+            ' A parent passed here may have no ConnectDictionary. Its address is inherited only
             ' when it has connections and an address above 0.
             If ConnectedProbedatItem IsNot Nothing AndAlso
+                ConnectedProbedatItem.ConnectDictionary IsNot Nothing AndAlso
                 ConnectedProbedatItem.ConnectDictionary.Count > 0 AndAlso
                 ConnectedProbedatItem.iConnectionAddress > 0 Then
                 Me.iConnectionAddress = ConnectedProbedatItem.iConnectionAddress

@@ -86,9 +86,10 @@ Public Class Tip
             ' afterwards.
             OffsetZumTaster = New Point
 
-            ' The same address inheritance as in ProbedatItem. The parent needs a
+            ' The same address inheritance as in ProbedatItem. The parent may have no
             ' ConnectDictionary here.
             If ConnectedProbedatItem IsNot Nothing AndAlso
+                ConnectedProbedatItem.ConnectDictionary IsNot Nothing AndAlso
                 ConnectedProbedatItem.ConnectDictionary.Count > 0 AndAlso
                 ConnectedProbedatItem.iConnectionAddress > 0 Then
                 Me.iConnectionAddress = ConnectedProbedatItem.iConnectionAddress
