@@ -34,10 +34,10 @@ Public Class Tip
         Try
             If ListOfLinesPerItem Is Nothing Then Exit Sub
 
-            ' The pattern is one digit, a colon, a space, then letters, digits, '_' or '-'.
-            ' Only the digit directly before the colon is read, so "12: T1" gives Tipnummer 2.
+            ' The pattern is one or more digits, a colon, a space, then letters, digits, '_' or '-'.
+            ' All digits directly before the colon are read, so "12: T1" gives Tipnummer 12.
             ' Without a match Tipnummer stays 0.
-            sPattern = "[0-9][:][ ][A-Z0-9_-]*"
+            sPattern = "[0-9]+[:][ ][A-Z0-9_-]*"
             matchResult = Regex.Match(TipnameInProbeFile, sPattern, RegexOptions.IgnoreCase)
             If matchResult.Success Then
                 Dim sVal As String = matchResult.Value
@@ -58,7 +58,7 @@ Public Class Tip
                     If Flds.Length() = 2 Then
                         _ItemName = Flds(1)
                     End If
-                    Flds = ItemName.Split(" "c)
+                    Flds = If(ItemName, String.Empty).Split(" "c)
                     ' TipName and Type are set only when ItemName splits on single spaces into
                     ' exactly two fields.
                     If Flds.Length = 2 Then
