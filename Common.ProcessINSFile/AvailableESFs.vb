@@ -21,7 +21,7 @@ Public Class AvailableESF
 
 
    Public Overrides Function ToString() As String
-      Return String.Format("{0,} ID = {1}", Me.GetType(), ID)
+      Return String.Format("{0} ID = {1}", Me.GetType(), ID)
    End Function
 
    ''' <summary>
