@@ -756,13 +756,13 @@ Partial Public Class EMSIPlan
                             Case Else
                                 If locEMSIPlanDimensionLOCATION.DimensionComment IsNot Nothing Then
                                     Dim locDIMComment As EMSIPlanComment = locEMSIPlanDimensionLOCATION.DimensionComment
-                                    ' The dimension ID is added to ILabel on the comment
-                                    ' object itself. The object keeps the longer label after
-                                    ' this call.
-                                    If locDIMComment.DimensionID IsNot String.Empty Then locDIMComment.ILabel = locDIMComment.ILabel & " " & locDIMComment.DimensionID
+                                    ' The dimension ID is added to the written label. The
+                                    ' comment object keeps its own label.
+                                    Dim locDIMLabel As String = locDIMComment.ILabel
+                                    If Not String.IsNullOrEmpty(locDIMComment.DimensionID) Then locDIMLabel = locDIMLabel & " " & locDIMComment.DimensionID
                                     ' Unlike the plain COMMENT command, the text is written
                                     ' here without braces.
-                                    Dim locString As String = "COMMENT" & "/" & locDIMComment.Type & "," & locDIMComment.Text & "," & locDIMComment.ILabel
+                                    Dim locString As String = "COMMENT" & "/" & locDIMComment.Type & "," & locDIMComment.Text & "," & locDIMLabel
                                     locString = locString & ";"
                                     locIPWriter.WriteLine("" & locString)
                                     locDIMComment = Nothing
@@ -789,16 +789,19 @@ Partial Public Class EMSIPlan
                                 locIPWriter.WriteLine("")
                                 WriteDistanceToCSVFile(locIPWriter, locEMSIPlanDimensionDISTANCE)
                                 WriteTXTLinesToCSVFile(locIPWriter, locEMSIPlanDimensionDISTANCE.DimensionComment, locEMSIPlanDimensionDISTANCE.Label, HasCSVFileT1CommentLine)
-                                ' An "M" axis is added to the dimension's own list, which
-                                ' keeps the entry after this call. The label is used as the TG
+                                ' An "M" axis is added to the dimension's own list for the TG
+                                ' lines and removed again afterwards. The label is used as the TG
                                 ' number, so it must be numeric.
-                                locEMSIPlanDimensionDISTANCE.DimensionAxisList.Add(New EMSIPlanDimensionAxis("M", locEMSIPlanDimensionDISTANCE.LTol, locEMSIPlanDimensionDISTANCE.UTol))
+                                Dim locMAxis As New EMSIPlanDimensionAxis("M", locEMSIPlanDimensionDISTANCE.UTol, locEMSIPlanDimensionDISTANCE.LTol)
+                                locEMSIPlanDimensionDISTANCE.DimensionAxisList.Add(locMAxis)
                                 WriteTGLinesToCSVFile(locIPWriter, locEMSIPlanDimensionDISTANCE.DimensionAxisList, "DISTANCE", loc_Plan_T1_Comment, CInt(locEMSIPlanDimensionDISTANCE.Label), "")
+                                locEMSIPlanDimensionDISTANCE.DimensionAxisList.Remove(locMAxis)
                             Case Else
                                 If locEMSIPlanDimensionDISTANCE.DimensionComment IsNot Nothing Then
                                     Dim locDIMComment As EMSIPlanComment = locEMSIPlanDimensionDISTANCE.DimensionComment
-                                    If locDIMComment.DimensionID IsNot String.Empty Then locDIMComment.ILabel = locDIMComment.ILabel & " " & locDIMComment.DimensionID
-                                    Dim locString As String = "COMMENT" & "/" & locDIMComment.Type & "," & locDIMComment.Text & "," & locDIMComment.ILabel
+                                    Dim locDIMLabel As String = locDIMComment.ILabel
+                                    If Not String.IsNullOrEmpty(locDIMComment.DimensionID) Then locDIMLabel = locDIMLabel & " " & locDIMComment.DimensionID
+                                    Dim locString As String = "COMMENT" & "/" & locDIMComment.Type & "," & locDIMComment.Text & "," & locDIMLabel
                                     locString = locString & ";"
                                     locIPWriter.WriteLine("" & locString)
                                     locDIMComment = Nothing
