@@ -259,7 +259,7 @@ Partial Public Class EMSIPlan
 
         End Select
       End If
-
+      bRet = True
     Catch ex As Exception
       MessageBox.Show(ex.Message, "WriteFeatureToCSVFile", _
                       MessageBoxButton.OK, MessageBoxImage.Exclamation)
@@ -472,7 +472,7 @@ Partial Public Class EMSIPlan
         ' line must stay in a form that CSV_TOL accepts.
         If Not TG Is Nothing Then TG.TolItems.Add(New ProcessINSFile.CSV_TOL(s, New ProcessINSFile.oCSVSettings()))
       Next
-
+      bRet = True
     Catch ex As Exception
       MessageBox.Show(ex.Message, "WriteTGLinesToCSVFile", _
                       MessageBoxButton.OK, MessageBoxImage.Exclamation)
