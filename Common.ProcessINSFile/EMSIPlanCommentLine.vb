@@ -96,9 +96,9 @@ Partial Public Class EMSIPlan
             Dim oRegex As New Regex(str)
 
             For Each ipc As IPlanCommand In IPCommands
-                If ipc.ILabel IsNot Nothing AndAlso oRegex.Matches(ipc.ILabel).Count = 1 Then
-                    ' Any matching command is cast whatever its type. If the first match is not an
-                    ' IPlanFeature, the cast throws and Nothing is returned.
+                If ipc.ILabel IsNot Nothing AndAlso oRegex.Matches(ipc.ILabel).Count = 1 AndAlso TypeOf ipc Is IPlanFeature Then
+                    ' Only a matching command that is an IPlanFeature is taken, and the first one
+                    ' wins.
                     ipfReturn = CType(ipc, IPlanFeature)
 
                     Exit For
@@ -138,9 +138,8 @@ Partial Public Class EMSIPlan
             Dim oRegex As New Regex(str)
 
             For Each ipc As IPlanCommand In IPCommands
-                ' A command with no label makes Matches throw, which ends the whole search and
-                ' returns Nothing.
-                If oRegex.Matches(ipc.ILabel).Count = 1 AndAlso ipc.IType = ENUM_TYPE.POINT Then
+                ' A command with no label is skipped.
+                If ipc.ILabel IsNot Nothing AndAlso oRegex.Matches(ipc.ILabel).Count = 1 AndAlso ipc.IType = ENUM_TYPE.POINT Then
                     pntReturn = CType(ipc, EMSIPlanFeatPOINT)
                     Exit For
                 End If
@@ -262,6 +261,7 @@ Partial Public Class EMSIPlan
                     For i = alTextLines.Count - 1 To 0 Step -1
                         SW.WriteLine(alTextLines(i))
                     Next
+                    bReturn = True
 
                 End If
 
@@ -271,7 +271,7 @@ Partial Public Class EMSIPlan
             MessageBox.Show(ex.Message, "WriteTXTLinesToCSVFile", MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
 
-        ' This returns False on every path, including after a successful write.
+        ' This returns False unless the lines were written.
         Return bReturn
     End Function
 
