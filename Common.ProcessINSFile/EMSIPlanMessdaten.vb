@@ -253,7 +253,6 @@ Partial Public Class EMSIPlan
                     Exit For
                 End If
             Next
-            i_Features.Add(New EMSIPlanFeature(objMidFeature.Label, "MID", objMidFeature))
 
             rVal = objMidFeature
 
