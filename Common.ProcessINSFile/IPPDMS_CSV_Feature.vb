@@ -464,8 +464,11 @@ Public Class oCSVFileHeader
         Dim reader As New IO.StreamReader(Dateiname)
         Dim XMLObj As oCSVFileHeader
 
-        XMLObj = XMLSerializer.Deserialize(reader)
-        reader.Close()
+        Try
+            XMLObj = XMLSerializer.Deserialize(reader)
+        Finally
+            reader.Close()
+        End Try
 
         Return XMLObj
     End Function
