@@ -14,11 +14,12 @@ Namespace ProcessINSFile
         ''' <param name="Object">Das Objekt zum Serialisieren</param>
         ''' <remarks>Objekte, die serialisiert werden sollen, müssen mit <Serializable()> markiert sein!</remarks>
         Public Shared Sub SerializeToFile(ByVal FileInfo As System.IO.FileInfo, ByVal [Object] As Object)
-            Dim stream As New FileStream(FileInfo.FullName, FileMode.Create)
-            Dim formatter As New Runtime.Serialization.Formatters.Soap.SoapFormatter(Nothing, New StreamingContext(StreamingContextStates.File))
-            formatter.Serialize(stream, [Object])
-            stream.Flush()
-            stream.Close()
+            Using stream As New FileStream(FileInfo.FullName, FileMode.Create)
+                Dim formatter As New Runtime.Serialization.Formatters.Soap.SoapFormatter(Nothing, New StreamingContext(StreamingContextStates.File))
+                formatter.Serialize(stream, [Object])
+                stream.Flush()
+                stream.Close()
+            End Using
         End Sub
 
 
@@ -29,10 +30,12 @@ Namespace ProcessINSFile
         ''' <returns>Ein Objekt</returns>
         ''' <remarks></remarks>
         Public Shared Function DeserializeFromFile(ByVal FileInfo As System.IO.FileInfo) As Object
-            Dim stream As New FileStream(FileInfo.FullName, FileMode.Open)
-            Dim formatter As New Runtime.Serialization.Formatters.Soap.SoapFormatter(Nothing, New StreamingContext(StreamingContextStates.File))
-            Dim result As Object = formatter.Deserialize(stream)
-            stream.Close()
+            Dim result As Object
+            Using stream As New FileStream(FileInfo.FullName, FileMode.Open)
+                Dim formatter As New Runtime.Serialization.Formatters.Soap.SoapFormatter(Nothing, New StreamingContext(StreamingContextStates.File))
+                result = formatter.Deserialize(stream)
+                stream.Close()
+            End Using
             Return result
         End Function
 
@@ -43,10 +46,11 @@ Namespace ProcessINSFile
         ''' <remarks></remarks>
         Public Sub XMLSerialize(ByVal Dateiname As String)
             Dim Serializer As New XmlSerializer(GetType(AudiplanProperties))
-            Dim Writer As New StreamWriter(Dateiname)
-            Serializer.Serialize(Writer, Me)
-            Writer.Flush()
-            Writer.Close()
+            Using Writer As New StreamWriter(Dateiname)
+                Serializer.Serialize(Writer, Me)
+                Writer.Flush()
+                Writer.Close()
+            End Using
         End Sub
 
         ''' <summary>
@@ -57,9 +61,11 @@ Namespace ProcessINSFile
         ''' <remarks></remarks>
         Public Shared Function XmlDeserialize(ByVal Dateiname As String) As AudiplanProperties
             Dim Serializer As New XmlSerializer(GetType(AudiplanProperties))
-            Dim Reader As New StreamReader(Dateiname)
-            Dim Result As AudiplanProperties = CType(Serializer.Deserialize(Reader), AudiplanProperties)
-            Reader.Close()
+            Dim Result As AudiplanProperties
+            Using Reader As New StreamReader(Dateiname)
+                Result = CType(Serializer.Deserialize(Reader), AudiplanProperties)
+                Reader.Close()
+            End Using
             Return Result
         End Function
     End Class
