@@ -31,11 +31,11 @@ Namespace ProcessINSFile
         Protected _sNameAusrichtung As String = "PCS"
         Protected _sRPSKennung As String = "RPS"
         ''' <summary>
-        ''' A new instance starts at 0 here. DefaultValue(5) on Iterationen is what the property
+        ''' A new instance starts at 5 here. DefaultValue(5) on Iterationen is what the property
         ''' grid's Reset applies and what XmlSerializer compares against when deciding whether to
         ''' write it.
         ''' </summary>
-        Protected _iIterationen As Integer
+        Protected _iIterationen As Integer = 5
 
         Protected _dToleranz As Double = 0.02
         Protected _dZielradius As Double = 2.5
