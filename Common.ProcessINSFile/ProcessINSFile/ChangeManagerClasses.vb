@@ -295,8 +295,8 @@ Namespace ProcessINSFile
 
                 ' Centre is written before vector. If TheoCenter or TheoVector was never read,
                 ' Nothing is passed on to PutData.
-                _Cmd.FeatureCommand.PutData(TheoCenter, PCDLRN.FDATA_TYPES.fdtCenter, PCDLRN.FDATA_DATASET.fdsActual, PCDLRN.FDATA_COORDSYS.TECS, idAlignment, 0)
-                _Cmd.FeatureCommand.PutData(TheoVector, PCDLRN.FDATA_TYPES.fdtVector, PCDLRN.FDATA_DATASET.fdsActual, PCDLRN.FDATA_COORDSYS.TECS, idAlignment, 0)
+                _Cmd.FeatureCommand.PutData(TheoCenter, PCDLRN.FDATA_TYPES.fdtCenter, PCDLRN.FDATA_DATASET.fdsNominal, PCDLRN.FDATA_COORDSYS.TECS, idAlignment, 0)
+                _Cmd.FeatureCommand.PutData(TheoVector, PCDLRN.FDATA_TYPES.fdtVector, PCDLRN.FDATA_DATASET.fdsNominal, PCDLRN.FDATA_COORDSYS.TECS, idAlignment, 0)
 
                 blnRetVal = True
             Catch ex As Exception
@@ -483,7 +483,6 @@ Namespace ProcessINSFile
         Public Function UpdateVar1(ByVal THEO_FDATA_DIAMETER As PCDLRN.PointData) As Boolean
             Dim blnRetVal As Boolean = False
             Try
-                blnRetVal = True
                 ' The update case is read once, before the loop, and applies to all commands.
                 Dim _UpdateCase As ENUM_UPDATE_CASE = Me.CM_VWFeatureInPCD.VWFeature.UpdateCase
                 For Each _ChangeManager_FeatCmd As ChangeManager_FeatCmd In Me
@@ -505,6 +504,7 @@ Namespace ProcessINSFile
                     ' Every command is redrawn, whatever the update case and command type.
                     _ChangeManager_FeatCmd.PCDCmd.ReDraw()
                 Next
+                blnRetVal = True
             Catch ex As Exception
                 MessageBox.Show(ex.Message, "ChangeManager_FeatCmds  - UpdateVar1()", MessageBoxButton.OK, MessageBoxImage.Exclamation)
             End Try
@@ -589,7 +589,7 @@ Namespace ProcessINSFile
                             Return resultValue
                         End If
                     Else
-                        Return resultValue
+                        Return String.Empty
                     End If
                     m_line = m_line + 1
                 Loop While (True AndAlso m_line <= 10)
@@ -637,12 +637,14 @@ Namespace ProcessINSFile
             Dim CmtCmd As PCDLRN.Comment
             Try
                 CmtCmd = _PCDCmd.CommentCommand
+                Dim index As Integer = 0
                 For Each _CSVInputLine As String In _CSVInputLines
-                    Dim index As Integer = _CSVInputLines.IndexOf(_CSVInputLine) + 1
+                    index += 1
                     CmtCmd.SetLine(index, SharedStrings.CSVFidesLineIndicator + " " + _CSVInputLine)
                 Next
 
             Catch ex As Exception
+                blnRetval = False
                 MessageBox.Show(ex.Message, "ChangeManager_CommentCmdClass  - UpdateFidesComment()", MessageBoxButton.OK, MessageBoxImage.Exclamation)
             End Try
             Return blnRetval
