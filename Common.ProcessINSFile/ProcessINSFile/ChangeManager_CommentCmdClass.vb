@@ -145,9 +145,9 @@ Namespace ProcessINSFile
             Try
                 Dim ppCmtCmd As Comment = _PCDCmd.CommentCommand
 
-                Dim index As Integer
+                Dim index As Integer = -1
                 For Each cmtLine As String In _CSVInputLines
-                    index = _CSVInputLines.IndexOf(cmtLine)
+                    index += 1
 
                     ' Entry i becomes comment line i + 1 with the indicator and a space in front.
                     ' Lines beyond the list are not cleared.
