@@ -58,6 +58,7 @@ Namespace ProcessINSFile
 
           ' its an Align command
           If TypeOf icmd Is ChangeManager_AlignCmd Then
+            chain_ChangeManager_AlignCmd = Nothing
             Dim startCommand As PCDLRN.Command = PCD_AlignCmd.START_ALIGN
             ' Read the stored second reference before comparing, so the check below sees what PCD
             ' currently holds.
@@ -144,6 +145,7 @@ Namespace ProcessINSFile
 
 
         Next icmd
+        bReturnValue = True
       Catch ex As Exception
         ' An exception ends the walk, so commands after the failing one are neither relinked nor
         ' restored.
