@@ -264,9 +264,9 @@ Namespace ProcessINSFile
 
         'Determine index of the feature_start_command
         Dim feature_S_Index As Integer = CM_PPCmds.IndexOf(PCDCommand_FeatureStartMarker)
-        ' Index 0 is never examined, so a start marker there is not found.
+        ' The search stops below index 0, so index 0 is still examined.
         For STARTMARKER_add_Index As Integer = feature_S_Index To feature_S_Index - 200 Step -1
-          If STARTMARKER_add_Index = 0 Then
+          If STARTMARKER_add_Index < 0 Then
             Exit For
           End If
           If String.Equals(CM_PPCmds(STARTMARKER_add_Index).ID, sCommandID_VWF_S) Then
