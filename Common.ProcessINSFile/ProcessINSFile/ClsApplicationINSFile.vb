@@ -220,9 +220,6 @@ Exit_Function:
                                 If Not tmpICommandWrapper.WFeature.RMeasFeature Is Nothing AndAlso
                                         tmpICommandWrapper.WFeature.RMeasFeature.StartsWith("<") Then
                                     LeadingList.Add(tmpIFeature)
-                                    ' Reversing after the "<" feature is added turns the backward
-                                    ' walk into program order, so that feature comes first.
-                                    LeadingList.Reverse()
                                     Exit Do
                                 End If
                                 LeadingList.Add(tmpIFeature)
@@ -232,6 +229,9 @@ Exit_Function:
                                     Exit Do
                                 End If
                             Loop
+                            ' Reversing turns the backward walk into program order, so the
+                            ' earliest leading feature comes first.
+                            LeadingList.Reverse()
 
                             ' The collection holds the leading features, then this feature. The
                             ' forward walk compares against the last element, so this order
@@ -287,7 +287,7 @@ Exit_Function:
                             ' catch then ends the whole grouping.
                             Dim checkIFeature_ As ICSVFeature = featureList_.Where(Function(x) String.Equals(x.ID, Ifeature_.ID & "_01")).SingleOrDefault()
                             If (checkIFeature_ Is Nothing) Then
-                                Exit For
+                                Continue For
                             End If
                             Dim ToDeleteFirstPoint As Integer = ICSVFeatureList.IndexOf(checkIFeature_)
                             Dim ToDeleteLastPoint As Integer = ICSVFeatureList.IndexOf(Ifeature_)
@@ -528,7 +528,7 @@ Exit_Function:
                 ' the direction. For example "ABCDXLZ" gives type "X", status LEFT_ONLY and
                 ' direction "Z".
                 If Me.CSVFeature.CSVFeatureName.Length <> 7 Then
-                    Stop
+                    System.Diagnostics.Debug.WriteLine("Unexpected feature name length: " & Me.CSVFeature.CSVFeatureName)
                 End If
                 Me.FeatureLRCLetter = Me.CSVFeature.CSVFeatureName.Substring(5, 1)
                 Select Case Me.FeatureLRCLetter
