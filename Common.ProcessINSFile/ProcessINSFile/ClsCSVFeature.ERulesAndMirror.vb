@@ -213,6 +213,7 @@ Partial Public Class ClsCSVFeature
                     ''Do nothing
             End Select
 
+            ProcessTOLItem = True
 
         Catch ex As Exception
             MessageBox.Show(ex.Message, Msg, MessageBoxButton.OK, MessageBoxImage.Exclamation)
@@ -262,6 +263,8 @@ Partial Public Class ClsCSVFeature
                 Z = Z - Sz
 
             End If
+
+            Compute_TARGForTELRILIN_CUT_PT = True
 
         Catch ex As Exception
             MessageBox.Show(ex.Message, "ClsCSVFeature - Compute_TARGForTELRILIN_CUT_PT()", MessageBoxButton.OK, MessageBoxImage.Exclamation)
