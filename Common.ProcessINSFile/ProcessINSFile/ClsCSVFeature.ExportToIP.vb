@@ -35,10 +35,10 @@ Namespace ProcessINSFile
                     sAddExport4RMeas = ",RMEASX(" & sRMEAS_ID & "),RMEASY(" & sRMEAS_ID & "),RMEASZ(" & sRMEAS_ID & ")"
                 End If
                 Dim sVec As String = I & "," & J & "," & K
-                ' Flipped features write the negated unflipped vector. The sign is prefixed as
+                ' Flipped features write the negated unflipped vector. The sign is toggled as
                 ' text, so unflipped 0,0,1 becomes "-0,-0,-1".
                 If Me.IsMarkedForFlipVector Then
-                    sVec = "-" & Me.IUnflipped & ",-" & Me.JUnflipped & ",-" & Me.KUnflipped
+                    sVec = NegateText(CStr(Me.IUnflipped)) & "," & NegateText(CStr(Me.JUnflipped)) & "," & NegateText(CStr(Me.KUnflipped))
                 End If
                 Dim sCommon As String = "," & CSVFeatureName & "," & X & "," & Y & "," & Z & "," & sVec
 
@@ -192,6 +192,12 @@ Namespace ProcessINSFile
                 MessageBox.Show(ex.Message, "ClsCSVFeature - ExportToIP()", MessageBoxButton.OK, MessageBoxImage.Exclamation)
             End Try
             Return returnValue
+        End Function
+
+        Private Shared Function NegateText(ByVal sValue As String) As String
+            sValue = If(sValue, "")
+            If sValue.StartsWith("-", StringComparison.Ordinal) Then Return sValue.Substring(1)
+            Return "-" & sValue
         End Function
 
     End Class
