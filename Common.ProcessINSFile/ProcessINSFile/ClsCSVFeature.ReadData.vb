@@ -38,7 +38,7 @@ Namespace ProcessINSFile
 
                 Dim uriSource As Uri = New Uri("pack://application:,,,/Common.Resources;component/Images/auto_vector_feature.bmp", UriKind.RelativeOrAbsolute)
                 Dim imageSource As BitmapImage = New BitmapImage(uriSource)
-                BitmapImage2Bitmap(imageSource)
+                BitmapImage2Bitmap(imageSource).Dispose()
 
                 Try
                     Dim myImageSourceUri As Uri = New Uri("pack://application:,,,/Common.Resources;component/Images/auto_vector_feature.bmp", UriKind.RelativeOrAbsolute)
@@ -61,7 +61,7 @@ Namespace ProcessINSFile
                         If VerifyIf.IsFeatureWithTorlaRiaName(CSVFeatureName) Then
                             TorlaRiaIDAttributes = New oTorlaRiaIDAttributes(Me)
                         Else
-                            Debugger.Break()
+                            If Debugger.IsAttached Then Debugger.Break()
                         End If
 
                         Select Case vct_vector_type
@@ -98,9 +98,10 @@ Namespace ProcessINSFile
 
                             Case "SLOT_SHEET"
 
-                                ' Any non-empty MP_SQR_HOLE value selects RLO, including "N" as in
-                                ' the sample row below; only a blank cell gives LLO.
-                                If String.IsNullOrEmpty(ImportDictionary("MP_SQR_HOLE")) Then
+                                ' A blank MP_SQR_HOLE cell or "N" as in the sample row below gives
+                                ' LLO; any other value selects RLO.
+                                If String.IsNullOrEmpty(ImportDictionary("MP_SQR_HOLE")) OrElse
+                                    String.Equals(ImportDictionary("MP_SQR_HOLE").Trim(), "N", StringComparison.OrdinalIgnoreCase) Then
                                     CSVFeatureType = "LLO"
                                     PCDFeatureFeatureType = CType(618, OBTYPE)
                                     PCDFeatureBitmapSourceUri = GlobalImageSourceUriClass.auto_roundslot_feature
@@ -428,7 +429,9 @@ Namespace ProcessINSFile
 
                 enc.Frames.Add(BitmapFrame.Create(bitmapImage))
                 enc.Save(outStream)
-                bitmap = New System.Drawing.Bitmap(outStream)
+                Using streamBitmap As New System.Drawing.Bitmap(outStream)
+                    bitmap = New System.Drawing.Bitmap(streamBitmap)
+                End Using
 
             End Using
             Return bitmap
