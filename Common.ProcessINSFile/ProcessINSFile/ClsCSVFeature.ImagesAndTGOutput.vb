@@ -117,7 +117,7 @@ Partial Public Class ClsCSVFeature
                         _csvfeature.PCDFeatureFeatureType = CType(597, PCDLRN.OBTYPE)
                         _csvfeature.PCDFeatureBitmapSourceUri = const_set
                     End If
-                    RetVal = New BitmapImage(auto_circle_feature)
+                    RetVal = New BitmapImage(const_set)
 
                 Case "IPE_Form"
                     If _csvfeature IsNot Nothing Then
@@ -347,6 +347,8 @@ Partial Public Class ClsCSVFeature
                             Case "2"
                                 CurTolOutputName = $"TOL_T_{CSVFeatureName}"
                                 TOLDMISLine &= $"T({CurTolOutputName}) = TOL / PROFP, {curTol.Lower}, {curTol.Upper}"
+                            Case Else
+                                Continue For
                         End Select
                         SW.WriteLine(TOLDMISLine) '                     ' Zeile mit Toleranz-Definitionen
                         OutputString &= $", TA({CurTolOutputName})"
