@@ -95,17 +95,17 @@ Namespace ProcessINSFile
                     IndexInCSVFile = .IndexInCSVFile
 
                     IsMarkedForFlipVector = .IsMarkedForFlipVector
-                    IsMarkedForMirrorButExistsAlreadyInCSVList = Me.IsMarkedForMirrorButExistsAlreadyInCSVList
+                    IsMarkedForMirrorButExistsAlreadyInCSVList = .IsMarkedForMirrorButExistsAlreadyInCSVList
                     IsMarkedForWriteIt = .IsMarkedForWriteIt
 
-                    IsMeasuredAsFeatureInsideAContourPoint = Me.IsMeasuredAsFeatureInsideAContourPoint
-                    IsMirroredAlready = Me.IsMirroredAlready
+                    IsMeasuredAsFeatureInsideAContourPoint = .IsMeasuredAsFeatureInsideAContourPoint
+                    IsMirroredAlready = .IsMirroredAlready
                     IsPresentInCSVMoreThanOnce = .IsPresentInCSVMoreThanOnce
                     IsSetMember = .IsSetMember
                     IsWrittenAs = .IsWrittenAs
 
                     IsSymmetriepunktFeature = .IsSymmetriepunktFeature
-                    IsVectorPointAlreadyPresentInPP = Me.IsVectorPointAlreadyPresentInPP
+                    IsVectorPointAlreadyPresentInPP = .IsVectorPointAlreadyPresentInPP
                     IsWrittenAlready = .IsWrittenAlready
 
                     J = .J
