@@ -156,7 +156,7 @@ Namespace ProcessINSFile
         Get
             ' For this strategy the projection is skipped and the thickness only goes through CDbl
             ' and back to a string. The result is written in the current culture's number format.
-            If VerifyIf.IsVWHoleOnFirstRow(Me.GetMessStrategyName) Then
+            If VerifyIf.IsVWHoleOnFirstRow(Me.GetMessStrategyName) AndAlso Not String.IsNullOrEmpty(Me.Thick) Then
                 Return CStr(CDbl(Me.Thick))
             ElseIf String.IsNullOrEmpty(Me.I2) OrElse String.IsNullOrEmpty(Me.J2) OrElse String.IsNullOrEmpty(Me.K2) Then
                 Return Me.Thick
@@ -541,7 +541,7 @@ Namespace ProcessINSFile
                 Dim Endcmdwrapper As New ClsCommandWrapper(UidCmdWrapper.WFeature.FindFeatureLocationEndDimensionCommand, Nothing)
                 Return {UidCmdWrapper, Endcmdwrapper}
             Else
-                Stop
+                Return Nothing
             End If
         Catch ex As Exception
             MessageBox.Show(ex.Message, ProcedureName, MessageBoxButton.OK, MessageBoxImage.Warning)
