@@ -831,6 +831,7 @@ Namespace ProcessINSFile
     ''' Offset commands written into the program are tracked here so they can be related to this
     ''' feature. The list is not created here.
     ''' </summary>
+    <NonSerialized()>
     <DebuggerBrowsable(DebuggerBrowsableState.Never)>
     Private _TransOffset_List As List(Of PCDLRN.Command)
 
@@ -852,6 +853,7 @@ Namespace ProcessINSFile
     ''' Recall alignment command and ID are stored side by side. The ID is text that stays readable
     ''' without the command object.
     ''' </summary>
+    <NonSerialized()>
     <DebuggerBrowsable(DebuggerBrowsableState.Never)>
     Protected _RecallAlignmentCommand As PCDLRN.Command
 
@@ -939,6 +941,7 @@ Namespace ProcessINSFile
     ''' <summary>
     ''' Required by INotifyPropertyChanged so bound views can refresh when a property value changes.
     ''' </summary>
+    <NonSerialized()>
     Public Event PropertyChanged As PropertyChangedEventHandler Implements INotifyPropertyChanged.PropertyChanged
 
   End Class
