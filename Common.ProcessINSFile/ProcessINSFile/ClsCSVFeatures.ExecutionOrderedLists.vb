@@ -808,10 +808,10 @@ Namespace ProcessINSFile
 
 
                     dt = Date.Now
-                    ' The Try wraps the whole loop, so the first exception stops the mirroring of
-                    ' the remaining items. Processing continues after the message.
-                    Try
-                        For Each locCSVFeatureOrOperation As ICSVFeature In locAllCSVFeaturesAndOperationsInExecutionOrderClone
+                    ' Each item has its own Try, so an exception stops the mirroring of that item
+                    ' only. Processing continues after the message.
+                    For Each locCSVFeatureOrOperation As ICSVFeature In locAllCSVFeaturesAndOperationsInExecutionOrderClone
+                        Try
                             Dim locClsCSV_OPR As CSV_OPR = TryCast(locCSVFeatureOrOperation, CSV_OPR)
                             If locClsCSV_OPR IsNot Nothing Then
                                 ' ------------------ TOLERANCE AND TEXT ---------------------------------------
@@ -894,10 +894,10 @@ Namespace ProcessINSFile
                                     End If
                                 End If
                             End If
-                        Next
-                    Catch ex As Exception
-                        MessageBox.Show(ex.Message, "Toleranz- und Textfelder umkehren", MessageBoxButton.OK, MessageBoxImage.Exclamation)
-                    End Try
+                        Catch ex As Exception
+                            MessageBox.Show(ex.Message, "Toleranz- und Textfelder umkehren", MessageBoxButton.OK, MessageBoxImage.Exclamation)
+                        End Try
+                    Next
                     dtEnd = Date.Now    ' For get the end time.
 
                     ts = dtEnd - dt
@@ -1078,7 +1078,7 @@ Namespace ProcessINSFile
                     If locClsCSV_OPR IsNot Nothing Then
                         If locClsCSV_OPR.IsBerechnungsElement = False Then
                             For Each locFeature As ClsCSVFeature In locClsCSV_OPR.FeatureInExecutionOrder
-                                If locFeature.IsMeasuredAsFeatureInsideAContourPoint Then
+                                If locFeature IsNot Nothing AndAlso locFeature.IsMeasuredAsFeatureInsideAContourPoint Then
                                     locFeature.OPR = locClsCSV_OPR
                                 End If
                             Next
@@ -1270,6 +1270,7 @@ Namespace ProcessINSFile
                                                 If CurrentSet.OperationsOrFeatures.Count <> 0 Then
                                                     locNew_AllCSVFeaturesAndOperationsInExecutionOrderOrderedBySets_ICSVFeatures.Add(CurrentSet)
                                                     CurrentSet = New CSV_SET
+                                                    CurrentSetID = String.Empty
                                                     containsMemberOfSet = True
                                                 End If
                                             End If
@@ -1326,6 +1327,7 @@ Namespace ProcessINSFile
                                 If CurrentSet.OperationsOrFeatures.Count <> 0 Then
                                     locNew_AllCSVFeaturesAndOperationsInExecutionOrderOrderedBySets_ICSVFeatures.Add(CurrentSet)
                                     CurrentSet = New CSV_SET
+                                    CurrentSetID = String.Empty
                                 End If
                             End If
                             locNew_AllCSVFeaturesAndOperationsInExecutionOrderOrderedBySets_ICSVFeatures.Add(locClsCSVFeatureItem)
