@@ -645,9 +645,9 @@ Public Class ClsEinlesenZeile
             If s.Length > 1 Then
                 _CSVFeature.CSVFeatureName = s(1)
                 _CSVFeature.LanromexIDAttributes = New ClsLanromexIDAttributes(_CSVFeature)
-                ' Only 12-character names yield a measuring task and check direction, taken from
+                ' Only 7- or 12-character names yield a measuring task and check direction, taken from
                 ' the 6th and 7th characters. For example, "ABCDEFGHIJKL" gives F and G.
-                If _CSVFeature.CSVFeatureName.Length = 12 Then
+                If _CSVFeature.CSVFeatureName.Length = 12 OrElse _CSVFeature.CSVFeatureName.Length = 7 Then
                     _CSVFeature.MeasuringTask = _CSVFeature.CSVFeatureName.Substring(5, 1)
                     _CSVFeature.DirectionOfCheck = _CSVFeature.CSVFeatureName.Substring(6, 1)
                 Else
