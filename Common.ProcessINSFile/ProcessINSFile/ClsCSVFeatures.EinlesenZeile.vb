@@ -451,7 +451,7 @@ Ende:
 							Dim s = CSV(4 + ii - 1)
 							Select Case curOPR.OperationType
 								Case "TELRILIN_PROFILE", "TELRILIN_POS_SQUARE"
-									s = CSV(4 + ii)
+									s = If(CSV.Length >= 5 + ii, CSV(4 + ii), String.Empty)
 							End Select
 							If Not String.IsNullOrEmpty(s) Then
 								Select Case CSVSettings.Firma
