@@ -174,8 +174,8 @@ Namespace ProcessINSFile
                                 Dim CSVCommand As String
                                 ' Two splits on purpose. sCSVRowOUT is trimmed to find the command
                                 ' word. strArrIN keeps the original spacing, so rejoined lines
-                                ' keep their column layout. The string comparisons below run on
-                                ' the untrimmed fields, so a padded "DIST" will not match.
+                                ' keep their column layout. The operation checks below use the
+                                ' trimmed fields.
                                 Dim sCSVRowOUT() As String = CSVLine.Split(","c)
                                 Dim strArrIN() As String = CSVLine.Split(","c)
                                 Dim cmdIndex As Integer
@@ -217,11 +217,11 @@ Namespace ProcessINSFile
 
                                         If Einlesen_OPRZeile(Loc_Ord, CSVSettings) = True Then
                                             'if it is a Dowel Pitch-Up Confirm the X-Value has to be changed
-                                            If (strArrIN.Length = 6 AndAlso String.Equals(strArrIN(2), "DIST") AndAlso String.Equals(strArrIN(3), "2")) OrElse
-                                               (strArrIN.Length = 7 AndAlso String.Equals(strArrIN(2), "PITCH3") AndAlso String.Equals(strArrIN(3), "3")) OrElse
-                                               (strArrIN.Length = 8 AndAlso String.Equals(strArrIN(2), "PITCH4") AndAlso String.Equals(strArrIN(3), "4")) Then
+                                            If (sCSVRowOUT.Length = 6 AndAlso String.Equals(sCSVRowOUT(2), "DIST") AndAlso String.Equals(sCSVRowOUT(3), "2")) OrElse
+                                               (sCSVRowOUT.Length = 7 AndAlso String.Equals(sCSVRowOUT(2), "PITCH3") AndAlso String.Equals(sCSVRowOUT(3), "3")) OrElse
+                                               (sCSVRowOUT.Length = 8 AndAlso String.Equals(sCSVRowOUT(2), "PITCH4") AndAlso String.Equals(sCSVRowOUT(3), "4")) Then
 
-                                                Select Case strArrIN(1).Substring(strArrIN(1).Length - 3, 3)
+                                                Select Case sCSVRowOUT(1).Substring(sCSVRowOUT(1).Length - 3, 3)
 
                                                     Case "SYM"
                                                         'find pitch-value in Line nor now we have to change the pich-name because of the layout in s7
@@ -236,12 +236,11 @@ Namespace ProcessINSFile
                                                         If (EinFlag1.StartsWith("L") And EinFlag2.StartsWith("R")) OrElse (EinFlag1.StartsWith("R") And EinFlag2.StartsWith("L")) Then
                                                             List_WithAlsoTheMirroredFeatures.Add(CSVLine)
                                                         Else
-                                                            ' The second condition compares EinFlag1 with
-                                                            ' itself, so only the R prefix decides. Only field 5
+                                                            ' Both references must start with R. Only field 5
                                                             ' gets the L prefix; for example "R12" becomes
                                                             ' "L12". The renamed line replaces the original line
                                                             ' rather than following it.
-                                                            If (EinFlag1.StartsWith("R") AndAlso String.Equals(EinFlag1, EinFlag1)) Then
+                                                            If (EinFlag1.StartsWith("R") AndAlso EinFlag2.StartsWith("R")) Then
                                                                 Dim newFeaturName As String = "L" + strArrIN(5).Substring(1, strArrIN(5).Length - 1)
                                                                 strArrIN(5) = newFeaturName
                                                                 Dim NewCSVLine As String = String.Join(",", strArrIN)
