@@ -78,7 +78,8 @@ Namespace ProcessINSFile
                                 ' C. The chain becomes C, B, and the output receives C, B, A.
                                 NewListToInsert.Insert(0, NewFeatureToInsert)
 
-                                strMeasureRefValue = NewFeatureToInsert.GetCSVFeature().GetTELRILIN_MEASURE_REF()
+                                Dim NextCSVFeature As ClsCSVFeature = NewFeatureToInsert.GetCSVFeature()
+                                strMeasureRefValue = If(NextCSVFeature IsNot Nothing, NextCSVFeature.GetTELRILIN_MEASURE_REF(), String.Empty)
                             Else
                                 Exit Do
                             End If
@@ -266,16 +267,13 @@ Namespace ProcessINSFile
 
                                     If FoundCSVFeature.IppDmsFeature.DependentIppFeatureInExecOrderDictionary IsNot Nothing Then
                                         For Each item As KeyValuePair(Of String, IPE) In FoundCSVFeature.IppDmsFeature.DependentIppFeatureInExecOrderDictionary
-                                            _MainIppDmsFeature.DependentIppFeatureInExecOrderDictionary.Add(item.Key, item.Value)
+                                            _MainIppDmsFeature.DependentIppFeatureInExecOrderDictionary(item.Key) = item.Value
                                         Next
-                                        FoundCSVFeature.IppDmsFeature.DependentIppFeatureInExecOrderDictionary.Add(id, FoundCSVFeature.IppDmsFeature)
+                                        FoundCSVFeature.IppDmsFeature.DependentIppFeatureInExecOrderDictionary(id) = FoundCSVFeature.IppDmsFeature
                                     End If
-                                    ' Dictionary.Add throws if the same uuid is recorded twice for
-                                    ' this feature, for example when two operands refer to one
-                                    ' element. The handler below then shows the message, the
-                                    ' remaining operands are not processed, and this feature is
-                                    ' not appended at this level.
-                                    MainIppDmsFeature.DependentIppFeatureInExecOrderDictionary.Add(id, FoundCSVFeature.IppDmsFeature)
+                                    ' A uuid is recorded once per feature, even when several
+                                    ' operands or features refer to one element.
+                                    MainIppDmsFeature.DependentIppFeatureInExecOrderDictionary(id) = FoundCSVFeature.IppDmsFeature
                                 End If
                             Next
 
@@ -616,13 +614,13 @@ Namespace ProcessINSFile
                 If CSVFeature Is Nothing Then
                     CSVFeature = FindCSVFeatureOrOPRByName(CSVFeat.CSVFeatureName, locAllCSVFeaturesAndOperationsInExecutionOrder)
                     If CSVFeature IsNot Nothing Then
+                        ' The entry found in the full list is added, not CSVFeat itself.
+                        locListOfFeaturesAndOPRinPPOrder.Add(CSVFeature)
+                        CSVFeature.IsWrittenAlready = True
                         Dim SymFeature As ClsCSVFeature = TryCast(CSVFeature, ClsCSVFeature)
                         If (SymFeature IsNot Nothing) AndAlso (SymFeature.IsSymmetriepunktFeature = True) Then
                             Add_SYMFeatureToSortedListRecursive(locListOfFeaturesAndOPRinPPOrder, locAllCSVFeaturesAndOperationsInExecutionOrder, CSVFeature)
                         End If
-                        ' The entry found in the full list is added, not CSVFeat itself.
-                        locListOfFeaturesAndOPRinPPOrder.Add(CSVFeature)
-                        CSVFeature.IsWrittenAlready = True
                     End If
                 End If
 
