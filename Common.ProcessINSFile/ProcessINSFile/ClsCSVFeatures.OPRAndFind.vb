@@ -38,9 +38,9 @@ Namespace ProcessINSFile
                             Dim InstancePair = instance_OPR.CSVFeature.MST.FindParamPairByRolename("TELRILIN_MEASURE_REF")
                             If InstancePair IsNot Nothing Then
                                 InstancePair.ParamValue = Get_MirroredFeatureID(CorrectValue)
-                                ' Replace swaps every occurrence of the old ID in the input line,
-                                ' not only the measure-reference parameter.
-                                Dim newCSVInputLine = instance_OPR.CSVFeature.MST.CSVInputLine.Replace(CorrectValue, InstancePair.ParamValue)
+                                ' Only whole occurrences of the old ID in the input line are swapped,
+                                ' not those inside a longer name.
+                                Dim newCSVInputLine = Regex.Replace(instance_OPR.CSVFeature.MST.CSVInputLine, "(?<!\w)" & Regex.Escape(CorrectValue) & "(?!\w)", Function(m) InstancePair.ParamValue)
                                 instance_OPR.CSVFeature.MST.CSVInputLine = newCSVInputLine
                                 instance_OPR.CSVFeature.MST.IsMirroredAlready = True
                             End If
