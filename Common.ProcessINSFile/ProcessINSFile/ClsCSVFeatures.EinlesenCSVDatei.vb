@@ -36,11 +36,11 @@ Partial Public Class ClsCSVFeatures
                 Case "PT"
                     If CSVSettings.Firma = ENUM_COMPANIES.IXVIVAN Then
                         Select Case True
-                            ' Both Substring calls need a name of at least 3 characters. A shorter
-                            ' name throws, and the Catch below reports it in a message box. A IXVIVAN
+                            ' A name shorter than 3 characters matches neither suffix and falls
+                            ' through to Case Else. A IXVIVAN
                             ' point whose name ends in "PIT" or "SYM" becomes a dimension location
                             ' rather than a measured point.
-                            Case curCSVFeature.CSVFeatureName.Substring(curCSVFeature.CSVFeatureName.Length - 3, 3) = "PIT", curCSVFeature.CSVFeatureName.Substring(curCSVFeature.CSVFeatureName.Length - 3, 3) = "SYM"
+                            Case curCSVFeature.CSVFeatureName.EndsWith("PIT", StringComparison.Ordinal), curCSVFeature.CSVFeatureName.EndsWith("SYM", StringComparison.Ordinal)
                                 ' Exit Sub returns at once. The company-specific override further
                                 ' down does not include IXVIVAN in any case.
                                 curCSVFeature.PCDFeatureFeatureType = OBTYPE.DIMENSION_POINT
@@ -197,7 +197,7 @@ Partial Public Class ClsCSVFeatures
         Dim myFileStream As FileStream
         myFileStream = New FileStream(sFile, FileMode.Open, FileAccess.Read)
 
-        Dim srReader As New StreamReader(myFileStream)
+        Dim srReader As New StreamReader(myFileStream, Encoding.Default)
 
         'Datei öffnen oder neu anlegen
 
@@ -213,8 +213,8 @@ Partial Public Class ClsCSVFeatures
 
         End Try
         OutStream = New FileStream(sFileTemp, FileMode.CreateNew, FileAccess.Write)
-        ' StreamWriter writes UTF-8, so the cleaned file may differ in encoding from the input.
-        Dim MyStreamWriter As New StreamWriter(OutStream)
+        ' StreamWriter writes the system ANSI code page, the same encoding the importer reads.
+        Dim MyStreamWriter As New StreamWriter(OutStream, Encoding.Default)
         'mit OutStream weiterarbeiten
         'einmal die CSV-Datei neu schreiben
 
