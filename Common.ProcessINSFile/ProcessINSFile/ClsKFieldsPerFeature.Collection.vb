@@ -156,6 +156,7 @@ Namespace ProcessINSFile
                     Dim oKFieldsPerAxis As New ClsKFieldsPerAxis(sLine, _CSVFeature, iCounter)
                     Me.Add(oKFieldsPerAxis)
                 Next
+                CreateInstanceFromInputString = True
 
             Catch ex As Exception
                 MessageBox.Show(ex.Message, sFullMethodName, MessageBoxButton.OK, MessageBoxImage.Exclamation)
@@ -199,6 +200,7 @@ Namespace ProcessINSFile
                                     aAssignedToAxis = {"3", "1"} 'comments and meanwhile diameter
                                 Case Else
                                     MessageBox.Show("Unsupported Axis Letter: " & oK.AssignedToAxis, "oKFieldsPerFeature - FindByAxisLetter()", MessageBoxButton.OK, MessageBoxImage.Exclamation)
+                                    aAssignedToAxis = New String() {}
                             End Select
 
                             'assign Lanromex-Ax-N to array
@@ -340,6 +342,8 @@ Namespace ProcessINSFile
 
                             Me.Add(_KFieldsPerAxisCollection(R))
                         End If
+                    Else
+                        _KFieldsPerAxisCollection.Add(Nothing)
                     End If
 
                 Next
