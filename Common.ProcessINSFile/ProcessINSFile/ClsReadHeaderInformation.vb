@@ -190,6 +190,7 @@ Namespace ProcessINSFile
         Next LineNr
 
       Catch ex As Exception
+        ValidPlan = False
         MessageBox.Show(ex.Message, FunctionName, MessageBoxButton.OK, MessageBoxImage.Exclamation)
       End Try
 
