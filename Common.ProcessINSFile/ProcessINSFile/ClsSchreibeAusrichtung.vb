@@ -52,7 +52,9 @@ Public Class ClsSchreibeAusrichtung
         Try
 
             'Referenzmessungsfeature für die Ausrichtung einfügen
-            Call Me.IntoRmeasFeature(CmdToInsertAt, RmeasID)
+            If Me.IntoRmeasFeature(CmdToInsertAt, RmeasID) Is Nothing Then
+                Return Nothing
+            End If
 
             'Das  Referenzmessungsfeature ermitteln (Achtung: kann nicht einfach mit Me.CSVFeature.paraent.paraent ermittelt werden,
             'da bei den neuen Kopierbefehlen zwar ganz am Ende ein Rmeas eingefügt wird, jedoch zuerst alle Gruppen ausgerichtet werden)
@@ -68,7 +70,9 @@ Public Class ClsSchreibeAusrichtung
             End If
 
             'Transformationsoffset schreiben
-            Me.TransOffsetIntoCSVFeature(CmdToInsertAt, CSVFeatureRmeas)
+            If Me.TransOffsetIntoCSVFeature(CmdToInsertAt, CSVFeatureRmeas) Is Nothing Then
+                Return Nothing
+            End If
 
             ' CmdToInsertAt now points at the return command of the offset block.
             CmdWrapper = New ClsCommandWrapper(CmdToInsertAt, Nothing)      ' NextCommand wurde in TransOffsetIntoCSVFeature verändert
