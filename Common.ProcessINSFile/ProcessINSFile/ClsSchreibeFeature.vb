@@ -229,9 +229,9 @@ Namespace ProcessINSFile
             pFeature.PutData(New Point(CSVFeature.dVar1, 0, 0).ToPCDPointData, FDATA_TYPES.FDT_DIA, FDATA_DATASET.POINT_NOM, FDATA_COORDSYS.COORDSYS_MESS)
             pFeature.Evaluate(EVALUATION_TYPES.REEVAL_TYPE)
             cmdInsPoint.SetToggleString(4, ENUM_FIELD_TYPES.FELD_TOGGLE_NOM_BESTIMMUNG, 0)
-          ' Only PUNKT_SLOT is handled here. PUNKT_STEG gets no diameter, length or type-specific
-          ' toggle in this method.
-          Case OBTYPE.PUNKT_SLOT
+          ' PUNKT_SLOT and PUNKT_STEG both get diameter, length and a type-specific toggle in this
+          ' method.
+          Case OBTYPE.PUNKT_SLOT, OBTYPE.PUNKT_STEG
             ' ProtoKosinusVektor vorhanden - Rest wird systemgerechnet
             pFeature.PutData(CSVFeature.MathAttibutesMTA.FeatureOrientVektorCAD.ToPCDPointData, FDATA_TYPES.VECTOR_KOSINUSVEKTOR_IJK, FDATA_DATASET.POINT_NOM, FDATA_COORDSYS.COORDSYS_MESS)
             Dim ptDia As New Point(CSVFeature.dVar1, 0, 0)
@@ -239,7 +239,12 @@ Namespace ProcessINSFile
             pFeature.PutData(ptDia.ToPCDPointData, FDATA_TYPES.FDT_DIA, FDATA_DATASET.POINT_NOM, FDATA_COORDSYS.COORDSYS_MESS)
             pFeature.PutData(ptLength.ToPCDPointData, FDATA_TYPES.FDT_LENGTH, FDATA_DATASET.POINT_NOM, FDATA_COORDSYS.COORDSYS_MESS)
             pFeature.Evaluate(EVALUATION_TYPES.REEVAL_TYPE)
-            cmdInsPoint.SetToggleString(7, ENUM_FIELD_TYPES.FELD_TOGGLE_NOM_BESTIMMUNG, 0)
+            Select Case CSVFeature.PCDFeatureFeatureType
+              Case OBTYPE.PUNKT_SLOT
+                cmdInsPoint.SetToggleString(7, ENUM_FIELD_TYPES.FELD_TOGGLE_NOM_BESTIMMUNG, 0)
+              Case OBTYPE.PUNKT_STEG
+                cmdInsPoint.SetToggleString(8, ENUM_FIELD_TYPES.FELD_TOGGLE_NOM_BESTIMMUNG, 0)
+            End Select
         End Select
         cmdInsPoint.SetToggleString(1, ENUM_FIELD_TYPES.FELD_TOGGLE_SIMULTAN, 0)
         cmdInsPoint.SetToggleString(1, ENUM_FIELD_TYPES.FELD_TOGGLE_NOMTOL, 0)
