@@ -61,6 +61,7 @@ Namespace ProcessINSFile
                     Me.wStartGroup.Uid.FindCommandAndPositionCursorBehindIt().ReDraw()
 
                     CmdToInsertAt = Me.wEndGroup.Uid.FindCommandAndPositionCursorBehindIt()
+                    bReturn = True
 
                 End With
 
