@@ -108,6 +108,7 @@ Namespace ProcessINSFile
                                         Cmd.Marked = True
                                         Cmd.SetToggleString(1, PCDLRN.ENUM_FIELD_TYPES._FT_LEARN_SKIP_POS_3_1, 0)
                                         Cmd.ReDraw()
+                                        uidRmeas = New ClsUID(Cmd)
 
                                 End Select
 
@@ -433,11 +434,14 @@ Namespace ProcessINSFile
                 Cmd = uidGroupEnd.FindCommandAndPositionCursorBehindIt
                 ' The caller continues behind the group end.
                 CmdToInsertAt = Cmd
+                blnGroupsInserted = True
 
             Catch ex As Exception
                 Dim strInfo As String = String.Format("{0} - {1}", ConstClassName, "SchreibeGruppe")
                 MessageBox.Show(ex.Message, strInfo, MessageBoxButton.OK, MessageBoxImage.Exclamation)
             End Try
+
+            Return blnGroupsInserted
 
         End Function
 
