@@ -55,7 +55,6 @@ Namespace ProcessINSFile
                     Else    ' Standard PCD-Ausgabe (older Sripts)
                         .InsertionPointAfter(cmd)
 
-                        Stop
                     End If
 
                     Dim PCdPart As PCDLRN.Part = TryCast(CSVFeature.Parent, PCDLRN.Part)
