@@ -434,7 +434,7 @@ Namespace ProcessINSFile
             sTG = sTG & "," & toleranceBase & "_P"
             listVWTolerances.Add("TOL,TOL" & iTG & "_P,2," & LocVWFeature.DimAxis_RT.LoTol.ToString("F3") & "," & LocVWFeature.DimAxis_RT.UpTol.ToString("F3") & ",,," & oneIfActive(3))
 
-          ElseIf VerifyIf.IsVA(LocVWFeature.MP) Then
+          ElseIf VerifyIf.IsVA(LocVWFeature.ID) Then
             '//Write DistanceVA
             sTG = sTG & "," & toleranceBase & "_E"
             listVWTolerances.Add("TOL,TOL" & iTG & "_E,4," & LocVWFeature.DimAxis_D.LoTol.ToString("F3") & "," & LocVWFeature.DimAxis_D.UpTol.ToString("F3") & ",,," & oneIfActive(3))
@@ -467,6 +467,7 @@ Namespace ProcessINSFile
 
         'add. Blank Line to CSVFile
         SW.WriteLine(String.Empty)
+        bReturn = True
 
 
       Catch ex As Exception
