@@ -169,6 +169,7 @@ Partial Public Class ClsVWFeature
 
             Dim bIsSkip As Boolean = Read_BooleanValueFromTKCommand(curCmd.GetToolkitData(sDP + "Skip"))
             Dim curVW As ClsVWFeature = Read_VWFeature(sDP, curCmd)
+            If curVW Is Nothing Then Return Nothing
 
             ' An empty sDP reads relative-measure references from the command. DP1 takes its
             ' parent's references, and other points keep their defaults. For DP1 with no Parent,
@@ -253,7 +254,7 @@ Partial Public Class ClsVWFeature
         Try
 
             retVal = ClsVWFeature.CreateFromCSVFeature(curCSV)
-            retVal.Parent = Parent
+            If Not retVal Is Nothing Then retVal.Parent = Parent
 
         Catch ex As Exception
             Windows.MessageBox.Show(ex.Message, "Create_FromCSVFeature", Windows.MessageBoxButton.OK, Windows.MessageBoxImage.Exclamation)
