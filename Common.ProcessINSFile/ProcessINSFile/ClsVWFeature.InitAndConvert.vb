@@ -42,7 +42,7 @@ Namespace ProcessINSFile
             ' -- Declarations
 
             Dim bReturn As Boolean = False
-            Dim sMethodName As String = String.Format("{0} - {1}", ConstClassName, bReturn)
+            Dim sMethodName As String = String.Format("{0} - {1}", ConstClassName, "InitializeProperties")
 
             ' -- Coding
 
@@ -75,6 +75,7 @@ Namespace ProcessINSFile
                 _DimAxis_D = New oTol
                 _DimAxis_L = New oTol
                 _UID = New Common.PCDWrapper.ClsUID()
+                bReturn = True
             Catch ex As Exception
                 MessageBox.Show(ex.Message, sMethodName, MessageBoxButton.OK, MessageBoxImage.Exclamation)
             End Try
@@ -366,9 +367,8 @@ Namespace ProcessINSFile
                                     LOC_DIM = LocationDimension
                                     Exit For
                                 End If
-                                If LocationDimension.DIMENSION_START_LOCATION.ID.Contains(Me.ID) Then
+                                If LOC_DIM Is Nothing AndAlso LocationDimension.DIMENSION_START_LOCATION.ID.Contains(Me.ID) Then
                                     LOC_DIM = LocationDimension
-                                    Exit For
                                 End If
                             Next
                             If LOC_DIM IsNot Nothing Then
