@@ -327,6 +327,7 @@ Namespace ProcessINSFile
                 Me.T1 = T1
                 Me.T2 = T2
                 Me.T3 = T3
+                ret = True
             Catch ex As Exception
 
             End Try
