@@ -36,7 +36,7 @@ Namespace ProcessINSFile
                                                        ByVal UpdateCase As ENUM_UPDATE_CASE) As Boolean
             Dim ConstFunctionREturnValueOnError As Boolean = False
             ' Used only as the caption of the error box in the Catch block.
-            Dim FunctionReturnValue As String = String.Format("{0} - {1}()", ConstClassName, ConstFunctionREturnValueOnError)
+            Dim FunctionReturnValue As String = String.Format("{0} - {1}()", ConstClassName, "Read_VWFeatureFromIsFeatureCmd")
 
             Try
 
@@ -59,7 +59,7 @@ Namespace ProcessINSFile
                     tmpCommand.Uid.FindCommandAndPositionCursorBehindIt()
 
                     ' These scratch wrappers live for this call only and are released at the end
-                    ' of the non-Fides path.
+                    ' of every path.
                     Dim i_TheoIJK_ReadFormFeature_AlignFeat As New ClsPCDPointDataWrapper
                     Dim i_TargXYZ_ReadFormFeature_AlignFeat As New ClsPCDPointDataWrapper
                     Dim i_TargXYZ_ReadFormFeature_GeomFeat As New ClsPCDPointDataWrapper
@@ -68,6 +68,7 @@ Namespace ProcessINSFile
                     Dim i_RprtIJK_ReadFormFeature_GeomFeat As New ClsPCDPointDataWrapper
                     Dim i_SlotVectorTheo As New ClsPCDPointDataWrapper
                     Dim i_SlotVectorTarg As New ClsPCDPointDataWrapper
+                    Try
 
                     Dim P As PCDLRN.PartProgram
                     P = CmdS.Parent
@@ -324,7 +325,7 @@ Namespace ProcessINSFile
                             VW_Feature.WPCDFeatCmd.GetData(i_TheoIJK_ReadFormFeature_AlignFeat, CType(2002, PCDLRN.FDATA_TYPES), CType(2, PCDLRN.FDATA_DATASET), CType(5, PCDLRN.FDATA_COORDSYS),
                                                   "", CType(0, PCDLRN.ENUM_PLANE_TYPE))
                             VW_Feature.WPCDFeatCmd.GetData(i_TargXYZ_ReadFormFeature_AlignFeat, CType(2002, PCDLRN.FDATA_TYPES), CType(27, PCDLRN.FDATA_DATASET),
-                                                  CType(13, PCDLRN.FDATA_COORDSYS), "", CType(0, PCDLRN.ENUM_PLANE_TYPE))
+                                                  CType(5, PCDLRN.FDATA_COORDSYS), "", CType(0, PCDLRN.ENUM_PLANE_TYPE))
 
                             VW_Feature.WPCDFeatCmd.GetData(i_RprtIJK_ReadFormFeature, CType(36, PCDLRN.FDATA_TYPES), CType(2, PCDLRN.FDATA_DATASET), CType(5, PCDLRN.FDATA_COORDSYS), "",
                                                   CType(0, PCDLRN.ENUM_PLANE_TYPE))
@@ -398,7 +399,7 @@ Namespace ProcessINSFile
                                 VW_Feature.WPCDFeatCmd.GetData(i_TheoIJK_ReadFormFeature_AlignFeat, CType(2002, PCDLRN.FDATA_TYPES), CType(2, PCDLRN.FDATA_DATASET), CType(5, PCDLRN.FDATA_COORDSYS),
                                                      "", CType(0, PCDLRN.ENUM_PLANE_TYPE))
                                 VW_Feature.WPCDFeatCmd.GetData(i_TargXYZ_ReadFormFeature_AlignFeat, CType(2002, PCDLRN.FDATA_TYPES), CType(27, PCDLRN.FDATA_DATASET),
-                                                     CType(13, PCDLRN.FDATA_COORDSYS), "", CType(0, PCDLRN.ENUM_PLANE_TYPE))
+                                                     CType(5, PCDLRN.FDATA_COORDSYS), "", CType(0, PCDLRN.ENUM_PLANE_TYPE))
 
                                 VW_Feature.WPCDFeatCmd.GetData(i_RprtIJK_ReadFormFeature, CType(36, PCDLRN.FDATA_TYPES), CType(2, PCDLRN.FDATA_DATASET), CType(5, PCDLRN.FDATA_COORDSYS), "",
                                                      CType(0, PCDLRN.ENUM_PLANE_TYPE))
@@ -488,6 +489,7 @@ Namespace ProcessINSFile
                         End Select
                     End If
 
+                    Finally
                     ' Only the locally created wrappers are released, after the last read. The
                     ' ByRef wrappers belong to the caller and are not released here.
                     i_TheoIJK_ReadFormFeature_AlignFeat.FinalReleasePointDataComObject()
@@ -498,6 +500,7 @@ Namespace ProcessINSFile
                     i_RprtIJK_ReadFormFeature_GeomFeat.FinalReleasePointDataComObject()
                     i_SlotVectorTheo.FinalReleasePointDataComObject()
                     i_SlotVectorTarg.FinalReleasePointDataComObject()
+                    End Try
                 End If
             Catch ex As Exception
                 ' Exceptions are shown in a modal box and swallowed, and the method returns False.
