@@ -241,10 +241,8 @@ Public Class ClsVWStandardPart
     Public Function Write_VWStandardPartFeature(ByRef cmd As PCDLRN.Command) As Boolean
         Write_VWStandardPartFeature = False
         Try
-            ' True means only that the overload raised no exception. Its own return value is not
-            ' checked.
-            Write_VWStandardPartFeature(cmd, New ClsCSVFeature)
-            Write_VWStandardPartFeature = True
+            ' The result is the return value of the overload.
+            Write_VWStandardPartFeature = Write_VWStandardPartFeature(cmd, New ClsCSVFeature)
         Catch exp As Exception
             MessageBox.Show(exp.Message, "Write_VWStandardPartFeature()", MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
@@ -337,7 +335,7 @@ Public Class ClsVWStandardPart
     End Function
 
     Public Shadows Function Create_FromCSVFeature(ByVal CSVFeature As ClsCSVFeature) As IVWFeature
-        Create_FromCSVFeature = New VW_DG(CSVSettings)
+        Create_FromCSVFeature = Me
         Try
             MyBase.Create_FromCSVFeature(CSVFeature)
             Me.Feature.CSVSettings = CSVSettings
@@ -400,11 +398,9 @@ Public Class ClsVWStandardPart
 
             TELRILIN_DefaultParams.IsT1WrittenToTheCSVFile = True
 
-            ' True whenever no exception escapes. The defaults are new for each call, with T1
+            ' The result is the return value of the overload. The defaults are new for each call, with T1
             ' marked as written.
-            Write_ToCSVFile(locCSVWriter, TELRILIN_DefaultParams, VWStandardPart, iTG, iMST, VWStandardPart.Feature.MP, CSVSettings)
-
-            Write_ToCSVFile = True
+            Write_ToCSVFile = Write_ToCSVFile(locCSVWriter, TELRILIN_DefaultParams, VWStandardPart, iTG, iMST, VWStandardPart.Feature.MP, CSVSettings)
         Catch exp As Exception
             MessageBox.Show(exp.Message, "Write_ToCSVFile", MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
