@@ -99,7 +99,10 @@ Namespace ProcessINSFile
         ' Ersten CSVFeature holen, und als OPR aufsetzen
         Dim CSVFeature As ClsCSVFeature = OPR.CSVFeature
         ' Ausgewerteten Write-Mode in das OPR schreiben
-        CSVFeature.IsWrittenAs = New ClsWriteMode(CSVFeature, cmd)
+        Dim evaluated As New ClsWriteMode(CSVFeature, cmd)
+        Me.IsWrittenAS = evaluated.IsWrittenAS
+        Me.AvailableESFOpticalItem = evaluated.AvailableESFOpticalItem
+        CSVFeature.IsWrittenAs = Me
         ' und auf die weiteren Ansichten übertragen
         For Each pair In OPR.Pairs
           pair.CSVFeature.IsWrittenAs = CSVFeature.IsWrittenAs
