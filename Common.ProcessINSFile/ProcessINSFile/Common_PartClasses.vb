@@ -134,7 +134,7 @@ End Class
   <NonSerialized()> Protected _ListTransAlignments As New Common.ProcessThePPCommands.ProcessThePPCommands.PCDCommandClass
   <NonSerialized()> Private _Uid As Common.PCDWrapper.ClsUID
   'A new field, _Cmds for new PCDCommand class from Offline programing
-  Private _Cmds As PCDLRN.Commands
+  <NonSerialized()> Private _Cmds As PCDLRN.Commands
   Private _WSTART_ALIGN As Common.PCDWrapper.ClsAlignCmndWrapper
   Private _WTRANSOFF_ALIGN_X As Common.PCDWrapper.ClsAlignCmndWrapper
   Private _WTRANSOFF_ALIGN_Y As Common.PCDWrapper.ClsAlignCmndWrapper
