@@ -47,8 +47,10 @@ Namespace ProcessINSFile
                         Case PCDLRN.OBTYPE.cmdPCALL
                             _MeasCmd = New PCDCommandClass
                         Case PCDLRN.OBTYPE.cmdRMEAS
-                            _MeasCmd.Add(_Cmd)
-                            MeasuredFeatures.Add(_MeasCmd)
+                            If Not _MeasCmd Is Nothing Then
+                                _MeasCmd.Add(_Cmd)
+                                MeasuredFeatures.Add(_MeasCmd)
+                            End If
                             _MeasCmd = Nothing
                         Case Else
                             If _Cmd.IsMeasuredFeature Then _MeasCmd = New PCDCommandClass
