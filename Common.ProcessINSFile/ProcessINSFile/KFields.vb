@@ -149,7 +149,11 @@ Namespace ProcessINSFile
         ''' Shallow copy: the clone and the original hold the same KField instances.
         ''' </summary>
         Public Function Clone() As Object Implements System.ICloneable.Clone
-            Return Me.MemberwiseClone
+            Dim r As New KFields
+            For Each kField As KField In Me
+                r.Add(kField)
+            Next
+            Return r
         End Function
 
         ''' <summary>
