@@ -775,7 +775,7 @@ Public Class PMPFeature
             Return bOffset
         End Get
         Set(ByVal Value As Boolean)
-            bOffset = False
+            bOffset = Value
         End Set
     End Property
     Public Property Offsetwert() As Double
