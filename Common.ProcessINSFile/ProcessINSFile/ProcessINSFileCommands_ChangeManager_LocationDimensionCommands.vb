@@ -756,7 +756,7 @@ Namespace ProcessINSFile
                     Exit Function
                 End If
 
-                If cmd.SetSlaveArm Then
+                If cmd.SlaveArm Then
                     Get_ArmAssignmentFromCommand = ENUM_ARMASSIGNMENT.ARM2
                     Exit Function
                 End If
