@@ -61,12 +61,12 @@ Public Class VWContourPoint
     Private Const sVectFormat As String = "F6"
 
     ''' <summary>
-    ''' Shared by every instance. The setters of ID, CreationGUID, Distance, Layer and the RP1 snap
+    ''' Held per instance. The setters of ID, CreationGUID, Distance, Layer and the RP1 snap
     ''' flags each append one "name = value" line per call, and so does the safe-move read. Only
-    ''' New(sTKFeatureType, OPR) clears the list, so lines from every instance that sets these
-    ''' properties afterwards pile up in the same list.
+    ''' New(sTKFeatureType, OPR) clears the list, so every later set of these properties on this
+    ''' instance adds to the same list.
     ''' </summary>
-    Private Shared _PropertiesStringList As New List(Of String)
+    Private _PropertiesStringList As New List(Of String)
 
     ''' <summary>
     ''' Hod die VW Commands in einer Sprache die (VB, PCDLrn, Excel, ...) verstehen kann
@@ -95,7 +95,7 @@ Public Class VWContourPoint
         Set(value As String)
             _ID = value
             ' Every set, including a repeat with the same value, appends another line to the
-            ' shared properties list.
+            ' properties list.
             _PropertiesStringList.Add("ID = " + value)
         End Set
         Get
@@ -271,7 +271,7 @@ Public Class VWContourPoint
     Public Property IsSymmetrical As Boolean Implements IVWFeature.IsSymmetrical
         Set(value As Boolean)
             _IsSymmetrical = value
-            ' Assigning Layer also appends a "Layer = ..." line to the shared properties list on
+            ' Assigning Layer also appends a "Layer = ..." line to the properties list on
             ' every call.
             If value = True Then
                 'siehe IPS_DefaultParams.vb - Attribute RP_LayerContour
@@ -359,7 +359,7 @@ Public Class VWContourPoint
     ''' </summary>
     ''' <remarks></remarks>
     Public Sub New(ByVal sTKFeatureType As String, Optional ByVal OPR As CSV_OPR = Nothing)
-        ' Clears the shared properties list; GetStringListOfProperties relies on this constructor
+        ' Clears the properties list; GetStringListOfProperties relies on this constructor
         ' for that reset.
         _PropertiesStringList.Clear()
         MP = sTKFeatureType
@@ -379,7 +379,7 @@ Public Class VWContourPoint
     ''' </summary>
     Public Sub New(ByVal VWFeatureList As VWFeatures, sTKFeatureType As String, OPR As CSV_OPR)
         ' Picks the points by role from the list, and a role that is not found leaves that point
-        ' Nothing. This constructor does not clear the shared properties list. An unsupported type
+        ' Nothing. This constructor does not clear the properties list. An unsupported type
         ' shows a message and leaves MP and OPR set but no points.
         Try
             MP = sTKFeatureType
@@ -807,9 +807,9 @@ Public Class VWContourPoint
 
                 Dim endTime As DateTime = DateTime.Now
                 Dim elapsed As System.TimeSpan = New System.TimeSpan(endTime.Ticks - startTime.Ticks)
-                ' TimeSpan.Seconds is only the seconds part (0-59), and Milliseconds is padded to
-                ' two digits. For example, 1.234 s prints as 01.234 and 2.005 s as 02.05.
-                Trace.WriteLine(NameOf(Write_VWContourPoint) + " - " + sType + " " + cmd.ID + sSeperator + elapsed.Seconds.ToString.PadLeft(2, "0"c) & "." & elapsed.Milliseconds.ToString.PadLeft(2, "0"c))
+                ' The whole seconds include any minutes, and Milliseconds is padded to three
+                ' digits. For example, 1.234 s prints as 01.234 and 2.005 s as 02.005.
+                Trace.WriteLine(NameOf(Write_VWContourPoint) + " - " + sType + " " + cmd.ID + sSeperator + (elapsed.Ticks \ TimeSpan.TicksPerSecond).ToString.PadLeft(2, "0"c) & "." & elapsed.Milliseconds.ToString.PadLeft(3, "0"c))
                 bAns = True
             End If
         Catch ex As Exception
@@ -1044,7 +1044,7 @@ Public Class VWContourPoint
             bAns = True
             Dim endTime As DateTime = DateTime.Now
             Dim elapsed As System.TimeSpan = New System.TimeSpan(endTime.Ticks - startTime.Ticks)
-            Trace.WriteLine(NameOf(Update_VWContourPoint) + " - " + cmd.GetToolkitData("VWMP").ToString + " " + cmd.ID + sSeperator + elapsed.Seconds.ToString.PadLeft(2, "0"c) & "." & elapsed.Milliseconds.ToString.PadLeft(2, "0"c))
+            Trace.WriteLine(NameOf(Update_VWContourPoint) + " - " + cmd.GetToolkitData("VWMP").ToString + " " + cmd.ID + sSeperator + (elapsed.Ticks \ TimeSpan.TicksPerSecond).ToString.PadLeft(2, "0"c) & "." & elapsed.Milliseconds.ToString.PadLeft(3, "0"c))
         Catch ex As Exception
             MessageBox.Show(ex.Message, NameOf(Update_VWContourPoint), MessageBoxButton.OK, MessageBoxImage.Error)
         End Try
@@ -1130,7 +1130,7 @@ Public Class VWContourPoint
                         CSVFeature.RoleName = "TELRILIN_MID_TNG_PT"
 
                     Case Is = ClsVWFeature.ENUM_ROLE.TELRILIN_MID_PT
-                        CSVFeature.RoleName = "TELRILIN_MID_TNG_PT"
+                        CSVFeature.RoleName = "TELRILIN_MID_PT"
 
                     Case Is = ClsVWFeature.ENUM_ROLE.TELRILIN_CORNER_TNG_PT
                         CSVFeature.RoleName = "TELRILIN_CORNER_TNG_PT"
@@ -1229,10 +1229,8 @@ Public Class VWContourPoint
                                 Me.RMeas.IDExport = parts(1)
                             End If
 
-                            ' IDExport is a string, which does not implement IFormattable, so the
-                            ' 0.000 part of the format has no effect and only the width applies.
-                            ' For example, "P7" becomes four spaces followed by "P7".
-                            cMst.ParamPairs.Add(New oParamPair("TELRILIN_MEASURE_REF", String.Format("{0,6:0.000}", Me.RMeas.IDExport)))
+                            ' IDExport is a string and is stored as it is, without padding.
+                            cMst.ParamPairs.Add(New oParamPair("TELRILIN_MEASURE_REF", Me.RMeas.IDExport))
                         End If
                         CSVFeature.MST = cMst
                 End Select
@@ -1814,8 +1812,8 @@ Public Class VWContourPoint
         Try
             ' First rereads the whole object from cmd, replacing all points. The search then
             ' returns the first T1, T2 or T3 containing "RPS_" in any case, checking DP1 before
-            ' DP2 and so on. Reaching a point that is Nothing shows the error and returns an empty
-            ' string.
+            ' DP2 and so on. DP3 to DP5 are skipped when Nothing; reaching DP1 or DP2 as Nothing
+            ' shows the error and returns an empty string.
             Read_VWContourPoint_FromCommand(cmd)
             'Go through All Points and get T1, if start with RPS, take it
             If (Not String.IsNullOrEmpty(DP1.T1)) AndAlso (DP1.T1.ToUpper.Contains("RPS_")) Then
@@ -1830,23 +1828,23 @@ Public Class VWContourPoint
                 bAns = DP2.T2
             ElseIf (Not String.IsNullOrEmpty(DP2.T3)) AndAlso (DP2.T3.ToUpper.Contains("RPS_")) Then
                 bAns = DP2.T3
-            ElseIf (Not String.IsNullOrEmpty(DP3.T1)) AndAlso (DP3.T1.ToUpper.Contains("RPS_")) Then
+            ElseIf DP3 IsNot Nothing AndAlso (Not String.IsNullOrEmpty(DP3.T1)) AndAlso (DP3.T1.ToUpper.Contains("RPS_")) Then
                 bAns = DP3.T1
-            ElseIf (Not String.IsNullOrEmpty(DP3.T2)) AndAlso (DP3.T2.ToUpper.Contains("RPS_")) Then
+            ElseIf DP3 IsNot Nothing AndAlso (Not String.IsNullOrEmpty(DP3.T2)) AndAlso (DP3.T2.ToUpper.Contains("RPS_")) Then
                 bAns = DP3.T2
-            ElseIf (Not String.IsNullOrEmpty(DP3.T3)) AndAlso (DP3.T3.ToUpper.Contains("RPS_")) Then
+            ElseIf DP3 IsNot Nothing AndAlso (Not String.IsNullOrEmpty(DP3.T3)) AndAlso (DP3.T3.ToUpper.Contains("RPS_")) Then
                 bAns = DP3.T3
-            ElseIf (Not String.IsNullOrEmpty(DP4.T1)) AndAlso (DP4.T1.ToUpper.Contains("RPS_")) Then
+            ElseIf DP4 IsNot Nothing AndAlso (Not String.IsNullOrEmpty(DP4.T1)) AndAlso (DP4.T1.ToUpper.Contains("RPS_")) Then
                 bAns = DP4.T1
-            ElseIf (Not String.IsNullOrEmpty(DP4.T2)) AndAlso (DP4.T2.ToUpper.Contains("RPS_")) Then
+            ElseIf DP4 IsNot Nothing AndAlso (Not String.IsNullOrEmpty(DP4.T2)) AndAlso (DP4.T2.ToUpper.Contains("RPS_")) Then
                 bAns = DP4.T2
-            ElseIf (Not String.IsNullOrEmpty(DP4.T3)) AndAlso (DP4.T3.ToUpper.Contains("RPS_")) Then
+            ElseIf DP4 IsNot Nothing AndAlso (Not String.IsNullOrEmpty(DP4.T3)) AndAlso (DP4.T3.ToUpper.Contains("RPS_")) Then
                 bAns = DP4.T3
-            ElseIf (Not String.IsNullOrEmpty(DP5.T1)) AndAlso (DP5.T1.ToUpper.Contains("RPS_")) Then
+            ElseIf DP5 IsNot Nothing AndAlso (Not String.IsNullOrEmpty(DP5.T1)) AndAlso (DP5.T1.ToUpper.Contains("RPS_")) Then
                 bAns = DP5.T1
-            ElseIf (Not String.IsNullOrEmpty(DP5.T2)) AndAlso (DP5.T2.ToUpper.Contains("RPS_")) Then
+            ElseIf DP5 IsNot Nothing AndAlso (Not String.IsNullOrEmpty(DP5.T2)) AndAlso (DP5.T2.ToUpper.Contains("RPS_")) Then
                 bAns = DP5.T2
-            ElseIf (Not String.IsNullOrEmpty(DP5.T3)) AndAlso (DP5.T3.ToUpper.Contains("RPS_")) Then
+            ElseIf DP5 IsNot Nothing AndAlso (Not String.IsNullOrEmpty(DP5.T3)) AndAlso (DP5.T3.ToUpper.Contains("RPS_")) Then
                 bAns = DP5.T3
             End If
 
@@ -1885,13 +1883,12 @@ Public Class VWContourPoint
     Public Shared Function GetStringListOfProperties(cmd As PCDLRN.Command) As List(Of String)
         Dim bAns As New List(Of String)
         Try
-            ' This constructor clears the shared list first, so the result holds what the
-            ' following read appends, plus anything another instance sets in the meantime.
+            ' This constructor clears the new instance's list first, so the result holds what the
+            ' following read appends.
             Dim VWCP As New VWContourPoint(String.Empty, Nothing)
             If VWCP.Read_VWContourPoint_FromCommand(cmd) Then
-                ' Hands back the shared list itself, not a copy, so any later read or property set
-                ' on any instance keeps adding to the list the caller now holds.
-                bAns = _PropertiesStringList
+                ' Hands back the instance's list itself, not a copy.
+                bAns = VWCP._PropertiesStringList
             End If
         Catch ex As Exception
             MessageBox.Show(ex.Message, NameOf(GetStringListOfProperties), MessageBoxButton.OK, MessageBoxImage.Error)
@@ -2240,7 +2237,7 @@ Public Class VWContourPoint
                         "TELRILIN_DIST_PRE_PROBING_PT2," + DefGR.TELRILIN_DIST_PRE_PROBING_PT2 + RMEASString
                     Dim sRMOPR As String
                     sRMOPR = "OPR," + VWCP.ID + _
-                    ",TELRILIN_EDGE,6,TELRILIN_FORM_PT1," + VWCP.DP1.ID + _
+                    ",TELRILIN_EDGE,5,TELRILIN_FORM_PT1," + VWCP.DP1.ID + _
                     ",TELRILIN_FORM_PT2," + VWCP.DP2.ID + _
                     ",TELRILIN_PRE_PROBING_PT1," + VWCP.PPP1.ID + _
                     ",TELRILIN_PRE_PROBING_PT2," + VWCP.PPP2.ID + _
@@ -2275,8 +2272,7 @@ Public Class VWContourPoint
             ' Runs the same export with fresh default parameters whose IsT1WrittenToTheCSVFile is
             ' True.
             Dim locTELRILIN_DefaultParams = New oAllDefaults_TELRILIN With {.IsT1WrittenToTheCSVFile = True}
-            VWContourPoint.Write_ToCSVFile(locCSVWriter, locTELRILIN_DefaultParams, VWCP, iTG, iMST, CSVSettings)
-            bAns = True
+            bAns = VWContourPoint.Write_ToCSVFile(locCSVWriter, locTELRILIN_DefaultParams, VWCP, iTG, iMST, CSVSettings)
         Catch ex As Exception
             MessageBox.Show(ex.Message, NameOf(VWContourPoint) + " - " + NameOf(Write_ToCSVFile) + "()", MessageBoxButton.OK, MessageBoxImage.Warning)
         End Try
