@@ -287,8 +287,7 @@ Namespace ProcessINSFile
             Dim tmpBool As Boolean = False
             Try
                 ' A new ClsCSVFeature supplies the strategy name for the overload below.
-                Write_VWDGFeature(cmd, New ClsCSVFeature)
-                tmpBool = True
+                tmpBool = Write_VWDGFeature(cmd, New ClsCSVFeature)
             Catch ex As Exception
                 System.Windows.MessageBox.Show(ex.Message, "WriteACompleteVWCAFeature", MessageBoxButton.OK, MessageBoxImage.Exclamation)
             End Try
@@ -358,7 +357,7 @@ Namespace ProcessINSFile
                     Dim diff = New TimeSpan(dtEnd.Ticks - dtBegin.Ticks)
                     ' TimeSpan.Seconds is only the seconds component, so a run of 1 min 3 s logs
                     ' as "03". A run of 1 s 234 ms logs as "01.234".
-                    Trace.WriteLine("Write_VWDGFeature - VWDG " & cmd.ID & ": " & diff.Seconds.ToString.PadLeft(2, "0"c) & "." & diff.Milliseconds.ToString.PadLeft(2, "0"c))
+                    Trace.WriteLine("Write_VWDGFeature - VWDG " & cmd.ID & ": " & diff.Seconds.ToString.PadLeft(2, "0"c) & "." & diff.Milliseconds.ToString.PadLeft(3, "0"c))
                     tmpBool = True
                 End If
 
@@ -388,7 +387,7 @@ Namespace ProcessINSFile
 #End Region
 #Region "Create_FromCSVFeature()"
         Public Overloads Function Create_FromCSVFeature(CSVFeature As ClsCSVFeature) As IVWFeature
-            Dim VW_Hole_CSV As IVWFeature = New VW_DG(CSVSettings)
+            Dim VW_Hole_CSV As IVWFeature = Me
             Try
                 MyBase.Create_FromCSVFeature(CSVFeature)
                 '----------------------------------------------
@@ -493,8 +492,7 @@ Namespace ProcessINSFile
                 Dim TELRILIN_DefaultParams As New oAllDefaults_TELRILIN
                 ' Each call uses fresh defaults.
                 TELRILIN_DefaultParams.IsT1WrittenToTheCSVFile = True
-                Write_ToCSVFile(locCSVWriter, TELRILIN_DefaultParams, VWDG, iTG, iMST, CSVSettings)
-                bRet = True
+                bRet = Write_ToCSVFile(locCSVWriter, TELRILIN_DefaultParams, VWDG, iTG, iMST, CSVSettings)
             Catch ex As Exception
                 System.Windows.MessageBox.Show(ex.Message, "VW_CA - Write_ToCSVFile()", MessageBoxButton.OK, MessageBoxImage.Exclamation)
             End Try
@@ -532,8 +530,7 @@ Namespace ProcessINSFile
                 ' number.
                 iMST += 1
 
-                Dim sTG As String = ClsVWFeature.Write_ToCSVFile(locCSVWriter, VWDG.Feature, TELRILIN_DefaultParams, iTG, CSVSettings, MSTCMD, Nothing)
-                bRet = True
+                bRet = ClsVWFeature.Write_ToCSVFile(locCSVWriter, VWDG.Feature, TELRILIN_DefaultParams, iTG, CSVSettings, MSTCMD, Nothing)
             Catch ex As Exception
                 System.Windows.MessageBox.Show(ex.Message, "Write_ToCSVFile", MessageBoxButton.OK, MessageBoxImage.Exclamation)
             End Try
