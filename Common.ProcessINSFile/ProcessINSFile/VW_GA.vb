@@ -201,12 +201,8 @@ Namespace ProcessINSFile
             Try
                 Dim CSVFeature As ClsCSVFeature = New ClsCSVFeature
 
-                ' True is returned whenever no exception escapes, even if the inner overload
-                ' returns False.
-                Call Write_VWGAFeature(cmd, CSVFeature)
-
-
-                bSuccess = True
+                ' The result of the inner overload is returned.
+                bSuccess = Write_VWGAFeature(cmd, CSVFeature)
             Catch ex As Exception
                 MessageBox.Show(ex.Message, "Write_VWGAFeature()", MessageBoxButton.OK, MessageBoxImage.Exclamation)
             End Try
@@ -255,7 +251,7 @@ Namespace ProcessINSFile
                     Dim lAfter As Date = DateTime.Now
                     ' The duration is measured from ticks and used only for the trace output.
                     Dim sDuration As TimeSpan = New TimeSpan(lAfter.Ticks - lNow.Ticks)
-                    Trace.WriteLine("Write_VWGAFeature - VWGA " & cmd.ID & ": " & sDuration.Seconds.ToString.PadLeft(2, "0"c) & "." & sDuration.Milliseconds.ToString.PadLeft(2, "0"c))
+                    Trace.WriteLine("Write_VWGAFeature - VWGA " & cmd.ID & ": " & sDuration.Seconds.ToString.PadLeft(2, "0"c) & "." & sDuration.Milliseconds.ToString.PadLeft(3, "0"c))
                     bSuccess = True
                 End If
             Catch ex As Exception
@@ -298,9 +294,8 @@ Namespace ProcessINSFile
         End Function
 
         Public Function Create_FromCSVFeature(ByVal CSVFeature As ClsCSVFeature) As IVWFeature
-            ' The returned object is a new VW_DG. The values set below go on this instance,
-            ' not on the returned one.
-            Dim aDG As IVWFeature = New VW_DG(Me.CSVSettings)
+            ' The returned object is this instance, which holds the values set below.
+            Dim aDG As IVWFeature = Me
 
             Try
                 Call MyBase.Create_FromCSVFeature(CSVFeature)
@@ -403,9 +398,7 @@ Namespace ProcessINSFile
                 ' delegating to the full overload.
                 TELRILIN_DefaultParams.IsT1WrittenToTheCSVFile = True
 
-                Write_ToCSVFile(locCSVWriter, TELRILIN_DefaultParams, VWGA, iTG, iMST, CSVSettings)
-
-                bSuccess = True
+                bSuccess = Write_ToCSVFile(locCSVWriter, TELRILIN_DefaultParams, VWGA, iTG, iMST, CSVSettings)
             Catch ex As Exception
                 MessageBox.Show(ex.Message, "VW_GA - Write_ToCSVFile(1)", MessageBoxButton.OK, MessageBoxImage.Exclamation)
             End Try
@@ -444,9 +437,7 @@ Namespace ProcessINSFile
                 ' The row above uses the current number. Because iMST is ByRef, the caller's
                 ' next feature gets the next MST number.
                 iMST += 1
-                ClsVWFeature.Write_ToCSVFile(locCSVWriter, VWGA.Feature, TELRILIN_DefaultParams, iTG, CSVSettings, sMST, Nothing)
-
-                bSuccess = True
+                bSuccess = ClsVWFeature.Write_ToCSVFile(locCSVWriter, VWGA.Feature, TELRILIN_DefaultParams, iTG, CSVSettings, sMST, Nothing)
             Catch ex As Exception
                 MessageBox.Show(ex.Message, "VW_GA - Write_ToCSVFile(2)", MessageBoxButton.OK, MessageBoxImage.Exclamation)
             End Try
