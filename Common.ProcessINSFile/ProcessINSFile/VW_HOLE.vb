@@ -11,6 +11,7 @@ Namespace ProcessINSFile
 		'New (06.03.2015)
 		Public Sub New(ByVal CSVSettings As oCSVSettings)
 			_CSVSettings = CSVSettings
+			_Feature = New ClsVWFeature(Me, CSVSettings)
 		End Sub
 		'Interface
 		Private _CSVSettings As New oCSVSettings
@@ -540,6 +541,7 @@ Namespace ProcessINSFile
 				' Errors from PutToolkitData are caught and shown, and the function does not
 				' rethrow.
 				Cmd.PutToolkitData(iLauf, "HOLE_Search")
+				bRet = True
 			Catch ex As Exception
 				MessageBox.Show(ex.Message, "Write_HoleSearch_Property", MessageBoxButton.OK, MessageBoxImage.Exclamation)
 			End Try
@@ -575,7 +577,7 @@ Namespace ProcessINSFile
 				HOLE_CheckStamped = ClsVWFeature.Read_BooleanValueFromTKCommand(CStr(cmd.GetToolkitData("HOLE_CheckStamped")))
 				HOLE_CheckDistanceStamped = ClsVWFeature.Read_DoubleValueFromTKCommand(CStr(cmd.GetToolkitData("HOLE_CheckDistanceStamped")))
 				HOLE_ShowErrorMessageIfNotStamped = ClsVWFeature.Read_BooleanValueFromTKCommand(CStr(cmd.GetToolkitData("HOLE_ShowErrorMessageIfNotStamped")))
-				SafeDistance = ClsVWFeature.Read_BooleanValueFromTKCommand(CStr(cmd.GetToolkitData("SafeDistance")))
+				SafeDistance = ClsVWFeature.Read_DoubleValueFromTKCommand(CStr(cmd.GetToolkitData("SafeDistance")))
 				LongDepth = ClsVWFeature.Read_DoubleValueFromTKCommand(CStr(cmd.GetToolkitData("LongDepth")))
 				ShortDepth = ClsVWFeature.Read_DoubleValueFromTKCommand(CStr(cmd.GetToolkitData("ShortDepth")))
 				LongSpacer = ClsVWFeature.Read_DoubleValueFromTKCommand(CStr(cmd.GetToolkitData("LongSpacer")))
