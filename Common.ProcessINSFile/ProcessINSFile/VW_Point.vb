@@ -494,9 +494,7 @@ Namespace ProcessINSFile
                 ' The counter is ByRef and advances before the row is written, so the caller's MST
                 ' numbering moves on even if writing the row fails.
                 iMST = iMST + 1
-                Call ClsVWFeature.Write_ToCSVFile(locCSVWriter, VWAA.Feature, TELRILIN_DefaultParams, iTG, CSVSettings, MSTString, Nothing)
-
-                sResults = True
+                sResults = ClsVWFeature.Write_ToCSVFile(locCSVWriter, VWAA.Feature, TELRILIN_DefaultParams, iTG, CSVSettings, MSTString, Nothing)
             Catch ex As Exception
                 System.Windows.MessageBox.Show(ex.Message, "VW_Point - Write_ToCSVFile()", System.Windows.MessageBoxButton.OK, System.Windows.MessageBoxImage.Exclamation)
             End Try
@@ -534,7 +532,7 @@ Namespace ProcessINSFile
 
                 ' Write coodinates for a versatile point
                 If Not VWAA.Feature.RMeas Is Nothing Then
-                    If Not String.IsNullOrEmpty(VWAA.Feature.RMeas.ID) Then
+                    If Not String.IsNullOrEmpty(VWAA.Feature.RMeas.IDExport) Then
                         MSTString = "MST,MST" &
                                         iMST.ToString &
                                         ",5," &
@@ -548,9 +546,7 @@ Namespace ProcessINSFile
                 ' written.
                 iMST = iMST + 1
 
-                ClsVWFeature.Write_ToCSVFile(locCSVWriter, VWAA.Feature, TELRILIN_DefaultParams, iTG, CSVSettings, MSTString, Nothing)
-
-                sResults = True
+                sResults = ClsVWFeature.Write_ToCSVFile(locCSVWriter, VWAA.Feature, TELRILIN_DefaultParams, iTG, CSVSettings, MSTString, Nothing)
             Catch ex As Exception
                 System.Windows.MessageBox.Show(ex.Message, "VW_Point - Write_ToCSVFile()", System.Windows.MessageBoxButton.OK, System.Windows.MessageBoxImage.Exclamation)
             End Try
@@ -637,9 +633,9 @@ Namespace ProcessINSFile
                 SliceCADPlane.X = ClsVWFeature.Read_DoubleValueFromTKCommand(cmd.GetToolkitData("SliceCAD_Coord.X"))
                 SliceCADPlane.Y = ClsVWFeature.Read_DoubleValueFromTKCommand(cmd.GetToolkitData("SliceCAD_Coord.Y"))
                 SliceCADPlane.Z = ClsVWFeature.Read_DoubleValueFromTKCommand(cmd.GetToolkitData("SliceCAD_Coord.Z"))
-                SliceCADPlane.I = ClsVWFeature.Read_DoubleValueFromTKCommand(cmd.GetToolkitData("SliceCAD_Vector.I"))
-                SliceCADPlane.J = ClsVWFeature.Read_DoubleValueFromTKCommand(cmd.GetToolkitData("SliceCAD_Vector.J"))
-                SliceCADPlane.K = ClsVWFeature.Read_DoubleValueFromTKCommand(cmd.GetToolkitData("SliceCAD_Vector.K"))
+                SliceCADPlane.I = ClsVWFeature.Read_DoubleValueFromTKCommand(cmd.GetToolkitData("SliceCAD_Vector.X"))
+                SliceCADPlane.J = ClsVWFeature.Read_DoubleValueFromTKCommand(cmd.GetToolkitData("SliceCAD_Vector.Y"))
+                SliceCADPlane.K = ClsVWFeature.Read_DoubleValueFromTKCommand(cmd.GetToolkitData("SliceCAD_Vector.Z"))
 
                 ' Feature was replaced by a fresh read, so the relative-measure values read into
                 ' Me.RMeas are copied onto it. Without this copy, Feature would keep its own RMeas
@@ -749,7 +745,7 @@ Namespace ProcessINSFile
                     If foundIDArr.Length = 3 Then RMeas.IDExport = foundIDArr(1)
                     parmst.ParamPairs.Add(
                         New oParamPair("TELRILIN_MEASURE_REF",
-                                       String.Format("{0,6:0.000}", RMeas.IDExport)))
+                                       RMeas.IDExport))
                 End If
 
                 VWMPFeatureVector.MST = parmst
