@@ -52,7 +52,7 @@ Public Class VerifyIf
                 End If
             End If
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsESFMatchCadSupported"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
         Return bResult
@@ -69,7 +69,7 @@ Public Class VerifyIf
                 End If
             End If
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsESFeatureForVW"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
         Return bResult
@@ -94,7 +94,7 @@ Public Class VerifyIf
                 System.Diagnostics.Trace.Flush()
             End If
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsLaserProbeActive"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
         Return bResult
@@ -114,7 +114,7 @@ Public Class VerifyIf
                     bResult = True
             End Select
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsLaserFeature"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
         Return bResult
@@ -156,7 +156,7 @@ Public Class VerifyIf
             End If
 
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsCopCommandPresent"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
 
@@ -175,7 +175,7 @@ Public Class VerifyIf
             ' throws and shows a message box.
             If mtcmp_VW.Count = 1 Then If mtcmp_VW(0).Index = 0 Then bResult = True
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsFeatureWithVWName"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
         Return bResult
@@ -191,7 +191,7 @@ Public Class VerifyIf
                     bResult = False
             End Select
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsXYZExportFeature"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
         Return bResult
@@ -206,7 +206,7 @@ Public Class VerifyIf
             mtcmp_Lanromex = RegexMP_Lanromex.Matches(Cmd.ID)
             If mtcmp_Lanromex.Count = 1 Then If mtcmp_Lanromex(0).Index = 0 Then bResult = True
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsFeatureWithLanromexName"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
         Return bResult
@@ -221,7 +221,7 @@ Public Class VerifyIf
             mtcmp_Lanromex = RegexMP_Lanromex.Matches(sID)
             If mtcmp_Lanromex.Count = 1 Then If mtcmp_Lanromex(0).Index = 0 Then bResult = True
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult & "()"
+            Dim sCaption = ConstClassName & " - " & "IsFeatureWithLanromexName" & "()"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
         Return bResult
@@ -447,7 +447,7 @@ Public Class VerifyIf
                                     .AlnAxis.Y = True
                                 Case "Fz"
                                     .AlnAxis.IsRPSFeature = True
-                                    .AlnAxis.Y = True
+                                    .AlnAxis.Z = True
                                 Case "fx"
                                     .AlnAxis.fx = True
                                     ' Lower-case flags make an adjustment point (ESP) a side RPS
@@ -512,7 +512,7 @@ Public Class VerifyIf
             End Select
 
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsFeatureNebenRPSOrEinstellpunkt"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
         Return bResult
@@ -587,7 +587,7 @@ Public Class VerifyIf
                 bResult = True
             End If
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsFeatureInAlignmentLoop"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
         Return bResult
@@ -602,7 +602,7 @@ Public Class VerifyIf
         Try
             bResult = IsFeatureWithDaimlerName(Cmd.ID)
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsFeatureWithDaimlerName"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
         Return bResult
@@ -627,7 +627,7 @@ Public Class VerifyIf
         Try
             bResult = IsFeatureWithTorlaRiaName(Cmd.ID)
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsFeatureWithTorlaRiaName"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
         Return bResult
@@ -652,7 +652,7 @@ Public Class VerifyIf
         Try
             bResult = IsFeatureWithIXVIVANName(Cmd.ID)
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsFeatureWithIXVIVANName"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
         Return bResult
@@ -668,7 +668,7 @@ Public Class VerifyIf
             mtcmp_IXVIVAN = RegexIXVIVAN.Matches(sID)
             If mtcmp_IXVIVAN.Count = 1 Then If mtcmp_IXVIVAN(0).Index = 0 Then bResult = True
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult & "(ID)"
+            Dim sCaption = ConstClassName & " - " & "IsFeatureWithIXVIVANName" & "(ID)"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
         Return bResult
@@ -695,7 +695,7 @@ Public Class VerifyIf
             Next
 
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsDistanceDimensionWithIXVIVANNamePresentInPP"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
 
@@ -739,7 +739,7 @@ Public Class VerifyIf
             Next
 
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsLanromexTracefieldCmd"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
         Return bResult
@@ -764,7 +764,7 @@ Public Class VerifyIf
             End Select
 
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsPCDAxisLetter"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
         Return bResult
@@ -780,7 +780,7 @@ Public Class VerifyIf
                     bResult = True
             End Select
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsPCDSlotFeature"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
         Return bResult
@@ -801,7 +801,7 @@ Public Class VerifyIf
             End Select
 
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsSupportedPARCase"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
         Return bResult
@@ -848,7 +848,7 @@ Public Class VerifyIf
             End Select
 
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsMessPrinzipSupportedAsLaserFeature"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
 
@@ -869,7 +869,7 @@ Public Class VerifyIf
             End Select
 
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsMessPrinzipSupportedAsESFFeature"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
         Return bResult
@@ -899,7 +899,7 @@ Public Class VerifyIf
             End Select
 
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsMessPrinzipSupportedAsTaktileSpaghettiCodedFeature"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
         Return bResult
@@ -918,7 +918,7 @@ Public Class VerifyIf
                     bResult = True
             End Select
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsSupportedFeatureForDAIMLER"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
         Return bResult
@@ -932,7 +932,7 @@ Public Class VerifyIf
                     bResult = True
             End Select
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsSupportedFeatureForGM"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
         Return bResult
@@ -970,7 +970,7 @@ Public Class VerifyIf
                     bResult = True
             End Select
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsSupportedFeatureForIXVIVAN"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
         Return bResult
@@ -987,7 +987,7 @@ Public Class VerifyIf
 
             End If
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsSupportedFeatureForNORRALOR"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
         Return bResult
@@ -1015,7 +1015,7 @@ Public Class VerifyIf
 
             End Select
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsSupportedIppDMS"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
         Return bResult
@@ -1048,7 +1048,7 @@ Public Class VerifyIf
                 Case Else : bResult = False
             End Select
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsSupportedFeatureForIppDms"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
 
@@ -1071,7 +1071,7 @@ Public Class VerifyIf
             End Select
 
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsVWPoint"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
         Return bResult
@@ -1093,7 +1093,7 @@ Public Class VerifyIf
             End If
 
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsVA"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
         Return bResult
@@ -1112,7 +1112,7 @@ Public Class VerifyIf
             If sCharacter1 = "VC" Then bResult = True
 
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsVC"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
         Return bResult
@@ -1147,7 +1147,7 @@ Public Class VerifyIf
             End If
 
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsVCBetweenSymmetricalFeatures"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
         Return bResult
@@ -1164,7 +1164,7 @@ Public Class VerifyIf
             If sCharacter1 = "ZZ" Then bResult = True
 
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsZZ"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
         Return bResult
@@ -1208,7 +1208,7 @@ Public Class VerifyIf
             End If
 
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsZZFeatureOnCenterline"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
         Return bResult
@@ -1222,7 +1222,7 @@ Public Class VerifyIf
             ' TELRILIN_-only K codes count too.
             If IsVWHoleOnFirstRow(sType) OrElse IsVWHoleOnSecondRow(sType) OrElse IsVWHoleOnThirdRow(sType) Then bResult = True
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsVWHoleOrSlot"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
         Return bResult
@@ -1240,7 +1240,7 @@ Public Class VerifyIf
             End Select
 
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsVWHole"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
         Return bResult
@@ -1261,7 +1261,7 @@ Public Class VerifyIf
                 End If
             End If
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsVWContourPoint"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
         Return bResult
@@ -1306,7 +1306,7 @@ Public Class VerifyIf
             End If
 
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsPCDHutmutterMessung"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
         Return bResult
@@ -1323,7 +1323,7 @@ Public Class VerifyIf
             End Select
 
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsVWSlot"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
         Return bResult
@@ -1340,7 +1340,7 @@ Public Class VerifyIf
             End Select
 
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsVWRoundSlot"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
         Return bResult
@@ -1357,7 +1357,7 @@ Public Class VerifyIf
             End Select
 
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsVWSquareSlot"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
         Return bResult
@@ -1375,7 +1375,7 @@ Public Class VerifyIf
 
 
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsVWPolygon"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
         Return bResult
@@ -1391,7 +1391,7 @@ Public Class VerifyIf
                     bResult = True
             End Select
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsVWHoleOnFirstRow"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
         Return bResult
@@ -1407,7 +1407,7 @@ Public Class VerifyIf
                     bResult = True
             End Select
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsVWHoleOnSecondRow"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
         Return bResult
@@ -1424,7 +1424,7 @@ Public Class VerifyIf
                     bResult = True
             End Select
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsVWHoleOnThirdRow"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
         Return bResult
@@ -1440,7 +1440,7 @@ Public Class VerifyIf
                     bResult = True
             End Select
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsVWStandardpart"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
         Return bResult
@@ -1459,7 +1459,7 @@ Public Class VerifyIf
                     bResult = True
             End Select
         Catch ex As Exception
-            Dim sCaption = ConstClassName & " - " & bResult
+            Dim sCaption = ConstClassName & " - " & "IsPCDLocationDimensionAxis"
             MessageBox.Show(ex.Message, sCaption, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
 
