@@ -82,26 +82,26 @@ Public Class clsAlignmentFeatureFromMeasurementRoutine
     Public ReadOnly Property IDInFeatureAndOprList As String
         Get
             Dim arr() As String
+            Dim strID As String = ID
 
-            ' Keeps only the part before the first dot when the ID contains "ITEM". This getter
-            ' writes the shortened value back into ID, so ID changes the first time this property
-            ' is read.
-            If ID.Contains("ITEM") = True Then
-                arr = ID.Split(CChar("."))
+            ' Keeps only the part before the first dot when the ID contains "ITEM". The shortened
+            ' value is kept in a local copy, so ID itself is not changed.
+            If strID.Contains("ITEM") = True Then
+                arr = strID.Split(CChar("."))
 
-                ID = arr(0)
+                strID = arr(0)
             End If
 
-            ' Replace removes every "_PO" in the ID, not just the ending. An ID ending in "_PO_N"
+            ' Only the ending "_PO" is removed. An ID ending in "_PO_N"
             ' does not end in "_PO", so only the second check handles it.
-            If ID.EndsWith("_PO") Then
-                ID = ID.Replace("_PO", "")
+            If strID.EndsWith("_PO") Then
+                strID = strID.Substring(0, strID.Length - "_PO".Length)
             End If
-            If ID.EndsWith("_PO_N") Then
-                ID = ID.Replace("_PO_N", "")
+            If strID.EndsWith("_PO_N") Then
+                strID = strID.Substring(0, strID.Length - "_PO_N".Length)
             End If
 
-            Return ID.ToUpper
+            Return strID.ToUpper
         End Get
 
     End Property
@@ -162,10 +162,13 @@ Public Class clsAlignmentFeatureFromMeasurementRoutine
                         Select Case strStatus
                             Case "x"
                                 NebenRPSAxis = ENUM_NEBENRPS_AXIS.Fx
+                                ReadStatusFromComment = True
                             Case "y"
                                 NebenRPSAxis = ENUM_NEBENRPS_AXIS.Fy
+                                ReadStatusFromComment = True
                             Case "z"
                                 NebenRPSAxis = ENUM_NEBENRPS_AXIS.Fz
+                                ReadStatusFromComment = True
                         End Select
                     End If
                 End If
