@@ -318,7 +318,7 @@ Namespace ProcessINSFile
                             IsYAxisMandatory = True
                             IsZAxisMandatory = True
                             IsDAxisMandatory = True
-                        Case 618, 619, 651
+                        Case 618, 619, 650, 651
                             IsXAxisMandatory = True
                             IsYAxisMandatory = True
                             IsZAxisMandatory = True
