@@ -147,7 +147,7 @@ Namespace ProcessINSFile
                     Return locResult
                 End If
 
-                If locCSVFeature.Y Is String.Empty Then
+                If String.IsNullOrEmpty(locCSVFeature.Y) Then
                     Return locResult
                 End If
 
