@@ -240,7 +240,8 @@ Namespace ProcessINSFile
                 Next
 
             Catch ex As Exception
-                ' After an exception, RVal keeps its current value, which can still be True.
+                ' After an exception, RVal is False.
+                RVal = False
                 Windows.MessageBox.Show(ex.Message, ProcedureName, Windows.MessageBoxButton.OK, Windows.MessageBoxImage.Exclamation)
             End Try
 
@@ -523,7 +524,7 @@ Namespace ProcessINSFile
                                 CurOPR.IsWrittenAlready = True
                             End If
 
-                            If CurOPR.Missing_TELRILIN_Rolenames.Count > 0 Then
+                            If CurOPR.Missing_TELRILIN_Rolenames.Count > 0 AndAlso CurOPR.OperationType <> "TELRILIN_EDGE" Then
                                 'Es fehlen Rollennamen
                                 Me.StatusFeatures.Add(New clsStatusFeature(CurOPR.CSVFeature, ENUM_STATUS.STATUS_ERROR, ENUM_STATUS_TYPE.STATUS_MANDATORYROLENANE_MISSING, "", ""))
                                 CheckResult = False
