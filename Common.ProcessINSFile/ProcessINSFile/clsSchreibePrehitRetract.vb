@@ -53,9 +53,8 @@ Namespace ProcessINSFile
                 ' The prehit plus the tip radius must fit inside the hole radius. Example:
                 ' diameter 4 gives radius 2, and a tip diameter of 1 gives 0.5. A prehit of 2
                 ' fails because 2 < 2.5, so it becomes 2 - 0.5 = 1.5.
-                If NominalFeatureRadius < CurrentPrehit + FeatureRadiusTool Then
-                    ' If the tip radius reaches the hole radius, this is zero or negative and is
-                    ' written as it is.
+                If NominalFeatureRadius < CurrentPrehit + FeatureRadiusTool AndAlso NominalFeatureRadius > FeatureRadiusTool Then
+                    ' If the tip radius reaches the hole radius, no prehit command is written.
                     Dim prehitValue As Double = NominalFeatureRadius - FeatureRadiusTool
                     PrehitDistance(Cmd, prehitValue)
 
@@ -86,7 +85,7 @@ Namespace ProcessINSFile
                 Dim NominalFeatureRadius As Double = GetNominalFeatureRadiusFromCSVFeature()
                 FeatureRadiusTool = varTool.DoubleValue / 2
 
-                If NominalFeatureRadius < CurrentRetract + FeatureRadiusTool Then
+                If NominalFeatureRadius < CurrentRetract + FeatureRadiusTool AndAlso NominalFeatureRadius > FeatureRadiusTool Then
                     Dim RetractValue As Double = NominalFeatureRadius - FeatureRadiusTool
                     RetractDistance(Cmd, RetractValue)
 
@@ -117,6 +116,7 @@ Namespace ProcessINSFile
                 ' Cmd now points at any inserted prehit command, so the retract command follows
                 ' it.
                 _IsRetractWasSetToASmalerValue = CSVFeature.Schreibe.PrehitRetract.ResetRetractToMaxValue(Cmd)
+                isChanged = _IsPrehitWasSetToASmalerValue OrElse _IsRetractWasSetToASmalerValue
 
 
             Catch ex As Exception
@@ -143,6 +143,7 @@ Namespace ProcessINSFile
                 If _IsRetractWasSetToASmalerValue = True Then
                     RetractDistance(Cmd, _PreviousRetractValue)
                 End If
+                isChanged = _IsPrehitWasSetToASmalerValue OrElse _IsRetractWasSetToASmalerValue
 
             Catch ex As Exception
                 System.Windows.MessageBox.Show(ex.Message, String.Format(CultureInfo.CurrentCulture, "{0} - {1}", "ClsSchreibeNachPCD", NameOf(SetPrehitAndRetractToPreviousValues)), Windows.MessageBoxButton.OK, Windows.MessageBoxImage.Exclamation)
