@@ -1156,8 +1156,7 @@ Namespace ProcessINSFile
 
 		Public Property IsAutoLoadMR As Boolean
 			Get
-				Dim XYZ_Auswahl As Boolean = False
-				Return XYZ_Auswahl
+				Return Me._IsAutoLoadMR
 			End Get
 			Set(ByVal Value As Boolean)
 				Me._IsAutoLoadMR = Value
