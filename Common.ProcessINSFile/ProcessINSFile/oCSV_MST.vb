@@ -1,4 +1,5 @@
 Imports System.Windows
+Imports System.Text.RegularExpressions
 
 Namespace ProcessINSFile
 
@@ -825,11 +826,11 @@ Namespace ProcessINSFile
                         ' throws after the pair has already changed, and IsMirroredAlready stays
                         ' False.
                         oTELRILIN_MEASURE_REF.ParamValue = sMirroredID
-                        ' String.Replace swaps every occurrence of the old ID text, also inside
-                        ' longer tokens: with old ID "F1" and mirrored ID "M1", the line "F1,F12"
-                        ' becomes "M1,M12".
-                        Dim sReplacedCSVInputLine As String = Me.CSVInputLine.Replace(sTELRILIN_MEASURE_REF, sMirroredID)
+                        ' Only whole tokens equal to the old ID text are swapped: with old ID "F1"
+                        ' and mirrored ID "M1", the line "F1,F12" becomes "M1,F12".
+                        Dim sReplacedCSVInputLine As String = Regex.Replace(Me.CSVInputLine, "(?<![^,;\s""])" & Regex.Escape(sTELRILIN_MEASURE_REF) & "(?![^,;\s""])", sMirroredID.Replace("$", "$$"))
                         Me.CSVInputLine = sReplacedCSVInputLine
+                        Mirror = True
                     End If
                 End If
 
