@@ -40,8 +40,8 @@ Namespace ProcessINSFile
             sMethodeSignature = String.Format(CultureInfo.CurrentCulture, "{0} - {1}", "oParamPairs", "InsertItem")
 
             Try
-                ' Pairs with a null or empty name are stored but not mapped.
-                If Not String.IsNullOrEmpty(item.ParamName) Then
+                ' Pairs with a null or empty name, or added while MST is Nothing, are stored but not mapped.
+                If MST IsNot Nothing AndAlso Not String.IsNullOrEmpty(item.ParamName) Then
 
                     ' Names are matched as exact strings. A later pair with the same name
                     ' overwrites the field set by an earlier one. Names not listed here are stored
