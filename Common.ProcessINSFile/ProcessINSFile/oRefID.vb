@@ -26,7 +26,7 @@ Namespace ProcessINSFile
 
             CmdID = Cmd.ID
             Cmd.GetUniqueID(UID.Hi, UID.Lo)
-            ' The stored index and field type are the ones passed in.
+            ' The stored index and field type are the ones passed in, unless a field matches sID.
             _Index = Index
             _FieldType = FieldType
 
@@ -54,7 +54,7 @@ Namespace ProcessINSFile
                     End If
                     If String.Equals(Cmd.GetText(PCDLRN.ENUM_FIELD_TYPES.FT_LINE, 2), sID) Then
                         FieldType = PCDLRN.ENUM_FIELD_TYPES.FT_LINE
-                        Index = 3
+                        Index = 2
                     End If
                     ' This check reads the expression of the third line field, not its text.
                     If String.Equals(Cmd.GetExpression(PCDLRN.ENUM_FIELD_TYPES.FT_LINE, 3), sID) Then
@@ -67,13 +67,15 @@ Namespace ProcessINSFile
                     End If
                     If String.Equals(Cmd.GetText(PCDLRN.ENUM_FIELD_TYPES.FT_CIRCLE, 2), sID) Then
                         FieldType = PCDLRN.ENUM_FIELD_TYPES.FT_CIRCLE
-                        Index = 1
+                        Index = 2
                     End If
                     If String.Equals(Cmd.GetText(PCDLRN.ENUM_FIELD_TYPES.FT_PLANE, 1), sID) Then
                         FieldType = PCDLRN.ENUM_FIELD_TYPES.FT_PLANE
                         Index = 1
                     End If
             End Select
+            _Index = Index
+            _FieldType = FieldType
         End Sub
 
         Public Property CmdID As String
