@@ -16,7 +16,9 @@ Public Class ADObjectCloner
 
         Try
 
-            DeepCopy = ADObjectCloner.DeserializeFromByteArray(CType(ADObjectCloner.SerializeToByteArray([Object]), Byte()))
+            Dim bytes As Byte() = CType(ADObjectCloner.SerializeToByteArray([Object]), Byte())
+            Dim copy As Object = ADObjectCloner.DeserializeFromByteArray(bytes)
+            If Not copy Is bytes Then DeepCopy = copy
 
         Catch ex As Exception
             Windows.MessageBox.Show(ex.Message, "ADObjectCloner - DeepCopy()", MessageBoxButton.OK, MessageBoxImage.Exclamation)
