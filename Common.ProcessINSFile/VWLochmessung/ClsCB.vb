@@ -148,6 +148,8 @@ Namespace VWLochmessung
 
                 If CBool(False) Then Me.SchreibeCBFeatureFlipped()
 
+                result = True
+
 
             Catch ex As Exception
                 MessageBox.Show(ex.Message, methodName, MessageBoxButton.OK, MessageBoxImage.Exclamation)
@@ -229,7 +231,7 @@ Namespace VWLochmessung
 
 
             Try
-                Me.VWLochmessung.SurfPlaneFlipped.InsMessprogrammSchreiben(Me.Cmd, "SurfPlane")
+                Me.VWLochmessung.SurfPlaneFlipped.InsMessprogrammSchreiben(Me.Cmd, "SurfPlaneFlipped")
                 Me.VWLochmessung.VapHitsFlipped.SchreibeHitsAlsVektorpunkt(Me.Cmd)
                 Me.VWLochmessung.IstEbene1HitsFlipped.SchreibeMeasPlane("IstEbene1Flipped")
                 Me.VWLochmessung.LagebestHitsFlipped.SchreibeMeasCircke("Suchlauf1Flipped")
