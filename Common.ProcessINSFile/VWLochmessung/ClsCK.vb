@@ -96,7 +96,7 @@ Namespace VWLochmessung
                 ' Created last, after all hit sets of this method, and given this instance as its
                 ' owner.
                 Me.VWEdgePoints = New clsVWEdgePoints(Me.CSVFeature, Me.VWLochmessung, Me)
-
+                result = True
 
             Catch ex As Exception
                 MessageBox.Show(ex.Message, methodName, MessageBoxButton.OK, MessageBoxImage.Exclamation)
