@@ -155,6 +155,8 @@ Namespace VWLochmessung
 
                 End If
 
+                result = True
+
             Catch ex As Exception
                 MessageBox.Show(ex.Message, methodName, MessageBoxButton.OK, MessageBoxImage.Exclamation)
 
