@@ -128,6 +128,8 @@ Namespace VWLochmessung
                     Me.SchreibeGAFeatureFlipped()
                 End If
 
+                bRet = True
+
             Catch ex As Exception
                 MessageBox.Show(ex.Message, aErrorString, MessageBoxButton.OK, MessageBoxImage.Exclamation)
             End Try
