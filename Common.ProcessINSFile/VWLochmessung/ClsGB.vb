@@ -124,6 +124,8 @@ Public Class ClsGB
                 Me.SchreibeGAFeatureFlipped()
             End If
 
+            bRet = True
+
         Catch ex As Exception
             MessageBox.Show(ex.Message, aErrorString, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
