@@ -118,6 +118,8 @@ Public Class ClsGK
                 Me.SchreibeGKFeatureFlipped()
             End If
 
+            bRet = True
+
         Catch ex As Exception
             MessageBox.Show(ex.Message, aErrorString, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
