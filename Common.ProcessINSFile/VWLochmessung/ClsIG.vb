@@ -121,6 +121,7 @@ Namespace VWLochmessung
                 ' prehit distance.
                 VWLochmessung.IstEbene1Hits = New clsVWSurfaceHits(VWLochmessung.SurfHits, VWLochmessung.SurfPlaneInPrehitDistance)
                 VWLochmessung.IstEbene1HitsFlipped = New clsVWSurfaceHits(VWLochmessung.SurfHitsFlipped, VWLochmessung.SurfPlaneInPrehitDistanceFlipped)
+                IsDone = IsDoneLayoutMesspunkte
 
             Catch ex As Exception
 
@@ -279,6 +280,7 @@ Namespace VWLochmessung
                 Dim CurrentCommand = CSVFeature.Cmds.CurrentCommand
                 'create points from surface boundary points
                 VWEdgePoints = New clsVWEdgePoints(CSVFeature, VWLochmessung, Me)
+                IsDone = IsDoneLayoutMesspunkte
 
             Catch ex As Exception
 
@@ -428,6 +430,7 @@ Namespace VWLochmessung
                 Dim CurrentCommand = CSVFeature.Cmds.CurrentCommand
                 'create points from surface boundary points
                 VWEdgePoints = New clsVWEdgePoints(CSVFeature, VWLochmessung, Me)
+                IsDone = IsDoneLayoutMesspunkte
             Catch ex As Exception
 
                 MessageBox.Show(ex.Message, msg, MessageBoxButton.OK, MessageBoxImage.Exclamation)
