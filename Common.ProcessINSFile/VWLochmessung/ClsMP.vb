@@ -1173,7 +1173,7 @@ Public MustInherit Class ClsMP
 
             Dim IndexOfSurfaceHit As Integer
             For Each f In VWLochmessung.AlignHitsBP
-                IndexOfSurfaceHit = VWLochmessung.SurfHitsBP.IndexOf(f) + 1
+                IndexOfSurfaceHit = VWLochmessung.AlignHitsBP.IndexOf(f) + 1
 
                 Dim NullEinsLineWithMeasure_Spacer As New Common.Math.WAI.Line(f.Point - 2 * f.Vector, FeatureNormalVector)
                 Dim NullEinsLineWithOUTMeasure_Spacer As New Common.Math.WAI.Line(f.Point, FeatureNormalVector)
