@@ -166,6 +166,8 @@ Public Class Cls_EG_EH
 
             Dim Cmd As PCDLRN.Command = Me.CSVFeature.Cmds.CurrentCommand
 
+            BerechneMesspunkte = True
+
         Catch ex As Exception
             Windows.MessageBox.Show(ex.Message, sAct, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
