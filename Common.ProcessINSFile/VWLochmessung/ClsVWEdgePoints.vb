@@ -85,7 +85,7 @@ Public Class clsVWEdgePoints
             ' A CAD failure stops here. Nothing further is derived and nothing is written back
             ' into VWLochMessung.
             If _MP.HasErrorsDuringAccessCAD Then Exit Sub
-            GetVapHitFromSurfHit()
+            If Not GetVapHitFromSurfHit() Then Exit Sub
             If _MP.HasErrorsDuringAccessCAD Then Exit Sub
             ' Without CSV edge points, the VAP hits are first filtered to those in the
             ' pierce-distance plane and then pierced onto the surface plane. With CSV edge points
@@ -94,7 +94,7 @@ Public Class clsVWEdgePoints
                 VapHitsInDistance = MP.GetHitsInPlane(VWLochMessung.SurfPlaneInPierceDistance, VWLochMessung.VapHits, "VapHitsInDistance")
                 VapHitsInDistanceFlipped = MP.GetHitsInPlane(VWLochMessung.SurfPlaneInPierceDistanceFlipped, VWLochMessung.VapHitsFlipped, "VapHitsInDistanceFlipped")
                 VapHits = MP.PierceHitsByLine(VWLochMessung.SurfPlane, VapHitsInDistance, "VapHits")
-                VapHitsFlipped = MP.PierceHitsByLine(VWLochMessung.SurfPlane, VapHitsInDistanceFlipped, "VapHitsFlipped")
+                VapHitsFlipped = MP.PierceHitsByLine(VWLochMessung.SurfPlaneFlipped, VapHitsInDistanceFlipped, "VapHitsFlipped")
             Else
                 VapHits = VWLochMessung.VapHits
                 VapHitsFlipped = VWLochMessung.VapHitsFlipped
@@ -159,7 +159,7 @@ Public Class clsVWEdgePoints
                     LageBestHits.InDistance = MP.GetHitsInPlane(VWLochMessung.SurfPlaneInPierceDistance, VWLochMessung.LagebestHits, "LageBestHitsInDistance")
                     LageBestHits.InDistanceFlipped = MP.GetHitsInPlane(VWLochMessung.SurfPlaneInPierceDistanceFlipped, VWLochMessung.LagebestHitsFlipped, "LageBestHitsInDistanceFlipped")
 
-                    LageBestHits.NullEinsInDistance = MP.GetHitsInPlane(VWLochMessung.SurfPlaneInPierceDistance, VWLochMessung.LagebestHitsNullEins, "AlignFeatHitsNullEinsInDistance")
+                    LageBestHits.NullEinsInDistance = MP.GetHitsInPlane(VWLochMessung.SurfPlaneInPierceDistance, VWLochMessung.LagebestHitsNullEins, "LageBestHitsNullEinsInDistance")
                     LageBestHits.NullEinsInDistanceFlipped = MP.GetHitsInPlane(VWLochMessung.SurfPlaneInPierceDistanceFlipped, VWLochMessung.LagebestHitsNullEinsFlipped, "LageBestHitsNullEinsInDistanceFlipped")
 
                     LageBestHits.NullEins = MP.PierceHitsByLine(VWLochMessung.SurfPlane, LageBestHits.NullEinsInDistance, "LageBestHitsNullEins")
