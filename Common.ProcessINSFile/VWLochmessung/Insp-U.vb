@@ -105,6 +105,8 @@ Namespace VWLochmessung
               FeatureProfileHits.Add(MatchCadVPHit)
             End If
 
+            If MatchCadVPHit Is Nothing Then Exit Do
+
             MatchCadVPHit.VP = MatchCadVPHit.VP.ProjectIntoToPlane(GetFeatureHitPlane)
 
             ' The next step starts from the hit just found, so the walk follows the curvature.
@@ -278,6 +280,7 @@ Namespace VWLochmessung
         GetLageBestHits()
 
         VWLochmessung.SurfHits.VerifyPlaneHitsDirection()
+        Result = True
 
       Catch ex As Exception
         MessageBox.Show(ex.Message, Name, MessageBoxButton.OK, MessageBoxImage.Exclamation)
