@@ -124,6 +124,8 @@ Namespace VWLochmessung
 
                 Dim CurrentCmd As PCDLRN.Command = CSVFeature.Cmds.CurrentCommand
 
+                blnResult = True
+
             Catch ex As Exception
                 ' Any exception ends the calculation here with a warning box. Lists assigned
                 ' before the failing step stay on VWLochmessung.
