@@ -133,6 +133,8 @@ Namespace VWLochmessung
                 ' step throws, it is never created.
                 VWEdgePoints = New clsVWEdgePoints(CSVFeature, VWLochmessung, Me)
 
+                blnResult = True
+
             Catch ex As Exception
                 ' A failure stops the remaining steps and shows a warning. Lists assigned before
                 ' it stay on VWLochmessung.
