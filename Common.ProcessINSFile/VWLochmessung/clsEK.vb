@@ -164,6 +164,8 @@ Namespace VWLochmessung
                 ' skips it.
                 VWEdgePoints = New clsVWEdgePoints(CSVFeature, VWLochmessung, Me)
 
+                blnResult = True
+
             Catch ex As Exception
                 ' Any exception stops the remaining steps with a warning. Lists set before it stay
                 ' on VWLochmessung.
