@@ -72,6 +72,7 @@ Public Class ClsHA
             VWLochmessung.SurfHits.VerifyPlaneHitsDirection()
             ''----------------
             Dim CAFeature As Command = CSVFeature.Cmds.CurrentCommand
+            isrOK = True
         Catch ex As Exception
             ' The operator sees the message and the function returns the current value of isrOK.
             MessageBox.Show(ex.Message, Methode, MessageBoxButton.OK, MessageBoxImage.Exclamation)
@@ -198,6 +199,7 @@ Public Class ClsHB
             VWLochmessung.SurfHits.VerifyPlaneHitsDirection()
             ''----------------
             Dim CAFeature As Command = CSVFeature.Cmds.CurrentCommand
+            isrOK = True
         Catch ex As Exception
             MessageBox.Show(ex.Message, Methode, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
@@ -364,6 +366,7 @@ Public Class ClsHK
             ' Built after the layout and given this instance. GetVAPFromFirstSurfaceHit reads
             ' VWEdgePoints, so that method depends on this step having run.
             VWEdgePoints = New clsVWEdgePoints(CSVFeature, VWLochmessung, Me)
+            isrOK = IsDoneLayoutMesspunkte
 
         Catch ex As Exception
             MessageBox.Show(ex.Message, Methode, MessageBoxButton.OK, MessageBoxImage.Exclamation)
