@@ -85,6 +85,8 @@ Namespace VWLochmessung
 
             Dim SubName = String.Format(CultureInfo.CurrentCulture, "{0} - {1}", "clsVWEdgePoints", "Sub New()")
 
+            VWEdgePoints = _VWEdgePoints
+
         End Sub
 
 #End Region 'Constructors
@@ -416,7 +418,8 @@ Namespace VWLochmessung
 
                 ' Both calls take cmd ByRef, so the line goes after the point and cmd ends on the
                 ' line command.
-                SchreibeGenericPunkt(cmd)
+                Dim startCmd As PCDLRN.Command = cmd
+                If SchreibeGenericPunkt(cmd) Is startCmd Then Return startCmd
                 SchreibeGenericLine(cmd)
                 Return cmd
 
