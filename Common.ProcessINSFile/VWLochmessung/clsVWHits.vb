@@ -389,6 +389,7 @@ Public Class clsVWHits
     Public Function SchreibeMeasCircke(sFeatureID As String) As Boolean
         SchreibeMeasCircke = False
         Dim sFuncName As String = String.Format(CultureInfo.CurrentCulture, "{0} - {1}", "clsVWHits", "SchreibeMeasCircke")
+        Dim bPrehitReset As Boolean = False
         Try
             If CSVFeature.Cmds Is Nothing Then SchreibeMeasCircke = False : Exit Function
             Dim cmd As PCDLRN.Command = CSVFeature.Cmds.CurrentCommand
@@ -399,6 +400,7 @@ Public Class clsVWHits
             ' This call pairs with the restore after the circle is computed; everything that
             ' writes the circle sits between the two.
             CSVFeature.Schreibe.PrehitRetract.ResetPrehitAndRetractToMaxValues(cmd)
+            bPrehitReset = True
 
             'Schreibe die Ebene deren VektorLinie der Honrichtung entspricht
             Dim PlaneID As String = EbeneInSollLochrichtung(cmd, Nothing)
@@ -458,9 +460,11 @@ Public Class clsVWHits
             cmd = uAfterFeature.FindCommandAndPositionCursorBehindIt()
 
             cmd.Compute()
+            bPrehitReset = False
             CSVFeature.Schreibe.PrehitRetract.SetPrehitAndRetractToPreviousValues(cmd)
             SchreibeMeasCircke = True
         Catch ex As Exception
+            If bPrehitReset Then CSVFeature.Schreibe.PrehitRetract.SetPrehitAndRetractToPreviousValues(CSVFeature.Cmds.CurrentCommand)
             MessageBox.Show(ex.Message, sFuncName, MessageBoxButton.OK, MessageBoxImage.Warning)
         End Try
     End Function
@@ -529,6 +533,7 @@ Public Class clsVWHits
             Cmd.SetToggleString(1, CType(136, ENUM_FIELD_TYPES))
 
             Cmd = uAfterGroup.FindCommandAndPositionCursorBehindIt
+            SchreibeAlleHits = Cmd
 
         Catch ex As Exception
             MessageBox.Show(ex.Message, sFuncName, MessageBoxButton.OK, MessageBoxImage.Warning)
@@ -579,7 +584,7 @@ Public Class clsVWHits
                                 W.SchreibeVectorpunkt(cmd)
                             Next
                             CSVFeature.Schreibe.Gruppe.wStartGroup.Uid.Group.CloseGroupAndPositionCursonBehindEndGroupCommand()
-                            Debugger.Break()
+                            If Debugger.IsAttached Then Debugger.Break()
 
                         Catch ex As Exception
                             MessageBox.Show(ex.Message, sFunctionName, MessageBoxButton.OK, MessageBoxImage.Warning)
