@@ -749,6 +749,7 @@ Namespace VWLochmessung
 
         ' A read sets MoveToApproachHit on the hit object stored in the set, so the stored hit is
         ' changed too.
+        If result Is Nothing Then Return Nothing
         result.MoveToApproachHit = Me.MP.Moves.MoveToApproachVapFlipDependent
 
         Return result
@@ -957,6 +958,7 @@ Namespace VWLochmessung
           If CSVFeature.IsMarkedForFlipVector Then
             _ListVWHits = Me.IstEbene1HitsFlipped
           Else
+            _ListVWHits = New List(Of clsVWHit)(_ListVWHits)
             _ListVWHits.Reverse()
           End If
       End Select
@@ -1072,7 +1074,7 @@ Namespace VWLochmessung
         Dim AKt_Uid As New ClsUID(Cmd)
         ' The insertion point is set after Cmd, so the hits are written behind that command.
         Cmd.Parent.InsertionPointAfter(Cmd)
-        Cmd = VWHits.SchreibeAlleHits(Cmd)
+        SchreibeAlleHits = VWHits.SchreibeAlleHits(Cmd)
 
       Catch ex As Exception
         MessageBox.Show(ex.Message, _MeTag, MessageBoxButton.OK, MessageBoxImage.Exclamation)
