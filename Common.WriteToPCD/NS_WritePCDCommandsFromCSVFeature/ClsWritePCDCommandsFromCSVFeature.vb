@@ -929,8 +929,8 @@ Namespace NS_WritePCDCommandsFromCSVFeature
                 DimensionCmd.TextualAnalysis = False
                 DimensionCmd.ArrowMultiplier = 0
 
-                ' Always uses toggle index 4, whatever CSVSettings.OuputCase says.
-                Cmd.SetToggleString(4, PCDLRN.ENUM_FIELD_TYPES.FT_COMMENT_ATTRIBUTE)
+                ' Always uses toggle index 1 (no output), whatever CSVSettings.OuputCase says.
+                Cmd.SetToggleString(1, PCDLRN.ENUM_FIELD_TYPES.FT_COMMENT_ATTRIBUTE)
 
                 DimensionCmd.Units = PCDLRN.UNITTYPE.UT_MILLIMETER
 
@@ -2650,6 +2650,7 @@ Namespace NS_WritePCDCommandsFromCSVFeature
                 Dim Cmds As PCDLRN.Commands = cmd.Parent
 
                 Cmds.InsertionPointAfter(cmd)
+                Dim PrevCmd As PCDLRN.Command = cmd
 
                 Select Case TOL.Type
 
@@ -2736,12 +2737,14 @@ Namespace NS_WritePCDCommandsFromCSVFeature
 
                 End Select
 
-                With cmd.DimensionCommand
-                    ' Plus takes Upper and Minus the negated Lower. Example: Upper 0.3 and Lower
-                    ' -0.1 give Plus 0.3 and Minus 0.1.
-                    .Plus = TOL.Upper
-                    .Minus = -TOL.Lower
-                End With
+                If cmd IsNot PrevCmd Then
+                    With cmd.DimensionCommand
+                        ' Plus takes Upper and Minus the negated Lower. Example: Upper 0.3 and Lower
+                        ' -0.1 give Plus 0.3 and Minus 0.1.
+                        .Plus = TOL.Upper
+                        .Minus = -TOL.Lower
+                    End With
+                End If
 
                 Cmds.InsertionPointAfter(cmd)
 
@@ -2788,8 +2791,8 @@ Namespace NS_WritePCDCommandsFromCSVFeature
 
                         tmpResult = TOL.AxisLetter & "="
 
-                        For Each Field In tmpKFields
-                            Dim i As Integer = tmpKFields.IndexOf(Field)
+                        For i As Integer = 0 To tmpKFields.Count - 1
+                            Dim Field As String = tmpKFields(i)
 
                             If i = 0 Then
                                 tmpResult = tmpResult & Field
@@ -2845,8 +2848,8 @@ Namespace NS_WritePCDCommandsFromCSVFeature
 
                         tmpResult = KFieldsPerAxis.AssignedToAxis & "="
 
-                        For Each Field In tmpKFields
-                            Dim i As Integer = tmpKFields.IndexOf(Field)
+                        For i As Integer = 0 To tmpKFields.Count - 1
+                            Dim Field As String = tmpKFields(i)
 
                             If i = 0 Then
                                 tmpResult = tmpResult & Field
@@ -2897,6 +2900,7 @@ Namespace NS_WritePCDCommandsFromCSVFeature
                 Dim t_AxisPos_X As IppDMSServiceLibraryNS.IppDmsNS.Tol_AxisPos_X = TryCast(t, IppDMSServiceLibraryNS.IppDmsNS.Tol_AxisPos_X)
                 If t_AxisPos_X IsNot Nothing Then
                     cmd = Cmds.Add(OBTYPE.DIMENSIONXLOCATION, True)
+                    CM_DimensionCommand.DIMENSION_X_LOCATION = cmd.DimensionCommand
                     With cmd.DimensionCommand
                         .Plus = Convert.ToDouble(t_AxisPos_X.Criterion.UpperToleranceValue)
                         .Minus = -Convert.ToDouble(t_AxisPos_X.Criterion.LowerToleranceValue)
@@ -2990,10 +2994,12 @@ Namespace NS_WritePCDCommandsFromCSVFeature
                         cmd = Cmds.Add(OBTYPE.DIMENSIONRTLOCATION, True)
                         CM_DimensionCommand.DIMENSION_RT_LOCATION = cmd.DimensionCommand
                     End If
-                    With cmd.DimensionCommand
-                        .Plus = Convert.ToDouble(t_Distance.Criterion.UpperToleranceValue)
-                        .Minus = -Convert.ToDouble(t_Distance.Criterion.LowerToleranceValue)
-                    End With
+                    If DiamerLikeValue OrElse LengthLikeValue OrElse MainAxis2LikeValue Then
+                        With cmd.DimensionCommand
+                            .Plus = Convert.ToDouble(t_Distance.Criterion.UpperToleranceValue)
+                            .Minus = -Convert.ToDouble(t_Distance.Criterion.LowerToleranceValue)
+                        End With
+                    End If
                     Return cmd
                 End If
 
