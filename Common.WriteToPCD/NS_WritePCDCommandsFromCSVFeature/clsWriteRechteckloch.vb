@@ -953,7 +953,7 @@ Namespace NS_WritePCDCommandsFromCSVFeature
                 Dim sSymmPointID5 As String = GetID.GetNextID(CSVFeature, GetID.ENUM_GETNEXTID_TYPE.POINT) ' nächste freie ID holen
 
                 ' Symmetriepunkt 5 erzeugen
-                ClsSharedSchreibeFeature.CONST_MID_POINT(cmd, SymmPoint5.ToLocalCoordinates(cmd), CSVFeature.Vector.ToLocalCoordinates(cmd), clsVWEdgePoint1.HitOnFeatureID, clsVWEdgePoint3.HitOnFeatureID, sSymmPointID5, CSVFeature.ArmAssignment)
+                ClsSharedSchreibeFeature.CONST_MID_POINT(cmd, SymmPoint5.ToLocalCoordinates(cmd), CSVFeature.Vector.ToLocalCoordinates(cmd), clsVWHit17.ID, clsVWHit19.ID, sSymmPointID5, CSVFeature.ArmAssignment)
 
                 ' Schreibt eine Translation in Richtung der relevanten Ebenenachse, basierend auf CommandPoint.ID
                 Schreibe_DMISLikeToPP.Schreibe_KommentarNoReport(cmd, New String() {"Verschiebung des aktuellen KS in den Symmetriepunkt 5 in Richtung der relevanten Ebenenachse"},
@@ -1857,7 +1857,7 @@ Namespace NS_WritePCDCommandsFromCSVFeature
         ''' <summary>
         ''' Writes a CT_SQUARE feature with the theoretical size from dVar1 and dVar2 and the CAD
         ''' normal, orientation and centre. It then sets one theoretical hit per entry of
-        ''' GetFeatureHitsAtMeasureDepthFlipDependent. NumHits is set to 6 independent of how many
+        ''' GetFeatureHitsAtMeasureDepthFlipDependent. NumHits is set to the number of
         ''' hits the loop writes. Returns the new command, which is also left in Cmd, or Nothing
         ''' after a failure.
         ''' </summary>
@@ -1904,7 +1904,7 @@ Namespace NS_WritePCDCommandsFromCSVFeature
 
                 With Cmd.FeatureCommand
                     .Inner = True
-                    .NumHits = 6
+                    .NumHits = aFeatureHits.Count
 
                     ' dVar1 goes to TheoDiam and dVar2 to TheoLength. Both are also written as
                     ' point data below.
