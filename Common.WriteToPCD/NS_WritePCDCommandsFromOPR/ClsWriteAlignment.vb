@@ -232,7 +232,7 @@ Namespace NS_WritePCDCommandsFromOPR
                 ' the last type 2 command seen. If there is none the method throws, and the line
                 ' already added stays in the program.
                 While True
-                    zAlignmentCommand.Next()
+                    If Not zAlignmentCommand.Next() Then Exit While
                     Select Case zAlignmentCommand.Type
                         Case CType(2, PCDLRN.OBTYPE)
                             lvlAlignCmd = zAlignmentCommand.AlignmentCommand
@@ -786,7 +786,7 @@ Namespace NS_WritePCDCommandsFromOPR
                 Dim nominalPlaneOrientVektor As Vektor3 = CSVFeature.MathAttibutesMTA.PlaneOrientVektorCAD.ToLocalCoordinates(cmd)
 
 
-                Dim lFeatureVector As PCDLRN.ENUM_AXIS_TYPE = CType(CSVFeature.MathAttibutesMTA.FeatureVektorCAD.GetPCDRotateAxisForVW(), PCDLRN.ENUM_AXIS_TYPE)
+                Dim lFeatureVector As PCDLRN.ENUM_AXIS_TYPE = CType(nominalVector.GetPCDRotateAxisForVW(), PCDLRN.ENUM_AXIS_TYPE)
                 Dim lorientfeature As PCDLRN.ENUM_AXIS_TYPE = CType(nominalFeatureOrientVektor.GetPCDRotateAxisForVW(), PCDLRN.ENUM_AXIS_TYPE)
 
                 cmd = _Cmds.Add(CType(597, PCDLRN.OBTYPE), True)
@@ -814,7 +814,7 @@ Namespace NS_WritePCDCommandsFromOPR
                 Dim lvlAlignCmd As AlignCmnd = Nothing
                 Dim sLevelAlignmentID As String = zAlignmentCommand.ID
                 While True
-                    zAlignmentCommand.Next()
+                    If Not zAlignmentCommand.Next() Then Exit While
                     Select Case zAlignmentCommand.Type
                         Case CType(2, PCDLRN.OBTYPE)
                             lvlAlignCmd = zAlignmentCommand.AlignmentCommand
@@ -906,7 +906,7 @@ Namespace NS_WritePCDCommandsFromOPR
                 Dim nominalVectorLinie As Vektor3 = New WAI.Vektor3(ActlinDirFromLine)
                 Dim ActPntFromLine As WAI.Point = New WAI.Point(ActlinPntFromLine)
 
-                Dim lnominal As PCDLRN.ENUM_AXIS_TYPE = CType(CSVFeature.MathAttibutesMTA.FeatureVektorCAD.GetPCDRotateAxisForVW(), PCDLRN.ENUM_AXIS_TYPE)
+                Dim lnominal As PCDLRN.ENUM_AXIS_TYPE = CType(nominalVector.GetPCDRotateAxisForVW(), PCDLRN.ENUM_AXIS_TYPE)
                 ' The line direction's axis goes to index 1 of the rotation and the feature
                 ' vector's axis to index 2, the same order as in
                 ' EindrehenAufSollLochrichtungNebenachse.
@@ -1782,6 +1782,7 @@ Namespace NS_WritePCDCommandsFromOPR
                 Dim MKS As Match = Nothing
                 Dim cmdMKS As Command = _Cmds.Item(sAlignID)
                 Dim bExists As Boolean = False
+                Dim bPositioned As Boolean = False
 
                 ' The alignment counts as present only when a command with ID sAlignID exists and
                 ' is an alignment. A non-alignment command with that ID still leads to a new
@@ -1802,6 +1803,7 @@ Namespace NS_WritePCDCommandsFromOPR
                         ' Prev() steps cmd back one command, so inserting after it places the new
                         ' block directly in front of the named command.
                         cmd.Prev()
+                        bPositioned = True
                     End If
 
                     If cmd Is Nothing Then
@@ -1810,6 +1812,7 @@ Namespace NS_WritePCDCommandsFromOPR
 
                         If Not cmd Is Nothing Then
                             cmd.Prev()
+                            bPositioned = True
                         End If
 
 
@@ -1822,6 +1825,7 @@ Namespace NS_WritePCDCommandsFromOPR
                                 ' A command of type 752 also ends the scan, one step before it.
                                 If cmd.Type = CType(752, PCDLRN.OBTYPE) Then
                                     cmd.Prev()
+                                    bPositioned = True
 
                                     Exit For
                                 End If
@@ -1862,11 +1866,11 @@ Namespace NS_WritePCDCommandsFromOPR
                     End If
 
                     ' MKS stays Nothing unless some command ID in the scan above had exactly one
-                    ' pattern match, at any index. When it stays Nothing, which includes a found
-                    ' WKS_ALIGNMENT_TELRILIN or WKS_ALIGNMENT_S, cmd falls back to the caller's
-                    ' command, found again by its unique ID, and the new alignment goes right
-                    ' after it.
-                    If MKS Is Nothing Then
+                    ' pattern match, at any index. When it stays Nothing and no position came from
+                    ' WKS_ALIGNMENT_TELRILIN, WKS_ALIGNMENT_S or a type 752 command, cmd falls back
+                    ' to the caller's command, found again by its unique ID, and the new alignment
+                    ' goes right after it.
+                    If MKS Is Nothing AndAlso Not bPositioned Then
                         cmd = _Cmds.FindByUniqueID(UID1, UID2)
                     End If
 
@@ -1879,11 +1883,12 @@ Namespace NS_WritePCDCommandsFromOPR
 
                     _Cmds.InsertionPointAfter(cmd)
                     WKSMitNullverschiebung(cmd, _Cmds, sAlignID)
-                    If Not MKS Is Nothing Then
-                        ' When MKS was found, cmd returns to the caller's command, so the
-                        ' insertion point set below is after it again. Otherwise cmd stays where
-                        ' WKSMitNullverschiebung left it, on the closing command of the new block,
-                        ' and later writes continue after that block.
+                    If Not MKS Is Nothing OrElse bPositioned Then
+                        ' When MKS was found or a position came from the search above, cmd
+                        ' returns to the caller's command, so the insertion point set below is
+                        ' after it again. Otherwise cmd stays where WKSMitNullverschiebung left it,
+                        ' on the closing command of the new block, and later writes continue after
+                        ' that block.
                         cmd = _Cmds.FindByUniqueID(UID1, UID2)
                     End If
 
