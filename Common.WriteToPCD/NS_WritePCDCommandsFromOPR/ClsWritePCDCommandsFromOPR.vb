@@ -593,7 +593,7 @@ Namespace NS_WritePCDCommandsFromOPR
                             Dim cmdss As PCDLRN.Commands = Prgs.Item(p).Commands
                             CmdFeat2 = cmdss.Item(Feat2Array(1))
                             If CmdFeat2 IsNot Nothing Then
-                                cmdss.InsertionPointAfter(CmdFeat1)
+                                cmdss.InsertionPointAfter(CmdFeat2)
 
                                 Dim FeatCmd2 As PCDLRN.FeatCmd = CmdFeat2.FeatureCommand
                                 FeatCmd2.GetData(Feat2Data, CType(0, PCDLRN.FDATA_TYPES), CType(2, PCDLRN.FDATA_DATASET), CType(5, PCDLRN.FDATA_COORDSYS), cmdss.CurrentAlignment.ID, CType(0, PCDLRN.ENUM_PLANE_TYPE))
