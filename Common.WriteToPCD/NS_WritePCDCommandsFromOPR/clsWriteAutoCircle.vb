@@ -57,6 +57,7 @@ Namespace NS_WritePCDCommandsFromOPR
         Public Function ElementstiftNorralor(ByRef Cmd As PCDLRN.Command) As PCDLRN.Command
             Dim oRet As PCDLRN.Command = Nothing
             Dim sSource As String = String.Format("{0} - {1}", "oMove", "ElementstiftNorralor")
+            Dim oOrigCmd As PCDLRN.Command = Cmd
             Try
                 Dim oCommands As PCDLRN.Commands = Cmd.Parent
                 Dim oPointData As PCDLRN.PointData = CreateObject("PCDLRN.PointData", "")
@@ -71,8 +72,8 @@ Namespace NS_WritePCDCommandsFromOPR
                 ' becomes "A1".
                 Dim sAlignmentName As String = Cmd.Parent.CurrentAlignment.ID.Split(":"c)(0)
 
-                ' Cmd is ByRef, so from here on the caller's variable refers to the new command,
-                ' also when Nothing is returned below.
+                ' Cmd is ByRef, so from here on the caller's variable refers to the new command.
+                ' When Nothing is returned below, the new command is removed and Cmd is restored.
                 If ProcessINSFile.ProcessINSFile.VerifyIf.IsLaserProbeActive(Cmd) Then
                     Cmd = oCommands.Add(CType(270, PCDLRN.OBTYPE), True)
                 Else
@@ -81,7 +82,7 @@ Namespace NS_WritePCDCommandsFromOPR
                 Dim oCSVFeature As ProcessINSFile.ProcessINSFile.ClsCSVFeature = Nothing
                 ' A cap sphere takes its data from the first pin element, and an empty pin
                 ' collection ends in the catch block. A circle uses its own data, and any other
-                ' type returns Nothing after the command was added.
+                ' type removes the added command again and returns Nothing.
                 Select Case Me.CSVFeature.NorralorAttributes.Formelementtyp
                     Case ENUM_FORMELEMENTTYP.CapSphere
                         Dim CSVElementstift As ProcessINSFile.ProcessINSFile.ClsCSVFeature = Me.CSVFeature.NorralorAttributes.ElementstiftCollection(0).GetCSVFeature
@@ -90,6 +91,8 @@ Namespace NS_WritePCDCommandsFromOPR
                         oCSVFeature = Me.CSVFeature
                 End Select
                 If oCSVFeature Is Nothing Then
+                    Cmd.Remove()
+                    Cmd = oOrigCmd
                     Return Nothing
                 End If
                 Cmd.ID = oCSVFeature.CSVFeatureName
@@ -182,6 +185,8 @@ Namespace NS_WritePCDCommandsFromOPR
                 oRet = Cmd
                 Trace.WriteLine(sSource & " :" & Cmd.ID)
             Catch ex As Exception
+                If Cmd IsNot oOrigCmd AndAlso Cmd IsNot Nothing Then Cmd.Remove()
+                Cmd = oOrigCmd
                 MessageBox.Show(ex.Message & vbCrLf & vbCrLf & Me.CSVFeature.CSVFeatureName, sSource, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             End Try
 
