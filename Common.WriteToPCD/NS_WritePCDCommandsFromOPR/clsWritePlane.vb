@@ -72,8 +72,10 @@ Public Class clsWritePlane
             Dim UID_Searchsector = New Common.PCDWrapper.ClsUID(cmd)
 
             cmd = UID_ArmCommand.FindCommandAndPositionCursorBehindIt
+            cmd = Cmnds.Add(Pcdlrn.OBTYPE.PLANE_MEAS_FEAT, True)
+            cmd.Marked = True
             ' Add throws if "Istebene1" already exists. The error is then shown and an empty ID
-            ' returned, but the arm and search-sector commands stay inserted.
+            ' returned, but the arm, plane and search-sector commands stay inserted.
             CSVFeature.GemesseneElementeDictionary.Add("Istebene1", New Common.PCDWrapper.ClsUID(cmd))
 
             Dim Plane As Pcdlrn.FeatCmd = cmd.FeatureCommand
