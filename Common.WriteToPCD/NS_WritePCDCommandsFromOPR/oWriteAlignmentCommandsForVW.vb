@@ -207,7 +207,7 @@ Public Class oWriteAlignmentCommandsForVW
             Dim strLevelAlignmentID As String = cmdCursor.ID
 
             Do
-                cmdCursor.Next()
+                If Not cmdCursor.Next() Then Exit Do
                 Select Case cmdCursor.Type
                     Case OBTYPE.LEVEL_ALIGN
                         LevelAlignCmd = cmdCursor.AlignmentCommand
@@ -666,9 +666,9 @@ Public Class oWriteAlignmentCommandsForVW
             Dim m_CenterVector As Vektor3 = CSVFeature.MathAttibutesMTA.FeatureVektorCAD.ToLocalCoordinates(cmd)
             Dim m_OrientVector As Vektor3 = CSVFeature.MathAttibutesMTA.FeatureOrientVektorCAD.ToLocalCoordinates(cmd)
             Dim m_PlaneVector As Vektor3 = CSVFeature.MathAttibutesMTA.PlaneOrientVektorCAD.ToLocalCoordinates(cmd)
-            ' The axis to rotate about is taken from the CAD feature vector as stored. The axis to
+            ' The axis to rotate about is taken from the converted CAD feature vector. The axis to
             ' rotate, on the next line, uses the converted orient vector.
-            Dim GithMoveAxisRotaxis As ENUM_AXIS_TYPE = CSVFeature.MathAttibutesMTA.FeatureVektorCAD.GetPCDRotateAxisForVW
+            Dim GithMoveAxisRotaxis As ENUM_AXIS_TYPE = m_CenterVector.GetPCDRotateAxisForVW
             Dim GithMoveAxis As ENUM_AXIS_TYPE = m_OrientVector.GetPCDRotateAxisForVW
 
             'Sollrichtung
@@ -702,7 +702,7 @@ Public Class oWriteAlignmentCommandsForVW
             Dim strLevelAlignmentID As String = cmdCursor.ID
 
             Do
-                cmdCursor.Next()
+                If Not cmdCursor.Next() Then Exit Do
                 Select Case cmdCursor.Type
                     Case OBTYPE.LEVEL_ALIGN
                         LevelAlignCmd = cmdCursor.AlignmentCommand
