@@ -101,6 +101,8 @@ Public Module Module_RMEASAusrichtung
             Dim CmdToRefresh As Command = Commands.FindByUniqueID(u.Hi, u.Lo)
             CmdToRefresh.ReDraw()
 
+            Schreibe_RMEASAusrichtung = True
+
         Catch ex As Exception
             ' The exception is shown and not rethrown. Commands inserted before the failure stay
             ' in the program.
@@ -135,6 +137,7 @@ Public Module Module_RMEASAusrichtung
             Dim StrAlignmentID() As String = {StrSimulation, StrCurrAlignment}
 
 
+            Commands.InsertionPointAfter(cmd)
             cmd = Commands.Add(1, True)
             WriteToPCD.WriteFeaturesToPP.Schreibe_DMISLikeToPP.Sub_AssignArm(cmd, FirstCSVFeature.ArmAssignment, False)
             cmd.Marked() = True
@@ -202,6 +205,7 @@ Public Module Module_RMEASAusrichtung
             cmd.PutText(CStr(-FirstCSVFeature.dZ), 74, 0)
             _PCDCommand.Add(cmd)
 
+            Commands.InsertionPointAfter(cmd)
             cmd = Commands.Add(19, True)
             WriteToPCD.WriteFeaturesToPP.Schreibe_DMISLikeToPP.Sub_AssignArm(cmd, FirstCSVFeature.ArmAssignment, False)
             cmd.Marked() = True
@@ -209,6 +213,8 @@ Public Module Module_RMEASAusrichtung
 
             Dim CmdToRefresh As Command = Commands.FindByUniqueID(u.Hi, u.Lo)
             CmdToRefresh.ReDraw()
+
+            Schreibe_AlignmentForVE = True
 
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Module_RMEASAusrichtung - Schreibe_AlignmentForVE()", MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -250,6 +256,7 @@ Public Module Module_RMEASAusrichtung
 
             ' All three offsets are written as "0", in the toggle order 2, 3, 1 used by the other
             ' methods.
+            Commands.InsertionPointAfter(cmd)
             cmd = Commands.Add(5, True)
             WriteToPCD.WriteFeaturesToPP.Schreibe_DMISLikeToPP.Sub_AssignArm(cmd, CSVFeature.ArmAssignment, False)
             cmd.Marked() = True
