@@ -947,6 +947,7 @@ Namespace WriteFeaturesToPP
                 ' InvalidOperationException.
                 curCSVFeature.AsyncBackgroundWorker.ReportProgress(-1, curCSVFeature.StatusBarInfoTwo)
             Catch ex As Exception
+                ReturnValue = False
                 System.Windows.MessageBox.Show(ex.Message, catchErrorMessage, System.Windows.MessageBoxButton.OK, System.Windows.MessageBoxImage.Warning)
             Finally
                 ' Finally runs on every exit, including Exit Function and the Return True of the
@@ -958,9 +959,9 @@ Namespace WriteFeaturesToPP
                     curCSVFeature.AsyncBackgroundWorker.ReportProgress(-1, curCSVFeature.StatusBarInfoTwo)
                 End If
             End Try
-            ' ReturnValue is set to False only when CAD access failed or no edge points were
-            ' found. An exception is caught and shown in a message box, and the function still
-            ' returns True. The typed branches return True directly.
+            ' ReturnValue is set to False when CAD access failed, no edge points were found,
+            ' or an exception was caught. An exception is shown in a message box, and the
+            ' function then returns False. The typed branches return True directly.
             Return ReturnValue
         End Function
     End Class
