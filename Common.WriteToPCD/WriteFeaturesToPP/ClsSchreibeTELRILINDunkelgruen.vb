@@ -319,7 +319,7 @@ Public Class ClsSchreibeTELRILINDunkelgruen
 
                     Schreibe_DMISLikeToPP.Schreibe_KommentarNoReport(cmd, {"Schritt 24: Ausrichtung der Raumachse des aktuellen KS in Normalenrichtung der Istebene 1",
                                     "Schritt 25: Verschiebung des aktuellen KS in die Istebene 1 in Richtung der Raumachse"},
-                                                                              curCSVFeature, ENUM_SCHRITT.SCHRITT25)
+                                                                              curCSVFeature, ENUM_SCHRITT.SCHRITT24)
                     ' Ausrichtung der Raumachse des aktuellen KS in Normalenrichtung der Istebene 1
                     curSchreibeVWPCDFeature.SchreibeVWAusrichtung.EindrehenAufIstebene1(cmd)
 
