@@ -525,9 +525,9 @@ Public Class ClsSchreibeTELRILINHellgruen
                                                                 oVWLochmessung.FeatHits, strID)
 
                         ' Any other strategy is measured under the CSV feature name, and its
-                        ' result is not stored in strProjectGuid.
+                        ' result is stored in strProjectGuid for the projection.
                         Case Else
-                            FeatureMessungLochHellgruen.SchreibeMeasFeature(cmd,
+                            strProjectGuid = FeatureMessungLochHellgruen.SchreibeMeasFeature(cmd,
                                                                 curCSVFeature,
                                                                 curCSVFeature.MeasureDepth,
                                                                 oVWLochmessung.FeatHits, curCSVFeature.CSVFeatureName)
