@@ -48,6 +48,7 @@ Public Class ClsSchreibeTip
                         curOldActiveTip = cmd.ActiveTipCommand.TipID
                     End If
                     ' cmd is ByRef, so the caller continues after the new tip command.
+                    Dim curPrevCmd As PCDLRN.Command = cmd
                     cmd = curCommands.Add(OBTYPE.ob_tip, True)
                     With cmd.ActiveTipCommand
                         .SetShankVector(curV.I, curV.J, curV.K)
@@ -56,6 +57,7 @@ Public Class ClsSchreibeTip
                         ' Otherwise it is recorded in RecentAddedCommandsList.
                         If String.Equals(.TipID, curOldActiveTip) Then
                             cmd.Remove()
+                            cmd = curPrevCmd
                         Else
                             Dim curwr As New PCDWrapper.ClsCommandWrapper(cmd, Nothing)
                             curOPR.RecentAddedCommandsList.Add(curwr)
