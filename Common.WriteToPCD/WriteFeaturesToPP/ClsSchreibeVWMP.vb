@@ -16,8 +16,8 @@ Public Class ClsSchreibeVWMP
                                   CSVSettings As oCSVSettings,
                                   Optional UpdateCandidate As ClsVWFeature = Nothing,
                                   Optional IsArmAssignmentUnconditioned As Boolean = False) As Boolean
-        ' The result stays True unless a feature writer returns False; an exception is only shown
-        ' in a message box, so the caller still gets True.
+        ' The result stays True unless a feature writer returns False; an exception is shown
+        ' in a message box and the caller gets False.
         Schreibe_VWMP = True
 
         Dim Message = $"{NameOf(ClsSchreibeVWMP)} - {NameOf(Schreibe_VWMP)}(1)"
@@ -72,6 +72,7 @@ Public Class ClsSchreibeVWMP
             End Select
             Me.CSVFeature.Schreibe.Move.AvoidanceMoveIfRequired(cmd, ENUM_AUTOMOVE.AfterMeasuring)
         Catch ex As Exception
+            Schreibe_VWMP = False
             MessageBox.Show(ex.Message, Message, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
     End Function
