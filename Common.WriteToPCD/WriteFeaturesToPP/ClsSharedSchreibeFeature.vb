@@ -69,8 +69,10 @@ Public Class ClsSharedSchreibeFeature
                             ' Loch geht es für DCCM nur um die Haltekraft, nicht um die LochGröße
                             ' Wir übertragen aus diesem Grunde den Wert aus der Spalte Var1 der CSV in den hier in den
                             ' Lochnenndurchmesser
-                            vecPoint.X = CSVFeature.Var1
-                            .PutData(vecPoint, PCDLRN.FDATA_TYPES.ftND_FULL, PCDLRN.FDATA_DATASET.ldNOMDEVCENTER, PCDLRN.FDATA_COORDSYS.csMCS)
+                            If Not String.IsNullOrEmpty(CSVFeature.Var1) Then
+                                vecPoint.X = CSVFeature.Var1
+                                .PutData(vecPoint, PCDLRN.FDATA_TYPES.ftND_FULL, PCDLRN.FDATA_DATASET.ldNOMDEVCENTER, PCDLRN.FDATA_COORDSYS.csMCS)
+                            End If
 
                         Case PCDLRN.OBTYPE.obBFEATURE_AUTOROUNDSLOT, _
                              PCDLRN.OBTYPE.obBFEATURE_LASERSCAN_ROUNDSLOT
@@ -308,6 +310,7 @@ Public Class ClsSharedSchreibeFeature
                     Case PCDLRN.OBTYPE.obBFEATURE_LASERCYLINDER
 
                         ' Gewindestift
+                        If Not CSVFeature.Normteil Is Nothing AndAlso Not CSVFeature.Normteil.Gewindestift Is Nothing Then
                         dRetract = (CSVFeature.Normteil.Gewindestift.DA - CSVFeature.Normteil.Gewindestift.D) / 2 + dRetractOffset
                         dHoverHeight = dRetract + dHoverOffset
                         dPrehit = dHoverHeight + 1
@@ -329,11 +332,12 @@ Public Class ClsSharedSchreibeFeature
                         cmd.PutText(dHoverHeight, ENUM_FIELD_TYPES.ftPARMD1, 0)
                         cmd.PutText(dPrehit, ENUM_FIELD_TYPES.ftMIN_PATCH_LENGTH, 0)
                         cmd.PutText(dNumHeights, ENUM_FIELD_TYPES.ftMAX_PATCH_LENGTH, 0)
-                        ' ARBRADIUS is forced to "0" for laser cylinders, replacing any MST value
-                        ' written above.
+                        ' ARBRADIUS is forced to "0" for laser cylinders with set-screw data,
+                        ' replacing any MST value written above.
                         cmd.PutText("0", ENUM_FIELD_TYPES.ftARBRADIUS, 0)
                         cmd.PutText(dOffsetProbingPt, ENUM_FIELD_TYPES.ftDEPTH, 0)
                         cmd.PutText(dMaxDepth, ENUM_FIELD_TYPES.ftHEIGHT, 2)
+                        End If
 
                 End Select
 
@@ -891,6 +895,10 @@ Public Class ClsSharedSchreibeFeature
             End If
             ' Zurück ins AKS
             If Not Schreibe_RecallAlignment_RücksprungInsAKS_DMISLike(cmd, curCSVFeature) Then
+                blnRetVal = False
+                Exit Try
+            End If
+            If String.IsNullOrEmpty(strKreisID) OrElse String.IsNullOrEmpty(sKreisEbenen_ID) Then
                 blnRetVal = False
                 Exit Try
             End If
