@@ -496,8 +496,11 @@ ExitLBL:
                             cmd = cmds.Add(CType(525, PCDLRN.OBTYPE), True)
                             cmd.PutText(oPMPAlnFeature.DVal.ToString, CType(34, PCDLRN.ENUM_FIELD_TYPES), 0)
                         Case 649
+                            Continue For
                         Case 650
+                            Continue For
                         Case 651
+                            Continue For
 
                     End Select
 
