@@ -222,7 +222,7 @@ Partial Public Class ClsWriteFeaturesToPP
             ' component.
             If curEl.Erule.IndexOf("E"c) = 0 Then
                 cmds.InsertionPointAfter(cmd)
-                cmd = cmds.Add(OBTYPE.obDistance2D, True)
+                cmd = cmds.Add(OBTYPE.obDistance3D, True)
                 cmd.Marked = True
                 cmd.ShowIDOnCad = False
                 cmd.SetMasterArm()
@@ -251,9 +251,9 @@ Partial Public Class ClsWriteFeaturesToPP
     ''' </summary>
     Public Sub SchreibeKommentareZeile(ByVal curEl As PMPFeature, ByVal bDualArm As Boolean)
         Try
-            ' A comment is written only when T1 is non-empty. In VB, a Nothing string compares
+            ' A comment is written only when at least one of T1 to T3 is non-empty. In VB, a Nothing string compares
             ' equal to "", so Nothing behaves like empty.
-            If curEl.T1 <> "" And curEl.T1 <> "" And curEl.T1 <> "" Then
+            If curEl.T1 <> "" Or curEl.T2 <> "" Or curEl.T3 <> "" Then
 
                 cmds.InsertionPointAfter(cmd)
                 cmd = cmds.Add(OBTYPE.obComment, True)
