@@ -360,7 +360,7 @@ Namespace WriteFeaturesToPP
                 curCmd.PutText(curCSVFeature.Y, PCDLRN.ENUM_FIELD_TYPES.ft_InvokePointENDPOINTY)
                 curCmd.PutText(curCSVFeature.Z, PCDLRN.ENUM_FIELD_TYPES.ft_InvokePointENDPOINTZ)
 
-                cmd.ReDraw()
+                curCmd.ReDraw()
 
             Catch ex As Exception
                 GenericExeptionMessage(ex, "UpdateAutoElementKoordinatenUndVektorFürCSVFeature")
