@@ -499,11 +499,13 @@ Namespace WriteFeaturesToPP
           cmd = cmds.LastCommand
           ' --- Finde einen Ausrichtungsbefehl vom Typ WKS_ALIGNMENT_TELRILIN
           cmd = cmds.Item("WKS_ALIGNMENT_TELRILIN")
+          Dim bAlignFound As Boolean = cmd IsNot Nothing
           ' Steps back one command so the new alignment lands before the found one.
           cmd?.Prev()
           If cmd Is Nothing Then
             ' --- Finde einen Ausrichtungsbefehl vom Typ WKS_ALIGNMENT_S
             cmd = cmds.Item("WKS_ALIGNMENT_S")
+            bAlignFound = cmd IsNot Nothing
             cmd?.Prev()
             If cmd Is Nothing Then
               ' Fallback scan when neither named alignment exists. It stops at the first USER
@@ -513,6 +515,7 @@ Namespace WriteFeaturesToPP
                 mtcCol_WKS_VWMP = rgxFindWKS_VWMP.Matches(cmd.ID)
                 If cmd.Type = OBTYPE.USER Then
                   cmd.Prev()  ' Kommando vor dem ALMAC einfügen, sonst wird das PCDMIS-Progamm durcheinandergebracht
+                  bAlignFound = True
                   Exit For
                 ElseIf mtcCol_WKS_VWMP.Count = 1 Then
                   ' Set on any single pattern match, even one not at position 0, and that alone
@@ -530,14 +533,14 @@ Namespace WriteFeaturesToPP
             End If
           End If
 
-          ' Only a pattern-scan match keeps the found position. Every other path, including a
-          ' found WKS_ALIGNMENT_TELRILIN or WKS_ALIGNMENT_S, inserts after the starting command.
-          If mtcFndMtchValue Is Nothing Then
+          ' A found WKS_ALIGNMENT_TELRILIN or WKS_ALIGNMENT_S, a USER command or a pattern-scan
+          ' match keeps the found position. Every other path inserts after the starting command.
+          If mtcFndMtchValue Is Nothing AndAlso Not bAlignFound Then
             cmd = cmds.FindByUniqueID(RimID1, RimID2)
           End If
           cmds.InsertionPointAfter(cmd)
           Schreibe_DMISLikeToPP.Schreibe_Ausrichtung_WKSMitNullverschiebung(cmd, sAlignID)
-          If mtcFndMtchValue IsNot Nothing Then
+          If mtcFndMtchValue IsNot Nothing OrElse bAlignFound Then
             ' After inserting at the found position, the insertion point returns to just after the
             ' starting command.
             cmd = cmds.FindByUniqueID(RimID1, RimID2)
