@@ -136,7 +136,7 @@ Namespace WriteFeaturesToPP
               cmd.PutText(strTmpSystemName, PCDLRN.ENUM_FIELD_TYPES.FIELD_NAME)
               ' Parent reference 1 is the system name read from the LangStr(57002) setting.
               cmd.PutText(strTmpKSForVW_HLUID.StringValue, PCDLRN.ENUM_FIELD_TYPES.Field_ParentReference, 1)
-              cmd.PutText(strTmpSystemName, PCDLRN.ENUM_FIELD_TYPES.Field_ParentReference, 2)
+              cmd.PutText(strTmpParentRefs(1), PCDLRN.ENUM_FIELD_TYPES.Field_ParentReference, 2)
               cmd.SetToggleString(2, PCDLRN.ENUM_FIELD_TYPES.Field_PreferredOriginSysDir)
 
               ' The origin's unique ID is stored so the alignment can be found again with
