@@ -84,6 +84,18 @@ Public Class ProcessINSFileTests
         End Try
     End Sub
 
+    ' Five alignment iterations, the default, come back as five after saving and loading.
+    <Fact>
+    Public Sub DefaultIterationCountSurvivesSaveAndLoad()
+        Dim file As String = Path.GetTempFileName()
+        Try
+            AudiplanProperties.XMLSerializeToFile(file, New AudiplanProperties With {.Iterationen = 5})
+            Assert.Equal(5, AudiplanProperties.XMLDeserializeFromFile(file).Iterationen)
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
     ' Strips every control character (tab included) from an inspection file in place and keeps
     ' its lines.
     <Fact>
