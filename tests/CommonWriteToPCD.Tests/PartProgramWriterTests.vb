@@ -152,6 +152,22 @@ Public Class PartProgramWriterTests
         Assert.Equal(count, cmds.Count)
     End Sub
 
+    ' With a WKS_ALIGNMENT_TELRILIN in the program, the workpiece alignment is written in front of it,
+    ' not behind the caller's command further down, and the cursor goes back to the caller's command.
+    <Fact>
+    Public Sub WorkpieceAlignmentGoesInFrontOfTheTelrilinAlignment()
+        Dim cmds = NeuesProgramm()
+        cmds.Add(OBTYPE.START_ALIGN, True).ID = "WKS_ALIGNMENT_TELRILIN"
+        cmds.Add(OBTYPE.END_ALIGN, True)
+        Dim cmd = cmds.Add(OBTYPE.kPoint, True)
+        Dim writer As New Common.WriteToPCD.NS_WritePCDCommandsFromOPR.ClsWriteAlignment()
+        writer.WKSIfNotYetPresent(cmd, "WKS", Common.CommonEnumerations.ENUM_COMPANIES.GM)
+
+        Assert.True(cmds.IndexOf(cmds.Item("WKS")) < cmds.IndexOf(cmds.Item("WKS_ALIGNMENT_TELRILIN")))
+        Assert.Equal(cmds.IndexOf(cmds.LastCommand), cmds.IndexOf(cmd))
+        Assert.Equal(cmds.IndexOf(cmd), cmds.IndexOf(cmds.CurrentCommand))
+    End Sub
+
     ' A GOTO keeps its target; the jump mark written after it is the label (type 72, as 002's import
     ' checks its marker) that its name finds; a comment line written as field F_LINE is the comment's line 1.
     <Fact>
