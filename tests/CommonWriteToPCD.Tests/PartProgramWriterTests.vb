@@ -183,4 +183,24 @@ Public Class PartProgramWriterTests
         Assert.Equal("Name;Ticks", cmd.CommentCommand.GetLine(1))
     End Sub
 
+    ' A PMP plan feature's texts go into one comment after the cursor; a feature without a part
+    ' ID (T1) still gets its topic (T2) and name (T3).
+    <Fact>
+    Public Sub CommentOfAPMPFeatureWithoutPartIDHoldsTopicAndName()
+        Dim cmds = NeuesProgramm()
+        Dim writer = CType(Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(ClsWriteFeaturesToPP)), ClsWriteFeaturesToPP)
+        Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        GetType(ClsWriteFeaturesToPP).GetField("cmds", flags).SetValue(writer, cmds)
+        GetType(ClsWriteFeaturesToPP).GetField("cmd", flags).SetValue(writer, cmds.CurrentCommand)
+        Dim count = cmds.Count
+
+        writer.SchreibeKommentareZeile(New PMPFeature With {.T1 = "", .T2 = "Spaltmass", .T3 = "R16003139"}, False)
+
+        Assert.Equal(count + 1, cmds.Count)
+        Dim comment = CType(GetType(ClsWriteFeaturesToPP).GetField("cmd", flags).GetValue(writer), Command)
+        Assert.Equal(OBTYPE.obComment, comment.Type)
+        Assert.Equal("Spaltmass", comment.CommentCommand.GetLine(1))
+        Assert.Equal("R16003139", comment.CommentCommand.GetLine(2))
+    End Sub
+
 End Class
