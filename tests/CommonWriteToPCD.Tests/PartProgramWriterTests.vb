@@ -183,24 +183,51 @@ Public Class PartProgramWriterTests
         Assert.Equal("Name;Ticks", cmd.CommentCommand.GetLine(1))
     End Sub
 
+    ' The PMP writer's constructors name WPF types, so it is made without them; its methods work on
+    ' the program and the cursor command set here, and leave the cursor on the last command written.
+    Private Shared Function PMPSchreiber(cmds As Commands) As ClsWriteFeaturesToPP
+        Dim writer = CType(Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(ClsWriteFeaturesToPP)), ClsWriteFeaturesToPP)
+        GetType(ClsWriteFeaturesToPP).GetField("cmds", Flags).SetValue(writer, cmds)
+        GetType(ClsWriteFeaturesToPP).GetField("cmd", Flags).SetValue(writer, cmds.CurrentCommand)
+        Return writer
+    End Function
+
+    Private Const Flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+
+    Private Shared Function LetzterBefehl(writer As ClsWriteFeaturesToPP) As Command
+        Return CType(GetType(ClsWriteFeaturesToPP).GetField("cmd", Flags).GetValue(writer), Command)
+    End Function
+
     ' A PMP plan feature's texts go into one comment after the cursor; a feature without a part
     ' ID (T1) still gets its topic (T2) and name (T3).
     <Fact>
     Public Sub CommentOfAPMPFeatureWithoutPartIDHoldsTopicAndName()
         Dim cmds = NeuesProgramm()
-        Dim writer = CType(Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(ClsWriteFeaturesToPP)), ClsWriteFeaturesToPP)
-        Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
-        GetType(ClsWriteFeaturesToPP).GetField("cmds", flags).SetValue(writer, cmds)
-        GetType(ClsWriteFeaturesToPP).GetField("cmd", flags).SetValue(writer, cmds.CurrentCommand)
+        Dim writer = PMPSchreiber(cmds)
         Dim count = cmds.Count
 
         writer.SchreibeKommentareZeile(New PMPFeature With {.T1 = "", .T2 = "Spaltmass", .T3 = "R16003139"}, False)
 
         Assert.Equal(count + 1, cmds.Count)
-        Dim comment = CType(GetType(ClsWriteFeaturesToPP).GetField("cmd", flags).GetValue(writer), Command)
+        Dim comment = LetzterBefehl(writer)
         Assert.Equal(OBTYPE.obComment, comment.Type)
         Assert.Equal("Spaltmass", comment.CommentCommand.GetLine(1))
         Assert.Equal("R16003139", comment.CommentCommand.GetLine(2))
+    End Sub
+
+    ' A functional dimension with the rule E is the spatial distance between its two references,
+    ' checked against the D nominal.
+    <Fact>
+    Public Sub FunctionalDimensionERuleIsASpatialDistance()
+        Dim cmds = NeuesProgramm()
+        Dim writer = PMPSchreiber(cmds)
+
+        writer.SubSchreibeFunktionsMass(New PMPFeature With {.Erule = "E", .Ref1 = "P1", .Ref2 = "P2", .DVal = 25}, False)
+
+        Dim dist = LetzterBefehl(writer)
+        Assert.Equal(OBTYPE.obDistance3D, dist.Type)
+        Assert.Equal("P2", dist.DimensionCommand.Feat2)
+        Assert.Equal(25.0, dist.DimensionCommand.NOMINAL)
     End Sub
 
 End Class
