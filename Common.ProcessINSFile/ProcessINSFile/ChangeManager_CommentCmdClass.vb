@@ -66,8 +66,7 @@ Namespace ProcessINSFile
 
         ''' <summary>
         ''' Only leading OPR lines are skipped, and the first other line ends the scan. If that line
-        ''' carries the indicator, its text is returned. Otherwise the text of the last skipped OPR
-        ''' line is returned, or an empty string when there was none.
+        ''' carries the indicator, its text is returned. Otherwise an empty string is returned.
         ''' </summary>
         Public ReadOnly Property CSVInputLine As String
             Get
@@ -83,6 +82,8 @@ Namespace ProcessINSFile
                         If fidesCommentLine.Contains("OPR") Then
                             Continue For
                         End If
+                    Else
+                        Return String.Empty
                     End If
                     Return fidesCommentLine
                 Next commentLineNumber
