@@ -139,7 +139,7 @@ Namespace ProcessINSFile
 
 #Region "Methods"
         ''' <summary>
-        ''' Errors are only shown to the user; the returned value stays True.
+        ''' Errors are shown to the user and the returned value is False.
         ''' </summary>
         Public Function UpdateFidesComment(ByVal _CSVInputLines As List(Of String)) As Boolean
             Dim bReturnValue As Boolean = True
@@ -155,6 +155,7 @@ Namespace ProcessINSFile
                     ppCmtCmd.SetLine(index + 1, SharedPattern.SharedStrings.CSVFidesLineIndicator + " " + cmtLine)
                 Next
             Catch ex As Exception
+                bReturnValue = False
                 MessageBox.Show(ex.Message, "ChangeManager_CommentCmdClass  - UpdateFidesComment()", MessageBoxButton.OK, MessageBoxImage.Warning)
             End Try
 
