@@ -260,8 +260,9 @@ Namespace NS_WritePCDCommandsFromOPR
                 ' Shrinks only when the prehit plus the probe radius exceeds the value from
                 ' GetNominalFeatureRadiusFromCSVFeature. Example: hole 4 gives 2, tip diameter 2
                 ' gives 1, prehit 3: 2 < 3 + 1, so the new prehit is 2 - 1 = 1. A NaN prehit makes
-                ' the test false and nothing is written.
-                If nomFeatureDiameter < ActPrehitValue + nominalProbeRadius Then
+                ' the test false and nothing is written, and so does a probe radius that reaches
+                ' the hole radius.
+                If nomFeatureDiameter < ActPrehitValue + nominalProbeRadius AndAlso nomFeatureDiameter > nominalProbeRadius Then
                     Dim newPrehit As Double = nomFeatureDiameter - nominalProbeRadius
                     ' Cmd is ByRef and comes back as the new prehit command.
                     PrehitDistance(Cmd, newPrehit)
@@ -288,7 +289,7 @@ Namespace NS_WritePCDCommandsFromOPR
                 Dim nomFeatureDiameter As Double = GetNominalFeatureRadiusFromCSVFeature()
                 nominalProbeRadius = var.DoubleValue / 2
 
-                If nomFeatureDiameter < ActRetractValue + nominalProbeRadius Then
+                If nomFeatureDiameter < ActRetractValue + nominalProbeRadius AndAlso nomFeatureDiameter > nominalProbeRadius Then
                     Dim newRetract As Double = nomFeatureDiameter - nominalProbeRadius
                     RetractDistance(Cmd, newRetract)
                     Return True
