@@ -317,6 +317,7 @@ Namespace NS_WritePCDCommandsFromOPR
                 ' it.
                 _IsPrehitWasSetToASmalerValue = CSVFeature.Schreibe.PrehitRetract.ResetPrehitToMaxValue(Cmd)
                 _IsRetractWasSetToASmalerValue = CSVFeature.Schreibe.PrehitRetract.ResetRetractToMaxValue(Cmd)
+                ResetPrehitAndRetractToMaxValues = _IsPrehitWasSetToASmalerValue OrElse _IsRetractWasSetToASmalerValue
 
             Catch ex As Exception
                 Dim errmsg As String = String.Format(CultureInfo.CurrentCulture, "{0} - {1}", "ClsSchreibeNachPCD", "ResetPrehitAndRetractToMaxValues")
@@ -337,6 +338,7 @@ Namespace NS_WritePCDCommandsFromOPR
                 If _IsRetractWasSetToASmalerValue Then
                     RetractDistance(Cmd, _PreviousRetractValue)
                 End If
+                SetPrehitAndRetractToPreviousValues = _IsPrehitWasSetToASmalerValue OrElse _IsRetractWasSetToASmalerValue
 
             Catch ex As Exception
                 Dim errmsg As String = String.Format(CultureInfo.CurrentCulture, "{0} - {1}", "ClsSchreibeNachPCD", "SetPrehitAndRetractToPreviousValues")
