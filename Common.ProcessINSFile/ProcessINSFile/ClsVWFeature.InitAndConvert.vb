@@ -223,10 +223,11 @@ Namespace ProcessINSFile
                 Dim PCDToolCmd As PCDLRN.Command = _RelatedLocDimension.Uid.FindCommandAndPositionCursorBehindIt()
                 Dim cmdList As New List(Of Common.PCDWrapper.ClsCommandWrapper)
                 ' This collects only the run of dimension commands directly behind the related
-                ' location dimension and stops at the first command that is not a dimension.
+                ' location dimension and stops at the first command that is not a dimension, or
+                ' at the end of the program.
                 While PCDToolCmd.IsDimension
                     cmdList.Add(New Common.PCDWrapper.ClsCommandWrapper(PCDToolCmd, Nothing))
-                    PCDToolCmd.Next()
+                    If Not PCDToolCmd.Next() Then Exit While
                 End While
                 Dim d = (From x In cmdList
                          Select x.WDimension).ToList()
