@@ -375,7 +375,7 @@ Partial Public Class ViewModel_PCDCommands
             Next
 
             If _ListNoDimesion.Count > 0 Then
-                Debugger.Break()
+                If Debugger.IsAttached Then Debugger.Break()
             End If
 
             Dim _RecallCommand As PCDLRN.Command = Common.WriteToPCD.WriteFeaturesToPP.Schreibe_DMISLikeToPP.Schreibe_WKS_RecallAlignmentExternal(Me.ToolkitCmd)

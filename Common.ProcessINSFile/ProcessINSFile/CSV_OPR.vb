@@ -1339,7 +1339,7 @@ Namespace ProcessINSFile
                             RPSUmbenennungsMatchCollection = RegexRPS.Matches(oOneTXTCmd)
                             If Not RPSUmbenennungsMatchCollection.Count = 0 Then
                                 Dim m As Match = RPSUmbenennungsMatchCollection(0)
-                                System.Diagnostics.Debugger.Break()
+                                If System.Diagnostics.Debugger.IsAttached Then System.Diagnostics.Debugger.Break()
                                 x.AlnAxis = Me.AlnAxis
                                 Return x
                             End If

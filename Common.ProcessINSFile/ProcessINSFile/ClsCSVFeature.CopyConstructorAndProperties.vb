@@ -530,7 +530,7 @@ Namespace ProcessINSFile
                 If value Is Nothing Then
                     ' Stops in an attached debugger on a Nothing value; the Nothing is still
                     ' stored afterwards.
-                    Debugger.Break()
+                    If Debugger.IsAttached Then Debugger.Break()
                 End If
                 _CSVSettings = value
             End Set

@@ -45,7 +45,7 @@ Namespace ProcessINSFile
                     Dim myBitmapImage As BitmapImage = New BitmapImage(myImageSourceUri)
                     Dim myImageSource = myImageSourceConverter.ConvertFromInvariantString(myImageSourceUri.AbsoluteUri)
                 Catch ex As Exception
-                    Debugger.Break()
+                    If Debugger.IsAttached Then Debugger.Break()
                 End Try
 
                 Select Case CSVSettings.Firma
@@ -473,11 +473,11 @@ Namespace ProcessINSFile
                 End If
 
                 If String.IsNullOrEmpty(CSVFeatureName) Then
-                    Debugger.Break()
+                    If Debugger.IsAttached Then Debugger.Break()
                 End If
 
                 If String.IsNullOrEmpty(Me.ID) Then
-                    Debugger.Break()
+                    If Debugger.IsAttached Then Debugger.Break()
                 End If
 
                 ' An unsupported type is reported through Parent.StatusFeatures but does not stop

@@ -485,10 +485,10 @@ Public Class PCDMISGroup
 
                 i += 1
                 ' A group longer than 1000 commands, or a start with no matching end, raises here.
-                ' Stop breaks into an attached debugger first. The exception is caught below, so
+                ' An attached debugger breaks first. The exception is caught below, so
                 ' the caller receives Nothing.
                 If i = hard_breaker Then
-                    Stop
+                    If Debugger.IsAttached Then Debugger.Break()
                     Throw New Exception(
                         String.Format("Overflow in loop - maximal number of commands = {0}", hard_breaker))
                 End If

@@ -38,7 +38,7 @@ Namespace Global.IppDMSServiceLibraryNS.IppDMSwh
                     Select Case ToleranceType.Name
                         Case "Tol_AxisPos_X", "Tol_AxisPos_Y", "Tol_AxisPos_Z", "Tol_AxisDist_A", "Tol_Diameter", "Tol_AxisPos", "Tol_ProfileOfPoint", "Tol_Circularity", "Tol_Distance", "Tol_PlaneAngle_XY", "Tol_PlaneAngle_XZ"
                         Case Else
-                            Debugger.Break()
+                            If Debugger.IsAttached Then Debugger.Break()
                     End Select
                     ' These casts are not exclusive. A tolerance matching several of them ends up
                     ' with the limits of the last match.
@@ -93,7 +93,7 @@ Namespace Global.IppDMSServiceLibraryNS.IppDMSwh
                         _Tol_Distance Is Nothing AndAlso
                         _Tol_PlaneAngle Is Nothing AndAlso
                         _Tol_AxisDistance Is Nothing Then
-                        Debugger.Break()
+                        If Debugger.IsAttached Then Debugger.Break()
                     End If
                 End If
 
