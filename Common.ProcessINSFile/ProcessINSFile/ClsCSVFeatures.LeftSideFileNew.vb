@@ -349,21 +349,20 @@ Partial Public Class ClsCSVFeatures
                                     '** SYM / PIT is Counted from Zero -- ..RG_DNSIDES_P01.SYM..
                                     '**                                           1   2   3   4
                                     '**                               0         1
-                                    If (oParts.Length = 6 AndAlso String.Equals(oOrigParts(2), "DIST") AndAlso _
-                                        String.Equals(oOrigParts(3), "2")) OrElse _
-                                        (oParts.Length = 7 AndAlso String.Equals(oOrigParts(2), "PITCH3") AndAlso _
-                                         String.Equals(oOrigParts(3), "3")) OrElse _
-                                        (oParts.Length = 8 AndAlso String.Equals(oOrigParts(2), "PITCH4") AndAlso _
-                                         String.Equals(oOrigParts(3), "4")) Then
+                                    If (oParts.Length = 6 AndAlso String.Equals(oParts(2), "DIST") AndAlso _
+                                        String.Equals(oParts(3), "2")) OrElse _
+                                        (oParts.Length = 7 AndAlso String.Equals(oParts(2), "PITCH3") AndAlso _
+                                         String.Equals(oParts(3), "3")) OrElse _
+                                        (oParts.Length = 8 AndAlso String.Equals(oParts(2), "PITCH4") AndAlso _
+                                         String.Equals(oParts(3), "4")) Then
                                         ' Only OPR lines of shape DIST,2 with 6 fields, PITCH3,3
                                         ' with 7 fields or PITCH4,4 with 8 fields get here, and
                                         ' the last three characters of the name field decide the
                                         ' handling. An OPR that fails this shape, or whose name
                                         ' ends in neither SYM nor PIT, is added to neither list
                                         ' and so drops out of the output. The tests use the
-                                        ' untrimmed fields, so spaces around DIST or the count
-                                        ' stop the match.
-                                        sSymPit = oOrigParts(1).Substring(oOrigParts(1).Length - 3, 3)
+                                        ' trimmed fields.
+                                        sSymPit = oParts(1).Substring(oParts(1).Length - 3, 3)
                                         Select Case sSymPit
                                             Case "SYM"
                                                 oOrigParts = sText.Split(CChar(","))
@@ -376,7 +375,7 @@ Partial Public Class ClsCSVFeatures
                                                     '** do not write anything
                                                     List_WithAlsoTheLeftFeatures.Add(sText)
                                                     '
-                                                ElseIf sOriginal3rdCSVColumn_RechteSeite.StartsWith("R") AndAlso String.Equals(sOriginal3rdCSVColumn_RechteSeite, sOriginal3rdCSVColumn_RechteSeite) Then
+                                                ElseIf sOriginal3rdCSVColumn_RechteSeite.StartsWith("R") AndAlso sOriginal4thCSVColumn_RechteSeite.StartsWith("R") Then
                                                     ' Only the first character of the second point
                                                     ' becomes L, and the new line replaces the original.
                                                     ' For example, "OPR,A.SYM,DIST,2,RP1,RP2" becomes
