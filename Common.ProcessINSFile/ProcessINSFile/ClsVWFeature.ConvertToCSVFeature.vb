@@ -286,10 +286,9 @@ Namespace ProcessINSFile
                     ' the bracketed part "12" is exported. Any other shape keeps the whole ID.
                     Dim arr() As String = RMeas.IDExport.Split("[]".ToCharArray)
                     If arr.Length = 3 Then RMeas.IDExport = arr(1)
-                    ' The ID is a string, so the "0.000" format has no effect and only the right
-                    ' alignment to width 6 applies: "12" becomes "    12".
+                    ' IDExport is a string and is stored as it is, without padding.
                     FeatureCSV.MST.ParamPairs.Add(New oParamPair("TELRILIN_MEASURE_REF",
-                                                                 String.Format("{0,6:0.000}", RMeas.IDExport)))
+                                                                 RMeas.IDExport))
                 End If
 
                 ' Symmetry and layer are applied again at the end, so the final Layer is always
