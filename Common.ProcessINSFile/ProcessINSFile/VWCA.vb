@@ -372,7 +372,7 @@ Namespace ProcessINSFile
                 If Me.Update_VWHoleFeature(cmd, CSVFeature) Then
                     Dim e As DateTime = System.DateTime.Now
                     Dim d As TimeSpan = New TimeSpan(e.Ticks - s.Ticks)
-                    System.Diagnostics.Trace.WriteLine("Write_VWCAFeature - " + MessStrategy + " " + CType(cmd, ICommand).ID + ": " + d.Seconds.ToString.PadLeft(2, "0"c) + "." + d.Milliseconds.ToString.PadLeft(2, "0"c))
+                    System.Diagnostics.Trace.WriteLine("Write_VWCAFeature - " + MessStrategy + " " + CType(cmd, ICommand).ID + ": " + d.Seconds.ToString.PadLeft(2, "0"c) + "." + d.Milliseconds.ToString.PadLeft(3, "0"c))
 
                     Write_VWCAFeature = True
                 End If

@@ -248,8 +248,8 @@ Namespace ProcessINSFile
                     Dim time2 As DateTime = DateTime.Now
                     Dim diff As New TimeSpan(time2.Ticks - time.Ticks)
                     ' Only the Seconds component is logged, so durations of a minute or more wrap.
-                    ' For example, 2 s 7 ms logs "02.07".
-                    Trace.WriteLine("Write_VWCBFeature - VWCB " & cmd.ID & ": " & diff.Seconds.ToString().PadLeft(2, "0"c) & "." & diff.Milliseconds.ToString().PadLeft(2, "0"c))
+                    ' For example, 2 s 7 ms logs "02.007".
+                    Trace.WriteLine("Write_VWCBFeature - VWCB " & cmd.ID & ": " & diff.Seconds.ToString().PadLeft(2, "0"c) & "." & diff.Milliseconds.ToString().PadLeft(3, "0"c))
 
                     Write_VWCBFeature = True
                 End If
