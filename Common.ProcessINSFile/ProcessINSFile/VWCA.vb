@@ -114,10 +114,10 @@ Namespace ProcessINSFile
         Protected _ZeroAngleVector As oIJK = New oIJK   'default constructor
 
         ''' <summary>
-        ''' This list is shared by all instances. Every CreationGUID assignment adds one entry,
+        ''' Held per instance. Every CreationGUID assignment adds one entry,
         ''' including each read from a command.
         ''' </summary>
-        Private Shared _PropertiesStringList As New List(Of String)
+        Private _PropertiesStringList As New List(Of String)
 
 
 #Region "   Constructors"

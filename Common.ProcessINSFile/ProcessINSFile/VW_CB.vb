@@ -101,10 +101,9 @@ Namespace ProcessINSFile
         End Property
 
         ''' <summary>
-        ''' One list is shared by every VW_CB instance, and each CreationGUID assignment appends
-        ''' another entry to it.
+        ''' Held per instance, and each CreationGUID assignment appends another entry to it.
         ''' </summary>
-        Private Shared _PropertiesStringList As List(Of String) = New List(Of String)
+        Private _PropertiesStringList As List(Of String) = New List(Of String)
 
         Sub New(CSVSettings As oCSVSettings)
             MyBase.New(CSVSettings)
