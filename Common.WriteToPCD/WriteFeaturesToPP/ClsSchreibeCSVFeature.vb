@@ -302,7 +302,7 @@ Namespace WriteFeaturesToPP
 
                 Trace.WriteLine($"Schreibe_CSVFeature - AsyncWorker.ReportProgress(m_WrittenFeaturesCounter, StatusBarInfo) - Before")
                 Trace.WriteLine($"Schreibe_CSVFeature - AsyncWorker.ReportProgress(m_WrittenFeaturesCounter, StatusBarInfo) - After")
-                Trace.WriteLine($"Schreibe_CSVFeature - {ANS_Type} {CSVFeature.CSVFeatureName}: {span.Seconds.ToString.PadLeft(2, CChar("0"))}.{span.Milliseconds.ToString.PadLeft(2, CChar("0"))}")
+                Trace.WriteLine($"Schreibe_CSVFeature - {ANS_Type} {CSVFeature.CSVFeatureName}: {span.Seconds.ToString.PadLeft(2, CChar("0"))}.{span.Milliseconds.ToString.PadLeft(3, CChar("0"))}")
                 Trace.Flush()
 
                 ' Cancellation is checked only after a whole feature has been written.

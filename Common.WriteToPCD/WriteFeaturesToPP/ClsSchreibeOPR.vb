@@ -423,7 +423,7 @@ Public Class ClsSchreibeOPR
                 ' Seconds is only the 0–59 part of the span. A run of 61 s and 7 ms prints
                 ' "01.07".
                 Dim differenz As New TimeSpan(endtime.Ticks - starttime.Ticks)
-                Trace.WriteLine("SchreibeDasKompletteOPR - " & curOPR.OperationType & " " & curOPR.Name & ": " & differenz.Seconds.ToString.PadLeft(2, "0"c) & "." & differenz.Milliseconds.ToString.PadLeft(2, "0"c))
+                Trace.WriteLine("SchreibeDasKompletteOPR - " & curOPR.OperationType & " " & curOPR.Name & ": " & differenz.Seconds.ToString.PadLeft(2, "0"c) & "." & differenz.Milliseconds.ToString.PadLeft(3, "0"c))
                 Trace.Flush()
 
                 ' Cancellation here still lets the method return True, since the operation was
