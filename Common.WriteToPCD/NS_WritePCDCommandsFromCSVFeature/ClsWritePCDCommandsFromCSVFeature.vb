@@ -1734,7 +1734,7 @@ Namespace NS_WritePCDCommandsFromCSVFeature
                                         End If
 
                                     Case Else
-                                        Debugger.Break()
+                                        If Debugger.IsAttached Then Debugger.Break()
 
                                 End Select
 
@@ -2337,7 +2337,7 @@ Namespace NS_WritePCDCommandsFromCSVFeature
                                         End If
 
                                     Case Else
-                                        Debugger.Break()
+                                        If Debugger.IsAttached Then Debugger.Break()
 
                                 End Select
 

@@ -1876,7 +1876,7 @@ Namespace NS_WritePCDCommandsFromOPR
 
 
                     If cmd Is Nothing Then
-                        System.Diagnostics.Debugger.Break()
+                        If System.Diagnostics.Debugger.IsAttached Then System.Diagnostics.Debugger.Break()
 
                     End If
 

@@ -193,7 +193,7 @@ Namespace WriteFeaturesToPP
                                     cmd = curCSVFeature.Schreibe.Feature.ConstFeature(cmd, CType(541, PP.OBTYPE), lstPointIDsToMeasure, curCSVFeature.ID)
 
                                 Case Else
-                                    System.Diagnostics.Debugger.Break()
+                                    If System.Diagnostics.Debugger.IsAttached Then System.Diagnostics.Debugger.Break()
                                     Throw New Exception(String.Concat("This operation type is not yet supported: ", calculationOperation))
 
                             End Select
