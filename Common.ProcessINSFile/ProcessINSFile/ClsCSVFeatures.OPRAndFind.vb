@@ -40,7 +40,7 @@ Namespace ProcessINSFile
                                 InstancePair.ParamValue = Get_MirroredFeatureID(CorrectValue)
                                 ' Only whole occurrences of the old ID in the input line are swapped,
                                 ' not those inside a longer name.
-                                Dim newCSVInputLine = Regex.Replace(instance_OPR.CSVFeature.MST.CSVInputLine, "(?<!\w)" & Regex.Escape(CorrectValue) & "(?!\w)", Function(m) InstancePair.ParamValue)
+                                Dim newCSVInputLine = oCSV_MST.ReplaceWholeID(instance_OPR.CSVFeature.MST.CSVInputLine, CorrectValue, InstancePair.ParamValue)
                                 instance_OPR.CSVFeature.MST.CSVInputLine = newCSVInputLine
                                 instance_OPR.CSVFeature.MST.IsMirroredAlready = True
                             End If

@@ -828,7 +828,7 @@ Namespace ProcessINSFile
                         oTELRILIN_MEASURE_REF.ParamValue = sMirroredID
                         ' Only whole tokens equal to the old ID text are swapped: with old ID "F1"
                         ' and mirrored ID "M1", the line "F1,F12" becomes "M1,F12".
-                        Dim sReplacedCSVInputLine As String = Regex.Replace(Me.CSVInputLine, "(?<![^,;\s""])" & Regex.Escape(sTELRILIN_MEASURE_REF) & "(?![^,;\s""])", sMirroredID.Replace("$", "$$"))
+                        Dim sReplacedCSVInputLine As String = ReplaceWholeID(Me.CSVInputLine, sTELRILIN_MEASURE_REF, sMirroredID)
                         Me.CSVInputLine = sReplacedCSVInputLine
                         Mirror = True
                     End If
@@ -839,6 +839,14 @@ Namespace ProcessINSFile
             Catch ex As Exception
                 MessageBox.Show(ex.Message, "Public Class CSV_MST - Mirror()", MessageBoxButton.OK, MessageBoxImage.Exclamation)
             End Try
+        End Function
+
+        ''' <summary>
+        ''' Replaces the tokens of sLine that equal sOldID, between commas, semicolons, spaces or quotes,
+        ''' with sNewID; an ID inside a longer name stays.
+        ''' </summary>
+        Public Shared Function ReplaceWholeID(ByVal sLine As String, ByVal sOldID As String, ByVal sNewID As String) As String
+            Return Regex.Replace(sLine, "(?<![^,;\s""])" & Regex.Escape(sOldID) & "(?![^,;\s""])", sNewID.Replace("$", "$$"))
         End Function
 #End Region
 
