@@ -38,7 +38,7 @@ Namespace ProcessINSFile
                 ' Flipped features write the negated unflipped vector. The sign is toggled as
                 ' text, so unflipped 0,0,1 becomes "-0,-0,-1".
                 If Me.IsMarkedForFlipVector Then
-                    sVec = NegateText(CStr(Me.IUnflipped)) & "," & NegateText(CStr(Me.JUnflipped)) & "," & NegateText(CStr(Me.KUnflipped))
+                    sVec = NegateText(Me.IUnflipped) & "," & NegateText(Me.JUnflipped) & "," & NegateText(Me.KUnflipped)
                 End If
                 Dim sCommon As String = "," & CSVFeatureName & "," & X & "," & Y & "," & Z & "," & sVec
 
