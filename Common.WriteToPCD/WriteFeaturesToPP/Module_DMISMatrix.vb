@@ -33,11 +33,12 @@ Module Module_DMISMatrix
             Dim Center0 As POINTDATA = CreateObject("PCDLRN.POINTDATA")  'Ursprung der Matrix (Offset)
             Center0.XYZ(Center.X, Center.Y, Center.Z)
 
-            ' Inputs are normalised, but RotateVector is never made perpendicular to LevelVector.
-            ' The cross product has length sin(angle), so the third axis is a unit vector only for
-            ' perpendicular inputs.
+            ' Inputs are normalised, and RotateVector is made perpendicular to LevelVector, so the
+            ' cross product of the two is a unit vector and the three axes are orthonormal.
             LevelVector = LevelVector.Normalize
             RotateVector = RotateVector.Normalize
+            ' (L×R)×L = R - L(L·R) for a unit L: the part of RotateVector perpendicular to LevelVector.
+            RotateVector = Structures.Vektor3.Cross(Structures.Vektor3.Cross(LevelVector, RotateVector), LevelVector).Normalize
 
             Dim dummyAchse3 As New Vektor3 'Wird gleich gefüllt. Lokale Routine
             Select Case LevelAxis
