@@ -625,9 +625,9 @@ Module Module_HitPatternCaluclated
                             If unterschied > 7 Then
                                 curCSVFeature.IsLangesRechteckloch = True
                             End If
-                            SurfHitsBP.Add(New VectorPoint(m_FeatureCenter + (Breite1 / 2) * m_FeatureVector, +m_PlaneVector))
+                            SurfHitsBP.Add(New VectorPoint(m_FeatureCenter + (Breite1 / 2) * m_FeatureVector, +m_FeatureVector))
                             SurfHitsBP.Add(New VectorPoint(m_FeatureCenter - (Breite2 / 2) * m_FeatureOrientVector, -m_FeatureOrientVector))
-                            SurfHitsBP.Add(New VectorPoint(m_FeatureCenter - (Breite1 / 2) * m_FeatureVector, -m_PlaneVector))
+                            SurfHitsBP.Add(New VectorPoint(m_FeatureCenter - (Breite1 / 2) * m_FeatureVector, -m_FeatureVector))
                             SurfHitsBP.Add(New VectorPoint(m_FeatureCenter + (Breite2 / 2) * m_FeatureOrientVector, m_FeatureOrientVector))
                             ' Offsets keep the wall hits 1 plus the probe radius away from the
                             ' corners. Example: width 10, length 20 and probe radius 1.5 give 2.5
@@ -927,8 +927,9 @@ Module Module_HitPatternCaluclated
                                         FeatHit.VP.Point = FeatHitBP.Point
                                         FeatHits.Add(FeatHit)
                                     Next
-                                    ' Cylinders continue with the 2/3 plane, while the other
-                                    ' standard parts keep their first plane. Example: H 12 gives
+                                    ' Cylinders continue with the 2/3 plane and cones with their
+                                    ' second plane, while the other standard parts keep their
+                                    ' first plane. Example: H 12 gives
                                     ' hits at 4 and 8, and the position hits use 8.
                                     BerechnungsEbene = ZweiteEbene
                                 Case Else
@@ -966,7 +967,7 @@ Module Module_HitPatternCaluclated
                                     FeatHit.VP.Point = FeatHitBP.Point
                                     FeatHits.Add(FeatHit)
                                 Next
-                                BerechnungsEbene = NeueBerechnungsEbene
+                                BerechnungsEbene = ZweiteEbene
                             End If
                         ElseIf curCSVFeature.Normteil.Kugel IsNot Nothing Then
 
