@@ -170,7 +170,7 @@ Module Module_HitPattern_LochBlau
                         mxVWEdgePoint.HitOnFeature.Vector = theFeatHit.Vector 'Normalenvektor
 
                         ''Vektor der von oben kommt
-                        mxVWEdgePoint.HitOnFeature1.Point = theFeatHit.Point - MeasurementSpace * curCSVFeature.UnflippedSurfaceVector
+                        mxVWEdgePoint.HitOnFeature1.Point = theFeatHit.Point + MeasurementSpace * curCSVFeature.UnflippedSurfaceVector
                         mxVWEdgePoint.HitOnFeature1.Vector = theFeatHit.Vector 'Normalenvektor
                     Else                        'Hitpattern Bestimmen
 
@@ -528,7 +528,7 @@ Module Module_HitPattern_LochBlau
                     mxVWEdgePoint.HitOnFeature.Vector = theFeatHit.Vector 'Normalenvektor
 
                     ''Vektor der von oben kommt
-                    mxVWEdgePoint.HitOnFeature1.Point = theFeatHit.Point - MeasurementSpace * curCSVFeature.UnflippedSurfaceVector
+                    mxVWEdgePoint.HitOnFeature1.Point = theFeatHit.Point + MeasurementSpace * curCSVFeature.UnflippedSurfaceVector
                     mxVWEdgePoint.HitOnFeature1.Vector = theFeatHit.Vector 'Normalenvektor
                 Else
                     'weiter Prob des Punkts on boundar plus halb sphärenkugel
