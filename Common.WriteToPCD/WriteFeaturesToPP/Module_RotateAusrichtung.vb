@@ -53,7 +53,7 @@ Public Module Module_RotateAusrichtung
             ' master arm for ENUM_ARM_ACTIVE, the slave arm for ENUM_ARM_MOBIL. cmd itself moves,
             ' which is why curUID was saved first.
             Do
-                cmd.Prev()
+                If Not cmd.Prev() Then Exit Do
                 Dim tstID = New ClsUID(cmd)
                 If cmd.IsActiveTip Then
                     If cmd.MasterArm AndAlso curCSVFeature.ArmAssignment = ENUM_ARMASSIGNMENT.ENUM_ARM_ACTIVE Then
