@@ -24,7 +24,7 @@ Public Module Module_VorausrichtungLagebestimmung_LD
     Public Function Schreibe_Ausrichtung_VorausrichtungLagebestimmung_LD(cmd As Command, curCSVFeature As ClsCSVFeature, LageBestHits As List(Of VWLochmessung.clsVWHit)) _
         As Boolean
 
-        ' The function returns False on every path, including when the Catch block reports an
+        ' The function returns True on success and False when the Catch block reports an
         ' exception.
         Schreibe_Ausrichtung_VorausrichtungLagebestimmung_LD = False
 
@@ -257,6 +257,7 @@ Public Module Module_VorausrichtungLagebestimmung_LD
             cmd = prn.FindByUniqueID(uidAuotAligntoInsertMatrix.Hi, uidAuotAligntoInsertMatrix.Lo)
 
 
+            Schreibe_Ausrichtung_VorausrichtungLagebestimmung_LD = True
             Exit Function
         Catch ex As Exception
             GenericExeptionMessage(ex, NameOf(Schreibe_Ausrichtung_VorausrichtungLagebestimmung_LD))
