@@ -30,7 +30,7 @@ Public Class PutTextItem
             Return _Index
         End Get
         Set(value As Integer)
-            _Index = 0
+            _Index = value
         End Set
     End Property
 
@@ -39,7 +39,7 @@ Public Class PutTextItem
             Return _FIELD_TYPE
         End Get
         Set(value As ENUM_FIELD_TYPES)
-            _FIELD_TYPE = 0
+            _FIELD_TYPE = value
         End Set
     End Property
 
@@ -48,7 +48,7 @@ Public Class PutTextItem
             Return _Value
         End Get
         Set(value As String)
-            _Value = Nothing
+            _Value = value
         End Set
     End Property
 
