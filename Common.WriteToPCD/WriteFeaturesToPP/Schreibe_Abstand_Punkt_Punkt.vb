@@ -50,7 +50,7 @@ Public Class Schreibe_BD
                 ' approach moves.
                 BewegungsKoordinate = Nothing
             End If
-            If curOPR.InnerOuterType = ProcessINSFile.ProcessINSFile.CSV_OPR.ENUM_INNEROUTER.OUTER Then
+            If curOPR.InnerOuterType = ProcessINSFile.ProcessINSFile.CSV_OPR.ENUM_INNEROUTER.OUTER AndAlso BewegungsKoordinate IsNot Nothing Then
                 'MOVE fährt und richtet auf das Zielmerkmal aus (da der Bohrer aktiv ist)
                 Schreibe_DMISLikeToPP.Schreibe_MoveCommandToPointByXYZ(cmd, BewegungsKoordinate.X, BewegungsKoordinate.Y, BewegungsKoordinate.Z, curOPR.ArmAssignment)
             End If
@@ -90,7 +90,7 @@ Public Class Schreibe_BD
             Module_AusrichtungTransOffset_VW_HIT.Schreibe_AusrichtungTransOffset_VW_HIT(cmd, PairPPP1.CSVFeature, tVWHit, Module_AusrichtungTransOffset_VW_HIT.TRANS_OFFSET_MODE.POINT_MODE)
 
             'Outer MoveCommand
-            If curOPR.InnerOuterType = ProcessINSFile.ProcessINSFile.CSV_OPR.ENUM_INNEROUTER.OUTER Then
+            If curOPR.InnerOuterType = ProcessINSFile.ProcessINSFile.CSV_OPR.ENUM_INNEROUTER.OUTER AndAlso BewegungsKoordinate IsNot Nothing Then
                 'MOVE fährt und richtet auf das Zielmerkmal aus (da der Bohrer aktiv ist)
                 Schreibe_DMISLikeToPP.Schreibe_MoveCommandToPointByXYZ(cmd, BewegungsKoordinate.X, BewegungsKoordinate.Y, BewegungsKoordinate.Z, curOPR.ArmAssignment)
             End If
@@ -98,7 +98,7 @@ Public Class Schreibe_BD
             ClsWriteFeaturesToPP.SchreibeAutoSurfaceFeatureForVWContourPoint(cmd, String.Empty, PairPPP2, curOPR.ArmAssignment)
 
             'Outer MoveCommand
-            If curOPR.InnerOuterType = ProcessINSFile.ProcessINSFile.CSV_OPR.ENUM_INNEROUTER.OUTER Then
+            If curOPR.InnerOuterType = ProcessINSFile.ProcessINSFile.CSV_OPR.ENUM_INNEROUTER.OUTER AndAlso BewegungsKoordinate IsNot Nothing Then
                 'MOVE fährt und richtet auf das Zielmerkmal aus (da der Bohrer aktiv ist)
                 Schreibe_DMISLikeToPP.Schreibe_MoveCommandToPointByXYZ(cmd, BewegungsKoordinate.X, BewegungsKoordinate.Y, BewegungsKoordinate.Z, curOPR.ArmAssignment)
             End If
@@ -155,7 +155,7 @@ Public Class Schreibe_BD
             ClsWriteFeaturesToPP.SchreibeAutoSurfaceFeatureForVWContourPoint(cmd, String.Empty, tOPR1, curOPR.ArmAssignment)
 
             'Outer MoveCommand
-            If curOPR.InnerOuterType = ProcessINSFile.ProcessINSFile.CSV_OPR.ENUM_INNEROUTER.OUTER Then
+            If curOPR.InnerOuterType = ProcessINSFile.ProcessINSFile.CSV_OPR.ENUM_INNEROUTER.OUTER AndAlso BewegungsKoordinate IsNot Nothing Then
                 'MOVE fährt und richtet auf das Zielmerkmal aus (da der Bohrer aktiv ist)
                 Schreibe_DMISLikeToPP.Schreibe_MoveCommandToPointByXYZ(cmd, BewegungsKoordinate.X, BewegungsKoordinate.Y, BewegungsKoordinate.Z, curOPR.ArmAssignment)
             End If
@@ -168,7 +168,7 @@ Public Class Schreibe_BD
             ClsWriteFeaturesToPP.SchreibeAutoSurfaceFeatureForVWContourPoint(cmd, String.Empty, tOPR2, curOPR.ArmAssignment)
 
             'Outer MoveCommand
-            If curOPR.InnerOuterType = ProcessINSFile.ProcessINSFile.CSV_OPR.ENUM_INNEROUTER.OUTER Then
+            If curOPR.InnerOuterType = ProcessINSFile.ProcessINSFile.CSV_OPR.ENUM_INNEROUTER.OUTER AndAlso BewegungsKoordinate IsNot Nothing Then
                 'MOVE fährt und richtet auf das Zielmerkmal aus (da der Bohrer aktiv ist)
                 Schreibe_DMISLikeToPP.Schreibe_MoveCommandToPointByXYZ(cmd, BewegungsKoordinate.X, BewegungsKoordinate.Y, BewegungsKoordinate.Z, curOPR.ArmAssignment)
             End If
