@@ -41,11 +41,11 @@ Namespace WriteFeaturesToPP
                     MoveCmdPoint = Schreibe_DMISLikeToPP.Berechne_BewegungspunktFürTELRILIN_EDGE(curOPR).Point
                 End If
 
-                ' UNDEFINED also clears the move point. Moves are written only for INNER: one
-                ' before the first point and one after each later step.
+                ' UNDEFINED also clears the move point. Moves are written only for INNER operations
+                ' not marked for a flipped vector: one before the first point and one after each later step.
                 If curOPR.InnerOuterType = CSV_OPR.ENUM_INNEROUTER.UNDEFINED Then MoveCmdPoint = Nothing
 
-                If curOPR.InnerOuterType = CSV_OPR.ENUM_INNEROUTER.INNER Then
+                If curOPR.InnerOuterType = CSV_OPR.ENUM_INNEROUTER.INNER AndAlso Not curOPR.IsMarkedForFlipVector Then
                     Schreibe_DMISLikeToPP.Schreibe_MoveCommandToPointByXYZ(cmd, MoveCmdPoint.X, MoveCmdPoint.Y, MoveCmdPoint.Z, curOPR.ArmAssignment)
                 End If
 
@@ -73,14 +73,14 @@ Namespace WriteFeaturesToPP
                 ' The point is written first, then the offset built from the same feature.
                 Module_AusrichtungTransOffset_VW_HIT.Schreibe_AusrichtungTransOffset_VW_HIT(cmd, PairPPP1.CSVFeature, VWHIT1, Module_AusrichtungTransOffset_VW_HIT.TRANS_OFFSET_MODE.POINT_MODE)
 
-                If curOPR.InnerOuterType = CSV_OPR.ENUM_INNEROUTER.INNER Then
+                If curOPR.InnerOuterType = CSV_OPR.ENUM_INNEROUTER.INNER AndAlso Not curOPR.IsMarkedForFlipVector Then
                     Schreibe_DMISLikeToPP.Schreibe_MoveCommandToPointByXYZ(cmd, MoveCmdPoint.X, MoveCmdPoint.Y, MoveCmdPoint.Z, curOPR.ArmAssignment)
                 End If
 
                 ' For PRE_PROBING_PT2 the move comes before its offset, unlike PRE_PROBING_PT1.
                 ClsWriteFeaturesToPP.SchreibeAutoSurfaceFeatureForVWContourPoint(cmd, String.Empty, PairPPP2, curOPR.ArmAssignment)
 
-                If curOPR.InnerOuterType = CSV_OPR.ENUM_INNEROUTER.INNER Then
+                If curOPR.InnerOuterType = CSV_OPR.ENUM_INNEROUTER.INNER AndAlso Not curOPR.IsMarkedForFlipVector Then
                     Schreibe_DMISLikeToPP.Schreibe_MoveCommandToPointByXYZ(cmd, MoveCmdPoint.X, MoveCmdPoint.Y, MoveCmdPoint.Z, curOPR.ArmAssignment)
                 End If
 
@@ -95,7 +95,7 @@ Namespace WriteFeaturesToPP
 
                 ClsWriteFeaturesToPP.SchreibeAutoSurfaceFeatureForVWContourPoint(cmd, String.Empty, pairDP1VWL_X, curOPR.ArmAssignment)
 
-                If curOPR.InnerOuterType = CSV_OPR.ENUM_INNEROUTER.INNER Then
+                If curOPR.InnerOuterType = CSV_OPR.ENUM_INNEROUTER.INNER AndAlso Not curOPR.IsMarkedForFlipVector Then
                     Schreibe_DMISLikeToPP.Schreibe_MoveCommandToPointByXYZ(cmd, MoveCmdPoint.X, MoveCmdPoint.Y, MoveCmdPoint.Z, curOPR.ArmAssignment)
                 End If
 
@@ -109,7 +109,7 @@ Namespace WriteFeaturesToPP
 
                 ClsWriteFeaturesToPP.SchreibeAutoSurfaceFeatureForVWContourPoint(cmd, String.Empty, pairDP1VWL_1, curOPR.ArmAssignment)
 
-                If curOPR.InnerOuterType = CSV_OPR.ENUM_INNEROUTER.INNER Then
+                If curOPR.InnerOuterType = CSV_OPR.ENUM_INNEROUTER.INNER AndAlso Not curOPR.IsMarkedForFlipVector Then
                     Schreibe_DMISLikeToPP.Schreibe_MoveCommandToPointByXYZ(cmd, MoveCmdPoint.X, MoveCmdPoint.Y, MoveCmdPoint.Z, curOPR.ArmAssignment)
                 End If
 
@@ -119,7 +119,7 @@ Namespace WriteFeaturesToPP
 
                 ClsWriteFeaturesToPP.SchreibeAutoSurfaceFeatureForVWContourPoint(cmd, String.Empty, pairDP2VWL, curOPR.ArmAssignment)
 
-                If curOPR.InnerOuterType = CSV_OPR.ENUM_INNEROUTER.INNER Then
+                If curOPR.InnerOuterType = CSV_OPR.ENUM_INNEROUTER.INNER AndAlso Not curOPR.IsMarkedForFlipVector Then
                     Schreibe_DMISLikeToPP.Schreibe_MoveCommandToPointByXYZ(cmd, MoveCmdPoint.X, MoveCmdPoint.Y, MoveCmdPoint.Z, curOPR.ArmAssignment)
                 End If
 
