@@ -53,7 +53,7 @@ Namespace WriteFeaturesToPP
                             sID = GetNextID(CSVFeature, ENUM_GETNEXTID_TYPE.PLANE)
                         Case OBTYPE.kCircumcircle, OBTYPE.kCircumcircle3Pt
                             sID = GetNextID(CSVFeature, ENUM_GETNEXTID_TYPE.CIRCLE)
-                        Case OBTYPE.kCone, OBTYPE.kCylinder, OBTYPE.kSphere
+                        Case OBTYPE.kSlot, OBTYPE.kCone, OBTYPE.kCylinder, OBTYPE.kSphere
                             sID = GetNextID(CSVFeature, ENUM_GETNEXTID_TYPE.SLOT)
                         Case OBTYPE.kLine
                             'In csv file the ids are without L/R - they are not unique => id will later be proberbly changed (in readcsvfile())
