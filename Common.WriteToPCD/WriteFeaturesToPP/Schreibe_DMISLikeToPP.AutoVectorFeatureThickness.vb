@@ -235,12 +235,12 @@ Namespace WriteFeaturesToPP
                     cmd.PutText("NO", PCDLRN.ENUM_FIELD_TYPES.FTYPE_REMOVE_FROM_PROGRAM)
                     cmd.PutText("1", PCDLRN.ENUM_FIELD_TYPES.FTYPE_NUM_MEAS_POINTS)
                     cmd.SetToggleString(Cmd_Toggles.PCD_BESTFIT_LS, PCDLRN.ENUM_FIELD_TYPES.FTYPE_TOGGLE5)
+
+                    ' A given FeatureID overrides the generated point ID.
+                    If FeatureID IsNot Nothing Then cmd.ID = FeatureID
+
+                    Schreibe_AutoVectorFeature_OhneACTLThickness = cmd.ID
                 End If
-
-                ' A given FeatureID overrides the generated point ID.
-                If FeatureID IsNot Nothing Then cmd.ID = FeatureID
-
-                Schreibe_AutoVectorFeature_OhneACTLThickness = cmd.ID
 
             Catch ex As Exception
                 GenericExeptionMessage(ex, "Schreibe_AutoVectorFeature_OhneACTLThickness")
