@@ -43,12 +43,12 @@ Partial Public Module Schreibe_DMISLikeToPP
                 cmd.PutText(Mid2.Z.ToString, CType(15, ENUM_FIELD_TYPES), 0)
                 ' Vector components use the F constant (ten fixed decimals, for example 1/3
                 ' becomes 0.3333333333). Coordinates use the default ToString.
-                cmd.PutText(m_FeatureNormalVector.I.ToString(F), CType(310, ENUM_FIELD_TYPES), 0)
-                cmd.PutText(m_FeatureNormalVector.J.ToString(F), CType(311, ENUM_FIELD_TYPES), 0)
-                cmd.PutText(m_FeatureNormalVector.K.ToString(F), CType(312, ENUM_FIELD_TYPES), 0)
-                cmd.PutText(m_FeatureNormalVector.I.ToString(F), CType(313, ENUM_FIELD_TYPES), 0)
-                cmd.PutText(m_FeatureNormalVector.J.ToString(F), CType(314, ENUM_FIELD_TYPES), 0)
-                cmd.PutText(m_FeatureNormalVector.K.ToString(F), CType(315, ENUM_FIELD_TYPES), 0)
+                cmd.PutText(Vector1.I.ToString(F), CType(310, ENUM_FIELD_TYPES), 0)
+                cmd.PutText(Vector1.J.ToString(F), CType(311, ENUM_FIELD_TYPES), 0)
+                cmd.PutText(Vector1.K.ToString(F), CType(312, ENUM_FIELD_TYPES), 0)
+                cmd.PutText(Vector2.I.ToString(F), CType(313, ENUM_FIELD_TYPES), 0)
+                cmd.PutText(Vector2.J.ToString(F), CType(314, ENUM_FIELD_TYPES), 0)
+                cmd.PutText(Vector2.K.ToString(F), CType(315, ENUM_FIELD_TYPES), 0)
                 cmd.PutText(RefID_2, CType(3, ENUM_FIELD_TYPES), 1)
                 cmd.PutText(RefID_1, CType(3, ENUM_FIELD_TYPES), 2)
 
