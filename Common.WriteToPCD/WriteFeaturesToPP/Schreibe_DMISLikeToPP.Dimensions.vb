@@ -19,6 +19,7 @@ Partial Public Module Schreibe_DMISLikeToPP
 
         ' Carries the final dimension ID and the axes written. It is returned only on success.
         Dim DimensionAxisInfo As New Common.ProcessINSFile.ProcessINSFile.DimensionAxisInfo()
+        Dim bDimStartInserted As Boolean = False
 
         'If we have no command, then it is no use to try anything
         If cmd Is Nothing Then
@@ -92,6 +93,7 @@ Partial Public Module Schreibe_DMISLikeToPP
             ' axis dimensions and END follow the feature in this order.
             parent.InsertionPointAfter(cmd)
             cmd = parent.Add(OBTYPE.DIMENSION_START_LOCATION, True)
+            bDimStartInserted = True
             Call Sub_AssignArm(cmd, curCSVFeature.ArmAssignment, False)
             curDimCmd = cmd.DimensionCommand
 
@@ -292,13 +294,15 @@ Partial Public Module Schreibe_DMISLikeToPP
                         If curTOL.OutputFlag = "1" Then
                             Select Case curCSVFeature.MP
                                 Case "VA", "VB"
-                                    ' This branch does not move the insertion point first, and
-                                    ' sets only the nominal. Plus and Minus stay as Add created
-                                    ' them, and there is no ReDraw.
+                                    ' This branch writes the diameter as an L dimension.
+                                    parent.InsertionPointAfter(cmd)
                                     cmd = parent.Add(OBTYPE.DIMENSION_L_LOCATION, True)
                                     Call Sub_AssignArm(cmd, curCSVFeature.ArmAssignment, False)
                                     curDimCmd = cmd.DimensionCommand
                                     curDimCmd.NOMINAL = curCSVFeature.Var1          'Durchmesser
+                                    curDimCmd.Plus = curTOL.Upper                   'Obertol.    -->    OWTOL
+                                    curDimCmd.Minus = -curTOL.Lower                 'Untertol.   -->    UWTOL
+                                    cmd.ReDraw()
 
                                     DimensionAxisInfo.AxisList.Add("L")
 
@@ -379,9 +383,16 @@ Partial Public Module Schreibe_DMISLikeToPP
 
             Return DimensionAxisInfo
         Catch ex As Exception
-            ' Any exception lands here and the function returns Nothing, but commands already
-            ' inserted stay in the program, including a DIMENSION_START_LOCATION without its
-            ' matching end command.
+            ' Any exception lands here and the function returns Nothing. Commands already
+            ' inserted stay in the program; an open dimension block is closed with its end command.
+            If bDimStartInserted Then
+                Try
+                    parent.InsertionPointAfter(cmd)
+                    cmd = parent.Add(OBTYPE.DIMENSION_END_LOCATION, True)
+                    Call Sub_AssignArm(cmd, curCSVFeature.ArmAssignment, False)
+                Catch
+                End Try
+            End If
             MessageBox.Show(ex.Message, String.Format("{0} - {1}", ConstClassName, "Schreibe_ZugehörendesQualitätskriteriumFürCSVFeature"), MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
     End Function
