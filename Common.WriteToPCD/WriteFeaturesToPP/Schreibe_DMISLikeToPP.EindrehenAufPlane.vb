@@ -213,9 +213,9 @@ Namespace WriteFeaturesToPP
                 ' same one-based offset as the level command.
                 cmd.SetToggleString(1 + Module_GlobalDeclarations.m_FeaturePCDRotateAxis, CType(132, PCDLRN.ENUM_FIELD_TYPES), 1)
                 cmd.SetToggleString(1 + Module_GlobalDeclarations.m_PlanePCDLevelAxis, CType(132, PCDLRN.ENUM_FIELD_TYPES), 2)
-                ' The rotation references the helper stored in m_GenericPlaneOrientID, which holds
-                ' PlaneOrientVector.
-                cmd.PutText(Module_GlobalDeclarations.m_GenericPlaneOrientID, CType(3, PCDLRN.ENUM_FIELD_TYPES), 0)
+                ' The rotation references the helper stored in m_GenericFeatureOrientID, which holds
+                ' FeatureOrientVector.
+                cmd.PutText(Module_GlobalDeclarations.m_GenericFeatureOrientID, CType(3, PCDLRN.ENUM_FIELD_TYPES), 0)
 
                 ' This UID is taken so the end command can be found again after cmd is used for
                 ' the start command.
