@@ -61,9 +61,10 @@ Partial Public Module Schreibe_DMISLikeToPP
 
 			Sub_AssignArm(cmd, curCSVFeature.ArmAssignment, False)
 
+			cmd.Marked = True
+
 			cmd.SetToggleString(1 + m_FeaturePCDRotateAxis, ENUM_FIELD_TYPES.AXIS, 1)
-			' Here the second rotate field uses the feature level axis, while
-			' Schreibe_AusrichtungEindrehenAufFeature uses m_PlanePCDLevelAxis.
+			' The second rotate field uses the feature level axis, as the level step above does.
 			cmd.SetToggleString(1 + m_FeaturePCDLevelAxis, ENUM_FIELD_TYPES.AXIS, 2)
 
 			cmd.PutText(m_GenericFeatureOrientID, ENUM_FIELD_TYPES.REF_ID, 0)
@@ -258,9 +259,8 @@ Partial Public Module Schreibe_DMISLikeToPP
 			cmd.Marked = True
 
 			cmd.SetToggleString(1 + m_FeaturePCDRotateAxis, ENUM_FIELD_TYPES.AXIS, 1)
-			' The second rotate field uses the plane level axis, unlike
-			' Schreibe_Ausrichtung_EindrehenInsFeatureKS.
-			cmd.SetToggleString(1 + m_PlanePCDLevelAxis, ENUM_FIELD_TYPES.AXIS, 2)
+			' The second rotate field uses the feature level axis, as the level step above does.
+			cmd.SetToggleString(1 + m_FeaturePCDLevelAxis, ENUM_FIELD_TYPES.AXIS, 2)
 			cmd.PutText(m_GenericFeatureOrientID, ENUM_FIELD_TYPES.REF_ID, 0)
 
 			'Ausrichtung abschließen
