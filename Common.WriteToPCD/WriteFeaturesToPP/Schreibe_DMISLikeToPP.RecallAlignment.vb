@@ -60,9 +60,9 @@ Partial Public Module Schreibe_DMISLikeToPP
             Sub_AssignArm(cmd, curCSVFeature.ArmAssignment, False)
             cmd.Marked = True
             cmd.SetToggleString(m_FeaturePCDRotateAxis + 1, CType(132, ENUM_FIELD_TYPES), 1) 'PCDValue1 + 1: [X+ Y+ Z+ X- Y- Z-]
-            ' Unlike ErstelleFeatureKS, the second rotate toggle here takes the plane level axis,
-            ' although the level step above uses the feature level axis.
-            cmd.SetToggleString(m_PlanePCDLevelAxis + 1, CType(132, ENUM_FIELD_TYPES), 2) 'PCDValue1 + 1: [X+ Y+ Z+ X- Y- Z-]
+            ' As in ErstelleFeatureKS, the second rotate toggle here takes the feature level axis,
+            ' matching the level step above.
+            cmd.SetToggleString(m_FeaturePCDLevelAxis + 1, CType(132, ENUM_FIELD_TYPES), 2) 'PCDValue1 + 1: [X+ Y+ Z+ X- Y- Z-]
             cmd.PutText(m_GenericFeatureOrientID, CType(3, ENUM_FIELD_TYPES), 0)
 
             cmd = oColCmds.Add(CType(19, OBTYPE), True)
@@ -214,7 +214,7 @@ Partial Public Module Schreibe_DMISLikeToPP
             cmd.Marked = True
             cmd.SetToggleString(m_FeaturePCDRotateAxis + 1, CType(132, ENUM_FIELD_TYPES), 1) 'PCDValue1 + 1: [X+ Y+ Z+ X- Y- Z-]
             ' In this builder the second rotate toggle uses the feature level axis. The plane
-            ' builder and the private builder use the plane level axis here.
+            ' builder uses the plane level axis here.
             cmd.SetToggleString(m_FeaturePCDLevelAxis + 1, CType(132, ENUM_FIELD_TYPES), 2) 'PCDValue1 + 1: [X+ Y+ Z+ X- Y- Z-]
             cmd.PutText(m_GenericFeatureOrientID, CType(3, ENUM_FIELD_TYPES), 0)
 
