@@ -86,7 +86,7 @@ Namespace WriteFeaturesToPP
                     m_AddedFeatures.Add(oUid)
                 End If
 
-                Schreibe_ConstructedCircle_Projection = cmd.ID
+                Schreibe_ConstructedCircle_Projection = If(m_IsXMLFileAskedFor, curCSVFeature.CSVFeatureName, cmd.ID)
             Catch ex As Exception
                 ' The exception is reported and not rethrown.
                 GenericExeptionMessage(ex, "Schreibe_ConstructedCircle_Projection")
@@ -354,7 +354,7 @@ Namespace WriteFeaturesToPP
                     Dim oPoint As New WAI.Point(curCSVRefFeature.X, curCSVRefFeature.Y, curCSVRefFeature.Z)
                     Dim oVec As New WAI.Vektor3(curCSVRefFeature.I, curCSVRefFeature.J, curCSVRefFeature.K)
 
-                    Schreibe_PCDCommandsInXMLDatei.XMLSchreibe_ConstructedOffsetPoint(m_XMLTextWriter, oPoint, oVec, sVar, curCSVFeature.CSVFeatureName, curCSVRefFeature.CSVFeatureName)
+                    Schreibe_PCDCommandsInXMLDatei.XMLSchreibe_ConstructedOffsetPoint(m_XMLTextWriter, oPoint, oVec, sVar, curCSVRefFeature.CSVFeatureName, curCSVFeature.CSVFeatureName)
                 Else
                     cmd = hcmds.Add(PCDLRN.OBTYPE.PCD_FEAT_CALC_OFFSETPOINT)
                     Sub_AssignArm(cmd, curCSVFeature.ArmAssignment, False)
