@@ -171,8 +171,13 @@ Partial Public Module Schreibe_DMISLikeToPP
 									   curCSVFeature.ArmAssignment)
 
 			' Each GetNextID call draws the next ID for its type, so changing the order of these
-			' calls renames the created features.
-			Dim IDConstructedSolLinePointProj As String = GetID.GetNextID(curCSVFeature, GetID.ENUM_GETNEXTID_TYPE.POINT)
+			' calls renames the created features. Only the Case Else branch below uses this point.
+			Dim IDConstructedSolLinePointProj As String = String.Empty
+			Select Case curCSVFeature.EnumVWMP
+				Case ENUM_VWMP.VWMP_Ebene_Parallelebene, ENUM_VWMP.VWMP_RabattebeneZuLochkante, ENUM_VWMP.VWMP_Profillinie
+				Case Else
+					IDConstructedSolLinePointProj = GetID.GetNextID(curCSVFeature, GetID.ENUM_GETNEXTID_TYPE.POINT)
+			End Select
 
 			Dim curPoint As WAI.Point
 			Dim curIJKVektor As Vektor3
@@ -186,7 +191,7 @@ Partial Public Module Schreibe_DMISLikeToPP
 			Dim IDTheoLine2, IDConstructedPointOnIDTheoPlane2, IDConstructedParallelPlane2 As String
 			IDTheoLine2 = GetID.GetNextID(curCSVFeature, GetID.ENUM_GETNEXTID_TYPE.LINE)
 			IDConstructedPointOnIDTheoPlane2 = GetID.GetNextID(curCSVFeature, GetID.ENUM_GETNEXTID_TYPE.POINT)
-			IDConstructedParallelPlane2 = GetID.GetNextID(curCSVFeature, GetID.ENUM_GETNEXTID_TYPE.PLANE)
+			IDConstructedParallelPlane2 = String.Empty
 
 			' These types derive the nominal line from the slot feature sSlotID. All other types
 			' first project the slot and then build the line from the nominal XYZ/IJK.
