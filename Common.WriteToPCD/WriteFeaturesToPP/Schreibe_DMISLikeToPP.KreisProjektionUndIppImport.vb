@@ -469,7 +469,7 @@ Partial Public Module Schreibe_DMISLikeToPP
                     Do
                         LCurEndCmd.Next()
                         If LCurEndCmd.IsComment Then
-                            lCmdList.Add(lCurCmd)
+                            lCmdList.Add(cmds.FindByUniqueID(New ClsUID(LCurEndCmd).Hi, New ClsUID(LCurEndCmd).Lo))
                         Else
                             Exit Do
                         End If
