@@ -268,14 +268,14 @@ Public Module Schreibe_ESF_Konturpunkt
          Dim tmpContourTNGCenterCSVFeature As ClsCSVFeature
          tmpContourTNGCenterCSVFeature = (From x In curOPR.Pairs Where String.Equals(x.RoleName, "TELRILIN_MID_TNG_PT") Select x.CSVFeature).SingleOrDefault
 
-         ' All six points, the contour points included, are created with distPPP. A role with no
-         ' pair passes Nothing to CreateFromCSVFeature.
+         ' The pre-probing points are created with distPPP and the contour points with distDP. A
+         ' role with no pair passes Nothing to CreateFromCSVFeature.
          VWBH.PPP1 = ClsVWFeature.CreateFromCSVFeature(tmpPreProbingCSVFeature, CSVSettings, distPPP)
          VWBH.PPP2 = ClsVWFeature.CreateFromCSVFeature(tmpProbingCSVFeature, CSVSettings, distPPP)
-         VWBH.DP1 = ClsVWFeature.CreateFromCSVFeature(tmpContourCSVFeature, CSVSettings, distPPP)
-         VWBH.DP2 = ClsVWFeature.CreateFromCSVFeature(tmpContourTngPtCSVFeature, CSVSettings, distPPP)
-         VWBH.DP3 = ClsVWFeature.CreateFromCSVFeature(tmpContourCenterCSVFeature, CSVSettings, distPPP)
-         VWBH.DP4 = ClsVWFeature.CreateFromCSVFeature(tmpContourTNGCenterCSVFeature, CSVSettings, distPPP)
+         VWBH.DP1 = ClsVWFeature.CreateFromCSVFeature(tmpContourCSVFeature, CSVSettings, distDP)
+         VWBH.DP2 = ClsVWFeature.CreateFromCSVFeature(tmpContourTngPtCSVFeature, CSVSettings, distDP)
+         VWBH.DP3 = ClsVWFeature.CreateFromCSVFeature(tmpContourCenterCSVFeature, CSVSettings, distDP)
+         VWBH.DP4 = ClsVWFeature.CreateFromCSVFeature(tmpContourTNGCenterCSVFeature, CSVSettings, distDP)
          ' This throws when there is no TELRILIN_FORM_PT1 pair, since tmpContourCSVFeature is then
          ' Nothing. The Catch then skips writing the contour point and assigning the arm.
          ContourPointName = tmpContourCSVFeature.CSVFeatureName
