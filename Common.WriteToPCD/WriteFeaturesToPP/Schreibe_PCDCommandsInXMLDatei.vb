@@ -197,10 +197,10 @@ Public Class Schreibe_PCDCommandsInXMLDatei
             ' Takes the start alignment's machine-to-part matrix again, so this alignment is built
             ' from the start alignment rather than from whatever earlier offsets left behind.
             m_STARTM2PKS = m_StartAlnCmd.AlignmentCommand.MachineToPartMatrix
-            ' The part offset is transformed back through the current machine-to-part matrix, and
-            ' the result becomes that matrix's offset. The Machine To Parts block then shows the
+            ' The part offset is transformed back through the start machine-to-part matrix, and
+            ' the result becomes the current matrix's offset. The Machine To Parts block then shows the
             ' shifted origin.
-            OFFSETxmls = Transform_PointBackward_CADToPart(m_CurM2PKS, CurOffset)
+            OFFSETxmls = Transform_PointBackward_CADToPart(m_STARTM2PKS, CurOffset)
             m_CurM2PKS.Offset = OFFSETxmls.ToPCDPointData
             ' m_OffsetXML was set to the new offset just above, so the CAD To Parts block inside
             ' the start command already carries this alignment's origin.
@@ -494,7 +494,7 @@ Public Class Schreibe_PCDCommandsInXMLDatei
 
             Dim sAchseOrtho As String = String.Empty
             Dim sDescriptionAchseOrtho As String = String.Empty
-            Select Case CurAxis
+            Select Case curRotateAboutAxis
                 Case ENUM_AXIS_TYPE.OBJMINX
                     sAchseOrtho = "XMINUS"
                     sDescriptionAchseOrtho = "5"
@@ -724,7 +724,7 @@ Public Class Schreibe_PCDCommandsInXMLDatei
     Public Shared Sub XMLSchreibe_ModeManual(ByRef w As XmlTextWriter)
         Try
             XMLSchreibe_CommandStart(w, "Manual/DCC Mode", "103")
-            XMLSchreibe_DataField(m_XMLTextWriter, "Mode", "DCC", "58", , "2")
+            XMLSchreibe_DataField(m_XMLTextWriter, "Mode", "MANUAL", "58", , "2")
             XMLSchreibe_CommandEnd(w)
         Catch ex As Exception
             GenericExeptionMessage(ex, "XMLSchreibe_ModeManual")
@@ -1141,9 +1141,9 @@ Public Class Schreibe_PCDCommandsInXMLDatei
     Public Shared Sub XMLSchreibe_The3CommentLines(ByRef w As XmlTextWriter, curCSVFeature As ClsCSVFeature)
         Try
             With w
-                ' Only an empty list ends early. TXT must not be Nothing past this point, because
-                ' the loop below reads its items.
-                If curCSVFeature.TXT IsNot Nothing AndAlso curCSVFeature.TXT.Items.Count = 0 Then
+                ' A missing or empty list ends early, so the loop below always has items to
+                ' read.
+                If curCSVFeature.TXT Is Nothing OrElse curCSVFeature.TXT.Items.Count = 0 Then
                     Return
                 End If
                 .WriteComment("Comment")
@@ -1406,7 +1406,7 @@ Public Class Schreibe_PCDCommandsInXMLDatei
                 ' When no relative-measure features are given, all three axes are written as
                 ' measured relative to the current alignment.
                 If sRMeasArr Is Nothing Then
-                    sRMeasArr = New String() {"&lt;Current Alignment&gt;", "&lt;Current Alignment&gt;", "&lt;Current Alignment&gt;"}
+                    sRMeasArr = New String() {"<Current Alignment>", "<Current Alignment>", "<Current Alignment>"}
                 End If
                 ' Theoretical, measured and target all take the same nominal point and vector, so
                 ' the command opens with zero deviation until it is measured.
@@ -1473,7 +1473,7 @@ Public Class Schreibe_PCDCommandsInXMLDatei
         Try
             With w
                 If sRMeasArr Is Nothing Then
-                    sRMeasArr = New String() {"&lt;Current Alignment&gt;", "&lt;Current Alignment&gt;", "&lt;Current Alignment&gt;"}
+                    sRMeasArr = New String() {"<Current Alignment>", "<Current Alignment>", "<Current Alignment>"}
                 End If
                 XMLSchreibe_CommandStart(w, "VECTOR POINT (CONTACT)", "602")
                 XMLSchreibe_TheoreticalIJK(w, curPoint.Vector)
@@ -1940,7 +1940,7 @@ Public Class Schreibe_PCDCommandsInXMLDatei
             ' The array must hold at least three entries. A shorter one throws after the earlier
             ' fields are written, and the command stays open.
             If sRMeasArr Is Nothing Then
-                sRMeasArr = New String() {"&lt;Current Alignment&gt;", "&lt;Current Alignment&gt;", "&lt;Current Alignment&gt;"}
+                sRMeasArr = New String() {"<Current Alignment>", "<Current Alignment>", "<Current Alignment>"}
             End If
             ' Entries 0, 1 and 2 are the X, Y and Z relative-measure features in that order.
             XMLSchreibe_DataField(w, "Relative Measure Feature X", sRMeasArr(0), "524")
@@ -2074,8 +2074,8 @@ Public Class Schreibe_PCDCommandsInXMLDatei
             XMLSchreibe_DataField(w, "2D/3D Type", "3D", "131",, "2")
             XMLSchreibe_DataField(w, "Best Fit Math Type", "LEAST_SQR", "51",, "1")
             XMLSchreibe_DataField(w, "User Specified Theos", "YES", "794",, "2")   'EntityIsMovedByAverageHitRadius, dann diese zeile löschen oder auf no stellen
-            XMLSchreibe_DataField(w, "Use Outlier Removal", "3", "137") 'Estimate With ?
-            XMLSchreibe_DataField(w, "Outlier Std Dev Multiplier", "CARTESIAN", "39",, "1")
+            XMLSchreibe_DataField(w, "Use Outlier Removal", "OFF", "145",, "1")
+            XMLSchreibe_DataField(w, "Outlier Std Dev Multiplier", "3", "137") 'Estimate With ?
             XMLSchreibe_DataField(w, "Use Filter", "OFF", "431",, "1")
             XMLSchreibe_DataField(w, "Cutoff Frequency (UPR)", "0", "83") 'Actuals Cutoff
             XMLSchreibe_CommandEnd(w)
@@ -2228,7 +2228,7 @@ Public Class Schreibe_PCDCommandsInXMLDatei
             XMLSchreibe_FeatureID(w, sFeatID)
             XMLSchreibe_DataArrayWithReferenceIDs(w, sRefIDArr)
             XMLSchreibe_DataField(w, "Coordinate Type", "CARTESIAN", "39",, "1")
-            XMLSchreibe_DataField(w, "User Specified Theos", "YES", "794",, "1") 'EntityIsMovedByAverageHitRadius, dann diese zeile löschen oder auf no stellen
+            XMLSchreibe_DataField(w, "User Specified Theos", "YES", "794",, "2") 'EntityIsMovedByAverageHitRadius, dann diese zeile löschen oder auf no stellen
             XMLSchreibe_CommandEnd(w)
         Catch ex As Exception
             GenericExeptionMessage(ex, "XMLSchreibe_ConstructedCastPoint")
