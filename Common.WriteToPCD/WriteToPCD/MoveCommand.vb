@@ -33,6 +33,7 @@ Namespace Global.Common.WriteToPCD
                 End If
 
                 oCmds = cmd.Parent
+                oCmds.InsertionPointAfter(cmd)
                 cmd = oCmds.Add(PCDLRN.OBTYPE.OBIMOVE, True)
                 WriteFeaturesToPP.Schreibe_DMISLikeToPP.Sub_AssignArm(cmd, ArmAssignment, False)
                 ''Wichtig sonst Fehermeldung
