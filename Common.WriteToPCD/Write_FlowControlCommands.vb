@@ -75,7 +75,7 @@ Public Module Write_FlowControlCommands
                     FlowCmd.Label = sLabel
 
                     Dim sSplitArr() As String = Split(sLabel, ".")
-                    If sSplitArr.Length > 0 Then
+                    If sSplitArr.Length > 1 Then
                         ' A dotted label is redirected to its prefix end label, e.g. "M1.3" gives
                         ' "M1_E". The jump keeps sLabel only when Item returns Nothing for that
                         ' end label.
