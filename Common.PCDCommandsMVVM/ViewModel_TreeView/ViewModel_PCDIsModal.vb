@@ -25,7 +25,7 @@ Namespace ViewModel_TreeView
         ''' The modal part is taken from the command once here and reused by every WPG read.
         ''' </summary>
         Sub New(PCDCmd As Command, parent As ViewModel_TreeView_Base)
-            MyBase.New(PCDCmd, Nothing)
+            MyBase.New(PCDCmd, parent)
             _PCDCmd = PCDCmd
             _PCDModalCmd = _PCDCmd.ModalCommand
         End Sub
