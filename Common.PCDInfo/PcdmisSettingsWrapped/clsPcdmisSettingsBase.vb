@@ -163,9 +163,9 @@ Namespace PcdmisSettingsWrapped
                 If versionYear < 2022 Then 'This is to be used for versions prior to 2022
                     Select Case settingCategory
                         Case CURRENT_USER
-                            Dim hiveKey = Registry.CurrentUser.OpenSubKey(PCDInfo.PCDRunningVersion_HKCURegistrySubkey, False)
+                            Using hiveKey = Registry.CurrentUser.OpenSubKey(PCDInfo.PCDRunningVersion_HKCURegistrySubkey, False)
                             If hiveKey IsNot Nothing Then
-                                Dim subKey As RegistryKey = hiveKey.OpenSubKey(section, False)
+                                Using subKey As RegistryKey = hiveKey.OpenSubKey(section, False)
                                 If subKey IsNot Nothing Then
                                     Dim val As Object = subKey.GetValue(entryName)
                                     If val IsNot Nothing Then
@@ -173,12 +173,14 @@ Namespace PcdmisSettingsWrapped
                                         Return True
                                     End If
                                 End If
+                                End Using
                             End If
+                            End Using
                             Return False
                         Case LOCAL_MACHINE
-                            Dim hiveKey = Registry.LocalMachine.OpenSubKey(PCDInfo.PCDRunningVersion_HKLMRegistrySubkey, False)
+                            Using hiveKey = Registry.LocalMachine.OpenSubKey(PCDInfo.PCDRunningVersion_HKLMRegistrySubkey, False)
                             If hiveKey IsNot Nothing Then
-                                Dim subKey As RegistryKey = hiveKey.OpenSubKey(section, False)
+                                Using subKey As RegistryKey = hiveKey.OpenSubKey(section, False)
                                 If subKey IsNot Nothing Then
                                     Dim val As Object = subKey.GetValue(entryName)
                                     If val IsNot Nothing Then
@@ -186,7 +188,9 @@ Namespace PcdmisSettingsWrapped
                                         Return True
                                     End If
                                 End If
+                                End Using
                             End If
+                            End Using
                             Return False
                     End Select
                 Else
@@ -241,23 +245,27 @@ Namespace PcdmisSettingsWrapped
                 If versionYear < 2022 Then 'This is to be used for versions prior to 2022
                     Select Case settingCategory
                         Case CURRENT_USER
-                            Dim currentUserHive = Registry.CurrentUser.OpenSubKey(PCDInfo.PCDRunningVersion_HKCURegistrySubkey, True)
+                            Using currentUserHive = Registry.CurrentUser.OpenSubKey(PCDInfo.PCDRunningVersion_HKCURegistrySubkey, True)
                             If currentUserHive IsNot Nothing Then
-                                Dim subKey As RegistryKey = currentUserHive.OpenSubKey(section, True)
+                                Using subKey As RegistryKey = currentUserHive.OpenSubKey(section, True)
                                 If subKey IsNot Nothing Then
                                     subKey.SetValue(entryName, inValue)
                                     Return True
                                 End If
+                                End Using
                             End If
+                            End Using
                         Case LOCAL_MACHINE
-                            Dim localMachineHive = Registry.LocalMachine.OpenSubKey(PCDInfo.PCDRunningVersion_HKLMRegistrySubkey, True)
+                            Using localMachineHive = Registry.LocalMachine.OpenSubKey(PCDInfo.PCDRunningVersion_HKLMRegistrySubkey, True)
                             If localMachineHive IsNot Nothing Then
-                                Dim subKey As RegistryKey = localMachineHive.OpenSubKey(section, True)
+                                Using subKey As RegistryKey = localMachineHive.OpenSubKey(section, True)
                                 If subKey IsNot Nothing Then
                                     subKey.SetValue(entryName, inValue)
                                     Return True
                                 End If
+                                End Using
                             End If
+                            End Using
                     End Select
                     Return False
                 End If
