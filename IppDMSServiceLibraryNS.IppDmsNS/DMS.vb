@@ -82,7 +82,7 @@ Public Class QC_Group
             ' Rewinds to the start before reading. Without it, ReadToEnd would start at the
             ' end of the stream and return an empty string.
             memoryStream.Seek(0, System.IO.SeekOrigin.Begin)
-            streamReader = New System.IO.StreamReader(memoryStream)
+            streamReader = New System.IO.StreamReader(memoryStream, encoding)
             result = streamReader.ReadToEnd()
         Finally
             If (streamReader IsNot Nothing) Then
@@ -182,7 +182,7 @@ Public Class QC_Group
             Dim xml As String = Serialize(encoding)
 
             ' Append is False: an existing file is overwritten and a missing one is created.
-            writer = New System.IO.StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            writer = New System.IO.StreamWriter(fileName, False, encoding)
 
             ' WriteLine adds a line break after the XML.
             writer.WriteLine(xml)
@@ -664,7 +664,7 @@ Public Class Inspection
             ' Rewinds first; otherwise ReadToEnd starts at the end of the stream and returns
             ' an empty string.
             memoryStream.Seek(0, System.IO.SeekOrigin.Begin)
-            streamReader = New System.IO.StreamReader(memoryStream)
+            streamReader = New System.IO.StreamReader(memoryStream, encoding)
             result = streamReader.ReadToEnd()
         Finally
             If (streamReader IsNot Nothing) Then
@@ -758,7 +758,7 @@ Public Class Inspection
             Dim xml As String = Serialize(encoding)
 
             ' Overwrites any existing file.
-            writer = New System.IO.StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            writer = New System.IO.StreamWriter(fileName, False, encoding)
 
             writer.WriteLine(xml)
             writer.Close()
@@ -932,7 +932,7 @@ Public MustInherit Class Inspected_IPE
             Serializer.Serialize(xmlWriter, Me)
             ' Rewinds first; otherwise ReadToEnd returns an empty string.
             memoryStream.Seek(0, System.IO.SeekOrigin.Begin)
-            streamReader = New System.IO.StreamReader(memoryStream)
+            streamReader = New System.IO.StreamReader(memoryStream, encoding)
             result = streamReader.ReadToEnd()
         Finally
             If (streamReader IsNot Nothing) Then
@@ -1024,7 +1024,7 @@ Public MustInherit Class Inspected_IPE
             ' untouched.
             Dim xml As String = Serialize(encoding)
 
-            writer = New System.IO.StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            writer = New System.IO.StreamWriter(fileName, False, encoding)
 
             writer.WriteLine(xml)
             writer.Close()
