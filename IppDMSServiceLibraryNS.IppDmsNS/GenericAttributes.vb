@@ -65,9 +65,9 @@ Public Class Textual_Attribute
             ' Writing leaves the position at the end of the stream; without rewinding, ReadToEnd
             ' would return an empty string.
             ms.Seek(0, SeekOrigin.Begin)
-            ' No encoding is given, so the reader picks UTF-8 unless a byte order mark in ms says
+            ' The reader decodes with the given encoding unless a byte order mark in ms says
             ' otherwise.
-            sr = New StreamReader(ms)
+            sr = New StreamReader(ms, encoding)
             Serialize = sr.ReadToEnd
         Finally
             If sr IsNot Nothing Then
@@ -166,7 +166,7 @@ Public Class Textual_Attribute
         Try
             Dim xml As String = Serialize(encoding)
 
-            sw = New StreamWriter(fileName, False, Encoding.UTF8)
+            sw = New StreamWriter(fileName, False, encoding)
             sw.WriteLine(xml)
             sw.Close()
         Finally
@@ -295,7 +295,7 @@ Public Class Numerical_Attribute
             Serializer.Serialize(xw, Me)
             ' Rewind so the reader starts at the first written byte rather than at the end.
             ms.Seek(0, SeekOrigin.Begin)
-            sr = New StreamReader(ms)
+            sr = New StreamReader(ms, encoding)
             Serialize = sr.ReadToEnd
         Finally
             If sr IsNot Nothing Then
@@ -377,7 +377,7 @@ Public Class Numerical_Attribute
         Try
             Dim xml As String = Serialize(encoding)
 
-            sw = New StreamWriter(fileName, False, Encoding.UTF8)
+            sw = New StreamWriter(fileName, False, encoding)
             sw.WriteLine(xml)
             sw.Close()
         Finally
@@ -497,7 +497,7 @@ Public Class Boolean_Attribute
             Serializer.Serialize(xw, Me)
             ' Rewind so the reader starts at the first written byte rather than at the end.
             ms.Seek(0, SeekOrigin.Begin)
-            sr = New StreamReader(ms)
+            sr = New StreamReader(ms, encoding)
             Serialize = sr.ReadToEnd
         Finally
             If sr IsNot Nothing Then
@@ -579,7 +579,7 @@ Public Class Boolean_Attribute
         Try
             Dim xml As String = Serialize(encoding)
 
-            sw = New StreamWriter(fileName, False, Encoding.UTF8)
+            sw = New StreamWriter(fileName, False, encoding)
             sw.WriteLine(xml)
             sw.Close()
         Finally
@@ -687,7 +687,7 @@ Public Class Gen_Vector3D_Type
             Serializer.Serialize(xw, Me)
             ' Rewind so the reader starts at the first written byte rather than at the end.
             ms.Seek(0, SeekOrigin.Begin)
-            sr = New StreamReader(ms)
+            sr = New StreamReader(ms, encoding)
             Serialize = sr.ReadToEnd
         Finally
             If sr IsNot Nothing Then
@@ -769,7 +769,7 @@ Public Class Gen_Vector3D_Type
         Try
             Dim xml As String = Serialize(encoding)
 
-            sw = New StreamWriter(fileName, False, Encoding.UTF8)
+            sw = New StreamWriter(fileName, False, encoding)
             sw.WriteLine(xml)
             sw.Close()
         Finally
@@ -877,7 +877,7 @@ Public Class Gen_Numerical_Type
             Serializer.Serialize(xw, Me)
             ' Rewind so the reader starts at the first written byte rather than at the end.
             ms.Seek(0, SeekOrigin.Begin)
-            sr = New StreamReader(ms)
+            sr = New StreamReader(ms, encoding)
             Serialize = sr.ReadToEnd
         Finally
             If sr IsNot Nothing Then
@@ -959,7 +959,7 @@ Public Class Gen_Numerical_Type
         Try
             Dim xml As String = Serialize(encoding)
 
-            sw = New StreamWriter(fileName, False, Encoding.UTF8)
+            sw = New StreamWriter(fileName, False, encoding)
             sw.WriteLine(xml)
             sw.Close()
         Finally
