@@ -58,7 +58,7 @@ Public Class IPE_Form
             ' Rewind before reading back. Otherwise ReadToEnd starts at the end of the stream
             ' and yields an empty string.
             ms.Seek(0, SeekOrigin.Begin)
-            sr = New StreamReader(ms)
+            sr = New StreamReader(ms, encoding)
             Return sr.ReadToEnd
         Finally
             If sr IsNot Nothing Then sr.Dispose()
@@ -141,7 +141,7 @@ Public Class IPE_Form
             ' an existing file.
             Dim xml As String = Serialize(encoding)
             ' Append is False, so any existing file is overwritten.
-            sw = New StreamWriter(fileName, false, System.Text.Encoding.UTF8)
+            sw = New StreamWriter(fileName, false, encoding)
             sw.WriteLine(xml)
             sw.Close
         Finally
