@@ -92,7 +92,7 @@ Public Class IPE_Group
             oMemoryStream.Seek(0, SeekOrigin.Begin)
             ' StreamReader detects a byte order mark, so a preamble written by the writer does
             ' not appear in the returned text.
-            oStreamReader = New System.IO.StreamReader(oMemoryStream)
+            oStreamReader = New System.IO.StreamReader(oMemoryStream, encoding)
 
             Return oStreamReader.ReadToEnd
         Finally
@@ -184,8 +184,8 @@ Public Class IPE_Group
             ' has not been opened yet.
             Dim xmlString As String = Me.Serialize(encoding)
             ' False replaces an existing file instead of appending to it. The bytes are
-            ' written as UTF-8 with a byte order mark.
-            streamWriter = New System.IO.StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            ' written in the given encoding, matching the XML declaration.
+            streamWriter = New System.IO.StreamWriter(fileName, False, encoding)
             ' WriteLine adds a line break after the closing tag.
             streamWriter.WriteLine(xmlString)
             streamWriter.Close()
