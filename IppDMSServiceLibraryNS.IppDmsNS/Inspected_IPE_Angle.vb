@@ -283,7 +283,7 @@ Public Class Inspected_IPE_Angle
 			' Rewinding is required here because serialization leaves the stream positioned at its
 			' end.
 			memoryStream.Seek(0, SeekOrigin.Begin)
-			streamReader = New System.IO.StreamReader(memoryStream)
+			streamReader = New System.IO.StreamReader(memoryStream, encoding)
 			'Reads the serialized Inspected_IPE_Angle object from the stream, and writes it to as string
 			Serialize = streamReader.ReadToEnd
 		Finally
@@ -376,9 +376,9 @@ Public Class Inspected_IPE_Angle
 		Dim streamWriter As System.IO.StreamWriter = Nothing
 		Try
 			Dim xmlString As String = Serialize(encoding)
-			' The file is always encoded as UTF-8 regardless of the encoding argument, and
+			' The file is encoded with the encoding argument, matching the XML declaration, and
 			' existing content is replaced.
-			streamWriter = New System.IO.StreamWriter(fileName, false, System.Text.Encoding.UTF8)
+			streamWriter = New System.IO.StreamWriter(fileName, false, encoding)
 			' WriteLine adds a line break after the closing tag.
 			streamWriter.WriteLine(xmlString)
 			streamWriter.Close
