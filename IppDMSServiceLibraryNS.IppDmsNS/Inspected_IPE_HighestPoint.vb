@@ -33,7 +33,7 @@ Public Class Inspected_IPE_HighestPoint
             Dim xw As System.Xml.XmlWriter = System.Xml.XmlWriter.Create(ms, xws)
             Serializer.Serialize(xw, Me)
             ms.Seek(0, System.IO.SeekOrigin.Begin)
-            sr = New System.IO.StreamReader(ms)
+            sr = New System.IO.StreamReader(ms, encoding)
             Return sr.ReadToEnd
         Finally
             If (Not (sr) Is Nothing) Then
@@ -118,7 +118,7 @@ Public Class Inspected_IPE_HighestPoint
             ' The string is built before the file is touched, so a serialization failure leaves
             ' the old file as it was.
             Dim xml As String = Me.Serialize(encoding)
-            sw = New System.IO.StreamWriter(fileName, false, System.Text.Encoding.UTF8)
+            sw = New System.IO.StreamWriter(fileName, false, encoding)
             sw.WriteLine(xml)
             sw.Close
         Finally
