@@ -45,7 +45,7 @@ Public Class Inspected_IPE_SectionPlane
       ' Rewinds the stream first; otherwise ReadToEnd would start at the end and return an empty
       ' string.
       memoryStream.Seek(0, System.IO.SeekOrigin.Begin)
-      reader = New System.IO.StreamReader(memoryStream)
+      reader = New System.IO.StreamReader(memoryStream, encoding)
       Return reader.ReadToEnd()
     Finally
       If Not reader Is Nothing Then reader.Dispose()
@@ -117,14 +117,14 @@ Public Class Inspected_IPE_SectionPlane
   End Sub
 
   ''' <summary>
-  ''' The file is always written as UTF-8 and replaced if it exists. encoding only changes the
-  ''' declaration inside the text. WriteLine adds a line break after the document.
+  ''' The file is written in the given encoding, which the declaration names, and replaced if it
+  ''' exists. WriteLine adds a line break after the document.
   ''' </summary>
   Public Overridable Shadows Sub SaveToFile(fileName As String, encoding As System.Text.Encoding)
     Dim streamWriter As System.IO.StreamWriter = Nothing
     Try
       Dim xml As String = Serialize(encoding)
-      streamWriter = New System.IO.StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+      streamWriter = New System.IO.StreamWriter(fileName, False, encoding)
       streamWriter.WriteLine(xml)
       ' Dispose after Close adds nothing. The Finally matters only when Serialize or the
       ' StreamWriter constructor throws.
