@@ -53,7 +53,7 @@ Public Class IPE_Point
             xtw = System.Xml.XmlWriter.Create(ms, xset)
             Serializer.Serialize(xtw, Me)
             ms.Seek(0, System.IO.SeekOrigin.Begin)
-            sr = New System.IO.StreamReader(ms)
+            sr = New System.IO.StreamReader(ms, encoding)
             Return sr.ReadToEnd
         Finally
             If (Not (sr) Is Nothing) Then
@@ -121,7 +121,7 @@ Public Class IPE_Point
         Dim sw As System.IO.StreamWriter = Nothing
         Try
             Dim xml As String = Serialize(encoding)
-            sw = New System.IO.StreamWriter(fileName, False, Encoding.UTF8)
+            sw = New System.IO.StreamWriter(fileName, False, encoding)
             sw.WriteLine(xml)
             sw.Close
         Finally
@@ -208,7 +208,7 @@ Public Class IPE_SymmetricPoint
             xtw = System.Xml.XmlWriter.Create(ms, xset)
             Serializer.Serialize(xtw, Me)
             ms.Seek(0, System.IO.SeekOrigin.Begin)
-            sr = New System.IO.StreamReader(ms)
+            sr = New System.IO.StreamReader(ms, encoding)
             Return sr.ReadToEnd
         Finally
             If (Not (sr) Is Nothing) Then
@@ -276,7 +276,7 @@ Public Class IPE_SymmetricPoint
         Dim sw As System.IO.StreamWriter = Nothing
         Try
             Dim xml As String = Serialize(encoding)
-            sw = New System.IO.StreamWriter(fileName, False, Encoding.UTF8)
+            sw = New System.IO.StreamWriter(fileName, False, encoding)
             sw.WriteLine(xml)
             sw.Close
         Finally
@@ -364,7 +364,7 @@ Public Class IPE_SurfacePoint
             xtw = System.Xml.XmlWriter.Create(ms, xset)
             Serializer.Serialize(xtw, Me)
             ms.Seek(0, System.IO.SeekOrigin.Begin)
-            sr = New System.IO.StreamReader(ms)
+            sr = New System.IO.StreamReader(ms, encoding)
             Return sr.ReadToEnd
         Finally
             If (Not (sr) Is Nothing) Then
@@ -432,7 +432,7 @@ Public Class IPE_SurfacePoint
         Dim sw As System.IO.StreamWriter = Nothing
         Try
             Dim xml As String = Serialize(encoding)
-            sw = New System.IO.StreamWriter(fileName, False, Encoding.UTF8)
+            sw = New System.IO.StreamWriter(fileName, False, encoding)
             sw.WriteLine(xml)
             sw.Close
         Finally
@@ -519,7 +519,7 @@ Public Class IPE_HighestPoint
             xtw = System.Xml.XmlWriter.Create(ms, xset)
             Serializer.Serialize(xtw, Me)
             ms.Seek(0, System.IO.SeekOrigin.Begin)
-            sr = New System.IO.StreamReader(ms)
+            sr = New System.IO.StreamReader(ms, encoding)
             Return sr.ReadToEnd
         Finally
             If (Not (sr) Is Nothing) Then
@@ -587,7 +587,7 @@ Public Class IPE_HighestPoint
         Dim sw As System.IO.StreamWriter = Nothing
         Try
             Dim xml As String = Serialize(encoding)
-            sw = New System.IO.StreamWriter(fileName, False, Encoding.UTF8)
+            sw = New System.IO.StreamWriter(fileName, False, encoding)
             sw.WriteLine(xml)
             sw.Close
         Finally
@@ -689,7 +689,7 @@ Public Class IPE_CurvePoint
             xtw = System.Xml.XmlWriter.Create(ms, xset)
             Serializer.Serialize(xtw, Me)
             ms.Seek(0, System.IO.SeekOrigin.Begin)
-            sr = New System.IO.StreamReader(ms)
+            sr = New System.IO.StreamReader(ms, encoding)
             Return sr.ReadToEnd
         Finally
             If (Not (sr) Is Nothing) Then
@@ -757,7 +757,7 @@ Public Class IPE_CurvePoint
         Dim sw As System.IO.StreamWriter = Nothing
         Try
             Dim xml As String = Serialize(encoding)
-            sw = New System.IO.StreamWriter(fileName, False, Encoding.UTF8)
+            sw = New System.IO.StreamWriter(fileName, False, encoding)
             sw.WriteLine(xml)
             sw.Close
         Finally
