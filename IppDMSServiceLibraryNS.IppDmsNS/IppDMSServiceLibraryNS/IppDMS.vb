@@ -65,10 +65,10 @@ Namespace Global.IppDMSServiceLibraryNS
                     ' Writing leaves the position at the end of the stream, so without this rewind
                     ' ReadToEnd would return an empty string.
                     memoryStream.Seek(0, System.IO.SeekOrigin.Begin)
-                    ' A new StreamReader looks for a byte-order mark and otherwise decodes as
-                    ' UTF-8. It turns the bytes written in the chosen encoding back into a .NET
-                    ' string.
-                    stringReader = New System.IO.StreamReader(memoryStream)
+                    ' A new StreamReader looks for a byte-order mark and otherwise decodes with
+                    ' the chosen encoding. It turns the bytes written in that encoding back into a
+                    ' .NET string.
+                    stringReader = New System.IO.StreamReader(memoryStream, encoding)
                     Return stringReader.ReadToEnd
                 Finally
                     ' Disposing the reader also closes the memory stream beneath it, which makes
@@ -166,11 +166,10 @@ Namespace Global.IppDMSServiceLibraryNS
                     ' Serializing before the file is opened means a failure here throws without
                     ' creating or truncating the target file.
                     Dim xmlString As String = Me.Serialize(encoding)
-                    ' The file bytes are always UTF-8, whatever encoding was passed. That encoding
-                    ' only reaches Serialize, where it sets the bytes the XML writer produces and
-                    ' the encoding named in the XML declaration. Passing false overwrites an
-                    ' existing file instead of appending to it.
-                    streamWriter = New System.IO.StreamWriter(fileName, false, System.Text.Encoding.UTF8)
+                    ' The file bytes are written in the encoding passed, which Serialize also
+                    ' names in the XML declaration. Passing false overwrites an existing file
+                    ' instead of appending to it.
+                    streamWriter = New System.IO.StreamWriter(fileName, false, encoding)
                     ' WriteLine leaves a line break after the closing tag of the document.
                     streamWriter.WriteLine(xmlString)
                     ' Close flushes the buffered text to the file. Calling Dispose again on the
@@ -322,7 +321,7 @@ Namespace Global.IppDMSServiceLibraryNS
                     Serializer.Serialize(xmlWriter, Me)
                     ' The stream must be rewound, or ReadToEnd would return an empty string.
                     memoryStream.Seek(0, System.IO.SeekOrigin.Begin)
-                    stringReader = New System.IO.StreamReader(memoryStream)
+                    stringReader = New System.IO.StreamReader(memoryStream, encoding)
                     Return stringReader.ReadToEnd
                 Finally
                     If (Not (stringReader) Is Nothing) Then
@@ -406,9 +405,9 @@ Namespace Global.IppDMSServiceLibraryNS
                     ' Serialization runs before the file is opened, so a failure leaves any
                     ' existing file untouched.
                     Dim xmlString As String = Me.Serialize(encoding)
-                    ' The file is always UTF-8, while the encoding argument only shapes the XML
-                    ' text and its declaration.
-                    streamWriter = New System.IO.StreamWriter(fileName, false, System.Text.Encoding.UTF8)
+                    ' The file is written in the encoding argument, which the XML declaration
+                    ' names.
+                    streamWriter = New System.IO.StreamWriter(fileName, false, encoding)
                     streamWriter.WriteLine(xmlString)
                     streamWriter.Close
                 Finally
@@ -524,7 +523,7 @@ Namespace Global.IppDMSServiceLibraryNS
                     ' Rewinding is required, because writing leaves the position at the end of the
                     ' stream.
                     memoryStream.Seek(0, System.IO.SeekOrigin.Begin)
-                    stringReader = New System.IO.StreamReader(memoryStream)
+                    stringReader = New System.IO.StreamReader(memoryStream, encoding)
                     Return stringReader.ReadToEnd
                 Finally
                     If (Not (stringReader) Is Nothing) Then
@@ -608,9 +607,9 @@ Namespace Global.IppDMSServiceLibraryNS
                     ' Serializing first means a failure throws before the file is created or
                     ' truncated.
                     Dim xmlString As String = Me.Serialize(encoding)
-                    ' The file is always UTF-8, whatever encoding was passed, and false overwrites
-                    ' any existing file.
-                    streamWriter = New System.IO.StreamWriter(fileName, false, System.Text.Encoding.UTF8)
+                    ' The file is written in the encoding passed, and false overwrites any
+                    ' existing file.
+                    streamWriter = New System.IO.StreamWriter(fileName, false, encoding)
                     streamWriter.WriteLine(xmlString)
                     streamWriter.Close
                 Finally
@@ -725,7 +724,7 @@ Namespace Global.IppDMSServiceLibraryNS
                     Serializer.Serialize(xmlWriter, Me)
                     ' The stream must be rewound before reading, or the result would be empty.
                     memoryStream.Seek(0, System.IO.SeekOrigin.Begin)
-                    stringReader = New System.IO.StreamReader(memoryStream)
+                    stringReader = New System.IO.StreamReader(memoryStream, encoding)
                     Return stringReader.ReadToEnd
                 Finally
                     If (Not (stringReader) Is Nothing) Then
@@ -810,9 +809,9 @@ Namespace Global.IppDMSServiceLibraryNS
                     ' Serialization happens before the file is opened, so a failure leaves an
                     ' existing file as it was.
                     Dim xmlString As String = Me.Serialize(encoding)
-                    ' The file is always UTF-8. The encoding argument only affects the XML text
-                    ' and its declaration.
-                    streamWriter = New System.IO.StreamWriter(fileName, false, System.Text.Encoding.UTF8)
+                    ' The file is written in the encoding argument, which the XML declaration
+                    ' names.
+                    streamWriter = New System.IO.StreamWriter(fileName, false, encoding)
                     streamWriter.WriteLine(xmlString)
                     streamWriter.Close
                 Finally
@@ -929,7 +928,7 @@ Namespace Global.IppDMSServiceLibraryNS
                     ' Rewinding is required before reading back, or ReadToEnd would return an
                     ' empty string.
                     memoryStream.Seek(0, System.IO.SeekOrigin.Begin)
-                    stringReader = New System.IO.StreamReader(memoryStream)
+                    stringReader = New System.IO.StreamReader(memoryStream, encoding)
                     Return stringReader.ReadToEnd
                 Finally
                     If (Not (stringReader) Is Nothing) Then
@@ -1013,9 +1012,9 @@ Namespace Global.IppDMSServiceLibraryNS
                     ' Serialization runs first, so a failure throws before the target file is
                     ' touched.
                     Dim xmlString As String = Me.Serialize(encoding)
-                    ' The file is always UTF-8, whatever encoding was passed, and false replaces
-                    ' any existing file.
-                    streamWriter = New System.IO.StreamWriter(fileName, false, System.Text.Encoding.UTF8)
+                    ' The file is written in the encoding passed, and false replaces any
+                    ' existing file.
+                    streamWriter = New System.IO.StreamWriter(fileName, false, encoding)
                     streamWriter.WriteLine(xmlString)
                     streamWriter.Close
                 Finally
