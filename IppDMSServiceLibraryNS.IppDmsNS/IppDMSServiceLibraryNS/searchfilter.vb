@@ -80,7 +80,7 @@ Public Class SearchFilter
             ' string.
             ms.Seek(0, SeekOrigin.Begin)
             ' Byte order mark detection strips the writer's preamble from the returned text.
-            sr = New StreamReader(ms)
+            sr = New StreamReader(ms, encoding)
             Return sr.ReadToEnd()
 
         Finally
@@ -202,7 +202,7 @@ Public Class SearchFilter
             Dim xml As String = Serialize(encoding)
             ' Append is False, so the file is overwritten. WriteLine ends the XML with a line
             ' break.
-            sw = New StreamWriter(fileName, False, Encoding.UTF8)
+            sw = New StreamWriter(fileName, False, encoding)
             sw.WriteLine(xml)
             ' Close flushes the text, and the Finally Dispose only matters when writing throws.
             sw.Close()
@@ -273,7 +273,7 @@ Public Class SearchFilter
             ' A missing file throws FileNotFoundException because of FileMode.Open.
             fs = New FileStream(fileName, FileMode.Open, FileAccess.Read)
             ' A byte order mark in the file takes precedence over the encoding argument.
-            ' SaveToFile writes the UTF8 BOM.
+            ' SaveToFile writes the byte order mark of its encoding, if that encoding has one.
             sr = New StreamReader(fs, encoding)
             Dim xml As String = sr.ReadToEnd()
             ' The file is read fully and released before parsing begins.
