@@ -95,7 +95,7 @@ Public Class Sender
             ' return nothing.
             ms.Seek(0, SeekOrigin.Begin)
             ' This reader consumes any byte order mark, so the preamble is not part of the result.
-            sr = New StreamReader(ms)
+            sr = New StreamReader(ms, encoding)
             Return sr.ReadToEnd()
 
         Finally
@@ -216,7 +216,7 @@ Public Class Sender
             ' truncate an existing file.
             Dim xml As String = Serialize(encoding)
             ' Append is False, so an existing file is overwritten. WriteLine appends a line break.
-            sw = New StreamWriter(fileName, False, Encoding.UTF8)
+            sw = New StreamWriter(fileName, False, encoding)
             sw.WriteLine(xml)
             ' Close flushes the text, and the Finally Dispose only matters if writing throws.
             sw.Close()
@@ -287,7 +287,7 @@ Public Class Sender
             ' FileMode.Open requires an existing file and otherwise throws FileNotFoundException.
             fs = New FileStream(fileName, FileMode.Open, FileAccess.Read)
             ' A byte order mark overrides the encoding argument. Files from SaveToFile carry the
-            ' UTF8 BOM.
+            ' preamble of the encoding they were saved with, if it has one.
             sr = New StreamReader(fs, encoding)
             Dim xml As String = sr.ReadToEnd()
             ' The file is read fully and closed before parsing, so it is not held open during
