@@ -346,7 +346,7 @@ Public Class IppDMSentity
 
             ' This reader honours a byte order mark written by the XmlWriter, so the mark is
             ' consumed rather than returned as the first character of the string.
-            stReader = New StreamReader(stream)
+            stReader = New StreamReader(stream, encoding)
 
             Return stReader.ReadToEnd
         Finally
@@ -460,7 +460,7 @@ Public Class IppDMSentity
     ''' <returns>true if operation is success.</returns>
     <System.Diagnostics.CodeAnalysis.SuppressMessage("Microsoft.Design", "CA1045:DoNotPassTypesByReference")> _
     Public Overridable Function SaveToFile(ByVal fileName As String, ByRef exception As Exception) As Boolean
-        ' UTF-8 is the default, which matches the encoding the file is always written in.
+        ' UTF-8 is the default encoding the file is written in.
         Return SaveToFile(fileName, Encoding.UTF8, exception)
     End Function
 
@@ -484,10 +484,10 @@ Public Class IppDMSentity
             ' Serializing before the file is opened means a serialization failure throws without
             ' creating or truncating the file.
             Dim xml As String = Serialize(encoding)
-            ' The encoding argument only reaches the XML declaration that Serialize writes. The
-            ' bytes in the file are always UTF-8, and this StreamWriter writes a UTF-8 byte order
-            ' mark first.
-            streamWriter = New StreamWriter(fileName, False, Encoding.UTF8) 'always use utf-8 for files
+            ' The encoding argument sets both the XML declaration that Serialize writes and the
+            ' bytes in the file, and this StreamWriter writes that encoding's byte order mark, if
+            ' it has one, first.
+            streamWriter = New StreamWriter(fileName, False, encoding) 'use the requested encoding for files
             ' WriteLine adds a trailing line break after the root element, which XML parsers read
             ' as whitespace.
             streamWriter.WriteLine(xml)
@@ -553,7 +553,7 @@ Public Class IppDMSentity
     ''' </summary> 
     ''' <param name="fileName">name of the file.</param>
     Public Shared Function LoadFromFile(ByVal fileName As String) As IppDMSentity
-        ' UTF-8 is the default because SaveToFile always writes UTF-8.
+        ' UTF-8 is the default because SaveToFile writes UTF-8 by default.
         Return LoadFromFile(fileName, Encoding.UTF8)
     End Function
 
@@ -571,7 +571,7 @@ Public Class IppDMSentity
             ' creating it. While the file is open, other readers are allowed but writers are not.
             fileStream = New System.IO.FileStream(fileName, FileMode.Open, FileAccess.Read)
             ' This StreamReader overload still honours a byte order mark, so a file written by
-            ' SaveToFile decodes as UTF-8 whatever encoding is passed.
+            ' SaveToFile with a byte order mark decodes in its own encoding whatever is passed.
             streamReader = New StreamReader(fileStream, encoding)
             Dim xml As String = streamReader.ReadToEnd()
             ' Both streams are closed before parsing starts, so the file is no longer held open
@@ -708,7 +708,7 @@ Public Class History
             ' string.
             stream.Seek(0, SeekOrigin.Begin)
 
-            stReader = New StreamReader(stream)
+            stReader = New StreamReader(stream, encoding)
 
             Return stReader.ReadToEnd
         Finally
@@ -833,9 +833,9 @@ Public Class History
         Try
             ' Serializing first means a failure leaves any existing file untouched.
             Dim xml As String = Serialize(encoding)
-            ' The encoding argument changes only the XML declaration, and the file bytes are
-            ' always UTF-8 with a byte order mark.
-            streamWriter = New StreamWriter(fileName, False, Encoding.UTF8) 'always use utf-8 for files
+            ' The encoding argument sets both the XML declaration and the file bytes, with that
+            ' encoding's byte order mark if it has one.
+            streamWriter = New StreamWriter(fileName, False, encoding) 'use the requested encoding for files
             streamWriter.WriteLine(xml)
             streamWriter.Close()
         Finally
