@@ -68,9 +68,9 @@ Public Class InspectionProgramList
             ms.Seek(0, SeekOrigin.Begin)
             ' After writing, the stream is positioned at its end, so the Seek above is what
             ' lets ReadToEnd return the document instead of an empty string. StreamReader
-            ' decodes as UTF-8 unless the stream starts with a byte-order mark, and it drops
-            ' any mark, so the string begins at the declaration.
-            reader = New StreamReader(ms)
+            ' decodes with the chosen encoding unless the stream starts with a byte-order mark,
+            ' and it drops any mark, so the string begins at the declaration.
+            reader = New StreamReader(ms, encoding)
 
             xml = reader.ReadToEnd()
         Finally
@@ -181,8 +181,8 @@ Public Class InspectionProgramList
             Dim xml As String = Serialize(encoding)
 
             ' False means an existing file is overwritten, not appended to; a missing file is
-            ' created. Encoding.UTF8 writes a byte-order mark at the start of the file.
-            streamWriter = New StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            ' created. The file is written in the chosen encoding, with any byte-order mark it defines.
+            streamWriter = New StreamWriter(fileName, False, encoding)
 
             ' WriteLine adds a line break after the closing root tag.
             streamWriter.WriteLine(xml)
@@ -331,9 +331,9 @@ Public Class InspectionTaskList
             ' Reset the stream and read it into a StreamReader
             ms.Seek(0, SeekOrigin.Begin)
             ' The Seek above rewinds the stream the writer left at its end; without it the
-            ' result would be empty. StreamReader assumes UTF-8 unless a byte-order mark says
-            ' otherwise, and strips the mark.
-            reader = New StreamReader(ms)
+            ' result would be empty. StreamReader decodes with the chosen encoding unless a
+            ' byte-order mark says otherwise, and strips the mark.
+            reader = New StreamReader(ms, encoding)
 
             xml = reader.ReadToEnd()
         Finally
@@ -431,9 +431,9 @@ Public Class InspectionTaskList
             ' truncate an existing file.
             Dim xml As String = Serialize(encoding)
 
-            ' Overwrites or creates the file, which starts with a UTF-8 byte-order mark and
-            ' ends with a line break.
-            streamWriter = New StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            ' Overwrites or creates the file in the chosen encoding, with any byte-order mark
+            ' it defines, and ends with a line break.
+            streamWriter = New StreamWriter(fileName, False, encoding)
 
             streamWriter.WriteLine(xml)
             streamWriter.Close()
@@ -567,9 +567,9 @@ Public Class KeyValueOperatorList
 
             ' Reset the stream and read it into a StreamReader
             ms.Seek(0, SeekOrigin.Begin)
-            ' Reading starts at the beginning only because of the Seek above. The reader
-            ' decodes as UTF-8 unless a byte-order mark is present, and strips the mark.
-            reader = New StreamReader(ms)
+            ' Reading starts at the beginning only because of the Seek above. The reader decodes
+            ' with the chosen encoding unless a byte-order mark is present, and strips the mark.
+            reader = New StreamReader(ms, encoding)
 
             xml = reader.ReadToEnd()
         Finally
@@ -667,9 +667,9 @@ Public Class KeyValueOperatorList
             ' serialization failure.
             Dim xml As String = Serialize(encoding)
 
-            ' Replaces any existing file; the output begins with a UTF-8 byte-order mark and
-            ' ends with a line break.
-            streamWriter = New StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            ' Replaces any existing file; the output is in the chosen encoding, with any
+            ' byte-order mark it defines, and ends with a line break.
+            streamWriter = New StreamWriter(fileName, False, encoding)
 
             streamWriter.WriteLine(xml)
             streamWriter.Close()
@@ -806,9 +806,9 @@ Public Class KeyValueList
 
             ' Reset the stream and read it into a StreamReader
             ms.Seek(0, SeekOrigin.Begin)
-            ' Without the Seek above, reading would start at the end and return nothing. UTF-8
-            ' is assumed unless a byte-order mark is present, and any mark is removed.
-            reader = New StreamReader(ms)
+            ' Without the Seek above, reading would start at the end and return nothing. The
+            ' chosen encoding is used unless a byte-order mark is present, and any mark is removed.
+            reader = New StreamReader(ms, encoding)
 
             xml = reader.ReadToEnd()
         Finally
@@ -904,9 +904,9 @@ Public Class KeyValueList
             ' An existing file is touched only after serialization has succeeded.
             Dim xml As String = Serialize(encoding)
 
-            ' Overwrites or creates the file with a UTF-8 byte-order mark; WriteLine adds a
+            ' Overwrites or creates the file in the chosen encoding; WriteLine adds a
             ' trailing line break.
-            streamWriter = New StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            streamWriter = New StreamWriter(fileName, False, encoding)
 
             streamWriter.WriteLine(xml)
             streamWriter.Close()
@@ -1068,9 +1068,9 @@ Public Class KeyValueOperator
 
             ' Reset the stream and read it into a StreamReader
             ms.Seek(0, SeekOrigin.Begin)
-            ' The Seek above is what makes ReadToEnd return the document. Decoding is UTF-8
-            ' unless a byte-order mark says otherwise, and the mark is dropped.
-            reader = New StreamReader(ms)
+            ' The Seek above is what makes ReadToEnd return the document. Decoding uses the
+            ' chosen encoding unless a byte-order mark says otherwise, and the mark is dropped.
+            reader = New StreamReader(ms, encoding)
 
             xml = reader.ReadToEnd()
         Finally
@@ -1164,9 +1164,9 @@ Public Class KeyValueOperator
             ' Serializing first means a failure leaves an existing file untouched.
             Dim xml As String = Serialize(encoding)
 
-            ' Overwrites or creates the file, starting with a UTF-8 byte-order mark and ending
-            ' with a line break.
-            streamWriter = New StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            ' Overwrites or creates the file in the chosen encoding, with any byte-order mark
+            ' it defines, ending with a line break.
+            streamWriter = New StreamWriter(fileName, False, encoding)
 
             streamWriter.WriteLine(xml)
             streamWriter.Close()
