@@ -56,9 +56,9 @@ Public Class Tol_Circularity
             ' The writer left the stream positioned at its end. Without rewinding, ReadToEnd
             ' would return an empty string.
             ms.Seek((0), System.IO.SeekOrigin.Begin)
-            ' The reader decodes as UTF-8 unless a byte order mark at the start of the stream
-            ' names another encoding.
-            sr = New System.IO.StreamReader(ms)
+            ' The reader decodes with the chosen encoding unless a byte order mark at the start of
+            ' the stream names another encoding.
+            sr = New System.IO.StreamReader(ms, encoding)
             Serialize = sr.ReadToEnd
         Finally
             ' Disposing the reader also closes the memory stream it wraps. The second Dispose
@@ -158,7 +158,7 @@ Public Class Tol_Circularity
             Dim xml As String = Serialize(encoding)
             ' False means overwrite: an existing file is truncated and a missing one is
             ' created.
-            sw = New System.IO.StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            sw = New System.IO.StreamWriter(fileName, False, encoding)
             ' WriteLine adds a line terminator after the closing root tag.
             sw.WriteLine(xml)
             sw.Close
@@ -280,7 +280,7 @@ Public Class Tol_Discrete
             Dim writer As System.Xml.XmlWriter = System.Xml.XmlWriter.Create(ms, settings)
             Serializer.Serialize(writer, Me)
             ms.Seek((0), System.IO.SeekOrigin.Begin)
-            sr = New System.IO.StreamReader(ms)
+            sr = New System.IO.StreamReader(ms, encoding)
             Serialize = sr.ReadToEnd
         Finally
             If (Not (sr) Is Nothing) Then
@@ -358,7 +358,7 @@ Public Class Tol_Discrete
         Dim sw As System.IO.StreamWriter = Nothing
         Try
             Dim xml As String = Serialize(encoding)
-            sw = New System.IO.StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            sw = New System.IO.StreamWriter(fileName, False, encoding)
             sw.WriteLine(xml)
             sw.Close
         Finally
@@ -476,7 +476,7 @@ Public Class Tol_Enumeration
             Dim writer As System.Xml.XmlWriter = System.Xml.XmlWriter.Create(ms, settings)
             Serializer.Serialize(writer, Me)
             ms.Seek((0), System.IO.SeekOrigin.Begin)
-            sr = New System.IO.StreamReader(ms)
+            sr = New System.IO.StreamReader(ms, encoding)
             Serialize = sr.ReadToEnd
         Finally
             If (Not (sr) Is Nothing) Then
@@ -552,7 +552,7 @@ Public Class Tol_Enumeration
         Dim sw As System.IO.StreamWriter = Nothing
         Try
             Dim xml As String = Serialize(encoding)
-            sw = New System.IO.StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            sw = New System.IO.StreamWriter(fileName, False, encoding)
             sw.WriteLine(xml)
             sw.Close
         Finally
@@ -669,7 +669,7 @@ Public Class Tol_Boolean
             Dim writer As System.Xml.XmlWriter = System.Xml.XmlWriter.Create(ms, settings)
             Serializer.Serialize(writer, Me)
             ms.Seek((0), System.IO.SeekOrigin.Begin)
-            sr = New System.IO.StreamReader(ms)
+            sr = New System.IO.StreamReader(ms, encoding)
             Serialize = sr.ReadToEnd
         Finally
             If (Not (sr) Is Nothing) Then
@@ -744,7 +744,7 @@ Public Class Tol_Boolean
         Dim sw As System.IO.StreamWriter = Nothing
         Try
             Dim xml As String = Serialize(encoding)
-            sw = New System.IO.StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            sw = New System.IO.StreamWriter(fileName, False, encoding)
             sw.WriteLine(xml)
             sw.Close
         Finally
@@ -900,7 +900,7 @@ Public MustInherit Class Tol_AxisWithReference
             Dim writer As System.Xml.XmlWriter = System.Xml.XmlWriter.Create(ms, settings)
             Serializer.Serialize(writer, Me)
             ms.Seek((0), System.IO.SeekOrigin.Begin)
-            sr = New System.IO.StreamReader(ms)
+            sr = New System.IO.StreamReader(ms, encoding)
             Serialize = sr.ReadToEnd
         Finally
             If (Not (sr) Is Nothing) Then
@@ -982,7 +982,7 @@ Public MustInherit Class Tol_AxisWithReference
         Dim sw As System.IO.StreamWriter = Nothing
         Try
             Dim xml As String = Serialize(encoding)
-            sw = New System.IO.StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            sw = New System.IO.StreamWriter(fileName, False, encoding)
             sw.WriteLine(xml)
             sw.Close
         Finally
