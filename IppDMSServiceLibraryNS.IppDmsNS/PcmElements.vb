@@ -58,9 +58,9 @@ Public MustInherit Class Tol_AxisAngle
             ' Rewind before reading. The writer leaves the position at the end of the stream, and
             ' reading from there would return an empty string.
             ms.Seek(0, System.IO.SeekOrigin.Begin)
-            ' Built without an encoding, so the reader decodes as UTF-8 unless a byte order mark
-            ' names another encoding. The mark itself is not part of the returned string.
-            sr = New System.IO.StreamReader(ms)
+            ' Built with the same encoding the writer used, unless a byte order mark names another
+            ' encoding. The mark itself is not part of the returned string.
+            sr = New System.IO.StreamReader(ms, encoding)
             Serialize = sr.ReadToEnd
         Finally 
             ' Disposing the reader also closes the memory stream, so the second Dispose finds it
@@ -167,7 +167,7 @@ Public MustInherit Class Tol_AxisAngle
             Dim xml As String = Serialize(encoding)
             ' Append is False, so an existing file is overwritten and a missing one is created.
             ' The directory must already exist.
-            sw = New System.IO.StreamWriter(fileName, false, System.Text.Encoding.UTF8)
+            sw = New System.IO.StreamWriter(fileName, false, encoding)
             ' WriteLine adds a line break after the document, so the file ends one line longer
             ' than the string from Serialize.
             sw.WriteLine(xml)
@@ -295,7 +295,7 @@ Public Class Tol_AxisAngle_Z
             Dim xw As System.Xml.XmlWriter = System.Xml.XmlWriter.Create(ms, xws)
             Serializer.Serialize(xw, Me)
             ms.Seek(0, System.IO.SeekOrigin.Begin)
-            sr = New System.IO.StreamReader(ms)
+            sr = New System.IO.StreamReader(ms, encoding)
             Serialize = sr.ReadToEnd
         Finally 
             If (Not (sr) Is Nothing) Then
@@ -386,7 +386,7 @@ Public Class Tol_AxisAngle_Z
             Dim xml As String = Serialize(encoding)
             ' Append is False, so an existing file is overwritten, and the XML has already been
             ' built, so a serialization failure leaves that file untouched.
-            sw = New System.IO.StreamWriter(fileName, false, System.Text.Encoding.UTF8)
+            sw = New System.IO.StreamWriter(fileName, false, encoding)
             sw.WriteLine(xml)
             sw.Close
         Finally 
@@ -495,7 +495,7 @@ Public Class Tol_AxisAngle_Y
             Dim xw As System.Xml.XmlWriter = System.Xml.XmlWriter.Create(ms, xws)
             Serializer.Serialize(xw, Me)
             ms.Seek(0, System.IO.SeekOrigin.Begin)
-            sr = New System.IO.StreamReader(ms)
+            sr = New System.IO.StreamReader(ms, encoding)
             Serialize = sr.ReadToEnd
         Finally 
             If (Not (sr) Is Nothing) Then
@@ -584,7 +584,7 @@ Public Class Tol_AxisAngle_Y
             Dim xml As String = Serialize(encoding)
             ' Append is False, so an existing file is overwritten, and the XML has already been
             ' built, so a serialization failure leaves that file untouched.
-            sw = New System.IO.StreamWriter(fileName, false, System.Text.Encoding.UTF8)
+            sw = New System.IO.StreamWriter(fileName, false, encoding)
             sw.WriteLine(xml)
             sw.Close
         Finally 
@@ -693,7 +693,7 @@ Public Class Tol_AxisAngle_X
             Dim xw As System.Xml.XmlWriter = System.Xml.XmlWriter.Create(ms, xws)
             Serializer.Serialize(xw, Me)
             ms.Seek(0, System.IO.SeekOrigin.Begin)
-            sr = New System.IO.StreamReader(ms)
+            sr = New System.IO.StreamReader(ms, encoding)
             Serialize = sr.ReadToEnd
         Finally 
             If (Not (sr) Is Nothing) Then
@@ -782,7 +782,7 @@ Public Class Tol_AxisAngle_X
             Dim xml As String = Serialize(encoding)
             ' Append is False, so an existing file is overwritten, and the XML has already been
             ' built, so a serialization failure leaves that file untouched.
-            sw = New System.IO.StreamWriter(fileName, false, System.Text.Encoding.UTF8)
+            sw = New System.IO.StreamWriter(fileName, false, encoding)
             sw.WriteLine(xml)
             sw.Close
         Finally 
@@ -929,7 +929,7 @@ Public Class ReferenceSystem
             Dim xw As System.Xml.XmlWriter = System.Xml.XmlWriter.Create(ms, xws)
             Serializer.Serialize(xw, Me)
             ms.Seek(0, System.IO.SeekOrigin.Begin)
-            sr = New System.IO.StreamReader(ms)
+            sr = New System.IO.StreamReader(ms, encoding)
             Serialize = sr.ReadToEnd
         Finally 
             If (Not (sr) Is Nothing) Then
@@ -1018,7 +1018,7 @@ Public Class ReferenceSystem
             Dim xml As String = Serialize(encoding)
             ' Append is False, so an existing file is overwritten, and the XML has already been
             ' built, so a serialization failure leaves that file untouched.
-            sw = New System.IO.StreamWriter(fileName, false, System.Text.Encoding.UTF8)
+            sw = New System.IO.StreamWriter(fileName, false, encoding)
             sw.WriteLine(xml)
             sw.Close
         Finally 
