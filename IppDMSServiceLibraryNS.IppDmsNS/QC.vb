@@ -193,7 +193,7 @@ Public MustInherit Class QC
             Serializer.Serialize(writer, Me)
             
             ms.Seek(0, SeekOrigin.Begin)
-            sr = New StreamReader(ms)
+            sr = New StreamReader(ms, encoding)
             Return sr.ReadToEnd
         Finally
             If sr IsNot Nothing Then sr.Dispose()
@@ -275,7 +275,7 @@ Public MustInherit Class QC
             ' unchanged.
             Dim xml As String = Serialize(encoding)
             ' Append is False, so the target file is overwritten.
-            sw = New StreamWriter(fileName, false, System.Text.Encoding.UTF8)
+            sw = New StreamWriter(fileName, false, encoding)
             sw.WriteLine(xml)
             sw.Close
         Finally
