@@ -89,7 +89,7 @@ Public Class QC_Single
             
             ' Rewind before reading back, or ReadToEnd returns an empty string.
             ms.Seek(0, SeekOrigin.Begin)
-            sr = New StreamReader(ms)
+            sr = New StreamReader(ms, encoding)
             Return sr.ReadToEnd
         Finally
             If sr IsNot Nothing Then sr.Dispose()
@@ -171,7 +171,7 @@ Public Class QC_Single
             ' leaves the old file intact.
             Dim xml As String = Serialize(encoding)
             ' Append is False, so an existing file is replaced.
-            sw = New StreamWriter(fileName, false, System.Text.Encoding.UTF8)
+            sw = New StreamWriter(fileName, false, encoding)
             sw.WriteLine(xml)
             sw.Close
         Finally
