@@ -77,9 +77,9 @@ Public Class MultiLanguageString
             ' the end.
             ms.Seek(0, SeekOrigin.Begin)
 
-            ' No encoding is given here, so the reader goes by a byte order mark and otherwise
-            ' reads UTF-8.
-            sr = New StreamReader(ms)
+            ' The chosen encoding is given here, and a byte order mark, when present, still
+            ' takes precedence.
+            sr = New StreamReader(ms, encoding)
             Serialize = sr.ReadToEnd()
         Finally
             If sr IsNot Nothing Then
@@ -178,7 +178,7 @@ Public Class MultiLanguageString
 
             ' False means an existing file is overwritten rather than appended to. WriteLine
             ' also leaves a line break after the closing tag.
-            sw = New StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            sw = New StreamWriter(fileName, False, encoding)
             sw.WriteLine(xml)
             sw.Close()
         Finally
@@ -350,7 +350,7 @@ Public Class ObjectStatus
 
             ms.Seek(0, SeekOrigin.Begin)
 
-            sr = New StreamReader(ms)
+            sr = New StreamReader(ms, encoding)
             Serialize = sr.ReadToEnd()
         Finally
             If sr IsNot Nothing Then
@@ -435,7 +435,7 @@ Public Class ObjectStatus
             Dim xml As String = Serialize(encoding)
 
             ' Overwrites an existing file instead of appending.
-            sw = New StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            sw = New StreamWriter(fileName, False, encoding)
             sw.WriteLine(xml)
             sw.Close()
         Finally
@@ -641,7 +641,7 @@ Public Class ProductStructure
 
             ms.Seek(0, SeekOrigin.Begin)
 
-            sr = New StreamReader(ms)
+            sr = New StreamReader(ms, encoding)
             Serialize = sr.ReadToEnd()
         Finally
             If sr IsNot Nothing Then
@@ -722,7 +722,7 @@ Public Class ProductStructure
             Dim xml As String = Serialize(encoding)
 
             ' Overwrites an existing file instead of appending.
-            sw = New StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            sw = New StreamWriter(fileName, False, encoding)
             sw.WriteLine(xml)
             sw.Close()
         Finally
@@ -879,7 +879,7 @@ Public Class ProductStructures
 
             ms.Seek(0, SeekOrigin.Begin)
 
-            sr = New StreamReader(ms)
+            sr = New StreamReader(ms, encoding)
             Serialize = sr.ReadToEnd()
         Finally
             If sr IsNot Nothing Then
@@ -959,7 +959,7 @@ Public Class ProductStructures
             Dim xml As String = Serialize(encoding)
 
             ' Overwrites an existing file instead of appending.
-            sw = New StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            sw = New StreamWriter(fileName, False, encoding)
             sw.WriteLine(xml)
             sw.Close()
         Finally
