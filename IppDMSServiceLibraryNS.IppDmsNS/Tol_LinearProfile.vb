@@ -56,7 +56,7 @@ Public Class Tol_LinearProfile
             ms.Seek(0, SeekOrigin.Begin)
             ' This reader detects a byte order mark, so any preamble the writer emitted is
             ' consumed and does not appear in the returned text.
-            sr = New StreamReader(ms)
+            sr = New StreamReader(ms, encoding)
             Return sr.ReadToEnd()
 
         Finally
@@ -192,7 +192,7 @@ Public Class Tol_LinearProfile
             Dim xml As String = Serialize(encoding)
             ' Append is False, so an existing file is overwritten. WriteLine adds a line break
             ' after the XML.
-            sw = New StreamWriter(fileName, False, Encoding.UTF8)
+            sw = New StreamWriter(fileName, False, encoding)
             sw.WriteLine(xml)
             ' Close flushes the buffered text. The Dispose in Finally only matters when WriteLine
             ' throws.
@@ -268,7 +268,8 @@ Public Class Tol_LinearProfile
             ' FileNotFoundException.
             fs = New FileStream(fileName, FileMode.Open, FileAccess.Read)
             ' This reader still honours a byte order mark, so a BOM in the file takes precedence
-            ' over the encoding argument. Files written by SaveToFile start with the UTF8 BOM.
+            ' over the encoding argument. Files written by SaveToFile start with the BOM of their
+            ' encoding, if it has one.
             sr = New StreamReader(fs, encoding)
             Dim xml As String = sr.ReadToEnd()
             ' The whole file is read and both streams are closed before parsing, so the file is
