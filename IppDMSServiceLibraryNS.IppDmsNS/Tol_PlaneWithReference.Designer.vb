@@ -57,7 +57,7 @@ Partial Public MustInherit Class Tol_PlaneWithReference
             Serializer.Serialize(writer, Me)
             ms.Seek(0, System.IO.SeekOrigin.Begin)
             
-            sr = New System.IO.StreamReader(ms)
+            sr = New System.IO.StreamReader(ms, encoding)
             xmlDoc = sr.ReadToEnd
         Finally
             If (Not (sr) Is Nothing) Then
@@ -141,7 +141,7 @@ Partial Public MustInherit Class Tol_PlaneWithReference
         Dim sw As System.IO.StreamWriter = Nothing
         Try
             Dim xmlString As String = Serialize(encoding)
-            sw = New System.IO.StreamWriter(fileName, false, System.Text.Encoding.UTF8)
+            sw = New System.IO.StreamWriter(fileName, false, encoding)
             sw.WriteLine(xmlString)
             sw.Close
         Finally
