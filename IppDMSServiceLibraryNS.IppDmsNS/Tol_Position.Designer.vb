@@ -50,7 +50,7 @@ Partial Public Class Tol_Position
             Serializer.Serialize(writer, Me)
             ms.Seek(0, System.IO.SeekOrigin.Begin)
             
-            sr = New System.IO.StreamReader(ms)
+            sr = New System.IO.StreamReader(ms, encoding)
             xmlDoc = sr.ReadToEnd
         Finally
             If (Not (sr) Is Nothing) Then
@@ -134,7 +134,7 @@ Partial Public Class Tol_Position
         Dim sw As System.IO.StreamWriter = Nothing
         Try
             Dim xmlString As String = Serialize(encoding)
-            sw = New System.IO.StreamWriter(fileName, false, System.Text.Encoding.UTF8)
+            sw = New System.IO.StreamWriter(fileName, false, encoding)
             sw.WriteLine(xmlString)
             sw.Close
         Finally
