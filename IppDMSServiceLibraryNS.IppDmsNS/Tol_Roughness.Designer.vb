@@ -41,7 +41,7 @@ Partial Public Class Tol_Roughness
             Serializer.Serialize(writer, Me)
             ms.Seek(0, System.IO.SeekOrigin.Begin)
             
-            sr = New System.IO.StreamReader(ms)
+            sr = New System.IO.StreamReader(ms, encoding)
             xmlDoc = sr.ReadToEnd
         Finally
             If (Not (sr) Is Nothing) Then
@@ -125,7 +125,7 @@ Partial Public Class Tol_Roughness
         Dim sw As System.IO.StreamWriter = Nothing
         Try
             Dim xmlString As String = Serialize(encoding)
-            sw = New System.IO.StreamWriter(fileName, false, System.Text.Encoding.UTF8)
+            sw = New System.IO.StreamWriter(fileName, false, encoding)
             sw.WriteLine(xmlString)
             sw.Close
         Finally
