@@ -112,7 +112,7 @@ Public Class ReturnStatus
             ms.Seek(0, SeekOrigin.Begin)
             ' The reader detects and drops a byte order mark, so the writer's preamble never
             ' reaches the returned string.
-            sr = New StreamReader(ms)
+            sr = New StreamReader(ms, encoding)
             Return sr.ReadToEnd()
 
         Finally
@@ -233,7 +233,7 @@ Public Class ReturnStatus
             ' existing file unchanged.
             Dim xml As String = Serialize(encoding)
             ' Append is False, so an existing file is replaced. A line break follows the XML.
-            sw = New StreamWriter(fileName, False, Encoding.UTF8)
+            sw = New StreamWriter(fileName, False, encoding)
             sw.WriteLine(xml)
             ' Close flushes the text, and the Finally Dispose only matters if writing throws.
             sw.Close()
@@ -303,8 +303,8 @@ Public Class ReturnStatus
         Try
             ' FileMode.Open throws FileNotFoundException for a missing file.
             fs = New FileStream(fileName, FileMode.Open, FileAccess.Read)
-            ' A byte order mark in the file overrides the encoding argument. SaveToFile always
-            ' writes the UTF8 BOM.
+            ' A byte order mark in the file overrides the encoding argument. SaveToFile writes
+            ' the preamble of the encoding it is given, if that encoding has one.
             sr = New StreamReader(fs, encoding)
             Dim xml As String = sr.ReadToEnd()
             ' Reading everything and closing both streams before parsing releases the file before
