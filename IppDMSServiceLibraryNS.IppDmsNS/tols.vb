@@ -58,7 +58,7 @@ Public Class Tol_UserDefined
             ' Without rewinding, ReadToEnd starts at the end of the written data and returns an
             ' empty string.
             memstream.Seek(0, SeekOrigin.Begin)
-            reader = New StreamReader(memstream)
+            reader = New StreamReader(memstream, encoding)
             Return reader.ReadToEnd()
         Finally
             If (reader IsNot Nothing) Then  
@@ -132,7 +132,7 @@ Public Class Tol_UserDefined
             ' file unchanged.
             Dim xml = Serialize(encoding)
             ' False overwrites an existing file instead of appending.
-            writer = New StreamWriter(fileName, false, system.Text.Encoding.UTF8)
+            writer = New StreamWriter(fileName, false, encoding)
             writer.WriteLine(xml)
             writer.Close()
         Finally
@@ -241,7 +241,7 @@ Public Class FormalTextualToleranceCriterion
             Serializer.Serialize(writer, Me)
             ' Without rewinding, ReadToEnd returns an empty string.
             memstream.Seek(0, SeekOrigin.Begin)
-            reader = New StreamReader(memstream)
+            reader = New StreamReader(memstream, encoding)
             Return reader.ReadToEnd()
         Finally
             If (reader IsNot Nothing) Then  
@@ -315,7 +315,7 @@ Public Class FormalTextualToleranceCriterion
             ' Serialized before the file is opened, so a failure leaves an existing file
             ' unchanged.
             Dim xml = Serialize(encoding)
-            writer = New StreamWriter(fileName, false, system.Text.Encoding.UTF8)
+            writer = New StreamWriter(fileName, false, encoding)
             writer.WriteLine(xml)
             writer.Close()
         Finally
@@ -418,7 +418,7 @@ Public MustInherit Class ToleranceCriterion
             ' expects a root named after that subtype.
             Serializer.Serialize(writer, Me)
             memstream.Seek(0, SeekOrigin.Begin)
-            reader = New StreamReader(memstream)
+            reader = New StreamReader(memstream, encoding)
             Return reader.ReadToEnd()
         Finally
             If (reader IsNot Nothing) Then  
@@ -495,7 +495,7 @@ Public MustInherit Class ToleranceCriterion
             ' Serialized before the file is opened, so a failure leaves an existing file
             ' unchanged.
             Dim xml = Serialize(encoding)
-            writer = New StreamWriter(fileName, false, system.Text.Encoding.UTF8)
+            writer = New StreamWriter(fileName, false, encoding)
             writer.WriteLine(xml)
             writer.Close()
         Finally
@@ -624,10 +624,10 @@ Public Class ScalarToleranceCriterion
             ' Writing leaves the position at the end of the stream; without rewinding, ReadToEnd
             ' returns an empty string.
             memstream.Seek(0, SeekOrigin.Begin)
-            ' The reader picks its encoding from a byte order mark and otherwise assumes UTF-8.
+            ' The reader picks its encoding from a byte order mark and otherwise uses the chosen one.
             ' The encoding argument also sets the encoding named in the XML declaration of the
             ' returned text.
-            reader = New StreamReader(memstream)
+            reader = New StreamReader(memstream, encoding)
             Return reader.ReadToEnd()
         Finally
             If (reader IsNot Nothing) Then  
@@ -707,7 +707,7 @@ Public Class ScalarToleranceCriterion
             ' the file is opened, so an existing file is left as it was.
             Dim xml = Serialize(encoding)
             ' False means an existing file is overwritten, not appended to.
-            writer = New StreamWriter(fileName, false, system.Text.Encoding.UTF8)
+            writer = New StreamWriter(fileName, false, encoding)
             ' WriteLine adds a line terminator after the closing tag, so the file is one line
             ' longer than the serialized text.
             writer.WriteLine(xml)
@@ -826,7 +826,7 @@ Public Class NaturalLanguageToleranceCriterion
             Serializer.Serialize(writer, Me)
             ' Without rewinding, ReadToEnd returns an empty string.
             memstream.Seek(0, SeekOrigin.Begin)
-            reader = New StreamReader(memstream)
+            reader = New StreamReader(memstream, encoding)
             Return reader.ReadToEnd()
         Finally
             If (reader IsNot Nothing) Then  
@@ -899,7 +899,7 @@ Public Class NaturalLanguageToleranceCriterion
             ' Serialized before the file is opened, so a failure leaves an existing file
             ' unchanged.
             Dim xml = Serialize(encoding)
-            writer = New StreamWriter(fileName, false, system.Text.Encoding.UTF8)
+            writer = New StreamWriter(fileName, false, encoding)
             writer.WriteLine(xml)
             writer.Close()
         Finally
