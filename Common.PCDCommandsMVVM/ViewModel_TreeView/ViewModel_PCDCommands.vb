@@ -55,6 +55,8 @@ Partial Public Class ViewModel_PCDCommands
     Dim iCount As Integer
     Dim IsMultiThreadingEnabled As Boolean = False
     Dim UpdateIntervalValue As Integer
+    ' Serializes the read-area threads: iCount, StatusbarInfo and the child collection are shared.
+    Private ReadOnly _ThreadLock As New Object()
 
 
     Private _WCommandsWrapper As Common.PCDWrapper.ClsCommandsWrapper
@@ -291,6 +293,7 @@ Partial Public Class ViewModel_PCDCommands
                 For i As Integer = .StartIndex To .EndIndex
                     ' StartIndex and EndIndex are used as 1-based and inclusive, and "i - 1"
                     ' addresses the zero-based wrapper list.
+                    SyncLock _ThreadLock
                     iCount += 1 : _wrappedCommand = Me.WCommandsWrapper(i - 1)
                     Me.StatusbarInfo.AnyKindOfObject = _wrappedCommand
                     Me.StatusbarInfo.Value = iCount
@@ -305,6 +308,7 @@ Partial Public Class ViewModel_PCDCommands
                         End If
                     End If
                     Create_Children(_wrappedCommand, Me, Me.i_AsyncWorker)
+                    End SyncLock
                 Next
             End With
         Catch ex As Exception
@@ -317,7 +321,7 @@ Partial Public Class ViewModel_PCDCommands
 #Region "BackgrounWorker  Methoden"
 
     Private Sub bwAsync_DoWork(ByVal sender As Object, ByVal e As DoWorkEventArgs)
-        Dim s As String = String.Format("{0} - {1}", "ViewModel_PCDCommands", "bwAsync_DoWork")
+        Dim _RecallCommand As PCDLRN.Command = Nothing
         Try
             Me.i_Date1 = System.DateTime.Now
 
@@ -378,7 +382,7 @@ Partial Public Class ViewModel_PCDCommands
                 If Debugger.IsAttached Then Debugger.Break()
             End If
 
-            Dim _RecallCommand As PCDLRN.Command = Common.WriteToPCD.WriteFeaturesToPP.Schreibe_DMISLikeToPP.Schreibe_WKS_RecallAlignmentExternal(Me.ToolkitCmd)
+            _RecallCommand = Common.WriteToPCD.WriteFeaturesToPP.Schreibe_DMISLikeToPP.Schreibe_WKS_RecallAlignmentExternal(Me.ToolkitCmd)
 
             ' The toolkit command is looked up again by the Hi/Lo unique ID saved before the run
             ' instead of reusing the earlier reference, so the group is placed on the command as
@@ -440,6 +444,7 @@ LblNext1:
             ' stays in the program only during the conversion.
             If _RecallCommand IsNot Nothing Then
                 _RecallCommand.Remove()
+                _RecallCommand = Nothing
             End If
 
             ' The command is looked up by ID once more so the insertion point ends directly after
@@ -449,7 +454,10 @@ LblNext1:
 
         Catch ex As Exception
             If Me.Pcd Is Nothing = False Then Me.Pcd.Visible = True
-            MessageBox.Show(ex.Message, s, MessageBoxButton.OK, MessageBoxImage.Exclamation)
+            ' The recall alignment is removed on failure too, and the error goes on to
+            ' RunWorkerCompleted, which shows it.
+            If _RecallCommand IsNot Nothing Then _RecallCommand.Remove()
+            Throw
         End Try
     End Sub
 
@@ -495,8 +503,6 @@ LblNext1:
             Dim _RunTime As String = ts.Hours.ToString.PadLeft(2, "0"c) & ":" & ts.Minutes.ToString.PadLeft(2, "0"c) & ":" & ts.Seconds.ToString.PadLeft(2, "0"c)
 
             Dim myStatusbarInfo As BasisKlassen.ClsStatusBarInfo = TryCast(e.UserState, BasisKlassen.ClsStatusBarInfo)
-
-            If Me.Pcd Is Nothing = False Then Me.Pcd.Visible = True
         Catch ex As Exception
             If Me.Pcd Is Nothing = False Then Me.Pcd.Visible = True
             MessageBox.Show(ex.Message, "bwAsync_ProgressChanged()", MessageBoxButton.OK, MessageBoxImage.Error)
