@@ -14,7 +14,7 @@ Namespace Global.IppDMSServiceLibraryNS.IppDMSwh
         ''' <summary>
         ''' Copies one characteristic from the plan. Exceptions, including the two thrown below, are
         ''' shown in a message box and not rethrown. The object still exists, but every field after
-        ''' the failing step stays unset, including the reason lists.
+        ''' the failing step stays unset; the reason lists always exist.
         ''' </summary>
         Public Sub New(_QC_Single As IppDmsNS.QC_Single, _IPlan As IPlan)
             MyBase.New()
@@ -112,13 +112,8 @@ Namespace Global.IppDMSServiceLibraryNS.IppDMSwh
                 End If
 
 
-                ' These lists must exist before any reason property is set or read. The IPE
-                ' reference that follows is Nothing for an empty list and throws for more than one
+                ' The IPE reference is Nothing for an empty list and throws for more than one
                 ' entry.
-                _IsToleranceAxisMissingReason = New Reason
-                _IsChangeOnLowerToleranceReason = New Reason
-                _IsChangeOnUpperToleranceReason = New Reason
-
                 'Singled out IPiece - IPieceKeyVariable
                 IPE_Reference = _QC_Single.IPE_ref.SingleOrDefault
 
@@ -219,7 +214,7 @@ Namespace Global.IppDMSServiceLibraryNS.IppDMSwh
                 Call OnPropertyChanged("IsToleranceAxisMissingReason")
             End Set
         End Property
-        Protected _IsToleranceAxisMissingReason As Reason
+        Protected _IsToleranceAxisMissingReason As New Reason
         Property IsChangeOnLowerToleranceReason As String
             Get
                 Return String.Join(ControlChars.NewLine, _IsChangeOnLowerToleranceReason)
@@ -229,7 +224,7 @@ Namespace Global.IppDMSServiceLibraryNS.IppDMSwh
                 Call OnPropertyChanged("IsChangeOnLowerToleranceReason")
             End Set
         End Property
-        Protected _IsChangeOnLowerToleranceReason As Reason
+        Protected _IsChangeOnLowerToleranceReason As New Reason
 
         Property IsChangeOnUpperToleranceReason As String
             Get
@@ -240,7 +235,7 @@ Namespace Global.IppDMSServiceLibraryNS.IppDMSwh
                 Call OnPropertyChanged("IsChangeOnUpperToleranceReason")
             End Set
         End Property
-        Protected _IsChangeOnUpperToleranceReason As Reason
+        Protected _IsChangeOnUpperToleranceReason As New Reason
         Public Event PropertyChanged As PropertyChangedEventHandler Implements INotifyPropertyChanged.PropertyChanged
         Protected Overridable Sub OnPropertyChanged(propertyName As String)
             RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs(propertyName))
