@@ -1,0 +1,32 @@
+Imports Common.ProcessINSFile.ProcessINSFile
+Imports Common.WriteToPCD
+Imports Common.WriteToPCD.WriteFeaturesToPP
+Imports PCDLRN
+Imports Xunit
+
+' Writers of WriteFeaturesToPP on plain plan input.
+Public Class MendsWriteFeaturesTests
+
+    ' A feature of the mobile arm in a program whose only tip command is the master arm's: the walk
+    ' back finds no tip for the feature's arm, ends at the first command, and the turned alignment
+    ' is written.
+    <Fact>
+    Public Sub RotationToTheTipEndsWhenNoTipOfTheFeaturesArmIsAbove()
+        Dim cmds = New Application().ActivePartProgram.Commands
+        Dim cmd = cmds.Add(OBTYPE.kPoint, True)
+        Dim f = CType(Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(ClsCSVFeature)), ClsCSVFeature)
+        GetType(ClsCSVFeature).GetField("_Y", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, "5")
+        f.Cmds = cmds
+        f.I = "0" : f.J = "0" : f.K = "1"
+        f.ArmAssignment = ENUM_ARMASSIGNMENT.ENUM_ARM_MOBIL
+        Module_GlobalDeclarations.m_FeatureNormalVector = New Common.Math.WAI.Vektor3(0, 0, 1)
+        Module_GlobalDeclarations.m_FeatureOrientVector = New Common.Math.WAI.Vektor3(1, 0, 0)
+        Dim count = cmds.Count
+
+        Dim run = Threading.Tasks.Task.Run(Function() Module_RotateAusrichtung.Schreibe_RotationDesAchsensytemsAufTastspitze(cmd, ENUM_AXIS_TYPE.ENUM_AXIS_Z_POS, f))
+        Assert.True(run.Wait(10000), "the walk back to a tip command does not end")
+        Assert.True(run.Result)
+        Assert.True(cmds.Count > count)
+    End Sub
+
+End Class
