@@ -47,9 +47,9 @@ Public Module Module_OffsetAusrichtung
 			curTip = Nothing
 
 			' Walks back to the nearest active-tip command on the same arm as the feature. The
-			' loop ends only when one is found.
+			' loop ends when one is found or at the first command.
 			Do
-				cmd.Prev()
+				If Not cmd.Prev() Then Exit Do
 				If cmd.IsActiveTip Then
 					If cmd.MasterArm AndAlso curCSVFeature.ArmAssignment = Common.ProcessINSFile.ProcessINSFile.ENUM_ARMASSIGNMENT.AA_MASTER Then
 						curTip = cmd.ActiveTipCommand
