@@ -51,7 +51,7 @@ Public MustInherit Class AlignmentStrategy
 			' StreamReader checks for a byte order mark, so text from an encoding that writes one,
 			' such as UTF-16, is decoded correctly. The declaration still names the chosen
 			' encoding even though the result is a .NET string.
-			streamReader = New StreamReader(memoryStream)
+			streamReader = New StreamReader(memoryStream, encoding)
 			xml = streamReader.ReadToEnd()
 		Finally
 			If Not streamReader Is Nothing Then
@@ -150,10 +150,10 @@ Public MustInherit Class AlignmentStrategy
 			' Serializing before the file is opened means a serialization failure leaves an
 			' existing file untouched, since opening with append False truncates it.
 			Dim xmlString = Serialize(encoding)
-			' The file is always written as UTF-8; the encoding argument only decides the encoding
+			' The file is written in the encoding argument, which also decides the encoding
 			' named in the declaration inside the text. WriteLine also adds a line break after the
 			' document.
-			streamWriter = New StreamWriter(fileName, False, Encoding.UTF8)
+			streamWriter = New StreamWriter(fileName, False, encoding)
 			streamWriter.WriteLine(xmlString)
 			streamWriter.Close()
 		Finally
@@ -271,7 +271,7 @@ Public Class Alignment_321
 			Dim xmlWriter As System.Xml.XmlWriter = System.Xml.XmlWriter.Create(memoryStream, xmlWriterSettings)
 			Serializer.Serialize(xmlWriter, Me)
 			memoryStream.Seek(0, SeekOrigin.Begin)
-			streamReader = New StreamReader(memoryStream)
+			streamReader = New StreamReader(memoryStream, encoding)
 			xml = streamReader.ReadToEnd()
 		Finally
 			If Not streamReader Is Nothing Then
@@ -361,7 +361,7 @@ Public Class Alignment_321
 		Dim streamWriter As StreamWriter = Nothing
 		Try
 			Dim xmlString = Serialize(encoding)
-			streamWriter = New StreamWriter(fileName, False, Encoding.UTF8)
+			streamWriter = New StreamWriter(fileName, False, encoding)
 			streamWriter.WriteLine(xmlString)
 			streamWriter.Close()
 		Finally

@@ -198,10 +198,10 @@ Public Class TransformationMatrix
 
             ' Save to string
             mem.Seek(0, SeekOrigin.Begin)
-            ' The reader decodes as UTF-8 unless it finds a byte order mark. An encoding that
-            ' writes a mark, such as Encoding.Unicode, is detected from it, and the mark does
-            ' not appear in the returned string.
-            str = New StreamReader(mem)
+            ' The reader decodes with the chosen encoding unless it finds a byte order mark. An
+            ' encoding that writes a mark, such as Encoding.Unicode, is detected from it, and the
+            ' mark does not appear in the returned string.
+            str = New StreamReader(mem, byteEncoding)
             Return str.ReadToEnd()
         Finally
             ' Disposing the reader also disposes mem. The second Dispose on mem is harmless
@@ -303,10 +303,10 @@ Public Class TransformationMatrix
             ' The XML is built before the file is opened. If serialization throws, an existing
             ' file is never opened or truncated.
             Dim xmlString = Serialize(encoding)
-            ' False overwrites any existing file. The bytes are always UTF-8 with a byte order
-            ' mark, whatever encoding was passed. LoadFromFile relies on that mark when
+            ' False overwrites any existing file. The bytes are in the encoding passed, with its
+            ' byte order mark if it has one. LoadFromFile relies on that mark when
             ' reading the file back.
-            streamWriter = New StreamWriter(fileName, False, UTF8Encoding.UTF8)
+            streamWriter = New StreamWriter(fileName, False, encoding)
             ' WriteLine adds a line break after the closing tag. Whitespace after the root
             ' element is allowed, so loading is unaffected.
             streamWriter.WriteLine(xmlString)
@@ -362,9 +362,7 @@ Public Class TransformationMatrix
             ' FileMode.Open never creates the file, so a missing file throws
             ' FileNotFoundException.
             fileStream = New FileStream(fileName, FileMode.Open, FileAccess.Read)
-            ' The encoding argument applies only when the file has no byte order mark. A file
-            ' written by SaveToFile starts with a UTF-8 mark, so it is read as UTF-8 whatever
-            ' is passed here.
+            ' The encoding argument applies only when the file has no byte order mark.
             streamReader = New StreamReader(fileStream, encoding)
             Dim xmlString = streamReader.ReadToEnd()
             streamReader.Close()
@@ -507,7 +505,7 @@ Public MustInherit Class GeometricObject
 
             ' Save to string
             mem.Seek(0, SeekOrigin.Begin)
-            str = New StreamReader(mem)
+            str = New StreamReader(mem, byteEncoding)
             Return str.ReadToEnd()
         Finally
             If Not str Is Nothing Then
@@ -597,7 +595,7 @@ Public MustInherit Class GeometricObject
         Dim streamWriter As StreamWriter = Nothing
         Try
             Dim xmlString = Serialize(encoding)
-            streamWriter = New StreamWriter(fileName, False, UTF8Encoding.UTF8)
+            streamWriter = New StreamWriter(fileName, False, encoding)
             streamWriter.WriteLine(xmlString)
             streamWriter.Close()
         Finally
@@ -870,7 +868,7 @@ Public MustInherit Class Part
 
             ' Save to string
             mem.Seek(0, SeekOrigin.Begin)
-            str = New StreamReader(mem)
+            str = New StreamReader(mem, byteEncoding)
             Return str.ReadToEnd()
         Finally
             If Not str Is Nothing Then
@@ -958,7 +956,7 @@ Public MustInherit Class Part
         Dim streamWriter As StreamWriter = Nothing
         Try
             Dim xmlString = Serialize(encoding)
-            streamWriter = New StreamWriter(fileName, False, UTF8Encoding.UTF8)
+            streamWriter = New StreamWriter(fileName, False, encoding)
             streamWriter.WriteLine(xmlString)
             streamWriter.Close()
         Finally
@@ -1090,7 +1088,7 @@ Public Class Feature
 
             ' Save to string
             mem.Seek(0, SeekOrigin.Begin)
-            str = New StreamReader(mem)
+            str = New StreamReader(mem, byteEncoding)
             Return str.ReadToEnd()
         Finally
             If Not str Is Nothing Then
@@ -1178,7 +1176,7 @@ Public Class Feature
         Dim streamWriter As StreamWriter = Nothing
         Try
             Dim xmlString = Serialize(encoding)
-            streamWriter = New StreamWriter(fileName, False, UTF8Encoding.UTF8)
+            streamWriter = New StreamWriter(fileName, False, encoding)
             streamWriter.WriteLine(xmlString)
             streamWriter.Close()
         Finally

@@ -66,9 +66,9 @@ Public Class Generic_Attribute
             ' The writer was flushed by Serialize. Rewinding to 0 is what makes ReadToEnd return
             ' the document.
             memoryStream.Seek(0, SeekOrigin.Begin)
-            ' With no encoding argument, the reader goes by the byte order mark, defaulting to
-            ' UTF-8.
-            streamReader = New StreamReader(memoryStream)
+            ' With the encoding argument, the reader goes by the byte order mark, defaulting to
+            ' that encoding.
+            streamReader = New StreamReader(memoryStream, encoding)
             Dim xmlString = streamReader.ReadToEnd()
             Return xmlString
         Finally
@@ -148,9 +148,9 @@ Public Class Generic_Attribute
         Dim streamWriter As StreamWriter = Nothing
         Try
             Dim xmlString As String = Serialize(encoding)
-            ' The file is always UTF-8. The encoding argument only affects the text produced by
+            ' The file is in the encoding argument, which also affects the text produced by
             ' Serialize.
-            streamWriter = New StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            streamWriter = New StreamWriter(fileName, False, encoding)
             streamWriter.WriteLine(xmlString)
             streamWriter.Close()
         Finally

@@ -106,9 +106,9 @@ Public Class Generic_Attribute_Type
             ' Serialize has already flushed into the stream. Without rewinding, the reader starts
             ' at the end and returns an empty string.
             memoryStream.Seek(0, SeekOrigin.Begin)
-            ' Decoding follows the byte order mark if present, otherwise UTF-8. The declaration
-            ' inside the text still names the encoding argument.
-            streamReader = New StreamReader(memoryStream)
+            ' Decoding follows the byte order mark if present, otherwise the encoding argument.
+            ' The declaration inside the text still names the encoding argument.
+            streamReader = New StreamReader(memoryStream, encoding)
             Dim xmlString = streamReader.ReadToEnd()
             Return xmlString
         Finally
@@ -189,8 +189,8 @@ Public Class Generic_Attribute_Type
         Dim streamWriter As StreamWriter = Nothing
         Try
             Dim xmlString As String = Serialize(encoding)
-            ' Output is always encoded as UTF-8, whatever encoding was passed to Serialize above.
-            streamWriter = New StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            ' Output is encoded with the encoding that was passed to Serialize above.
+            streamWriter = New StreamWriter(fileName, False, encoding)
             streamWriter.WriteLine(xmlString)
             streamWriter.Close()
         Finally

@@ -88,10 +88,10 @@ Public Class Generic_IPE_Type
             ' XmlSerializer.Serialize flushes the writer and leaves the stream position at the
             ' end, so the stream must be rewound before the reader can see the written bytes.
             memoryStream.Seek(0, SeekOrigin.Begin)
-            ' No encoding is given here, so the reader uses a byte order mark if there is one and
-            ' UTF-8 otherwise. The returned text keeps the XML declaration that names the chosen
-            ' encoding.
-            streamReader = New StreamReader(memoryStream)
+            ' The encoding is given here: the reader uses a byte order mark if there is one and
+            ' that encoding otherwise. The returned text keeps the XML declaration that names
+            ' the chosen encoding.
+            streamReader = New StreamReader(memoryStream, encoding)
             Dim xmlString = streamReader.ReadToEnd()
             Return xmlString
         Finally
@@ -174,14 +174,14 @@ Public Class Generic_IPE_Type
         SaveToFile(fileName, System.Text.Encoding.UTF8)
     End Sub
     ''' <summary>
-    ''' The file bytes are always UTF-8 because the StreamWriter is fixed to it. The encoding
-    ''' argument only reaches Serialize.
+    ''' The file bytes are in the encoding argument, which the StreamWriter and Serialize both
+    ''' use.
     ''' </summary>
     Public Overridable Shadows Sub SaveToFile(ByVal fileName As String, ByVal encoding As System.Text.Encoding)
         Dim streamWriter As StreamWriter = Nothing
         Try
             Dim xmlString As String = Serialize(encoding)
-            streamWriter = New StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            streamWriter = New StreamWriter(fileName, False, encoding)
             ' WriteLine adds a line break after the closing tag.
             streamWriter.WriteLine(xmlString)
             streamWriter.Close()

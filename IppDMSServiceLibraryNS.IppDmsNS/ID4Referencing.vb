@@ -63,10 +63,10 @@ Public Class ID4Referencing
             ' Rewind the stream after serializing. Without this, ReadToEnd would start at the
             ' end and return an empty string.
             memStream.Seek(0, SeekOrigin.Begin)
-            ' The reader skips a byte order mark and otherwise decodes as UTF-8. The returned
-            ' text therefore has no BOM, but its XML declaration still names the encoding that
-            ' was passed in.
-            reader = New StreamReader(memStream)
+            ' The reader skips a byte order mark and otherwise decodes with the given encoding.
+            ' The returned text therefore has no BOM, but its XML declaration still names the
+            ' encoding that was passed in.
+            reader = New StreamReader(memStream, encoding)
             Serialize = reader.ReadToEnd
         Finally
             If (Not (reader) Is Nothing) Then
@@ -155,10 +155,10 @@ Public Class ID4Referencing
         Dim writer As StreamWriter = Nothing
         Try
             Dim xml As String = Me.Serialize(encoding)
-            ' The file is always written as UTF-8 with a byte order mark, whatever encoding is
-            ' passed. That encoding affects only the declaration inside the text. An existing
+            ' The file is written in the encoding passed, with its byte order mark if it has one.
+            ' That encoding also sets the declaration inside the text. An existing
             ' file is overwritten.
-            writer = New StreamWriter(fileName, false, System.Text.Encoding.UTF8)
+            writer = New StreamWriter(fileName, false, encoding)
             writer.WriteLine(xml)
             writer.Close
         Finally
@@ -208,8 +208,7 @@ Public Class ID4Referencing
             ' FileMode.Open throws if the file does not exist. The file is opened read-only.
             file = New FileStream(fileName, FileMode.Open, FileAccess.Read)
             ' This constructor also honours a byte order mark, which takes precedence over the
-            ' encoding argument. Files written by SaveToFile therefore read back as UTF-8
-            ' whichever encoding is given here.
+            ' encoding argument.
             sr = New StreamReader(file, encoding)
             Dim xmlString As String = sr.ReadToEnd
             sr.Close

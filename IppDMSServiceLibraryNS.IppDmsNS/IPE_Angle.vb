@@ -265,7 +265,7 @@ Public Class IPE_Angle
             ' Writing leaves the position at the end of the stream. Without this rewind,
             ' ReadToEnd would return an empty string.
             oMemoryStream.Seek(0, SeekOrigin.Begin)
-            oStreamReader = New System.IO.StreamReader(oMemoryStream)
+            oStreamReader = New System.IO.StreamReader(oMemoryStream, encoding)
 
             Return oStreamReader.ReadToEnd
         Finally
@@ -347,13 +347,13 @@ Public Class IPE_Angle
     
     ''' <summary>
     ''' Serializes before opening the file, so an error leaves an existing file untouched.
-    ''' Otherwise the file is replaced, written as UTF-8 and ends with a line break.
+    ''' Otherwise the file is replaced, written in the given encoding and ends with a line break.
     ''' </summary>
     Public Overridable Shadows Sub SaveToFile(ByVal fileName As String, ByVal encoding As System.Text.Encoding)
         Dim streamWriter As System.IO.StreamWriter = Nothing
         Try
             Dim xmlString As String = Me.Serialize(encoding)
-            streamWriter = New System.IO.StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            streamWriter = New System.IO.StreamWriter(fileName, False, encoding)
             streamWriter.WriteLine(xmlString)
             streamWriter.Close()
         Finally

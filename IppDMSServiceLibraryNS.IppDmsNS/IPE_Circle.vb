@@ -89,7 +89,7 @@ Public Class IPE_Circle
             ' Rewind to the start of the buffer, or ReadToEnd reads from the end and returns
             ' an empty string.
             ms.Seek(0, SeekOrigin.Begin)
-            sr = New StreamReader(ms)
+            sr = New StreamReader(ms, encoding)
             Return sr.ReadToEnd
         Finally
             If sr IsNot Nothing Then sr.Dispose()
@@ -172,7 +172,7 @@ Public Class IPE_Circle
             ' or truncated.
             Dim xml As String = Serialize(encoding)
             ' Append is False, so the file is replaced rather than added to.
-            sw = New StreamWriter(fileName, false, System.Text.Encoding.UTF8)
+            sw = New StreamWriter(fileName, false, encoding)
             sw.WriteLine(xml)
             sw.Close
         Finally

@@ -59,7 +59,7 @@ Public Class IPE_Curve
             ' Rewind so the reader starts at the first byte written. Without this, ReadToEnd
             ' starts at the end and returns an empty string.
             ms.Seek(0, SeekOrigin.Begin)
-            sr = New StreamReader(ms)
+            sr = New StreamReader(ms, encoding)
             Return sr.ReadToEnd
         Finally
             If sr IsNot Nothing Then sr.Dispose()
@@ -143,7 +143,7 @@ Public Class IPE_Curve
             ' leaves any existing file untouched.
             Dim xml As String = Serialize(encoding)
             ' Append is False, so an existing file is overwritten rather than extended.
-            sw = New StreamWriter(fileName, false, System.Text.Encoding.UTF8)
+            sw = New StreamWriter(fileName, false, encoding)
             sw.WriteLine(xml)
             sw.Close
         Finally

@@ -80,7 +80,7 @@ Public Class IPE_CutPoint
             ' Without rewinding, the reader would start after the written bytes and return an
             ' empty string.
             memStream.Seek(0, SeekOrigin.Begin)
-            reader = New StreamReader(memStream)
+            reader = New StreamReader(memStream, encoding)
             Return reader.ReadToEnd()
         Finally
             If (Not reader Is Nothing) Then

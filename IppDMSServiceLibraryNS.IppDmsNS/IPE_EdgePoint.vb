@@ -66,7 +66,7 @@ Public Class IPE_EdgePoint
             ' Rewinds past what the serializer wrote. Reading from the end position would yield an
             ' empty string.
             memStream.Seek(0, SeekOrigin.Begin)
-            reader = New StreamReader(memStream)
+            reader = New StreamReader(memStream, encoding)
             Return reader.ReadToEnd()
         Finally
             If (Not reader Is Nothing) Then

@@ -81,7 +81,7 @@ Public Class IPE_LimitedPlane
             ' Rewinding is required; reading from the end position after writing returns an empty
             ' string.
             memStream.Seek(0, SeekOrigin.Begin)
-            reader = New StreamReader(memStream)
+            reader = New StreamReader(memStream, encoding)
             Return reader.ReadToEnd()
         Finally
             If (Not reader Is Nothing) Then

@@ -67,7 +67,7 @@ Public Class IPE_Plane
             ' The stream position is at the end after writing. Rewinding is needed, or ReadToEnd
             ' returns nothing.
             memStream.Seek(0, SeekOrigin.Begin)
-            reader = New StreamReader(memStream)
+            reader = New StreamReader(memStream, encoding)
             Return reader.ReadToEnd()
         Finally
             If (Not reader Is Nothing) Then

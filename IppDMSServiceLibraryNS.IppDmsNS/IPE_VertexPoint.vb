@@ -65,7 +65,7 @@ Public Class IPE_VertexPoint
             ' The writer leaves the stream position at the end. Without rewinding, ReadToEnd
             ' returns an empty string.
             memStream.Seek(0, SeekOrigin.Begin)
-            reader = New StreamReader(memStream)
+            reader = New StreamReader(memStream, encoding)
             Return reader.ReadToEnd()
         Finally
             If (Not reader Is Nothing) Then

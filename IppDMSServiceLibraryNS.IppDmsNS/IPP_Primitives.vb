@@ -67,8 +67,8 @@ Public Class IPE_HemiSphere
             ' ReadToEnd would return an empty string.
             stm.Seek(0, SeekOrigin.Begin)
             ' This reader detects a byte order mark if one is present. Bytes without one are
-            ' decoded as UTF-8.
-            sr = New StreamReader(stm)
+            ' decoded with the chosen encoding.
+            sr = New StreamReader(stm, encoding)
             xml = sr.ReadToEnd()
         Finally
             ' Disposing the reader also closes the memory stream. The second Dispose then does
@@ -203,7 +203,7 @@ Public Class IPE_HemiSphere
             Dim s As String = Serialize(encoding)
             ' Append False means an existing file is overwritten and a missing one is created.
             ' The directory must already exist.
-            sw = New StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            sw = New StreamWriter(fileName, False, encoding)
             ' WriteLine ends the file with a line break after the document.
             sw.WriteLine(s)
             sw.Close()
@@ -384,7 +384,7 @@ Public Class IPE_Cone
             Dim xtw As XmlWriter = XmlWriter.Create(stm, xtwSettings)
             Serializer.Serialize(xtw, Me)
             stm.Seek(0, SeekOrigin.Begin)
-            sr = New StreamReader(stm)
+            sr = New StreamReader(stm, encoding)
             xml = sr.ReadToEnd()
         Finally
             If sr IsNot Nothing Then sr.Dispose()
@@ -506,7 +506,7 @@ Public Class IPE_Cone
             Dim s As String = Serialize(encoding)
             ' An existing file is overwritten. A missing one is created, but its directory
             ' must exist.
-            sw = New StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            sw = New StreamWriter(fileName, False, encoding)
             sw.WriteLine(s)
             sw.Close()
         Finally
@@ -661,7 +661,7 @@ Public Class IPE_TruncatedCone
             Dim xtw As XmlWriter = XmlWriter.Create(stm, xtwSettings)
             Serializer.Serialize(xtw, Me)
             stm.Seek(0, SeekOrigin.Begin)
-            sr = New StreamReader(stm)
+            sr = New StreamReader(stm, encoding)
             xml = sr.ReadToEnd()
         Finally
             If sr IsNot Nothing Then sr.Dispose()
@@ -779,7 +779,7 @@ Public Class IPE_TruncatedCone
             ' IPE_TruncatedCone root.
             Dim s As String = Serialize(encoding)
             ' An existing file is overwritten. Its directory must exist.
-            sw = New StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            sw = New StreamWriter(fileName, False, encoding)
             sw.WriteLine(s)
             sw.Close()
         Finally
@@ -947,7 +947,7 @@ Public Class IPE_Bolt
             Dim xtw As XmlWriter = XmlWriter.Create(stm, xtwSettings)
             Serializer.Serialize(xtw, Me)
             stm.Seek(0, SeekOrigin.Begin)
-            sr = New StreamReader(stm)
+            sr = New StreamReader(stm, encoding)
             xml = sr.ReadToEnd()
         Finally
             If sr IsNot Nothing Then sr.Dispose()
@@ -1066,7 +1066,7 @@ Public Class IPE_Bolt
             ' existing file untouched.
             Dim s As String = Serialize(encoding)
             ' An existing file is overwritten. Its directory must exist.
-            sw = New StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            sw = New StreamWriter(fileName, False, encoding)
             sw.WriteLine(s)
             sw.Close()
         Finally
@@ -1234,7 +1234,7 @@ Public Class IPE_ThreadedBolt
             Dim xtw As XmlWriter = XmlWriter.Create(stm, xtwSettings)
             Serializer.Serialize(xtw, Me)
             stm.Seek(0, SeekOrigin.Begin)
-            sr = New StreamReader(stm)
+            sr = New StreamReader(stm, encoding)
             xml = sr.ReadToEnd()
         Finally
             If sr IsNot Nothing Then sr.Dispose()
@@ -1352,7 +1352,7 @@ Public Class IPE_ThreadedBolt
             ' IPE_ThreadedBolt root.
             Dim s As String = Serialize(encoding)
             ' An existing file is overwritten. Its directory must exist.
-            sw = New StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            sw = New StreamWriter(fileName, False, encoding)
             sw.WriteLine(s)
             sw.Close()
         Finally

@@ -102,7 +102,7 @@ Public Class Inspected_IPE_Annulus
       Serializer.Serialize(writer, Me)
       ' Rewinds so the reader starts at the first byte written.
       memoryStream.Seek(0, System.IO.SeekOrigin.Begin)
-      reader = New System.IO.StreamReader(memoryStream)
+      reader = New System.IO.StreamReader(memoryStream, encoding)
       Return reader.ReadToEnd()
     Finally
       If Not reader Is Nothing Then reader.Dispose()
@@ -166,14 +166,14 @@ Public Class Inspected_IPE_Annulus
   End Sub
 
   ''' <summary>
-  ''' The file is always UTF-8 and is replaced if present. encoding only affects the declaration
-  ''' text.
+  ''' The file is written in the given encoding, which the declaration names, and is replaced
+  ''' if present.
   ''' </summary>
   Public Overridable Shadows Sub SaveToFile(fileName As String, encoding As System.Text.Encoding)
     Dim streamWriter As System.IO.StreamWriter = Nothing
     Try
       Dim xml As String = Serialize(encoding)
-      streamWriter = New System.IO.StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+      streamWriter = New System.IO.StreamWriter(fileName, False, encoding)
       streamWriter.WriteLine(xml)
       streamWriter.Close()
     Finally

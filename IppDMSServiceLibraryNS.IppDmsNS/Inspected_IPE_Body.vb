@@ -127,7 +127,7 @@ Public Class Inspected_IPE_RectangularHole
             ' The rewind above is needed because the writer leaves the stream at its end;
             ' reading from there would give an empty string. If the chosen encoding wrote a
             ' byte order mark, this StreamReader consumes it while detecting the encoding.
-            sr = New StreamReader(ms)
+            sr = New StreamReader(ms, encoding)
             xmlString = sr.ReadToEnd()
 
         Finally
@@ -233,10 +233,10 @@ Public Class Inspected_IPE_RectangularHole
             ' leaves an existing file untouched. Once the StreamWriter below is created with
             ' append False, the old content is gone.
             Dim xml As String = Serialize(encoding)
-            ' The bytes on disk are always UTF-8. The encoding argument reaches only
-            ' Serialize, so it changes the encoding named in the XML declaration, not how the
+            ' The bytes on disk are in the encoding argument. It also reaches
+            ' Serialize, so it sets the encoding named in the XML declaration as well as how the
             ' file is written.
-            sw = New StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            sw = New StreamWriter(fileName, False, encoding)
             ' WriteLine adds a line break after the root element; XML parsers ignore trailing
             ' whitespace.
             sw.WriteLine(xml)
@@ -288,7 +288,7 @@ Public Class Inspected_IPE_RectangularHole
 
     '---------------------------------------------------------------------------
     Public Shared Function LoadFromFile(ByVal fileName As String) As Inspected_IPE_RectangularHole
-        ' UTF-8 matches what SaveToFile always writes.
+        ' UTF-8 matches what SaveToFile writes by default.
         Return LoadFromFile(fileName, System.Text.Encoding.UTF8)
     End Function
 
@@ -412,7 +412,7 @@ Public Class Inspected_IPE_RoundedRectangularHole
 
             ' Reading from the start is needed because the writer leaves the stream at its
             ' end. Any byte order mark is consumed here.
-            sr = New StreamReader(ms)
+            sr = New StreamReader(ms, encoding)
             xmlString = sr.ReadToEnd()
 
         Finally
@@ -505,9 +505,9 @@ Public Class Inspected_IPE_RoundedRectangularHole
             ' The object is serialized first, so a serialization failure leaves an existing
             ' file unchanged.
             Dim xml As String = Serialize(encoding)
-            ' The file is always UTF-8; the encoding argument only changes the declaration
+            ' The file is written in the encoding argument, which also changes the declaration
             ' text.
-            sw = New StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            sw = New StreamWriter(fileName, False, encoding)
             sw.WriteLine(xml)
             sw.Close()
         Finally
@@ -690,7 +690,7 @@ Public Class Inspected_IPE_OblongHole
             ms.Seek(0, SeekOrigin.Begin)
 
             ' The stream must be read from the start, because the writer leaves it at its end.
-            sr = New StreamReader(ms)
+            sr = New StreamReader(ms, encoding)
             xmlString = sr.ReadToEnd()
 
         Finally
@@ -782,8 +782,8 @@ Public Class Inspected_IPE_OblongHole
             ' Serializing before opening the file means a failure does not truncate an
             ' existing file.
             Dim xml As String = Serialize(encoding)
-            ' The bytes on disk are always UTF-8, whatever encoding was passed.
-            sw = New StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            ' The bytes on disk are in the encoding that was passed.
+            sw = New StreamWriter(fileName, False, encoding)
             sw.WriteLine(xml)
             sw.Close()
         Finally
@@ -909,7 +909,7 @@ Public MustInherit Class Inspected_IPE_Freeform
             '
             ms.Seek(0, SeekOrigin.Begin)
 
-            sr = New StreamReader(ms)
+            sr = New StreamReader(ms, encoding)
             xmlString = sr.ReadToEnd()
 
         Finally
@@ -1004,9 +1004,9 @@ Public MustInherit Class Inspected_IPE_Freeform
             ' Serializing first keeps an existing file intact if the derived type is not one
             ' the serializer includes.
             Dim xml As String = Serialize(encoding)
-            ' The file is always written as UTF-8; the encoding argument only changes the
+            ' The file is written in the encoding argument, which also changes the
             ' declaration.
-            sw = New StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            sw = New StreamWriter(fileName, False, encoding)
             sw.WriteLine(xml)
             sw.Close()
         Finally

@@ -98,8 +98,8 @@ Public Class Inspected_IPE_Bolt
                 Serializer.Serialize(writer, Me)
                 ' Without the rewind ReadToEnd would start at the end and return an empty string.
                 ms.Seek(0, SeekOrigin.Begin)
-                ' Decodes by byte order mark when present, UTF-8 otherwise.
-                sr = New StreamReader(ms)
+                ' Decodes by byte order mark when present, the given encoding otherwise.
+                sr = New StreamReader(ms, encoding)
                 Return sr.ReadToEnd()
             Finally
                 If (Not (sr) Is Nothing) Then
@@ -205,7 +205,7 @@ Public Class Inspected_IPE_Bolt
         End Sub
 
         ''' <summary>
-        ''' The file encoding is fixed at UTF-8; the argument only affects the XML text and the
+        ''' The file encoding is the argument, which also affects the XML text and the
         ''' encoding its declaration names.
         ''' </summary>
         Public Overridable Overloads Sub SaveToFile(fileName As String, encoding As System.Text.Encoding)
@@ -213,7 +213,7 @@ Public Class Inspected_IPE_Bolt
             Try
                 Dim xml As String = Serialize(encoding)
                 ' False truncates an existing file rather than appending.
-                sw = New StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+                sw = New StreamWriter(fileName, False, encoding)
                 sw.WriteLine(xml)
                 sw.Close()
             Finally

@@ -55,9 +55,9 @@ Public Class Inspected_IPE_CurvePoint
             ' Writing leaves the stream positioned at its end. Without this rewind, ReadToEnd
             ' would return an empty string.
             ms.Seek(0, System.IO.SeekOrigin.Begin)
-            ' The reader decodes by byte-order mark and falls back to UTF-8. With UTF-8 the 3-byte
-            ' mark is consumed, so the string starts at the declaration.
-            sr = New System.IO.StreamReader(ms)
+            ' The reader decodes by byte-order mark and falls back to the chosen encoding. With
+            ' UTF-8 the 3-byte mark is consumed, so the string starts at the declaration.
+            sr = New System.IO.StreamReader(ms, encoding)
             Return sr.ReadToEnd
         Finally
             If (Not (sr) Is Nothing) Then
@@ -131,7 +131,7 @@ Public Class Inspected_IPE_CurvePoint
             ' The XML is produced before the file is opened, so a serialization error leaves any
             ' existing file untouched.
             Dim xml As String = Me.Serialize(encoding)
-            sw = New System.IO.StreamWriter(fileName, false, System.Text.Encoding.UTF8)
+            sw = New System.IO.StreamWriter(fileName, false, encoding)
             sw.WriteLine(xml)
             sw.Close
         Finally

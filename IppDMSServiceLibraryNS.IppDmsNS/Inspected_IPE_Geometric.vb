@@ -122,7 +122,7 @@ Public MustInherit Class Inspected_IPE_Geometric
 			' The rewind lets ReadToEnd see the document just written, instead of starting at the
 			' end of the stream.
 			memoryStream.Seek(0, SeekOrigin.Begin)
-			streamReader = New System.IO.StreamReader(memoryStream)
+			streamReader = New System.IO.StreamReader(memoryStream, encoding)
 			'Reads the serialized Inspected_IPE_Geometric object from the stream, and writes it to as string
 			Serialize = streamReader.ReadToEnd
 		Finally
@@ -216,9 +216,9 @@ Public MustInherit Class Inspected_IPE_Geometric
 		Dim streamWriter As System.IO.StreamWriter = Nothing
 		Try
 			Dim xmlString As String = Serialize(encoding)
-			' Only Serialize sees the encoding argument. The file is always written as UTF-8,
+			' Serialize sees the encoding argument. The file is also written in it,
 			' overwriting any previous content.
-			streamWriter = New System.IO.StreamWriter(fileName, false, System.Text.Encoding.UTF8)
+			streamWriter = New System.IO.StreamWriter(fileName, false, encoding)
 			streamWriter.WriteLine(xmlString)
 			streamWriter.Close
 		Finally

@@ -71,7 +71,7 @@ Public Class Inspected_IPE_LimitedLine
       Serializer.Serialize(writer, Me)
       ' Rewinds so ReadToEnd returns the whole document rather than an empty string.
       memoryStream.Seek(0, System.IO.SeekOrigin.Begin)
-      reader = New System.IO.StreamReader(memoryStream)
+      reader = New System.IO.StreamReader(memoryStream, encoding)
       Return reader.ReadToEnd()
     Finally
       If Not reader Is Nothing Then reader.Dispose()
@@ -135,14 +135,14 @@ Public Class Inspected_IPE_LimitedLine
   End Sub
 
   ''' <summary>
-  ''' The file is always UTF-8 and replaced if it exists. encoding only changes the declaration
-  ''' text, and a line break follows the document.
+  ''' The file is written in the given encoding, which the declaration names, and replaced if it
+  ''' exists. A line break follows the document.
   ''' </summary>
   Public Overridable Shadows Sub SaveToFile(fileName As String, encoding As System.Text.Encoding)
     Dim streamWriter As System.IO.StreamWriter = Nothing
     Try
       Dim xml As String = Serialize(encoding)
-      streamWriter = New System.IO.StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+      streamWriter = New System.IO.StreamWriter(fileName, False, encoding)
       streamWriter.WriteLine(xml)
       streamWriter.Close()
     Finally

@@ -49,7 +49,7 @@ Public Class Inspected_IPE_Line
       Dim writer As System.Xml.XmlWriter = System.Xml.XmlWriter.Create(memoryStream, XmlWriterSettings)
       Serializer.Serialize(writer, Me)
       memoryStream.Seek(0, System.IO.SeekOrigin.Begin)
-      reader = New System.IO.StreamReader(memoryStream)
+      reader = New System.IO.StreamReader(memoryStream, encoding)
       ' Any byte order mark written for encoding is consumed by the reader and does not appear in
       ' the returned string.
       Return reader.ReadToEnd()
@@ -120,13 +120,13 @@ Public Class Inspected_IPE_Line
   End Sub
 
   ''' <summary>
-  ''' Writes the file as UTF-8 whatever encoding is passed, and overwrites an existing file.
+  ''' Writes the file in the encoding passed, and overwrites an existing file.
   ''' </summary>
   Public Overridable Shadows Sub SaveToFile(fileName As String, encoding As System.Text.Encoding)
     Dim streamWriter As System.IO.StreamWriter = Nothing
     Try
       Dim xml As String = Serialize(encoding)
-      streamWriter = New System.IO.StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+      streamWriter = New System.IO.StreamWriter(fileName, False, encoding)
       streamWriter.WriteLine(xml)
       streamWriter.Close()
     Finally

@@ -56,9 +56,9 @@ Public Class Inspected_IPE_Point
                 ' Rewind first; without it ReadToEnd starts after the written bytes and returns an
                 ' empty string.
                 ms.Seek(0, SeekOrigin.Begin)
-                ' No encoding is given here: the reader takes it from a byte order mark if one was
-                ' written and otherwise reads UTF-8.
-                sr = New StreamReader(ms)
+                ' The reader takes the encoding from a byte order mark if one was
+                ' written and otherwise uses the given one.
+                sr = New StreamReader(ms, encoding)
                 Return sr.ReadToEnd()
             Finally
                 ' Disposing sr also closes ms, so the later Dispose on ms has no further effect.
@@ -168,7 +168,7 @@ Public Class Inspected_IPE_Point
         End Sub
 
         ''' <summary>
-        ''' The file is always written as UTF-8; the encoding argument only affects the text from
+        ''' The file is written in the encoding argument, which also affects the text from
         ''' Serialize, including the encoding its declaration names.
         ''' </summary>
         Public Overridable Overloads Sub SaveToFile(fileName As String, encoding As System.Text.Encoding)
@@ -176,7 +176,7 @@ Public Class Inspected_IPE_Point
             Try
                 Dim xml As String = Serialize(encoding)
                 ' False overwrites an existing file instead of appending.
-                sw = New StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+                sw = New StreamWriter(fileName, False, encoding)
                 sw.WriteLine(xml)
                 ' Close flushes the text to disk; the Dispose in Finally only matters when an
                 ' earlier step threw.

@@ -194,7 +194,7 @@ Public Class Inspected_IPE_RoundedEdgeJoint
 			' Writing leaves the position at the end of the stream, so without this rewind
 			' ReadToEnd would return an empty string.
 			memoryStream.Seek(0, SeekOrigin.Begin)
-			streamReader = New System.IO.StreamReader(memoryStream)
+			streamReader = New System.IO.StreamReader(memoryStream, encoding)
 			'Reads the serialized Inspected_IPE_RoundedEdgeJoint object from the stream, and writes it to as string
 			Serialize = streamReader.ReadToEnd
 		Finally
@@ -290,9 +290,9 @@ Public Class Inspected_IPE_RoundedEdgeJoint
 		Dim streamWriter As System.IO.StreamWriter = Nothing
 		Try
 			Dim xmlString As String = Serialize(encoding)
-			' The encoding argument only shapes the text built by Serialize. The file itself is
-			' always written as UTF-8, and passing false overwrites any existing file.
-			streamWriter = New System.IO.StreamWriter(fileName, false, System.Text.Encoding.UTF8)
+			' The encoding argument shapes the text built by Serialize. The file itself is
+			' also written in it, and passing false overwrites any existing file.
+			streamWriter = New System.IO.StreamWriter(fileName, false, encoding)
 			streamWriter.WriteLine(xmlString)
 			streamWriter.Close
 		Finally

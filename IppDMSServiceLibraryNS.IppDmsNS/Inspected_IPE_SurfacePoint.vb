@@ -71,7 +71,7 @@ Public Class Inspected_IPE_SurfacePoint
             Dim xw As System.Xml.XmlWriter = System.Xml.XmlWriter.Create(ms, xws)
             Serializer.Serialize(xw, Me)
             ms.Seek(0, System.IO.SeekOrigin.Begin)
-            sr = New System.IO.StreamReader(ms)
+            sr = New System.IO.StreamReader(ms, encoding)
             Return sr.ReadToEnd
         Finally
             If (Not (sr) Is Nothing) Then
@@ -150,7 +150,7 @@ Public Class Inspected_IPE_SurfacePoint
             ' Serializing before the StreamWriter opens means a failure here does not truncate an
             ' existing file.
             Dim xml As String = Me.Serialize(encoding)
-            sw = New System.IO.StreamWriter(fileName, false, System.Text.Encoding.UTF8)
+            sw = New System.IO.StreamWriter(fileName, false, encoding)
             sw.WriteLine(xml)
             sw.Close
         Finally

@@ -35,7 +35,7 @@ Public Class Inspected_IPE_SymmetricPoint
             ' Rewinds the memory stream so the reader starts at the first byte rather than at the
             ' end of what was written.
             ms.Seek(0, System.IO.SeekOrigin.Begin)
-            sr = New System.IO.StreamReader(ms)
+            sr = New System.IO.StreamReader(ms, encoding)
             Return sr.ReadToEnd
         Finally
             If (Not (sr) Is Nothing) Then
@@ -113,7 +113,7 @@ Public Class Inspected_IPE_SymmetricPoint
         Try 
             Dim xml As String = Me.Serialize(encoding)
             ' Opened with append False, so an existing file is overwritten, not extended.
-            sw = New System.IO.StreamWriter(fileName, false, System.Text.Encoding.UTF8)
+            sw = New System.IO.StreamWriter(fileName, false, encoding)
             ' WriteLine adds a line break after the closing tag. Readers of the file must tolerate
             ' trailing whitespace.
             sw.WriteLine(xml)

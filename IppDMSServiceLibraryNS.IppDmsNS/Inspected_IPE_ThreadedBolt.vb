@@ -65,8 +65,8 @@ Public Class Inspected_IPE_ThreadedBolt
                 Serializer.Serialize(writer, Me)
                 ' Rewind, or ReadToEnd returns an empty string.
                 ms.Seek(0, SeekOrigin.Begin)
-                ' Decodes by byte order mark if present, otherwise as UTF-8.
-                sr = New StreamReader(ms)
+                ' Decodes by byte order mark if present, otherwise with the given encoding.
+                sr = New StreamReader(ms, encoding)
                 Return sr.ReadToEnd()
             Finally
                 If (Not (sr) Is Nothing) Then
@@ -172,14 +172,14 @@ Public Class Inspected_IPE_ThreadedBolt
         End Sub
 
         ''' <summary>
-        ''' Always writes UTF-8; the encoding argument only shapes the XML text and its declaration.
+        ''' Writes in the encoding argument, which also shapes the XML text and its declaration.
         ''' </summary>
         Public Overridable Overloads Sub SaveToFile(fileName As String, encoding As System.Text.Encoding)
             Dim sw As StreamWriter = Nothing
             Try
                 Dim xml As String = Serialize(encoding)
                 ' False overwrites rather than appends.
-                sw = New StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+                sw = New StreamWriter(fileName, False, encoding)
                 sw.WriteLine(xml)
                 ' Close flushes; Dispose in Finally only matters if a step before it threw.
                 sw.Close()

@@ -64,8 +64,8 @@ Public Class Inspected_IPE_TruncatedCone
                 Serializer.Serialize(writer, Me)
                 ' Rewind so ReadToEnd sees the written document rather than nothing.
                 ms.Seek(0, SeekOrigin.Begin)
-                ' The reader detects a byte order mark and falls back to UTF-8 otherwise.
-                sr = New StreamReader(ms)
+                ' The reader detects a byte order mark and falls back to encoding otherwise.
+                sr = New StreamReader(ms, encoding)
                 Return sr.ReadToEnd()
             Finally
                 ' sr owns ms here; disposing it closes ms, making the second Dispose a no-op.
@@ -176,14 +176,14 @@ Public Class Inspected_IPE_TruncatedCone
         End Sub
 
         ''' <summary>
-        ''' Output is always UTF-8 on disk whatever encoding is passed; that argument only shapes
+        ''' Output on disk is in the encoding passed; that argument also shapes
         ''' the XML text and its declaration.
         ''' </summary>
         Public Overridable Overloads Sub SaveToFile(fileName As String, encoding As System.Text.Encoding)
             Dim sw As StreamWriter = Nothing
             Try
                 Dim xml As String = Serialize(encoding)
-                sw = New StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+                sw = New StreamWriter(fileName, False, encoding)
                 ' WriteLine adds a line break after the document.
                 sw.WriteLine(xml)
                 sw.Close()

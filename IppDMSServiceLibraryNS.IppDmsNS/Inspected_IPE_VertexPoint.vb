@@ -49,7 +49,7 @@ Public Class Inspected_IPE_VertexPoint
             ' Without rewinding, ReadToEnd would start at the end of the stream and return an
             ' empty string.
             ms.Seek(0, System.IO.SeekOrigin.Begin)
-            sr = New System.IO.StreamReader(ms)
+            sr = New System.IO.StreamReader(ms, encoding)
             Return sr.ReadToEnd
         Finally
             If (Not (sr) Is Nothing) Then
@@ -126,7 +126,7 @@ Public Class Inspected_IPE_VertexPoint
         Try 
             ' Serializing first keeps a failed conversion from emptying an existing file.
             Dim xml As String = Me.Serialize(encoding)
-            sw = New System.IO.StreamWriter(fileName, false, System.Text.Encoding.UTF8)
+            sw = New System.IO.StreamWriter(fileName, false, encoding)
             sw.WriteLine(xml)
             sw.Close
         Finally

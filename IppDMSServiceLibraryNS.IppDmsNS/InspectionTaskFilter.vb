@@ -101,9 +101,9 @@ Public Class InspectionTaskFilter
             Serializer.Serialize(writer, Me)
             ' Rewind after serializing. Without it the returned string would be empty.
             memStream.Seek(0, SeekOrigin.Begin)
-            ' The reader drops the byte order mark and otherwise decodes as UTF-8. The
-            ' declaration in the text still names the requested encoding.
-            reader = New StreamReader(memStream)
+            ' The reader drops the byte order mark and otherwise decodes with the requested
+            ' encoding. The declaration in the text still names the requested encoding.
+            reader = New StreamReader(memStream, encoding)
             Serialize = reader.ReadToEnd
         Finally
             If (Not (reader) Is Nothing) Then
@@ -192,9 +192,9 @@ Public Class InspectionTaskFilter
         Dim writer As StreamWriter = Nothing
         Try
             Dim xml As String = Me.Serialize(encoding)
-            ' Whatever encoding is given, the file is written as UTF-8 with a byte order mark
+            ' The file is written in the given encoding, with its byte order mark if it has one,
             ' and any existing file is overwritten. WriteLine adds a trailing line break.
-            writer = New StreamWriter(fileName, false, System.Text.Encoding.UTF8)
+            writer = New StreamWriter(fileName, false, encoding)
             writer.WriteLine(xml)
             writer.Close
         Finally

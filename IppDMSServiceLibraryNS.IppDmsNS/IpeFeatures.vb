@@ -84,8 +84,8 @@ Public Class Inspected_IPE_EdgePoint
             ' without this ReadToEnd returns an empty string.
             ms.Seek(0, System.IO.SeekOrigin.Begin)
             ' StreamReader picks the decoding from a byte-order mark when the writer emitted
-            ' one, and otherwise reads as UTF-8.
-            sReader = New System.IO.StreamReader(ms)
+            ' one, and otherwise reads with the chosen encoding.
+            sReader = New System.IO.StreamReader(ms, encoding)
             retVal = sReader.ReadToEnd()
 
         Finally
@@ -183,10 +183,10 @@ Public Class Inspected_IPE_EdgePoint
 
         Try
             Dim xml As String = Serialize(encoding)
-            ' The file bytes are always UTF-8, whatever encoding was passed; that argument
-            ' only affects the text produced by Serialize. False means an existing file is
+            ' The file bytes are in the encoding that was passed; that argument
+            ' also affects the text produced by Serialize. False means an existing file is
             ' overwritten. WriteLine adds a line break after the document.
-            sw = New System.IO.StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            sw = New System.IO.StreamWriter(fileName, False, encoding)
             sw.WriteLine(xml)
             sw.Close()
         Finally
@@ -324,7 +324,7 @@ Public Class Inspected_IPE_CutPoint
             Dim iW As System.Xml.XmlWriter = System.Xml.XmlWriter.Create(ms, wSettings)
             Serializer.Serialize(iW, Me)
             ms.Seek(0, System.IO.SeekOrigin.Begin)
-            sReader = New System.IO.StreamReader(ms)
+            sReader = New System.IO.StreamReader(ms, encoding)
             retVal = sReader.ReadToEnd()
 
         Finally
@@ -406,8 +406,8 @@ Public Class Inspected_IPE_CutPoint
 
         Try
             Dim xml As String = Serialize(encoding)
-            ' Always UTF-8 on disk, and any existing file is overwritten.
-            sw = New System.IO.StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            ' Written in the given encoding, and any existing file is overwritten.
+            sw = New System.IO.StreamWriter(fileName, False, encoding)
             sw.WriteLine(xml)
             sw.Close()
         Finally
@@ -534,7 +534,7 @@ Public Class Inspected_IPE_Plane
             Dim iW As System.Xml.XmlWriter = System.Xml.XmlWriter.Create(ms, wSettings)
             Serializer.Serialize(iW, Me)
             ms.Seek(0, System.IO.SeekOrigin.Begin)
-            sReader = New System.IO.StreamReader(ms)
+            sReader = New System.IO.StreamReader(ms, encoding)
             retVal = sReader.ReadToEnd()
 
         Finally
@@ -616,8 +616,8 @@ Public Class Inspected_IPE_Plane
 
         Try
             Dim xml As String = Serialize(encoding)
-            ' Always UTF-8 on disk, and any existing file is overwritten.
-            sw = New System.IO.StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            ' Written in the given encoding, and any existing file is overwritten.
+            sw = New System.IO.StreamWriter(fileName, False, encoding)
             sw.WriteLine(xml)
             sw.Close()
         Finally
@@ -783,7 +783,7 @@ Public Class Inspected_IPE_LimitedPlane
             ' derived from it.
             Serializer.Serialize(iW, Me)
             ms.Seek(0, System.IO.SeekOrigin.Begin)
-            sReader = New System.IO.StreamReader(ms)
+            sReader = New System.IO.StreamReader(ms, encoding)
             retVal = sReader.ReadToEnd()
 
         Finally
@@ -866,8 +866,8 @@ Public Class Inspected_IPE_LimitedPlane
 
         Try
             Dim xml As String = Serialize(encoding)
-            ' Always UTF-8 on disk, and any existing file is overwritten.
-            sw = New System.IO.StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            ' Written in the given encoding, and any existing file is overwritten.
+            sw = New System.IO.StreamWriter(fileName, False, encoding)
             sw.WriteLine(xml)
             sw.Close()
         Finally

@@ -44,7 +44,7 @@ Public Class Part_Single
             ' The writer leaves the stream position at the end of the written XML. Without
             ' rewinding first, ReadToEnd would return an empty string.
             memoryStream.Seek(0, System.IO.SeekOrigin.Begin)
-            streamReader = New System.IO.StreamReader(memoryStream)
+            streamReader = New System.IO.StreamReader(memoryStream, encoding)
             Serialize = streamReader.ReadToEnd
         Finally
             If (Not (streamReader) Is Nothing) Then
@@ -140,9 +140,9 @@ Public Class Part_Single
             ' existing file with this name is left untouched.
             Dim xmlString As String = Serialize(encoding)
             ' Append False replaces any existing file, or creates the file if it does not
-            ' exist. The file bytes are always UTF-8 with a byte order mark, because
-            ' Encoding.UTF8 is passed here.
-            streamWriter = New System.IO.StreamWriter(fileName, false, System.Text.Encoding.UTF8)
+            ' exist. The file bytes are in the given encoding, with its byte order mark if it
+            ' has one, because encoding is passed here.
+            streamWriter = New System.IO.StreamWriter(fileName, false, encoding)
             ' WriteLine adds a line break after the closing root tag. XML allows whitespace
             ' after the root element, so the file still parses.
             streamWriter.WriteLine(xmlString)
@@ -303,7 +303,7 @@ Public Class Part_Assembly
             ' Rewinding is required for the same reason as in Part_Single. Otherwise ReadToEnd
             ' returns an empty string.
             memoryStream.Seek(0, System.IO.SeekOrigin.Begin)
-            streamReader = New System.IO.StreamReader(memoryStream)
+            streamReader = New System.IO.StreamReader(memoryStream, encoding)
             Serialize = streamReader.ReadToEnd
         Finally
             If (Not (streamReader) Is Nothing) Then
@@ -391,9 +391,9 @@ Public Class Part_Assembly
             ' Serializing before opening the file keeps an existing file intact when
             ' serialization fails.
             Dim xmlString As String = Serialize(encoding)
-            ' Append False overwrites any existing file. The bytes are always UTF-8 with a
-            ' byte order mark.
-            streamWriter = New System.IO.StreamWriter(fileName, false, System.Text.Encoding.UTF8)
+            ' Append False overwrites any existing file. The bytes are in the given encoding,
+            ' with its byte order mark if it has one.
+            streamWriter = New System.IO.StreamWriter(fileName, false, encoding)
             streamWriter.WriteLine(xmlString)
             streamWriter.Close
         Finally
@@ -686,7 +686,7 @@ Public Class Picture
             ' Rewinding is required for the same reason as in Part_Single. Otherwise ReadToEnd
             ' returns an empty string.
             memoryStream.Seek(0, System.IO.SeekOrigin.Begin)
-            streamReader = New System.IO.StreamReader(memoryStream)
+            streamReader = New System.IO.StreamReader(memoryStream, encoding)
             Serialize = streamReader.ReadToEnd
         Finally
             If (Not (streamReader) Is Nothing) Then
@@ -774,9 +774,9 @@ Public Class Picture
             ' Serializing before opening the file keeps an existing file intact when
             ' serialization fails.
             Dim xmlString As String = Serialize(encoding)
-            ' Append False overwrites any existing file. The bytes are always UTF-8 with a
-            ' byte order mark.
-            streamWriter = New System.IO.StreamWriter(fileName, false, System.Text.Encoding.UTF8)
+            ' Append False overwrites any existing file. The bytes are in the given encoding,
+            ' with its byte order mark if it has one.
+            streamWriter = New System.IO.StreamWriter(fileName, false, encoding)
             streamWriter.WriteLine(xmlString)
             streamWriter.Close
         Finally
@@ -984,7 +984,7 @@ Public Class AnalysisTemplate_Element
             ' Rewinding is required for the same reason as in Part_Single. Otherwise ReadToEnd
             ' returns an empty string.
             memoryStream.Seek(0, System.IO.SeekOrigin.Begin)
-            streamReader = New System.IO.StreamReader(memoryStream)
+            streamReader = New System.IO.StreamReader(memoryStream, encoding)
             Serialize = streamReader.ReadToEnd
         Finally
             If (Not (streamReader) Is Nothing) Then
@@ -1072,9 +1072,9 @@ Public Class AnalysisTemplate_Element
             ' Serializing before opening the file keeps an existing file intact when
             ' serialization fails.
             Dim xmlString As String = Serialize(encoding)
-            ' Append False overwrites any existing file. The bytes are always UTF-8 with a
-            ' byte order mark.
-            streamWriter = New System.IO.StreamWriter(fileName, false, System.Text.Encoding.UTF8)
+            ' Append False overwrites any existing file. The bytes are in the given encoding,
+            ' with its byte order mark if it has one.
+            streamWriter = New System.IO.StreamWriter(fileName, false, encoding)
             streamWriter.WriteLine(xmlString)
             streamWriter.Close
         Finally

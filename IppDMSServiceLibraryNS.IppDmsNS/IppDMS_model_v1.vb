@@ -118,9 +118,9 @@ Public Class Datum
             ' return an empty string.
             xmlDoc.Seek(0, System.IO.SeekOrigin.Begin)
 
-            ' The bytes are decoded as UTF-8 unless a byte-order mark names another encoding. The
-            ' encoding argument is not passed to this reader.
-            objectInstance = New System.IO.StreamReader(xmlDoc)
+            ' The bytes are decoded with the encoding argument unless a byte-order mark names
+            ' another encoding.
+            objectInstance = New System.IO.StreamReader(xmlDoc, encoding)
             Return objectInstance.ReadToEnd
         Finally
             'clean up
@@ -210,7 +210,7 @@ Public Class Datum
     End Sub
 
     ''' <summary>
-    ''' The file bytes are always written as UTF-8. The encoding argument only decides the encoding
+    ''' The file bytes are written in the encoding argument, which also decides the encoding
     ''' named in the XML declaration. WriteLine adds a line break after the XML.
     ''' </summary>
     Public Overridable Shadows Sub SaveToFile(ByVal fileName As String, ByVal encoding As System.Text.Encoding)
@@ -220,7 +220,7 @@ Public Class Datum
             ' existing file untouched.
             Dim xmlString As String = Serialize(encoding)
             ' False means overwrite rather than append. A missing file is created.
-            streamWriter = New System.IO.StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            streamWriter = New System.IO.StreamWriter(fileName, False, encoding)
             streamWriter.WriteLine(xmlString)
             streamWriter.Close()
         Finally
@@ -432,7 +432,7 @@ Public Class Vector3D
             Serializer.Serialize(writer, Me)
             xmlDoc.Seek(0, System.IO.SeekOrigin.Begin)
 
-            objectInstance = New System.IO.StreamReader(xmlDoc)
+            objectInstance = New System.IO.StreamReader(xmlDoc, encoding)
             Return objectInstance.ReadToEnd
         Finally
             'clean up
@@ -506,14 +506,14 @@ Public Class Vector3D
     End Sub
 
     ''' <summary>
-    ''' The file is UTF-8 whatever the encoding argument is. Serializing before opening the file
+    ''' The file is in the encoding argument. Serializing before opening the file
     ''' keeps the old file intact if serializing fails.
     ''' </summary>
     Public Overridable Sub SaveToFile(ByVal fileName As String, ByVal encoding As System.Text.Encoding)
         Dim streamWriter As System.IO.StreamWriter = Nothing
         Try
             Dim xmlString As String = Serialize(encoding)
-            streamWriter = New System.IO.StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            streamWriter = New System.IO.StreamWriter(fileName, False, encoding)
             streamWriter.WriteLine(xmlString)
             streamWriter.Close()
         Finally
@@ -649,7 +649,7 @@ Public Class DatumTarget
             Serializer.Serialize(writer, Me)
             xmlDoc.Seek(0, System.IO.SeekOrigin.Begin)
 
-            objectInstance = New System.IO.StreamReader(xmlDoc)
+            objectInstance = New System.IO.StreamReader(xmlDoc, encoding)
             Return objectInstance.ReadToEnd
         Finally
             'clean up
@@ -723,13 +723,13 @@ Public Class DatumTarget
     End Sub
 
     ''' <summary>
-    ''' UTF-8 file bytes and serialize-before-open ordering, as in Datum.SaveToFile.
+    ''' File encoding and serialize-before-open ordering, as in Datum.SaveToFile.
     ''' </summary>
     Public Overridable Shadows Sub SaveToFile(ByVal fileName As String, ByVal encoding As System.Text.Encoding)
         Dim streamWriter As System.IO.StreamWriter = Nothing
         Try
             Dim xmlString As String = Serialize(encoding)
-            streamWriter = New System.IO.StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            streamWriter = New System.IO.StreamWriter(fileName, False, encoding)
             streamWriter.WriteLine(xmlString)
             streamWriter.Close()
         Finally
@@ -1027,7 +1027,7 @@ Public Class InspectionPlan
             Serializer.Serialize(writer, Me)
             xmlDoc.Seek(0, System.IO.SeekOrigin.Begin)
 
-            objectInstance = New System.IO.StreamReader(xmlDoc)
+            objectInstance = New System.IO.StreamReader(xmlDoc, encoding)
             Return objectInstance.ReadToEnd
         Finally
             'clean up
@@ -1101,13 +1101,13 @@ Public Class InspectionPlan
     End Sub
 
     ''' <summary>
-    ''' UTF-8 file bytes and serialize-before-open ordering, as in Datum.SaveToFile.
+    ''' File encoding and serialize-before-open ordering, as in Datum.SaveToFile.
     ''' </summary>
     Public Overridable Shadows Sub SaveToFile(ByVal fileName As String, ByVal encoding As System.Text.Encoding)
         Dim streamWriter As System.IO.StreamWriter = Nothing
         Try
             Dim xmlString As String = Serialize(encoding)
-            streamWriter = New System.IO.StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            streamWriter = New System.IO.StreamWriter(fileName, False, encoding)
             streamWriter.WriteLine(xmlString)
             streamWriter.Close()
         Finally

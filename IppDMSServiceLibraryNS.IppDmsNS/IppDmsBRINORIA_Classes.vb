@@ -135,7 +135,7 @@ Public MustInherit Class Tolerance
             mem_stream.Seek(0, SeekOrigin.Begin)
             ' Reads from the start only because the buffer was rewound just above. Without the
             ' rewind, ReadToEnd would start after the written data and return an empty string.
-            xml_stream = New StreamReader(mem_stream)
+            xml_stream = New StreamReader(mem_stream, encoding)
             Return xml_stream.ReadToEnd()
 
         Finally
@@ -234,17 +234,17 @@ Public MustInherit Class Tolerance
     End Sub
 
     ''' <summary>
-    ''' The file is created or overwritten (append is False) and is always written as UTF-8 with
-    ''' a byte order mark. The encoding argument only affects the text Serialize produces,
-    ''' including the encoding named in its XML declaration. WriteLine adds a line break after
-    ''' the closing tag.
+    ''' The file is created or overwritten (append is False) and is written in the encoding
+    ''' argument, with its byte order mark if it has one. The encoding argument also affects the
+    ''' text Serialize produces, including the encoding named in its XML declaration. WriteLine
+    ''' adds a line break after the closing tag.
     ''' </summary>
     Public Overridable Overloads Sub SaveToFile(ByVal fileName As String, ByVal encoding As Encoding)
         Dim streamWriter As StreamWriter = Nothing
         Try
 
             Dim xml As String = Me.Serialize(encoding)
-            streamWriter = New StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            streamWriter = New StreamWriter(fileName, False, encoding)
             streamWriter.WriteLine(xml)
             streamWriter.Close()
 
@@ -416,7 +416,7 @@ Public Class ToleranceSource
             mem_stream.Seek(0, SeekOrigin.Begin)
             ' The buffer was rewound just above; without that, ReadToEnd would return an empty
             ' string.
-            xml_stream = New StreamReader(mem_stream)
+            xml_stream = New StreamReader(mem_stream, encoding)
             Return xml_stream.ReadToEnd()
 
         Finally
@@ -513,9 +513,9 @@ Public Class ToleranceSource
         Try
 
             Dim xml As String = Me.Serialize(encoding)
-            ' Always UTF-8 with a byte order mark, whatever encoding was passed; an existing
+            ' In the encoding passed, with its byte order mark if it has one; an existing
             ' file is overwritten.
-            streamWriter = New StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            streamWriter = New StreamWriter(fileName, False, encoding)
             streamWriter.WriteLine(xml)
             streamWriter.Close()
 
@@ -811,7 +811,7 @@ Public Class InspectionProgram
             mem_stream.Seek(0, SeekOrigin.Begin)
             ' The buffer was rewound just above; without that, ReadToEnd would return an empty
             ' string.
-            xml_stream = New StreamReader(mem_stream)
+            xml_stream = New StreamReader(mem_stream, encoding)
             Return xml_stream.ReadToEnd()
 
         Finally
@@ -908,9 +908,9 @@ Public Class InspectionProgram
         Try
 
             Dim xml As String = Me.Serialize(encoding)
-            ' Always UTF-8 with a byte order mark, whatever encoding was passed; an existing
+            ' In the encoding passed, with its byte order mark if it has one; an existing
             ' file is overwritten.
-            streamWriter = New StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            streamWriter = New StreamWriter(fileName, False, encoding)
             streamWriter.WriteLine(xml)
             streamWriter.Close()
 
@@ -1037,7 +1037,7 @@ Public Class InspectionSubProgram
             mem_stream.Seek(0, SeekOrigin.Begin)
             ' The buffer was rewound just above; without that, ReadToEnd would return an empty
             ' string.
-            xml_stream = New StreamReader(mem_stream)
+            xml_stream = New StreamReader(mem_stream, encoding)
             Return xml_stream.ReadToEnd()
 
         Finally
@@ -1140,9 +1140,9 @@ Public Class InspectionSubProgram
         Try
 
             Dim xml As String = Me.Serialize(encoding)
-            ' Always UTF-8 with a byte order mark, whatever encoding was passed; an existing
+            ' In the encoding passed, with its byte order mark if it has one; an existing
             ' file is overwritten.
-            streamWriter = New StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            streamWriter = New StreamWriter(fileName, False, encoding)
             streamWriter.WriteLine(xml)
             streamWriter.Close()
 

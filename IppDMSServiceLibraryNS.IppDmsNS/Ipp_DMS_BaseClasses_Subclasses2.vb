@@ -149,8 +149,8 @@ Public Class AnalysisTemplate_Part
             memStream.Seek(0,SeekOrigin.Begin)
             ' The reader detects a byte order mark, so text written with a UTF-16 or UTF-8
             ' preamble decodes correctly, and the mark is not part of the result. Without a
-            ' mark the bytes are read as UTF-8.
-            reader = New StreamReader(memStream)
+            ' mark the bytes are read in the chosen encoding.
+            reader = New StreamReader(memStream, encoding)
             Return reader.ReadToEnd
         Finally
             ' Disposing the reader also closes memStream. The later Dispose on the
@@ -264,7 +264,7 @@ Public Class AnalysisTemplate_Part
             ' therefore throws before an existing file is touched.
             Dim xmlString As String = Me.Serialize(encoding)
             ' The False argument overwrites an existing file rather than appending to it.
-            writer = New StreamWriter(fileName,false,System.Text.Encoding.UTF8)
+            writer = New StreamWriter(fileName,false,encoding)
             ' WriteLine leaves a line break after the closing tag, so the file is one byte
             ' sequence longer than the serialized text.
             writer.WriteLine(xmlString)
@@ -489,7 +489,7 @@ Public Class AnalysisTemplate
             Serializer.Serialize(writer,Me)
             ' Rewind is required, or ReadToEnd would return an empty string.
             memStream.Seek(0,SeekOrigin.Begin)
-            reader = New StreamReader(memStream)
+            reader = New StreamReader(memStream, encoding)
             Return reader.ReadToEnd
         Finally
             If (Not (reader) Is Nothing) Then
@@ -578,7 +578,7 @@ Public Class AnalysisTemplate
             ' Serialized before the file is opened, so a failure leaves an existing file
             ' untouched.
             Dim xmlString As String = Me.Serialize(encoding)
-            writer = New StreamWriter(fileName,false,System.Text.Encoding.UTF8)
+            writer = New StreamWriter(fileName,false,encoding)
             writer.WriteLine(xmlString)
             writer.Close
         Finally
@@ -699,7 +699,7 @@ Public Class Alignment_RPS
             Serializer.Serialize(writer,Me)
             ' Rewind is required, or ReadToEnd would return an empty string.
             memStream.Seek(0,SeekOrigin.Begin)
-            reader = New StreamReader(memStream)
+            reader = New StreamReader(memStream, encoding)
             Return reader.ReadToEnd
         Finally
             If (Not (reader) Is Nothing) Then
@@ -786,7 +786,7 @@ Public Class Alignment_RPS
             ' Serialized before the file is opened, so a failure leaves an existing file
             ' untouched.
             Dim xmlString As String = Me.Serialize(encoding)
-            writer = New StreamWriter(fileName,false,System.Text.Encoding.UTF8)
+            writer = New StreamWriter(fileName,false,encoding)
             writer.WriteLine(xmlString)
             writer.Close
         Finally
@@ -906,7 +906,7 @@ Public Class Alignment_FSS
             Serializer.Serialize(writer,Me)
             ' Rewind is required, or ReadToEnd would return an empty string.
             memStream.Seek(0,SeekOrigin.Begin)
-            reader = New StreamReader(memStream)
+            reader = New StreamReader(memStream, encoding)
             Return reader.ReadToEnd
         Finally
             If (Not (reader) Is Nothing) Then
@@ -993,7 +993,7 @@ Public Class Alignment_FSS
             ' Serialized before the file is opened, so a failure leaves an existing file
             ' untouched.
             Dim xmlString As String = Me.Serialize(encoding)
-            writer = New StreamWriter(fileName,false,System.Text.Encoding.UTF8)
+            writer = New StreamWriter(fileName,false,encoding)
             writer.WriteLine(xmlString)
             writer.Close
         Finally

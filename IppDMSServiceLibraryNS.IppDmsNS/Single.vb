@@ -183,9 +183,9 @@ Public Overridable Overloads Function Serialize(encoding As System.Text.Encoding
         Serializer.Serialize(xwr, Me)
         ' Serializing leaves the position at the end, so it is moved back before reading.
         msg.Seek(0, SeekOrigin.[Begin])
-        ' The reader decodes as UTF-8 unless a byte-order mark names another Unicode encoding.
-        ' It drops the mark, so the returned string starts at the declaration.
-        srMsg = New StreamReader(msg)
+        ' The reader decodes with the given encoding unless a byte-order mark names another
+        ' Unicode encoding. It drops the mark, so the returned string starts at the declaration.
+        srMsg = New StreamReader(msg, encoding)
         Return srMsg.ReadToEnd()
     Finally
 
@@ -285,9 +285,9 @@ Public Overridable Overloads Sub SaveToFile(fileName As String, encoding As Syst
         ' Serializing happens before the file is opened, so a failure there leaves an existing
         ' file untouched.
         Dim xmlString As String = Serialize(encoding)
-        ' Append is False, so an existing file is overwritten. This writer puts a UTF-8
-        ' byte-order mark at the start.
-        streamWriter = New StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+        ' Append is False, so an existing file is overwritten. This writer puts the encoding's
+        ' byte-order mark, if it has one, at the start.
+        streamWriter = New StreamWriter(fileName, False, encoding)
         ' WriteLine adds a line break after the document.
         streamWriter.WriteLine(xmlString)
         streamWriter.Close()
@@ -488,7 +488,7 @@ Public Overridable Overloads Function Serialize(encoding As System.Text.Encoding
         Dim xwr As XmlWriter = XmlWriter.Create(msg, settings)
         Serializer.Serialize(xwr, Me)
         msg.Seek(0, SeekOrigin.[Begin])
-        srMsg = New StreamReader(msg)
+        srMsg = New StreamReader(msg, encoding)
         Return srMsg.ReadToEnd()
     Finally
 
@@ -579,7 +579,7 @@ Public Overridable Overloads Sub SaveToFile(fileName As String, encoding As Syst
         ' This unqualified call binds to this class's Serialize, so the file gets an
         ' IPE_RoundedEdgeJoint root element.
         Dim xmlString As String = Serialize(encoding)
-        streamWriter = New StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+        streamWriter = New StreamWriter(fileName, False, encoding)
         streamWriter.WriteLine(xmlString)
         streamWriter.Close()
     Finally
@@ -746,7 +746,7 @@ Public Overridable Overloads Function Serialize(encoding As System.Text.Encoding
         ' InvalidOperationException.
         Serializer.Serialize(xwr, Me)
         msg.Seek(0, SeekOrigin.[Begin])
-        srMsg = New StreamReader(msg)
+        srMsg = New StreamReader(msg, encoding)
         Return srMsg.ReadToEnd()
     Finally
 
@@ -837,7 +837,7 @@ Public Overridable Overloads Sub SaveToFile(fileName As String, encoding As Syst
         ' This binds to this class's Serialize, so the file holds an IPE_Prismatic root
         ' carrying the subtype in xsi:type.
         Dim xmlString As String = Serialize(encoding)
-        streamWriter = New StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+        streamWriter = New StreamWriter(fileName, False, encoding)
         streamWriter.WriteLine(xmlString)
         streamWriter.Close()
     Finally
@@ -968,7 +968,7 @@ Public Overridable Overloads Function Serialize(encoding As System.Text.Encoding
         ' run instead, and the root element takes that base name.
         Serializer.Serialize(xwr, Me)
         msg.Seek(0, SeekOrigin.[Begin])
-        srMsg = New StreamReader(msg)
+        srMsg = New StreamReader(msg, encoding)
         Return srMsg.ReadToEnd()
     Finally
 
@@ -1057,7 +1057,7 @@ Public Overridable Overloads Sub SaveToFile(fileName As String, encoding As Syst
     Dim streamWriter As StreamWriter = Nothing
     Try
         Dim xmlString As String = Serialize(encoding)
-        streamWriter = New StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+        streamWriter = New StreamWriter(fileName, False, encoding)
         streamWriter.WriteLine(xmlString)
         streamWriter.Close()
     Finally

@@ -83,7 +83,7 @@ Public Class SuperID
             ' Return to the start of the buffer so ReadToEnd sees the whole document rather
             ' than nothing.
             memStream.Seek(0, SeekOrigin.Begin)
-            reader = New StreamReader(memStream)
+            reader = New StreamReader(memStream, encoding)
             Serialize = reader.ReadToEnd
         Finally
             ' Disposing the reader also closes the memory stream. Disposing the stream again
@@ -179,10 +179,10 @@ Public Class SuperID
         Dim writer As StreamWriter = Nothing
         Try
             Dim xml As String = Me.Serialize(encoding)
-            ' The file always gets UTF-8 with a byte order mark, regardless of the encoding
-            ' argument, which appears only in the XML declaration. The file is replaced, not
+            ' The file gets the encoding argument, with its byte order mark if it has one, and
+            ' the XML declaration names it too. The file is replaced, not
             ' appended to.
-            writer = New StreamWriter(fileName, false, System.Text.Encoding.UTF8)
+            writer = New StreamWriter(fileName, false, encoding)
             ' WriteLine adds a line break after the document.
             writer.WriteLine(xml)
             writer.Close
@@ -327,7 +327,7 @@ Public Class Extension
             Serializer.Serialize(writer, Me)
             ' Rewind before reading. Otherwise the result is an empty string.
             memStream.Seek(0, SeekOrigin.Begin)
-            reader = New StreamReader(memStream)
+            reader = New StreamReader(memStream, encoding)
             Serialize = reader.ReadToEnd
         Finally
             If (Not (reader) Is Nothing) Then
@@ -415,9 +415,9 @@ Public Class Extension
         Dim writer As StreamWriter = Nothing
         Try
             Dim xml As String = Me.Serialize(encoding)
-            ' Always UTF-8 with a byte order mark. The encoding argument changes only the
+            ' Written in the encoding argument, which also changes the
             ' declaration text.
-            writer = New StreamWriter(fileName, false, System.Text.Encoding.UTF8)
+            writer = New StreamWriter(fileName, false, encoding)
             writer.WriteLine(xml)
             writer.Close
         Finally
@@ -532,7 +532,7 @@ Public Class ID4Objects
             Serializer.Serialize(writer, Me)
             ' Rewind so the whole buffer is read back.
             memStream.Seek(0, SeekOrigin.Begin)
-            reader = New StreamReader(memStream)
+            reader = New StreamReader(memStream, encoding)
             Serialize = reader.ReadToEnd
         Finally
             If (Not (reader) Is Nothing) Then
@@ -619,9 +619,9 @@ Public Class ID4Objects
         Dim writer As StreamWriter = Nothing
         Try
             Dim xml As String = Me.Serialize(encoding)
-            ' The file encoding is fixed to UTF-8 with a byte order mark. The argument affects
-            ' only the XML declaration.
-            writer = New StreamWriter(fileName, false, System.Text.Encoding.UTF8)
+            ' The file encoding is the encoding argument, which also affects
+            ' the XML declaration.
+            writer = New StreamWriter(fileName, false, encoding)
             writer.WriteLine(xml)
             writer.Close
         Finally

@@ -63,9 +63,9 @@ Public Class Vector3D_Attribute
             ' Serialize leaves the position at the end of the written bytes, so the stream is
             ' rewound before reading.
             memoryStream.Seek(0, SeekOrigin.Begin)
-            ' The reader decodes by byte order mark, else UTF-8. The declaration text keeps the
-            ' chosen encoding name.
-            streamReader = New StreamReader(memoryStream)
+            ' The reader decodes by byte order mark, else with the chosen encoding. The
+            ' declaration text keeps the chosen encoding name.
+            streamReader = New StreamReader(memoryStream, encoding)
             Dim xmlString = streamReader.ReadToEnd()
             Return xmlString
         Finally
@@ -149,8 +149,8 @@ Public Class Vector3D_Attribute
         Dim streamWriter As StreamWriter = Nothing
         Try
             Dim xmlString As String = Serialize(encoding)
-            ' Always UTF-8 on disk, regardless of the encoding passed in.
-            streamWriter = New StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            ' Written in the encoding passed in.
+            streamWriter = New StreamWriter(fileName, False, encoding)
             streamWriter.WriteLine(xmlString)
             streamWriter.Close()
         Finally

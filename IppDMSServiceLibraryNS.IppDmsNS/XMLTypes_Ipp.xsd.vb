@@ -81,7 +81,7 @@ Public Class Gen_Function_Type
             stream.Seek(0, System.IO.SeekOrigin.Begin)
             ' The reader's default byte-order-mark detection decodes the buffer. This lets a
             ' UTF-16 encoding come back as the right string too.
-            reader = New System.IO.StreamReader(stream)
+            reader = New System.IO.StreamReader(stream, encoding)
             Serialize = reader.ReadToEnd
         Finally
             If ((Not (reader) Is Nothing) _
@@ -184,7 +184,7 @@ Public Class Gen_Function_Type
             ' The whole document is built in memory before the file is opened. A serialization
             ' failure therefore leaves any existing file untouched.
             Dim xml As String = Serialize(encoding)
-            stream = New System.IO.StreamWriter(fileName, false, System.Text.Encoding.UTF8)
+            stream = New System.IO.StreamWriter(fileName, false, encoding)
             ' WriteLine adds a line break after the closing root tag; the XML reader ignores this
             ' trailing whitespace on load.
             stream.WriteLine(xml)
@@ -313,7 +313,7 @@ Public Class Gen_Enumeration_Type
             Serializer.Serialize(writer, Me)
             ' Rewind after writing, or nothing is read back.
             stream.Seek(0, System.IO.SeekOrigin.Begin)
-            reader = New System.IO.StreamReader(stream)
+            reader = New System.IO.StreamReader(stream, encoding)
             Serialize = reader.ReadToEnd
         Finally
             If ((Not (reader) Is Nothing) _
@@ -394,7 +394,7 @@ Public Class Gen_Enumeration_Type
         Dim stream As System.IO.StreamWriter = Nothing
         Try
             Dim xml As String = Serialize(encoding)
-            stream = New System.IO.StreamWriter(fileName, false, System.Text.Encoding.UTF8)
+            stream = New System.IO.StreamWriter(fileName, false, encoding)
             stream.WriteLine(xml)
             stream.Close
         Finally
@@ -496,7 +496,7 @@ Public Class Gen_Boolean_Type
             Serializer.Serialize(writer, Me)
             ' Rewind after writing, or nothing is read back.
             stream.Seek(0, System.IO.SeekOrigin.Begin)
-            reader = New System.IO.StreamReader(stream)
+            reader = New System.IO.StreamReader(stream, encoding)
             Serialize = reader.ReadToEnd
         Finally
             If ((Not (reader) Is Nothing) _
@@ -576,7 +576,7 @@ Public Class Gen_Boolean_Type
         Dim stream As System.IO.StreamWriter = Nothing
         Try
             Dim xml As String = Serialize(encoding)
-            stream = New System.IO.StreamWriter(fileName, false, System.Text.Encoding.UTF8)
+            stream = New System.IO.StreamWriter(fileName, false, encoding)
             stream.WriteLine(xml)
             stream.Close
         Finally
@@ -711,7 +711,7 @@ Public Class IPE_Generic
             Serializer.Serialize(writer, Me)
             ' Rewind after writing, or nothing is read back.
             stream.Seek(0, System.IO.SeekOrigin.Begin)
-            reader = New System.IO.StreamReader(stream)
+            reader = New System.IO.StreamReader(stream, encoding)
             Serialize = reader.ReadToEnd
         Finally
             If ((Not (reader) Is Nothing) _
@@ -792,7 +792,7 @@ Public Class IPE_Generic
         Dim stream As System.IO.StreamWriter = Nothing
         Try
             Dim xml As String = Serialize(encoding)
-            stream = New System.IO.StreamWriter(fileName, false, System.Text.Encoding.UTF8)
+            stream = New System.IO.StreamWriter(fileName, false, encoding)
             stream.WriteLine(xml)
             stream.Close
         Finally

@@ -93,10 +93,10 @@ Public Class IntervalToleranceCriterion
             Serializer.Serialize(writer, Me)
 
             ms.Seek(0, SeekOrigin.Begin)
-            ' StreamReader follows a byte order mark and otherwise decodes as UTF-8. The
-            ' encoding argument therefore shapes the bytes and the declaration, but not how
+            ' StreamReader follows a byte order mark and otherwise decodes with the encoding
+            ' argument, which therefore shapes the bytes, the declaration, and how
             ' they are read back into the string.
-            sr = New StreamReader(ms)
+            sr = New StreamReader(ms, encoding)
 
             xml = sr.ReadToEnd()
 
@@ -225,14 +225,14 @@ Public Class IntervalToleranceCriterion
 
             Dim xml As String = Serialize(encoding)
 
-            ' The file is always UTF-8 with the byte order mark that Encoding.UTF8 emits,
-            ' whatever encoding was passed to Serialize. False means an existing file is
+            ' The file is in the encoding passed to Serialize, with its byte order mark if it
+            ' has one. False means an existing file is
             ' overwritten, and a missing one is created.
-            streamWriter = New StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            streamWriter = New StreamWriter(fileName, False, encoding)
             ' WriteLine adds a line break after the document. XML parsing tolerates it on
             ' load.
             streamWriter.WriteLine(xml)
-            ' Close flushes the UTF-8 bytes to disk. The Dispose in Finally covers the case
+            ' Close flushes the bytes to disk. The Dispose in Finally covers the case
             ' where an exception came first, and a second dispose does nothing.
             streamWriter.Close()
 
@@ -294,9 +294,8 @@ Public Class IntervalToleranceCriterion
             ' constructor only shares the file for reading, so a file held open for writing
             ' elsewhere fails with IOException.
             file = New FileStream(fileName, FileMode.Open, FileAccess.Read)
-            ' A byte order mark in the file takes precedence over the encoding argument. Files
-            ' from SaveToFile start with a UTF-8 mark, so they read correctly with any
-            ' encoding passed here. The argument only matters for files without a mark.
+            ' A byte order mark in the file takes precedence over the encoding argument. The
+            ' argument only matters for files without a mark.
             sr = New StreamReader(file, encoding)
 
             Dim xml As String = sr.ReadToEnd()
@@ -373,9 +372,9 @@ Public Class DiscreteToleranceCriterion
             Serializer.Serialize(writer, Me)
 
             ms.Seek(0, SeekOrigin.Begin)
-            ' Decoding follows a byte order mark, otherwise UTF-8, independent of the encoding
+            ' Decoding follows a byte order mark, otherwise the encoding
             ' argument.
-            sr = New StreamReader(ms)
+            sr = New StreamReader(ms, encoding)
 
             xml = sr.ReadToEnd()
 
@@ -486,8 +485,8 @@ Public Class DiscreteToleranceCriterion
 
             Dim xml As String = Serialize(encoding)
 
-            ' Always UTF-8 with a byte order mark, overwriting any existing file.
-            streamWriter = New StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            ' In the given encoding, overwriting any existing file.
+            streamWriter = New StreamWriter(fileName, False, encoding)
             streamWriter.WriteLine(xml)
             streamWriter.Close()
 
@@ -618,8 +617,8 @@ Public Class BooleanToleranceCriterion
             Serializer.Serialize(writer, Me)
 
             ms.Seek(0, SeekOrigin.Begin)
-            ' Decoding follows a byte order mark, otherwise UTF-8.
-            sr = New StreamReader(ms)
+            ' Decoding follows a byte order mark, otherwise the encoding argument.
+            sr = New StreamReader(ms, encoding)
 
             xml = sr.ReadToEnd()
 
@@ -730,8 +729,8 @@ Public Class BooleanToleranceCriterion
 
             Dim xml As String = Serialize(encoding)
 
-            ' Always UTF-8 with a byte order mark, overwriting any existing file.
-            streamWriter = New StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            ' In the given encoding, overwriting any existing file.
+            streamWriter = New StreamWriter(fileName, False, encoding)
             streamWriter.WriteLine(xml)
             streamWriter.Close()
 
@@ -863,8 +862,8 @@ Public Class Tol_Textual
             Serializer.Serialize(writer, Me)
 
             ms.Seek(0, SeekOrigin.Begin)
-            ' Decoding follows a byte order mark, otherwise UTF-8.
-            sr = New StreamReader(ms)
+            ' Decoding follows a byte order mark, otherwise the encoding argument.
+            sr = New StreamReader(ms, encoding)
 
             xml = sr.ReadToEnd()
 
@@ -975,8 +974,8 @@ Public Class Tol_Textual
 
             Dim xml As String = Serialize(encoding)
 
-            ' Always UTF-8 with a byte order mark, overwriting any existing file.
-            streamWriter = New StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            ' In the given encoding, overwriting any existing file.
+            streamWriter = New StreamWriter(fileName, False, encoding)
             streamWriter.WriteLine(xml)
             streamWriter.Close()
 
@@ -1118,8 +1117,8 @@ Public MustInherit Class Tol_Size
             Serializer.Serialize(writer, Me)
 
             ms.Seek(0, SeekOrigin.Begin)
-            ' Decoding follows a byte order mark, otherwise UTF-8.
-            sr = New StreamReader(ms)
+            ' Decoding follows a byte order mark, otherwise the encoding argument.
+            sr = New StreamReader(ms, encoding)
 
             xml = sr.ReadToEnd()
 
@@ -1237,8 +1236,8 @@ Public MustInherit Class Tol_Size
             ' SaveToFile writes.
             Dim xml As String = Serialize(encoding)
 
-            ' Always UTF-8 with a byte order mark, overwriting any existing file.
-            streamWriter = New StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            ' In the given encoding, overwriting any existing file.
+            streamWriter = New StreamWriter(fileName, False, encoding)
             streamWriter.WriteLine(xml)
             streamWriter.Close()
 

@@ -80,10 +80,10 @@ Public Class IPE_RectangularHole
             ' The writer leaves the stream positioned at its end. Without rewinding, ReadToEnd
             ' would return an empty string.
             memoryStream.Seek(0, System.IO.SeekOrigin.Begin)
-            ' No encoding is given, so the reader relies on byte order mark detection. For
+            ' The reader uses the given encoding unless it detects a byte order mark. For
             ' example, Encoding.Unicode writes a UTF-16 mark that the reader detects, and a
             ' UTF-8 mark is removed rather than returned as text.
-            stringReader = New System.IO.StreamReader(memoryStream)
+            stringReader = New System.IO.StreamReader(memoryStream, encoding)
             Return stringReader.ReadToEnd
         Finally
             ' Disposing the reader also closes the memory stream; the second Dispose below
@@ -184,7 +184,7 @@ Public Class IPE_RectangularHole
             ' leaves an existing file untouched.
             Dim xmlString As String = Serialize(encoding)
             ' Append is False, so an existing file is replaced, not extended.
-            streamWriter = New System.IO.StreamWriter(fileName,false,System.Text.Encoding.UTF8)
+            streamWriter = New System.IO.StreamWriter(fileName,false,encoding)
             ' WriteLine adds a line break after the closing root tag.
             streamWriter.WriteLine(xmlString)
             streamWriter.Close
@@ -316,7 +316,7 @@ Public Class IPE_RoundedRectangularHole
             Dim xmlWriter As XmlWriter = XmlWriter.Create(memoryStream, xmlWriterSettings)
             Serializer.Serialize(xmlWriter, Me)
             memoryStream.Seek(0, System.IO.SeekOrigin.Begin)
-            stringReader = New System.IO.StreamReader(memoryStream)
+            stringReader = New System.IO.StreamReader(memoryStream, encoding)
             Return stringReader.ReadToEnd
         Finally
             If (Not (stringReader) Is Nothing) Then
@@ -394,7 +394,7 @@ Public Class IPE_RoundedRectangularHole
         Dim streamWriter As System.IO.StreamWriter = nothing
         Try
             Dim xmlString As String = Serialize(encoding)
-            streamWriter = New System.IO.StreamWriter(fileName,false,System.Text.Encoding.UTF8)
+            streamWriter = New System.IO.StreamWriter(fileName,false,encoding)
             streamWriter.WriteLine(xmlString)
             streamWriter.Close
         Finally
@@ -520,7 +520,7 @@ Public Class IPE_OblongHole
             Dim xmlWriter As XmlWriter = XmlWriter.Create(memoryStream, xmlWriterSettings)
             Serializer.Serialize(xmlWriter, Me)
             memoryStream.Seek(0, System.IO.SeekOrigin.Begin)
-            stringReader = New System.IO.StreamReader(memoryStream)
+            stringReader = New System.IO.StreamReader(memoryStream, encoding)
             Return stringReader.ReadToEnd
         Finally
             If (Not (stringReader) Is Nothing) Then
@@ -595,7 +595,7 @@ Public Class IPE_OblongHole
         Dim streamWriter As System.IO.StreamWriter = nothing
         Try
             Dim xmlString As String = Serialize(encoding)
-            streamWriter = New System.IO.StreamWriter(fileName,false,System.Text.Encoding.UTF8)
+            streamWriter = New System.IO.StreamWriter(fileName,false,encoding)
             streamWriter.WriteLine(xmlString)
             streamWriter.Close
         Finally
@@ -711,7 +711,7 @@ Public MustInherit Class IPE_Freeform
             Dim xmlWriter As XmlWriter = XmlWriter.Create(memoryStream, xmlWriterSettings)
             Serializer.Serialize(xmlWriter, Me)
             memoryStream.Seek(0, System.IO.SeekOrigin.Begin)
-            stringReader = New System.IO.StreamReader(memoryStream)
+            stringReader = New System.IO.StreamReader(memoryStream, encoding)
             Return stringReader.ReadToEnd
         Finally
             If (Not (stringReader) Is Nothing) Then
@@ -782,7 +782,7 @@ Public MustInherit Class IPE_Freeform
         Dim streamWriter As System.IO.StreamWriter = nothing
         Try
             Dim xmlString As String = Serialize(encoding)
-            streamWriter = New System.IO.StreamWriter(fileName,false,System.Text.Encoding.UTF8)
+            streamWriter = New System.IO.StreamWriter(fileName,false,encoding)
             streamWriter.WriteLine(xmlString)
             streamWriter.Close
         Finally
@@ -885,7 +885,7 @@ Public Class IPE_Face
             Dim xmlWriter As XmlWriter = XmlWriter.Create(memoryStream, xmlWriterSettings)
             Serializer.Serialize(xmlWriter, Me)
             memoryStream.Seek(0, System.IO.SeekOrigin.Begin)
-            stringReader = New System.IO.StreamReader(memoryStream)
+            stringReader = New System.IO.StreamReader(memoryStream, encoding)
             Return stringReader.ReadToEnd
         Finally
             If (Not (stringReader) Is Nothing) Then
@@ -954,7 +954,7 @@ Public Class IPE_Face
         Dim streamWriter As System.IO.StreamWriter = nothing
         Try
             Dim xmlString As String = Serialize(encoding)
-            streamWriter = New System.IO.StreamWriter(fileName,false,System.Text.Encoding.UTF8)
+            streamWriter = New System.IO.StreamWriter(fileName,false,encoding)
             streamWriter.WriteLine(xmlString)
             streamWriter.Close
         Finally

@@ -77,10 +77,10 @@ Public Class DisplayID
             ' Rewinds to the first byte written. The writer leaves the position at the end, and
             ' reading from there would return an empty string.
             sw.Seek(0, SeekOrigin.Begin)  
-            ' This reader decodes as UTF-8 unless a byte order mark says otherwise. The encoding
-            ' argument therefore governs the declaration and the bytes, not how they are read back
-            ' into the string.
-            sread = New StreamReader(sw)  
+            ' This reader decodes with the given encoding unless a byte order mark says otherwise.
+            ' The encoding argument therefore governs the declaration, the bytes, and how they are
+            ' read back into the string.
+            sread = New StreamReader(sw, encoding)  
             str = sread.ReadToEnd()  
         Finally  
             ' Disposing the reader also closes the MemoryStream, so the Dispose of sw below acts
@@ -160,10 +160,10 @@ Public Class DisplayID
             ' Serialization runs before the file is opened, so if it throws, an existing file is
             ' left untouched.
             Dim xml As String = Serialize(encoding)  
-            ' The file is always written as UTF-8 whatever encoding was passed. That argument only
-            ' reaches Serialize, so the XML declaration can name a different encoding than the
+            ' The file is written in the encoding passed. That argument also
+            ' reaches Serialize, so the XML declaration names the same encoding as the
             ' bytes on disk. False overwrites an existing file instead of appending to it.
-            sw = New StreamWriter(fileName, False, Encoding.UTF8)  
+            sw = New StreamWriter(fileName, False, encoding)  
             ' WriteLine adds a line break after the document, so the file ends with one more
             ' newline than the Serialize result.
             sw.WriteLine(xml)  
@@ -337,7 +337,7 @@ Public Class ProductStructureContext
             Dim xmlWriter As XmlWriter = XmlWriter.Create(sw, xmlSettings)  
             Serializer.Serialize(xmlWriter, Me)  
             sw.Seek(0, SeekOrigin.Begin)  
-            sread = New StreamReader(sw)  
+            sread = New StreamReader(sw, encoding)  
             str = sread.ReadToEnd()  
         Finally  
             If Not sread Is Nothing Then  
@@ -407,8 +407,8 @@ Public Class ProductStructureContext
         Dim sw As StreamWriter = Nothing  
         Try  
             Dim xml As String = Serialize(encoding)  
-            ' Always UTF-8 on disk, whatever encoding reaches Serialize.
-            sw = New StreamWriter(fileName, False, Encoding.UTF8)  
+            ' Written in the same encoding that reaches Serialize.
+            sw = New StreamWriter(fileName, False, encoding)  
             sw.WriteLine(xml)  
             sw.Close()  
         Finally  
@@ -596,7 +596,7 @@ Public Class InspectionTask
             Dim xmlWriter As XmlWriter = XmlWriter.Create(sw, xmlSettings)  
             Serializer.Serialize(xmlWriter, Me)  
             sw.Seek(0, SeekOrigin.Begin)  
-            sread = New StreamReader(sw)  
+            sread = New StreamReader(sw, encoding)  
             str = sread.ReadToEnd()  
         Finally  
             If Not sread Is Nothing Then  
@@ -666,8 +666,8 @@ Public Class InspectionTask
         Dim sw As StreamWriter = Nothing  
         Try  
             Dim xml As String = Serialize(encoding)  
-            ' Always UTF-8 on disk, whatever encoding reaches Serialize.
-            sw = New StreamWriter(fileName, False, Encoding.UTF8)  
+            ' Written in the same encoding that reaches Serialize.
+            sw = New StreamWriter(fileName, False, encoding)  
             sw.WriteLine(xml)  
             sw.Close()  
         Finally  
@@ -812,7 +812,7 @@ Public Class Comment
             Dim xmlWriter As XmlWriter = XmlWriter.Create(sw, xmlSettings)  
             Serializer.Serialize(xmlWriter, Me)  
             sw.Seek(0, SeekOrigin.Begin)  
-            sread = New StreamReader(sw)  
+            sread = New StreamReader(sw, encoding)  
             str = sread.ReadToEnd()  
         Finally  
             If Not sread Is Nothing Then  
@@ -882,8 +882,8 @@ Public Class Comment
         Dim sw As StreamWriter = Nothing  
         Try  
             Dim xml As String = Serialize(encoding)  
-            ' Always UTF-8 on disk, whatever encoding reaches Serialize.
-            sw = New StreamWriter(fileName, False, Encoding.UTF8)  
+            ' Written in the same encoding that reaches Serialize.
+            sw = New StreamWriter(fileName, False, encoding)  
             sw.WriteLine(xml)  
             sw.Close()  
         Finally  
