@@ -469,7 +469,8 @@ Partial Public Module Schreibe_DMISLikeToPP
                     Do
                         LCurEndCmd.Next()
                         If LCurEndCmd.IsComment Then
-                            lCmdList.Add(cmds.FindByUniqueID(New ClsUID(LCurEndCmd).Hi, New ClsUID(LCurEndCmd).Lo))
+                            Dim uidComment As New ClsUID(LCurEndCmd)
+                            lCmdList.Add(cmds.FindByUniqueID(uidComment.Hi, uidComment.Lo))
                         Else
                             Exit Do
                         End If
