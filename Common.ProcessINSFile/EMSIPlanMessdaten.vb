@@ -233,7 +233,7 @@ Partial Public Class EMSIPlan
         Try
             Dim sValues As String() = sIPCommand.Split(New Char() {","c})
             'MID,MEASRD,MIDA1,SFA,P102=SFA(EUP).PNT.1,P103=SFA(EUP).PNT.3
-            Dim objMidFeature As New EMSIPlanCFEAT_MID(CStr(sValues(1)), CStr(sValues(3)), CStr(sValues(4)))
+            Dim objMidFeature As New EMSIPlanCFEAT_MID(sValues(1), sValues(3), sValues(4))
             Dim objMidFeatureFeat As New EMSIPlanFeature(objMidFeature.Label, "MID", objMidFeature)
             i_Features.Add(objMidFeatureFeat)
 
@@ -275,19 +275,19 @@ Partial Public Class EMSIPlan
             For iIndex As Integer = 0 To sValues.Length - 1
                 Select Case iIndex
                     Case 1
-                        objMeasPoint.Label = CStr(sValues(iIndex))
+                        objMeasPoint.Label = sValues(iIndex)
                     Case 2
-                        objMeasPoint.X = CStr(sValues(iIndex))
+                        objMeasPoint.X = sValues(iIndex)
                     Case 3
-                        objMeasPoint.Y = CStr(sValues(iIndex))
+                        objMeasPoint.Y = sValues(iIndex)
                     Case 4
-                        objMeasPoint.Z = CStr(sValues(iIndex))
+                        objMeasPoint.Z = sValues(iIndex)
                     Case 5
-                        objMeasPoint.I = CStr(sValues(iIndex))
+                        objMeasPoint.I = sValues(iIndex)
                     Case 6
-                        objMeasPoint.J = CStr(sValues(iIndex))
+                        objMeasPoint.J = sValues(iIndex)
                     Case 7
-                        objMeasPoint.K = CStr(sValues(iIndex))
+                        objMeasPoint.K = sValues(iIndex)
                 End Select
 
                 ' Every field is checked for RMEASX, including one already used by position, and
@@ -297,7 +297,7 @@ Partial Public Class EMSIPlan
                 If sValues(iIndex).StartsWith("RMEASX") Then
                     Dim tempString = sValues(iIndex).Split(New Char() {"("c, ")"c})
                     If tempString.Length >= 1 Then
-                        objMeasPoint.RMEAS = CStr(tempString(1))
+                        objMeasPoint.RMEAS = tempString(1)
                     End If
                 End If
             Next iIndex
@@ -323,31 +323,31 @@ Partial Public Class EMSIPlan
             For iIndex As Integer = 0 To sValues.Length - 1
                 Select Case iIndex
                     Case 1
-                        objMeasPoint.Label = CStr(sValues(iIndex))
+                        objMeasPoint.Label = sValues(iIndex)
                     Case 2
-                        objMeasPoint.X = CStr(sValues(iIndex))
+                        objMeasPoint.X = sValues(iIndex)
                     Case 3
-                        objMeasPoint.Y = CStr(sValues(iIndex))
+                        objMeasPoint.Y = sValues(iIndex)
                     Case 4
-                        objMeasPoint.Z = CStr(sValues(iIndex))
+                        objMeasPoint.Z = sValues(iIndex)
                     Case 5
-                        objMeasPoint.I = CStr(sValues(iIndex))
+                        objMeasPoint.I = sValues(iIndex)
                     Case 6
-                        objMeasPoint.J = CStr(sValues(iIndex))
+                        objMeasPoint.J = sValues(iIndex)
                     Case 7
-                        objMeasPoint.K = CStr(sValues(iIndex))
+                        objMeasPoint.K = sValues(iIndex)
                     Case 8
-                        objMeasPoint.I2 = CStr(sValues(iIndex))
+                        objMeasPoint.I2 = sValues(iIndex)
                     Case 9
-                        objMeasPoint.J2 = CStr(sValues(iIndex))
+                        objMeasPoint.J2 = sValues(iIndex)
                     Case 10
-                        objMeasPoint.K2 = CStr(sValues(iIndex))
+                        objMeasPoint.K2 = sValues(iIndex)
                 End Select
 
                 If sValues(iIndex).StartsWith("RMEASX") Then
                     Dim tempString = sValues(iIndex).Split(New Char() {"("c, ")"c})
                     If tempString.Length >= 1 Then
-                        objMeasPoint.RMEAS = CStr(tempString(1))
+                        objMeasPoint.RMEAS = tempString(1)
                     End If
                 End If
             Next iIndex
@@ -370,27 +370,27 @@ Partial Public Class EMSIPlan
             For iIndex As Integer = 0 To sValues.Length - 1
                 Select Case iIndex
                     Case 1
-                        objMeasCircle.Label = CStr(sValues(iIndex))
+                        objMeasCircle.Label = sValues(iIndex)
                     Case 2
-                        objMeasCircle.X = CStr(sValues(iIndex))
+                        objMeasCircle.X = sValues(iIndex)
                     Case 3
-                        objMeasCircle.Y = CStr(sValues(iIndex))
+                        objMeasCircle.Y = sValues(iIndex)
                     Case 4
-                        objMeasCircle.Z = CStr(sValues(iIndex))
+                        objMeasCircle.Z = sValues(iIndex)
                     Case 5
-                        objMeasCircle.I = CStr(sValues(iIndex))
+                        objMeasCircle.I = sValues(iIndex)
                     Case 6
-                        objMeasCircle.J = CStr(sValues(iIndex))
+                        objMeasCircle.J = sValues(iIndex)
                     Case 7
-                        objMeasCircle.K = CStr(sValues(iIndex))
+                        objMeasCircle.K = sValues(iIndex)
                     Case 8
-                        objMeasCircle.D = CStr(sValues(iIndex))
+                        objMeasCircle.D = sValues(iIndex)
                 End Select
 
                 If sValues(iIndex).StartsWith("RMEASX") Then
                     Dim tempString = sValues(iIndex).Split(New Char() {"("c, ")"c})
                     If tempString.Length >= 1 Then
-                        objMeasCircle.RMEAS = CStr(tempString(1))
+                        objMeasCircle.RMEAS = tempString(1)
                     End If
                 End If
             Next iIndex
@@ -413,25 +413,25 @@ Partial Public Class EMSIPlan
             For iIndex As Integer = 0 To sValues.Length - 1
                 Select Case iIndex
                     Case 1
-                        objMeasPlane.Label = CStr(sValues(iIndex))
+                        objMeasPlane.Label = sValues(iIndex)
                     Case 2
-                        objMeasPlane.X = CStr(sValues(iIndex))
+                        objMeasPlane.X = sValues(iIndex)
                     Case 3
-                        objMeasPlane.Y = CStr(sValues(iIndex))
+                        objMeasPlane.Y = sValues(iIndex)
                     Case 4
-                        objMeasPlane.Z = CStr(sValues(iIndex))
+                        objMeasPlane.Z = sValues(iIndex)
                     Case 5
-                        objMeasPlane.I = CStr(sValues(iIndex))
+                        objMeasPlane.I = sValues(iIndex)
                     Case 6
-                        objMeasPlane.J = CStr(sValues(iIndex))
+                        objMeasPlane.J = sValues(iIndex)
                     Case 7
-                        objMeasPlane.K = CStr(sValues(iIndex))
+                        objMeasPlane.K = sValues(iIndex)
                 End Select
 
                 If sValues(iIndex).StartsWith("RMEASX") Then
                     Dim tempString = sValues(iIndex).Split(New Char() {"("c, ")"c})
                     If tempString.Length >= 1 Then
-                        objMeasPlane.RMEAS = CStr(tempString(1))
+                        objMeasPlane.RMEAS = tempString(1)
                     End If
                 End If
             Next iIndex
@@ -456,35 +456,35 @@ Partial Public Class EMSIPlan
             For iIndex As Integer = 0 To sValues.Length - 1
                 Select Case iIndex
                     Case 1
-                        objMeasPlane.Label = CStr(sValues(iIndex))
+                        objMeasPlane.Label = sValues(iIndex)
                     Case 2
-                        objMeasPlane.X = CStr(sValues(iIndex))
+                        objMeasPlane.X = sValues(iIndex)
                     Case 3
-                        objMeasPlane.Y = CStr(sValues(iIndex))
+                        objMeasPlane.Y = sValues(iIndex)
                     Case 4
-                        objMeasPlane.Z = CStr(sValues(iIndex))
+                        objMeasPlane.Z = sValues(iIndex)
                     Case 5
-                        objMeasPlane.I = CStr(sValues(iIndex))
+                        objMeasPlane.I = sValues(iIndex)
                     Case 6
-                        objMeasPlane.J = CStr(sValues(iIndex))
+                        objMeasPlane.J = sValues(iIndex)
                     Case 7
-                        objMeasPlane.K = CStr(sValues(iIndex))
+                        objMeasPlane.K = sValues(iIndex)
                     Case 8
-                        objMeasPlane.I2 = CStr(sValues(iIndex))
+                        objMeasPlane.I2 = sValues(iIndex)
                     Case 9
-                        objMeasPlane.J2 = CStr(sValues(iIndex))
+                        objMeasPlane.J2 = sValues(iIndex)
                     Case 10
-                        objMeasPlane.K2 = CStr(sValues(iIndex))
+                        objMeasPlane.K2 = sValues(iIndex)
                     Case 11
-                        objMeasPlane.W = CStr(sValues(iIndex))
+                        objMeasPlane.W = sValues(iIndex)
                     Case 12
-                        objMeasPlane.L = CStr(sValues(iIndex))
+                        objMeasPlane.L = sValues(iIndex)
                 End Select
 
                 If sValues(iIndex).StartsWith("RMEASX") Then
                     Dim tempString = sValues(iIndex).Split(New Char() {"("c, ")"c})
                     If tempString.Length >= 1 Then
-                        objMeasPlane.RMEAS = CStr(tempString(1))
+                        objMeasPlane.RMEAS = tempString(1)
                     End If
                 End If
             Next iIndex
@@ -507,35 +507,35 @@ Partial Public Class EMSIPlan
             For iIndex As Integer = 0 To sValues.Length - 1
                 Select Case iIndex
                     Case 1
-                        objMeasPlane.Label = CStr(sValues(iIndex))
+                        objMeasPlane.Label = sValues(iIndex)
                     Case 2
-                        objMeasPlane.X = CStr(sValues(iIndex))
+                        objMeasPlane.X = sValues(iIndex)
                     Case 3
-                        objMeasPlane.Y = CStr(sValues(iIndex))
+                        objMeasPlane.Y = sValues(iIndex)
                     Case 4
-                        objMeasPlane.Z = CStr(sValues(iIndex))
+                        objMeasPlane.Z = sValues(iIndex)
                     Case 5
-                        objMeasPlane.I = CStr(sValues(iIndex))
+                        objMeasPlane.I = sValues(iIndex)
                     Case 6
-                        objMeasPlane.J = CStr(sValues(iIndex))
+                        objMeasPlane.J = sValues(iIndex)
                     Case 7
-                        objMeasPlane.K = CStr(sValues(iIndex))
+                        objMeasPlane.K = sValues(iIndex)
                     Case 8
-                        objMeasPlane.I2 = CStr(sValues(iIndex))
+                        objMeasPlane.I2 = sValues(iIndex)
                     Case 9
-                        objMeasPlane.J2 = CStr(sValues(iIndex))
+                        objMeasPlane.J2 = sValues(iIndex)
                     Case 10
-                        objMeasPlane.K2 = CStr(sValues(iIndex))
+                        objMeasPlane.K2 = sValues(iIndex)
                     Case 11
-                        objMeasPlane.W = CStr(sValues(iIndex))
+                        objMeasPlane.W = sValues(iIndex)
                     Case 12
-                        objMeasPlane.L = CStr(sValues(iIndex))
+                        objMeasPlane.L = sValues(iIndex)
                 End Select
 
                 If sValues(iIndex).StartsWith("RMEASX") Then
                     Dim tempString = sValues(iIndex).Split(New Char() {"("c, ")"c})
                     If tempString.Length >= 1 Then
-                        objMeasPlane.RMEAS = CStr(tempString(1))
+                        objMeasPlane.RMEAS = tempString(1)
                     End If
                 End If
             Next iIndex
@@ -567,48 +567,48 @@ Partial Public Class EMSIPlan
                         Dim sResult = sValues(iIndex).Split(New Char() {"/"c})
                         If sResult IsNot Nothing Then
                             If sResult.Length >= 1 Then
-                                strFeatureType = CStr(sResult(1))
+                                strFeatureType = sResult(1)
                             End If
                         End If
 
                     Case 1
-                        objMeasPolygon.Label = CStr(sValues(iIndex))
+                        objMeasPolygon.Label = sValues(iIndex)
                     Case 2
-                        objMeasPolygon.X = CStr(sValues(iIndex))
+                        objMeasPolygon.X = sValues(iIndex)
                     Case 3
-                        objMeasPolygon.Y = CStr(sValues(iIndex))
+                        objMeasPolygon.Y = sValues(iIndex)
                     Case 4
-                        objMeasPolygon.Z = CStr(sValues(iIndex))
+                        objMeasPolygon.Z = sValues(iIndex)
                     Case 5
-                        objMeasPolygon.I = CStr(sValues(iIndex))
+                        objMeasPolygon.I = sValues(iIndex)
                     Case 6
-                        objMeasPolygon.J = CStr(sValues(iIndex))
+                        objMeasPolygon.J = sValues(iIndex)
                     Case 7
-                        objMeasPolygon.K = CStr(sValues(iIndex))
+                        objMeasPolygon.K = sValues(iIndex)
                     ' Indexes 8 to 10 hold I2, J2, K2, 11 holds D and 12 holds NumberOfSides,
                     ' which is kept as text.
                     Case 8
-                        objMeasPolygon.I2 = CStr(sValues(iIndex))
+                        objMeasPolygon.I2 = sValues(iIndex)
                     Case 9
-                        objMeasPolygon.J2 = CStr(sValues(iIndex))
+                        objMeasPolygon.J2 = sValues(iIndex)
                     Case 10
-                        objMeasPolygon.K2 = CStr(sValues(iIndex))
+                        objMeasPolygon.K2 = sValues(iIndex)
                     Case 11
-                        objMeasPolygon.D = CStr(sValues(iIndex))
+                        objMeasPolygon.D = sValues(iIndex)
                     Case 12
-                        objMeasPolygon.NumberOfSides = CStr(sValues(iIndex))
+                        objMeasPolygon.NumberOfSides = sValues(iIndex)
                 End Select
 
                 If sValues(iIndex).StartsWith("RMEASX") Then
                     Dim tempString = sValues(iIndex).Split(New Char() {"("c, ")"c})
                     If tempString.Length >= 1 Then
-                        objMeasPolygon.RMEAS = CStr(tempString(1))
+                        objMeasPolygon.RMEAS = tempString(1)
                     End If
                 End If
             Next iIndex
 
             rVal = objMeasPolygon
-            i_Features.Add(New EMSIPlanFeature(objMeasPolygon.Label, CStr(strFeatureType), objMeasPolygon))
+            i_Features.Add(New EMSIPlanFeature(objMeasPolygon.Label, strFeatureType, objMeasPolygon))
 
         Catch exp As Exception
             MessageBox.Show(exp.Message, "CreateNewPOLYGONFeature", MessageBoxButton.OK, MessageBoxImage.Exclamation)
@@ -684,7 +684,7 @@ Partial Public Class EMSIPlan
                             End If
                             objMeasComment.Type = sArgs(1)
                         Case 1
-                            objMeasComment.Text = CStr(sValues(iIndex))
+                            objMeasComment.Text = sValues(iIndex)
                         Case 2
                             ' Part 2 is trimmed of commas, then of spaces, and split on single
                             ' spaces. Two spaces between words therefore produce an empty word and
@@ -695,11 +695,11 @@ Partial Public Class EMSIPlan
                             Dim sBez As String() = sValues(iIndex).Trim(New Char() {","c}).Trim(New Char() {" "c}).Split(New Char() {" "c})
                             Select Case sBez.Length
                                 Case 1
-                                    objMeasComment.ILabel = CStr(sValues(iIndex))
+                                    objMeasComment.ILabel = sValues(iIndex)
                                 Case 2
                                     Dim sActBez As String() = sBez(1).Split(New Char() {","c})
-                                    objMeasComment.ILabel = CStr(sBez(0))
-                                    objMeasComment.DimensionID = CStr(sActBez(0))
+                                    objMeasComment.ILabel = sBez(0)
+                                    objMeasComment.DimensionID = sActBez(0)
 
                                     andActIdent = True
                             End Select
