@@ -89,7 +89,7 @@ Namespace VWLochmessung
                 For Each FeatPoint As VectorPoint In Me.VWLochmessung.FeatHitsBP
                     ' FeatHitsCALC receives clones, not the FeatHitsBP instances. Entries are
                     ' appended and the list is not cleared here, so points already in it stay.
-                    Me.VWLochmessung.FeatHitsCALC.Add(DirectCast(FeatPoint.Clone(), VectorPoint))
+                    Me.VWLochmessung.FeatHitsCALC.Add(FeatPoint.Clone())
                 Next
 
                 ' Every BP list above is assigned before the first hit set is calculated.
@@ -111,7 +111,7 @@ Namespace VWLochmessung
 
 #Region "ins Mesprogramm schreiben"
 
-                If CBool(False) Then
+                If False Then
                     Me.VWLochmessung.SurfPlane.InsMessprogrammSchreiben(cmd, "SurfPlane")
                     Me.VWLochmessung.SurfPlaneAtMeasureDepth.InsMessprogrammSchreiben(cmd, "SurfPlaneAtMeasureDepth")
                     Me.VWLochmessung.SurfPlaneAtMeasureDepthLageErkennung.InsMessprogrammSchreiben(cmd,
@@ -124,7 +124,7 @@ Namespace VWLochmessung
                     Me.VWLochmessung.LagebestHits.SchreibeHitsAlsVektorpunkt(cmd)
 
                 End If
-                If CBool(False) Then
+                If False Then
                     Me.VWLochmessung.SurfPlaneFlipped.InsMessprogrammSchreiben(cmd, "SurfPlaneFlipped")
                     Me.VWLochmessung.SurfPlaneAtMeasureDepthFlipped.InsMessprogrammSchreiben(cmd,
                                                                                              "SurfPlaneAtMeasureDepthFlipped")
@@ -141,12 +141,12 @@ Namespace VWLochmessung
 
                 'Schreibe Feature Circle
 
-                If CBool(False) Then
+                If False Then
                     Me.SchreibeCBFeature()
 
                 End If
 
-                If CBool(False) Then Me.SchreibeCBFeatureFlipped()
+                If False Then Me.SchreibeCBFeatureFlipped()
 
                 result = True
 

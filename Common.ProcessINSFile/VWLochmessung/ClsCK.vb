@@ -74,7 +74,7 @@ Namespace VWLochmessung
                 For Each FeatPoint As VectorPoint In Me.VWLochmessung.FeatHitsBP
                     ' Clones are appended to FeatHitsCALC. The list is not cleared first, so
                     ' earlier entries remain.
-                    Me.VWLochmessung.FeatHitsCALC.Add(DirectCast(FeatPoint.Clone(), VectorPoint))
+                    Me.VWLochmessung.FeatHitsCALC.Add(FeatPoint.Clone())
                 Next
 
                 Me.VWLochmessung.VapHits = GetVAPHits(5.0)

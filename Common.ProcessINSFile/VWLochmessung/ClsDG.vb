@@ -121,7 +121,7 @@ Namespace VWLochmessung
 
 #Region "ins Mesprogramm schreiben"
 
-                If CBool(False) Then
+                If False Then
                     Me.VWLochmessung.VapHits.SchreibeHitsAlsVektorpunkt(cmd)
                     Me.VWLochmessung.IstEbene1Hits.SchreibeHitsAlsVektorpunkt(cmd)
                     Me.VWLochmessung.FeatureHitsAtMeasureDepth.SchreibeHitsAlsVektorpunkt(cmd)
@@ -131,7 +131,7 @@ Namespace VWLochmessung
                     Me.VWLochmessung.AlignHits.SchreibeHitsAlsVektorpunkt(cmd)
 
                 End If
-                If CBool(False) Then
+                If False Then
                     Me.VWLochmessung.SurfPlaneFlipped.InsMessprogrammSchreiben(cmd, "SurfPlaneFlipped")
                     Me.VWLochmessung.VapHitsFlipped.SchreibeHitsAlsVektorpunkt(cmd)
                     Me.VWLochmessung.IstEbene1HitsFlipped.SchreibeHitsAlsVektorpunkt(cmd)
@@ -145,12 +145,12 @@ Namespace VWLochmessung
 
                 'Schreibe Feature Circle
 
-                If CBool(False) Then
+                If False Then
                     Me.SchreibeFeature()
 
                 End If
 
-                If CBool(False) Then
+                If False Then
                     Me.SchreibeFeatureFlipped()
 
                 End If

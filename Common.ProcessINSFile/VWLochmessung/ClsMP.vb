@@ -1149,7 +1149,7 @@ Public MustInherit Class ClsMP
         Try
 
             For Each f In VWLochmessung.FeatHitsBP
-                Dim FeatBP As Common.Math.WAI.VectorPoint = DirectCast(f.Clone, Common.Math.WAI.VectorPoint)
+                Dim FeatBP As Common.Math.WAI.VectorPoint = f.Clone
                 FeatBP.Vector *= -1
                 Result.Add(FeatBP)
             Next
@@ -1423,7 +1423,7 @@ Public MustInherit Class ClsMP
                 IndexOfLagebestHit = VWLochmessung.LagebestHitsBP.IndexOf(f) + 1
 
                 'For calculation the hits are needed, but not for G Code
-                VWLochmessung.LagebestHitsCALC.Add(CType(f.Clone, Common.Math.WAI.VectorPoint))
+                VWLochmessung.LagebestHitsCALC.Add(f.Clone)
 
 
                 Dim LageLine As New Common.Math.WAI.Line(f.Point, FeatureNormalVector)

@@ -864,7 +864,7 @@ Public Class clsVWEdgePoints
 
             If cmd Is Nothing Then Throw New Exception("cmd Is Nothing")
 
-            CType(cmd.Parent, PCDLRN.Commands).InsertionPointAfter(cmd)
+            cmd.Parent.InsertionPointAfter(cmd)
             For Each EP As clsVWEdgePoint In Me
                 EP.SchreibeEdgePointHitMessung(cmd)
             Next
@@ -957,8 +957,8 @@ Public Class clsVWEdgePoints
 
             Dim _PointOnBoundary As Point = VWHitItem.Point
             Dim _VectorOfLine As Vektor3 = VWHitItem.Vector
-            Dim _PointOnBoundaryResult = CType(CADIntersectLineForCADBoundary, ClsVWHit).Point
-            Dim _VektorOnBoundaryResult = CType(CADIntersectLineForCADBoundary, ClsVWHit).Vector
+            Dim _PointOnBoundaryResult = CADIntersectLineForCADBoundary.Point
+            Dim _VektorOnBoundaryResult = CADIntersectLineForCADBoundary.Vector
             ergebnis = cad.CADIntersectLine(_PointOnBoundary.X, _PointOnBoundary.Y, _PointOnBoundary.Z, -_VectorOfLine.I, -_VectorOfLine.J, -_VectorOfLine.K, cadFilter, CType(1, PCDLRN.ENUM_CAD_VECTOR_OPTION),
             CType(1, PCDLRN.ENUM_CAD_SURFACE_BOUNDARY_OPTION), CType(1, PCDLRN.ENUM_CAD_LINE_INTERSECT_FLAGS),
              _PointOnBoundaryResult.X, _PointOnBoundaryResult.Y, _PointOnBoundaryResult.Z, _VektorOnBoundaryResult.I, _VektorOnBoundaryResult.J, _VektorOnBoundaryResult.K,

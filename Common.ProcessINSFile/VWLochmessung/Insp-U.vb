@@ -271,7 +271,7 @@ Namespace VWLochmessung
 
         ' FeatHitsCALC is filled from FeatHitsBP before the hit lists are computed below.
         For Each VectorPoint As Math.SOLLETIX.VectorPoint In VWLochmessung.FeatHitsBP
-          VWLochmessung.FeatHitsCALC.Add(CType(VectorPoint.Clone, Math.SOLLETIX.VectorPoint))
+          VWLochmessung.FeatHitsCALC.Add(VectorPoint.Clone)
         Next
 
         VWLochmessung.VapHits = GetVAPHits(5)

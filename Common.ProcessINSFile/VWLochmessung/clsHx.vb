@@ -61,7 +61,7 @@ Public Class ClsHA
             For Each Circle As Math.SOLLETIX.VectorPoint In VWLochmessung.FeatHitsBP
                 ' Appends to FeatHitsCALC. Nothing here clears it first, so a second call adds a
                 ' second set.
-                VWLochmessung.FeatHitsCALC.Add(DirectCast(Circle.Clone, Math.SOLLETIX.VectorPoint))
+                VWLochmessung.FeatHitsCALC.Add(Circle.Clone)
             Next
             ' The offset is MeasureSpacer plus 2. A spacer of 3 gives 5, the value ClsHK uses.
             VWLochmessung.VapHits = GetVAPHits(CSVFeature.MeasureSpacer + 2)
@@ -329,9 +329,7 @@ Public Class ClsHK
             '' Pushen wegen Berechnung bei denen die Durchzugsrichtung geändert wurde zb. rechts auf
             '' links
             For Each Circle As Math.SOLLETIX.VectorPoint In VWLochmessung.FeatHitsBP
-                ' TryCast yields Nothing instead of throwing if Clone does not return a
-                ' VectorPoint. Such an entry would be added as Nothing.
-                VWLochmessung.FeatHitsCALC.Add(TryCast(Circle.Clone, VectorPoint))
+                VWLochmessung.FeatHitsCALC.Add(Circle.Clone)
             Next
             ' Uses a fixed 5 here, where ClsHA and ClsHB pass MeasureSpacer + 2.
             VWLochmessung.VapHits = GetVAPHits(5)

@@ -218,7 +218,7 @@ Namespace VWLochmessung
     Dim _SurfPlane As New Plane()
     Public Property SurfPlane As Plane
       Get
-        Return CType(_SurfPlane, Plane)
+        Return _SurfPlane
       End Get
       Set(value As Plane)
         _SurfPlane = value
