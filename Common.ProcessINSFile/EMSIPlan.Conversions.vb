@@ -495,7 +495,7 @@ labExit:
             If TypeInfo Is Nothing Then Return False
             ' A missing property or a failed conversion returns False without a message, unlike
             ' the other routines here.
-            val = CType(Convert.ChangeType(val, TypeInfo.PropertyType), Object)
+            val = Convert.ChangeType(val, TypeInfo.PropertyType)
             TypeInfo.SetValue(obj, val, Nothing)
             Return True
         Catch

@@ -162,7 +162,7 @@ Partial Public Class EMSIPlan
                         For i_Index As Integer = CInt(locMessPunktNummer) + 1 To 9999
                             If locLabelList.IndexOf(i_Index) = -1 Then
                                 If loc_List_CSV_FileT1_TG.IndexOf(i_Index) = -1 Then
-                                    i_selected_MSL = CInt(i_Index)
+                                    i_selected_MSL = i_Index
                                     If loc_List_Used_LabelNumbers.IndexOf(i_selected_MSL) = -1 Then
                                         loc_List_Used_LabelNumbers.Add(i_Index)
                                         loc_List_CSV_FileT1_TG.Add(i_Index)

@@ -575,7 +575,7 @@ Public Class VerifyIf
             ' Moving the insertion point makes CurrentAlignment report the alignment in effect at
             ' Cmd. The insertion point is not restored afterwards.
             Cmds.InsertionPointAfter(Cmd)
-            Dim CurrentCmd As PcdLrn.Command = CType(Cmds.CurrentAlignment, PcdLrn.Command)
+            Dim CurrentCmd As PcdLrn.Command = Cmds.CurrentAlignment
 
             If String.Equals(CurrentCmd.ID, sAlignemntID) = True Then
                 bResult = True
