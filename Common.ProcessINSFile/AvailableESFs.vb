@@ -580,8 +580,7 @@ Public Class AvailableESFsOptical
          ' Strategy names carry a prefix. Replace removes every occurrence of it, so "TELRILIN_AA"
          ' becomes "AA".
          If sMP.StartsWith("TELRILIN_") = True Then
-            Dim mpNew As String = sMP.Replace("TELRILIN_", "")
-            sMP = mpNew
+            sMP = sMP.Replace("TELRILIN_", "")
          End If
          ' SingleOrDefault throws if two entries share the ID. The handler below shows the
          ' message, and the caller then gets Nothing.

@@ -1327,9 +1327,7 @@ Public Class VWContourPoint
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function Create_FromCSVFeature(CSVFeature As ClsCSVFeature) As IVWFeature Implements IVWFeature.Create_FromCSVFeature
-        Dim bAns As IVWFeature = Nothing
-
-        Return bAns
+        Return Nothing
     End Function
 
     Private Function ReadTheSafeMovePointForAContourFeature(Cmd As PCDLRN.Command) As oPoint

@@ -828,8 +828,7 @@ Namespace ProcessINSFile
                         oTELRILIN_MEASURE_REF.ParamValue = sMirroredID
                         ' Only whole tokens equal to the old ID text are swapped: with old ID "F1"
                         ' and mirrored ID "M1", the line "F1,F12" becomes "M1,F12".
-                        Dim sReplacedCSVInputLine As String = ReplaceWholeID(Me.CSVInputLine, sTELRILIN_MEASURE_REF, sMirroredID)
-                        Me.CSVInputLine = sReplacedCSVInputLine
+                        Me.CSVInputLine = ReplaceWholeID(Me.CSVInputLine, sTELRILIN_MEASURE_REF, sMirroredID)
                         Mirror = True
                     End If
                 End If

@@ -45,9 +45,7 @@ Namespace ProcessINSFile
         <DebuggerBrowsable(DebuggerBrowsableState.Never)>
         Public ReadOnly Property ShortID As String
             Get
-                Dim _ShortID = GetInnerID()
-
-                Return _ShortID
+                Return GetInnerID()
 
             End Get
         End Property
@@ -64,9 +62,7 @@ Namespace ProcessINSFile
         End Property
 
         Private Function GetInnerID() As String
-            Dim _ShortID = ID
-
-            Return _ShortID
+            Return ID
         End Function
 
         <DebuggerBrowsable(DebuggerBrowsableState.Never)>

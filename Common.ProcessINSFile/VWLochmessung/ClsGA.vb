@@ -218,8 +218,7 @@ Namespace VWLochmessung
         Public Overrides Function ToString() As String
             ' Reads CSVFeature.MathAttibutesMTA, so this throws when CSVFeature or its math
             ' attributes are Nothing.
-            Dim retValue As String = String.Format("ID = {0} - {1}", Me.ID, Me.CSVFeature.MathAttibutesMTA.FeatureCenterCAD)
-            Return retValue
+            Return String.Format("ID = {0} - {1}", Me.ID, Me.CSVFeature.MathAttibutesMTA.FeatureCenterCAD)
         End Function
 
 #End Region ' Methods

@@ -212,8 +212,7 @@ Public Class ClsGB
 
     Public Overrides Function ToString() As String
         ' Throws when CSVFeature or MathAttibutesMTA is Nothing.
-        Dim retValue As String = String.Format("ID = {0} - {1}", Me.ID, Me.CSVFeature.MathAttibutesMTA.FeatureCenterCAD)
-        Return retValue
+        Return String.Format("ID = {0} - {1}", Me.ID, Me.CSVFeature.MathAttibutesMTA.FeatureCenterCAD)
     End Function
 
 #End Region ' Methods

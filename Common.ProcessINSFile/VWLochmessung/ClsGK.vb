@@ -206,8 +206,7 @@ Public Class ClsGK
 
     Public Overrides Function ToString() As String
         ' Throws if CSVFeature or MathAttibutesMTA is Nothing.
-        Dim retValue As String = String.Format("ID = {0} - {1}", Me.ID, Me.CSVFeature.MathAttibutesMTA.FeatureCenterCAD)
-        Return retValue
+        Return String.Format("ID = {0} - {1}", Me.ID, Me.CSVFeature.MathAttibutesMTA.FeatureCenterCAD)
     End Function
 
 #End Region ' Methods

@@ -1218,9 +1218,7 @@ Public Class clsVWEdgePoints
                 Dim Index As Integer = VWHits.IndexOf(_VWHitItem)
 
                 Dim hit = New clsVWHit(_VWHitItem.Point, _VWHitItem.Vector, sPlaneID & "Hit_" & CStr(Index))
-                ' VWhItem refers to the same hit object, so the shift applies to hit.
-                Dim VWhItem As clsVWHit = hit
-                VWhItem.Point -= CSVFeature.LochSuchlauftiefe * FeatureVektorInPlane
+                hit.Point -= CSVFeature.LochSuchlauftiefe * FeatureVektorInPlane
 
                 Dim VWHitItemVector As Vektor3 = ComputedLageBestHits(Index).Vector
                 hit.Vector = VWHitItemVector.ProjectIntoPlane(Plane)
