@@ -515,14 +515,14 @@ Namespace VWLochmessung
                 ' The point is converted into the coordinate system of the command it is inserted
                 ' after. Only then are X, Y and Z written.
                 Dim LocalPoint = Me.ToLocalCoordinates(cmd)
-                Dim Typeee = 150
+                Dim MovePointType = 150
                 ' Parent must be read before cmd is reassigned, because afterwards cmd refers to
                 ' the new command.
                 Dim Parent As PCDLRN.Commands = cmd.Parent
                 ' From here on cmd already points at the new command. A failure in the following
                 ' steps leaves the caller's cmd on a partly filled move, while the function
                 ' returns Nothing.
-                cmd = Parent.Add(Typeee, True)
+                cmd = Parent.Add(MovePointType, True)
                 cmd.Marked = True
                 ' Double.ToString uses the current culture, so the decimal separator written here
                 ' follows the machine's regional settings.

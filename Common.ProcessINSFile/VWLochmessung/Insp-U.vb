@@ -93,9 +93,9 @@ Namespace VWLochmessung
 
             ' The start point is shifted by Multiplikator along the current surface normal, then
             ' by Offset2 along the tangent. For example, dVar1 = 20 gives a step of 2.0.
-            Dim Test = New Math.SOLLETIX.Plane(SurfaceHitPlane.OffsetVerschiebung(Multiplikator).Point, IP).OffsetVerschiebung(Offset2)
+            Dim ShiftedPlane = New Math.SOLLETIX.Plane(SurfaceHitPlane.OffsetVerschiebung(Multiplikator).Point, IP).OffsetVerschiebung(Offset2)
 
-            Dim ArtificalHit = New clsVWHit(Test.Point, FeatureHitVektor, String.Format("{0}{1}", sHitCounter, Count))
+            Dim ArtificalHit = New clsVWHit(ShiftedPlane.Point, FeatureHitVektor, String.Format("{0}{1}", sHitCounter, Count))
             Dim MatchCadVPHit = ArtificalHit.CADIntersectLine(CType(CSVFeature.Cmds, ICommands).Parent.CadModel, ArtificalHit.ID)
 
             ' A CAD hit is kept only if its normal has turned at most 40 from the previous hit
