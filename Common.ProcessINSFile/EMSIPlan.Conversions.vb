@@ -193,8 +193,7 @@ Partial Public Class EMSIPlan
                                 ' "_PLANE_VECTOR_DATA"; without one the circle is left
                                 ' unconverted. The plane is removed, and its I, J, K become the
                                 ' feature's plane vector.
-                                Dim s As String = pnCmd.ILabel & "_PLANE_VECTOR_DATA"
-                                Dim pln As EMSIPlanFeatPLANE = CType(LocPlan.FindPlanCommandByID(s), EMSIPlanFeatPLANE)
+                                Dim pln As EMSIPlanFeatPLANE = CType(LocPlan.FindPlanCommandByID(pnCmd.ILabel & "_PLANE_VECTOR_DATA"), EMSIPlanFeatPLANE)
                                 If pln Is Nothing Then Continue For
                                 Dim mp As New VW_CB
                                 Dim objCircle As EMSIPlanFeatCIRCLE = LocPlan.FindCircleByID(pnCmd.ILabel)

@@ -213,8 +213,7 @@ Partial Public Class EMSIPlan
                                         ' list holds S or RS. The tolerance edits below then
                                         ' change the copy and not the parent feature's
                                         ' dimension.
-                                        Dim lc_DimSecondType As EMSIPlanDimensionLOCATION = TryCast(Common.ProcessINSFile.Serialization.ADObjectCloner.DeepCopy(locPlanFeature.LocationDimension), EMSIPlanDimensionLOCATION)
-                                        locFeatMPL_FormPt1.LocationDimension = lc_DimSecondType
+                                        locFeatMPL_FormPt1.LocationDimension = TryCast(Common.ProcessINSFile.Serialization.ADObjectCloner.DeepCopy(locPlanFeature.LocationDimension), EMSIPlanDimensionLOCATION)
                                     End If
                                 Next
                             End If
