@@ -117,14 +117,14 @@ Partial Public Class EMSIPlan
                                         Dim mp As New VW_DG
                                         ' A slot may be round or square; the round slot lookup is
                                         ' tried first.
-                                        Dim objCircle As Object = TryCast(LocPlan.FindPlanCommandByID(strLd.Label), EMSIPlanFeatRDSLOT)
+                                        Dim objSlot As Object = TryCast(LocPlan.FindPlanCommandByID(strLd.Label), EMSIPlanFeatRDSLOT)
 
-                                        If objCircle Is Nothing Then
-                                            objCircle = TryCast(LocPlan.FindPlanCommandByID(strLd.Label), EMSIPlanFeatSQSLOT)
+                                        If objSlot Is Nothing Then
+                                            objSlot = TryCast(LocPlan.FindPlanCommandByID(strLd.Label), EMSIPlanFeatSQSLOT)
                                         End If
 
-                                        Dim ix As Integer = LocPlan.IPCommands.IndexOf(objCircle)
-                                        mp.Feature = Convert_EMSPlanFeature_To_VWFeature(strLd, LocPlan, objCircle)
+                                        Dim ix As Integer = LocPlan.IPCommands.IndexOf(objSlot)
+                                        mp.Feature = Convert_EMSPlanFeature_To_VWFeature(strLd, LocPlan, objSlot)
                                         mp.Feature.THEO.X = ptZenter.X
                                         mp.Feature.THEO.Y = ptZenter.Y
                                         mp.Feature.THEO.Z = ptZenter.Z
@@ -208,15 +208,15 @@ Partial Public Class EMSIPlan
                             ' slots; both kinds become VW_DG.
                             Case "EG", "EH", "EI"
                                 Dim mp As New VW_DG
-                                Dim objCircle As EMSIPlanFeatSQSLOT = LocPlan.FindSQSlotByID(pnCmd.ILabel)
-                                Dim ix As Integer = LocPlan.IPCommands.IndexOf(objCircle)
-                                mp.Feature = Convert_EMSPlanFeature_To_VWFeature(pnFeat, LocPlan, objCircle)
+                                Dim objSlot As EMSIPlanFeatSQSLOT = LocPlan.FindSQSlotByID(pnCmd.ILabel)
+                                Dim ix As Integer = LocPlan.IPCommands.IndexOf(objSlot)
+                                mp.Feature = Convert_EMSPlanFeature_To_VWFeature(pnFeat, LocPlan, objSlot)
                                 LocPlan.IPCommands.Insert(ix, mp)
                             Case "DG", "DH", "DI"
                                 Dim mp As New VW_DG
-                                Dim objCircle As EMSIPlanFeatRDSLOT = LocPlan.FindRDSlotByID(pnCmd.ILabel)
-                                Dim ix As Integer = LocPlan.IPCommands.IndexOf(objCircle)
-                                mp.Feature = Convert_EMSPlanFeature_To_VWFeature(pnFeat, LocPlan, objCircle)
+                                Dim objSlot As EMSIPlanFeatRDSLOT = LocPlan.FindRDSlotByID(pnCmd.ILabel)
+                                Dim ix As Integer = LocPlan.IPCommands.IndexOf(objSlot)
+                                mp.Feature = Convert_EMSPlanFeature_To_VWFeature(pnFeat, LocPlan, objSlot)
                                 LocPlan.IPCommands.Insert(ix, mp)
                             Case "GA"
                                 Dim mp As New VW_GA

@@ -449,48 +449,48 @@ Partial Public Class EMSIPlan
         Dim rVal As EMSIPlanFeatRDSLOT = Nothing
         Try
             Dim sValues As String() = sIPCommand.Split(New Char() {","c})
-            Dim objMeasPlane As New EMSIPlanFeatRDSLOT
+            Dim objMeasSlot As New EMSIPlanFeatRDSLOT
 
             ' Same layout as a point, plus I2, J2, K2 at indexes 8 to 10, W at 11 and L at 12.
             ' SQSLOT lines use the same layout.
             For iIndex As Integer = 0 To sValues.Length - 1
                 Select Case iIndex
                     Case 1
-                        objMeasPlane.Label = sValues(iIndex)
+                        objMeasSlot.Label = sValues(iIndex)
                     Case 2
-                        objMeasPlane.X = sValues(iIndex)
+                        objMeasSlot.X = sValues(iIndex)
                     Case 3
-                        objMeasPlane.Y = sValues(iIndex)
+                        objMeasSlot.Y = sValues(iIndex)
                     Case 4
-                        objMeasPlane.Z = sValues(iIndex)
+                        objMeasSlot.Z = sValues(iIndex)
                     Case 5
-                        objMeasPlane.I = sValues(iIndex)
+                        objMeasSlot.I = sValues(iIndex)
                     Case 6
-                        objMeasPlane.J = sValues(iIndex)
+                        objMeasSlot.J = sValues(iIndex)
                     Case 7
-                        objMeasPlane.K = sValues(iIndex)
+                        objMeasSlot.K = sValues(iIndex)
                     Case 8
-                        objMeasPlane.I2 = sValues(iIndex)
+                        objMeasSlot.I2 = sValues(iIndex)
                     Case 9
-                        objMeasPlane.J2 = sValues(iIndex)
+                        objMeasSlot.J2 = sValues(iIndex)
                     Case 10
-                        objMeasPlane.K2 = sValues(iIndex)
+                        objMeasSlot.K2 = sValues(iIndex)
                     Case 11
-                        objMeasPlane.W = sValues(iIndex)
+                        objMeasSlot.W = sValues(iIndex)
                     Case 12
-                        objMeasPlane.L = sValues(iIndex)
+                        objMeasSlot.L = sValues(iIndex)
                 End Select
 
                 If sValues(iIndex).StartsWith("RMEASX") Then
                     Dim tempString = sValues(iIndex).Split(New Char() {"("c, ")"c})
                     If tempString.Length >= 1 Then
-                        objMeasPlane.RMEAS = tempString(1)
+                        objMeasSlot.RMEAS = tempString(1)
                     End If
                 End If
             Next iIndex
 
-            rVal = objMeasPlane
-            i_Features.Add(New EMSIPlanFeature(objMeasPlane.Label, "RDSLOT", objMeasPlane))
+            rVal = objMeasSlot
+            i_Features.Add(New EMSIPlanFeature(objMeasSlot.Label, "RDSLOT", objMeasSlot))
 
         Catch exp As Exception
             MessageBox.Show(exp.Message, "CreateNewRDSLOTFeature", MessageBoxButton.OK, MessageBoxImage.Exclamation)
@@ -502,46 +502,46 @@ Partial Public Class EMSIPlan
         Dim rVal As EMSIPlanFeatSQSLOT = Nothing
         Try
             Dim sValues As String() = sIPCommand.Split(New Char() {","c})
-            Dim objMeasPlane As New EMSIPlanFeatSQSLOT
+            Dim objMeasSlot As New EMSIPlanFeatSQSLOT
 
             For iIndex As Integer = 0 To sValues.Length - 1
                 Select Case iIndex
                     Case 1
-                        objMeasPlane.Label = sValues(iIndex)
+                        objMeasSlot.Label = sValues(iIndex)
                     Case 2
-                        objMeasPlane.X = sValues(iIndex)
+                        objMeasSlot.X = sValues(iIndex)
                     Case 3
-                        objMeasPlane.Y = sValues(iIndex)
+                        objMeasSlot.Y = sValues(iIndex)
                     Case 4
-                        objMeasPlane.Z = sValues(iIndex)
+                        objMeasSlot.Z = sValues(iIndex)
                     Case 5
-                        objMeasPlane.I = sValues(iIndex)
+                        objMeasSlot.I = sValues(iIndex)
                     Case 6
-                        objMeasPlane.J = sValues(iIndex)
+                        objMeasSlot.J = sValues(iIndex)
                     Case 7
-                        objMeasPlane.K = sValues(iIndex)
+                        objMeasSlot.K = sValues(iIndex)
                     Case 8
-                        objMeasPlane.I2 = sValues(iIndex)
+                        objMeasSlot.I2 = sValues(iIndex)
                     Case 9
-                        objMeasPlane.J2 = sValues(iIndex)
+                        objMeasSlot.J2 = sValues(iIndex)
                     Case 10
-                        objMeasPlane.K2 = sValues(iIndex)
+                        objMeasSlot.K2 = sValues(iIndex)
                     Case 11
-                        objMeasPlane.W = sValues(iIndex)
+                        objMeasSlot.W = sValues(iIndex)
                     Case 12
-                        objMeasPlane.L = sValues(iIndex)
+                        objMeasSlot.L = sValues(iIndex)
                 End Select
 
                 If sValues(iIndex).StartsWith("RMEASX") Then
                     Dim tempString = sValues(iIndex).Split(New Char() {"("c, ")"c})
                     If tempString.Length >= 1 Then
-                        objMeasPlane.RMEAS = tempString(1)
+                        objMeasSlot.RMEAS = tempString(1)
                     End If
                 End If
             Next iIndex
 
-            rVal = objMeasPlane
-            i_Features.Add(New EMSIPlanFeature(objMeasPlane.Label, "SQSLOT", objMeasPlane))
+            rVal = objMeasSlot
+            i_Features.Add(New EMSIPlanFeature(objMeasSlot.Label, "SQSLOT", objMeasSlot))
 
         Catch exp As Exception
             MessageBox.Show(exp.Message, "CreateNewSQSLOTFeature", MessageBoxButton.OK, MessageBoxImage.Exclamation)
