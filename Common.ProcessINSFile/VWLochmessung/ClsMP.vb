@@ -139,15 +139,15 @@ Public MustInherit Class ClsMP
             ' this same KS and reads it again after this returns.
             LocalKS.RotateByAngle(Angle, PCDPlaneForRotateKS)
 
-            Dim PointRChandGotRotated As New Common.Math.WAI.Vektor3
-            PointRChandGotRotated = Transform_VectorForward_CADToPart(LocalKS, VectorToRotate)
+            Dim VectorRChandGotRotated As New Common.Math.WAI.Vektor3
+            VectorRChandGotRotated = Transform_VectorForward_CADToPart(LocalKS, VectorToRotate)
             ' The back rotation has to come before the backward transform. The forward transform
             ' ran in the rotated frame and the backward one runs in the original frame, so the net
             ' result is VectorToRotate turned by Angle about the level axis, expressed in CAD
             ' coordinates.
             LocalKS.RotateByAngle(-Angle, PCDPlaneForRotateKS)
 
-            Result = Transform_VectorBackward_CADToPart(LocalKS, PointRChandGotRotated)
+            Result = Transform_VectorBackward_CADToPart(LocalKS, VectorRChandGotRotated)
 
 
         Catch ex As Exception

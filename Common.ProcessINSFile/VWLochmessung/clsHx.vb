@@ -58,10 +58,10 @@ Public Class ClsHA
             ''--------------------
             '' Pushen wegen Berechnung bei denen die Durchzugsrichtung geändert wurde zb. rechts auf
             '' links
-            For Each Circle As Math.SOLLETIX.VectorPoint In VWLochmessung.FeatHitsBP
+            For Each FeatPoint As Math.SOLLETIX.VectorPoint In VWLochmessung.FeatHitsBP
                 ' Appends to FeatHitsCALC. Nothing here clears it first, so a second call adds a
                 ' second set.
-                VWLochmessung.FeatHitsCALC.Add(Circle.Clone)
+                VWLochmessung.FeatHitsCALC.Add(FeatPoint.Clone)
             Next
             ' The offset is MeasureSpacer plus 2. A spacer of 3 gives 5, the value ClsHK uses.
             VWLochmessung.VapHits = GetVAPHits(CSVFeature.MeasureSpacer + 2)
@@ -328,8 +328,8 @@ Public Class ClsHK
             ''--------------------
             '' Pushen wegen Berechnung bei denen die Durchzugsrichtung geändert wurde zb. rechts auf
             '' links
-            For Each Circle As Math.SOLLETIX.VectorPoint In VWLochmessung.FeatHitsBP
-                VWLochmessung.FeatHitsCALC.Add(Circle.Clone)
+            For Each FeatPoint As Math.SOLLETIX.VectorPoint In VWLochmessung.FeatHitsBP
+                VWLochmessung.FeatHitsCALC.Add(FeatPoint.Clone)
             Next
             ' Uses a fixed 5 here, where ClsHA and ClsHB pass MeasureSpacer + 2.
             VWLochmessung.VapHits = GetVAPHits(5)
