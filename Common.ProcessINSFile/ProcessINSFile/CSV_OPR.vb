@@ -1153,7 +1153,7 @@ Namespace ProcessINSFile
                     End If
                 Next
                 ' Returns Nothing when an exception was caught.
-                Clone = DirectCast(clone1, CSV_OPR)
+                Clone = clone1
             Catch ex As Exception
                 MessageBox.Show(ex.Message, Name, MessageBoxButton.OK, MessageBoxImage.Exclamation)
             End Try

@@ -66,7 +66,7 @@ Namespace ProcessINSFile
                                 ' The default is applied negated, so a DimensionTolerance of 0.2
                                 ' gives "-0.200". The flag lets callers tell this from a value
                                 ' read from the file.
-                                Me.Lower = (-CDbl(CSVSettings.DimensionTolerance)).ToString("F3")
+                                Me.Lower = (-CSVSettings.DimensionTolerance).ToString("F3")
                                 Me.IsLowerFromDefaultTolerance = True
                             Case Else
                         End Select
@@ -87,7 +87,7 @@ Namespace ProcessINSFile
                         If Me.CSVSettings IsNot Nothing Then
                             Select Case Me.CSVSettings.Firma
                                 Case ENUM_COMPANIES.TESTCOMPANY
-                                    Me.Upper = (CDbl(CSVSettings.DimensionTolerance)).ToString("F3")
+                                    Me.Upper = CSVSettings.DimensionTolerance.ToString("F3")
                                     Me.IsUpperFromDefaultTolerance = True
                                 Case Else
                             End Select

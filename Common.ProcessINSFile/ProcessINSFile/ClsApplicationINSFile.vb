@@ -102,7 +102,7 @@ Exit_Function:
                 If csvFeature.IsMeasuredAsFeatureInsideAContourPoint Then
 
                     'getting the knwon element name in the partprogram
-                    Dim CSVOPR As CSV_OPR = CType(csvFeature.OPR, CSV_OPR)
+                    Dim CSVOPR As CSV_OPR = csvFeature.OPR
                     Dim PVFeatureNameOPs As PCDLRN.Command = pcdCommands.Item(CSVOPR.Name)
 
                     'is the PCD-feature-element an outer contour based esf ?

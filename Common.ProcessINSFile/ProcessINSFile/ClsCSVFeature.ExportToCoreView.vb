@@ -368,7 +368,7 @@ Partial Public Class ClsCSVFeature
 
             Dim Achse As PCDLRN.ENUM_AXIS_TYPE
             ' The axis index comes from the command vector, not from this feature's IJK.
-            Achse = CType(Common.Math.SOLLETIX.Structures.Vektor3.GetPCDLevelAxisForVW(FA, False), PCDLRN.ENUM_AXIS_TYPE)
+            Achse = Common.Math.SOLLETIX.Structures.Vektor3.GetPCDLevelAxisForVW(FA, False)
 
 
             ' The sign of Y picks which axis-index range is flipped. For Y < 0, indices 2 to 4 are

@@ -746,7 +746,7 @@ Namespace ProcessINSFile
             Dim Vektor As New WAI.Vektor3(CDbl(Me.I), CDbl(Me.J), CDbl(Me.K))
             Vektor.Normalize()
 
-            Orientation = CType(WAI.Structures.Vektor3.GetPCDLevelAxisForVW(Vektor, False), PCDLRN.ENUM_AXIS_TYPE)
+            Orientation = WAI.Structures.Vektor3.GetPCDLevelAxisForVW(Vektor, False)
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Get_FeaturePCDLevelAxis", MessageBoxButton.OK, MessageBoxImage.Warning)
         End Try

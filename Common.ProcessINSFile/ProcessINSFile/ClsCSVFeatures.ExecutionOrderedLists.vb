@@ -772,7 +772,7 @@ Namespace ProcessINSFile
                     ' mirroring below runs on this snapshot, so the live objects in the execution
                     ' order list keep their unmirrored values. The snapshot is declared As Object,
                     ' so the For Each, indexing and Add on it below are late-bound.
-                    Dim locAllCSVFeaturesAndOperationsInExecutionOrderClone As Object = CType(ADObjectCloner.DeepCopy(Me.AllCSVFeaturesAndOperationsInExecutionOrder), Object)
+                    Dim locAllCSVFeaturesAndOperationsInExecutionOrderClone As Object = ADObjectCloner.DeepCopy(Me.AllCSVFeaturesAndOperationsInExecutionOrder)
                     ' The mirrored-feature and mirrored-OPR lists are replaced by copies, so
                     ' Mirror works on copies and not on the live features and operations.
                     Me.i_ListOfMirroredCSVFeatures = CType(ADObjectCloner.DeepCopy(Me.i_ListOfMirroredCSVFeatures), List(Of ClsCSVFeature))

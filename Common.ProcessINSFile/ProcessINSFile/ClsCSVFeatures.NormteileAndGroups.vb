@@ -230,7 +230,7 @@ Partial Public Class ClsCSVFeatures
                                                 ' parameter ends the whole check and the remaining
                                                 ' features are not examined. Without it, every
                                                 ' affected feature is collected before returning.
-                                                If CBool(IsShowMessageBox) Then
+                                                If IsShowMessageBox Then
                                                     MessageBox.Show(Text, "TELRILIN_STANDARDPART " + CurFeature.Normteil.ID,
                                                                     MessageBoxButton.OK, MessageBoxImage.Error)
                                                     Verify_ThatAllNormteileArePresentNew = False

@@ -131,7 +131,7 @@ Namespace ProcessINSFile
                                     ' the distance and thickness steps below do not apply to them.
                                     Dim vHoleRetractMove As Common.Math.SOLLETIX.Point = Me.CSVFeature.RetractMove(CmdToInsertAt)
                                     Dim CurrentInsertedCommand As PCDLRN.Command = .Add(PCDLRN.OBTYPE.PCDLRN_OBTYPE_MOVE, True)
-                                    CType(CurrentInsertedCommand.MoveCommand, PCDLRN.MoveCmd).XYZ = vHoleRetractMove.ToPCDPointData()
+                                    CurrentInsertedCommand.MoveCommand.XYZ = vHoleRetractMove.ToPCDPointData()
                                     CurrentInsertedCommand.Marked = True
                                     CurrentInsertedCommand.ReDraw()
                                     CmdToInsertAt = CurrentInsertedCommand
@@ -174,7 +174,7 @@ Namespace ProcessINSFile
                         ' move point (100, 0, 57).
                         Dim vRetractMove As Common.Math.SOLLETIX.Point = Me.CSVFeature.Center + (Me.CSVFeature.Vector * vMove)
                         Dim wCommand As PCDLRN.Command = .Add(PCDLRN.OBTYPE.PCDLRN_OBTYPE_MOVE, True)
-                        CType(wCommand.MoveCommand, PCDLRN.MoveCmd).XYZ = vRetractMove.CreatePointData()
+                        wCommand.MoveCommand.XYZ = vRetractMove.CreatePointData()
                         wCommand.Marked = True
                         wCommand.ReDraw()
                         CmdToInsertAt = wCommand
