@@ -586,8 +586,7 @@ Namespace ProcessINSFile
         Public Function GetPairByRoleName(ByVal Rolename As String) As oPair
             ' SingleOrDefault throws when two pairs share the role name. FindPairByRoleName
             ' returns the first of them instead.
-            Dim oPair As oPair = Me.Where(Function(x) String.Equals(Rolename, x.RoleName)).SingleOrDefault()
-            Return oPair
+            Return Me.Where(Function(x) String.Equals(Rolename, x.RoleName)).SingleOrDefault()
         End Function
 
         Public Function FindPairByRoleName(ByVal Rolename As String) As oPair

@@ -56,8 +56,7 @@ Namespace ProcessINSFile
                 Next
                 ' All matches of all comment lines are joined in line order, e.g. "A1" and "B2"
                 ' give "A1, B2". No matches give an empty string.
-                Dim sB As String = String.Join(", ", pickedUpMatches.ToArray)
-                sMatchString = sB
+                sMatchString = String.Join(", ", pickedUpMatches.ToArray)
             Catch ex As Exception
                 MessageBox.Show(ex.Message, sThisFunctionsName, MessageBoxButton.OK, MessageBoxImage.Warning)
             End Try

@@ -488,8 +488,7 @@ Namespace ProcessINSFile
 
     Public Function GetPCDLevelAxis(_PCDLevelAxis As PCDLRN.ENUM_AXIS_TYPE) As PCDLRN.ENUM_AXIS_TYPE
         Dim ProcedureName As String = String.Format("{0} - {1}", ConstClassName, "GetPCDLevelAxis")
-        Dim PCDLevelAxis As PCDLRN.ENUM_AXIS_TYPE = CType(-1, PCDLRN.ENUM_AXIS_TYPE)
-        Return PCDLevelAxis
+        Return CType(-1, PCDLRN.ENUM_AXIS_TYPE)
     End Function
 
 

@@ -1071,8 +1071,7 @@ Partial Public Class ClsCSVFeatures
                         ' r1,r2 and B r3. If the counts add up to more than the RFTs left,
                         ' GetRange throws and the outer handler reports it. Leftover RFTs stay in
                         ' the list.
-                        Dim RFTFeatureCommands As List(Of CSV_RFT) = allRFTCommands.GetRange(0, CInt(NumberOfReferenceFeatures)).ToList()
-                        actALG.RFTFeatureCommandList = RFTFeatureCommands
+                        actALG.RFTFeatureCommandList = allRFTCommands.GetRange(0, CInt(NumberOfReferenceFeatures)).ToList()
                         allRFTCommands.RemoveRange(0, CInt(NumberOfReferenceFeatures))
                     Next
                     b_ReturnValue = True

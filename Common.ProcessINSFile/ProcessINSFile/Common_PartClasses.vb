@@ -29,8 +29,7 @@ Namespace ProcessINSFile
       _T = 11.5
 
     Catch ex As Exception
-      Dim strErrorMessage As String = ex.Message
-      MessageBox.Show(strErrorMessage, "TBolt - Sub New()", MessageBoxButton.OK, MessageBoxImage.Exclamation)
+      MessageBox.Show(ex.Message, "TBolt - Sub New()", MessageBoxButton.OK, MessageBoxImage.Exclamation)
 
     End Try
   End Sub
@@ -399,8 +398,7 @@ End Class
       FirstRefID = START_ALIGN.GetText(PCDLRN.ENUM_FIELD_TYPES.ALGN_FIELD_REF, 1)
       SecondRefID = START_ALIGN.GetText(PCDLRN.ENUM_FIELD_TYPES.ALGN_FIELD_REF, 2)
     Catch ex As Exception
-      Dim strErrorMessage As String = ex.Message
-      MessageBox.Show(strErrorMessage, "ChangeManager_RotateOffset_AlignCmd - Sub New()", MessageBoxButton.OK, MessageBoxImage.Exclamation)
+      MessageBox.Show(ex.Message, "ChangeManager_RotateOffset_AlignCmd - Sub New()", MessageBoxButton.OK, MessageBoxImage.Exclamation)
     End Try
 
   End Sub
@@ -455,8 +453,7 @@ End Class
       _CM_VWFeatureInPCD = _ChangeManager_VWFeatureInPCD
 
     Catch ex As Exception
-      Dim strErrorMessage As String = ex.Message
-      MessageBox.Show(strErrorMessage, "ChangeManager_RotateOffset_AlignCmds  - Sub New()", MessageBoxButton.OK, MessageBoxImage.Exclamation)
+      MessageBox.Show(ex.Message, "ChangeManager_RotateOffset_AlignCmds  - Sub New()", MessageBoxButton.OK, MessageBoxImage.Exclamation)
 
     End Try
 
@@ -521,8 +518,7 @@ End Class
       Next
 
     Catch ex As Exception
-      Dim strErrorMessage As String = ex.Message
-      MessageBox.Show(strErrorMessage, "ChangeManager_RotateOffset_AlignCmds - FindByAlignmentID()", MessageBoxButton.OK, MessageBoxImage.Exclamation)
+      MessageBox.Show(ex.Message, "ChangeManager_RotateOffset_AlignCmds - FindByAlignmentID()", MessageBoxButton.OK, MessageBoxImage.Exclamation)
     End Try
     ' Nothing means either no match or an error that was already shown.
     Return _ChangeManager_AlignmentCmd
@@ -587,8 +583,7 @@ End Class
       Next
 
     Catch ex As Exception
-      Dim strErrorMessage As String = ex.Message
-      MessageBox.Show(strErrorMessage, "ChangeManager_AlignCmd_RotateOffset - Sub New()", MessageBoxButton.OK, MessageBoxImage.Exclamation)
+      MessageBox.Show(ex.Message, "ChangeManager_AlignCmd_RotateOffset - Sub New()", MessageBoxButton.OK, MessageBoxImage.Exclamation)
     End Try
 
   End Sub
@@ -636,8 +631,7 @@ End Class
       Me.Add(New ChangeManager_TransOffset_AlignCmd(CM_ListOfTransOffsetAlignment, CM_VWFeatureInPCD))
 
     Catch ex As Exception
-      Dim strErrorMessage As String = ex.Message
-      MessageBox.Show(strErrorMessage, "ChangeManager_AlignCmds_RotateOffset  - Sub New()", MessageBoxButton.OK, MessageBoxImage.Exclamation)
+      MessageBox.Show(ex.Message, "ChangeManager_AlignCmds_RotateOffset  - Sub New()", MessageBoxButton.OK, MessageBoxImage.Exclamation)
     End Try
 
   End Sub
