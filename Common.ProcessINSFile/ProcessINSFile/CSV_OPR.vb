@@ -161,9 +161,9 @@ Namespace ProcessINSFile
                 If Me.CSVFeature IsNot Nothing Then
                     Me.CSVFeature.WrappedPOPunkt = value
                 End If
-                Dim xxx As ClsCSVFeature
-                For Each xxx In Me.FeatureInExecutionOrder
-                    xxx.WrappedPOPunkt = value
+                Dim curFeature As ClsCSVFeature
+                For Each curFeature In Me.FeatureInExecutionOrder
+                    curFeature.WrappedPOPunkt = value
 
                 Next
 
@@ -220,9 +220,9 @@ Namespace ProcessINSFile
                 If Not Me.CSVFeature Is Nothing Then
                     Me.CSVFeature.Cmds = value
                 End If
-                Dim xxx As ClsCSVFeature
-                For Each xxx In Me.FeatureInExecutionOrder
-                    xxx.Cmds = value
+                Dim curFeature As ClsCSVFeature
+                For Each curFeature In Me.FeatureInExecutionOrder
+                    curFeature.Cmds = value
                 Next
             End Set
         End Property
@@ -1038,10 +1038,10 @@ Namespace ProcessINSFile
             Set(value As ENUM_ARMASSIGNMENT)
                 Me._ArmAssignment = value
                 Me.CSVFeature.ArmAssignment = value
-                Dim xx As ClsCSVFeature
-                For Each xx In Me.FeatureInExecutionOrder
-                    If Not xx.ArmAssignment = value Then
-                        xx.ArmAssignment = value
+                Dim curFeature As ClsCSVFeature
+                For Each curFeature In Me.FeatureInExecutionOrder
+                    If Not curFeature.ArmAssignment = value Then
+                        curFeature.ArmAssignment = value
                     End If
 
                 Next
@@ -1468,11 +1468,11 @@ Namespace ProcessINSFile
                         '   abgebildet werden. Grund ist das hier immer nur dann
                         '   gemessen wird wenn die letzte RPS-Achse vermessen ist.
                         SW.Flush()
-                        Dim KK As String = Me.CSVFeature.GetTELRILIN_MEASURE_REF()
+                        Dim sMeasureRef As String = Me.CSVFeature.GetTELRILIN_MEASURE_REF()
                         Dim UPMerkmalGleich As String = "FEAT/EDGEPOINT,"
                         Dim RMEAS_Uerpsungspunkt As String = String.Empty
-                        If Not String.IsNullOrEmpty(KK) Then
-                            RMEAS_Uerpsungspunkt = ",RMEASX(" & KK & ")" & ",RMEASY(" & KK & ")" & ",RMEASZ(" & KK & ")"
+                        If Not String.IsNullOrEmpty(sMeasureRef) Then
+                            RMEAS_Uerpsungspunkt = ",RMEASX(" & sMeasureRef & ")" & ",RMEASY(" & sMeasureRef & ")" & ",RMEASZ(" & sMeasureRef & ")"
                         End If
                         ' TELRILIN_BK needs both roles among FeatureInExecutionOrder. If either is
                         ' missing, the next lines throw, the exception is caught and the function
@@ -1506,9 +1506,9 @@ Namespace ProcessINSFile
                         UPMerkmalGleich = "FEAT/POINT,"
                         ' The support point's RMEAS now refers to the edge point just written, so
                         ' the edge point must be written first.
-                        KK = cUP.CSVFeatureName
-                        If Not String.IsNullOrEmpty(KK) Then
-                            RMEAS_Uerpsungspunkt = ",RMEASX(" & KK & ")" & ",RMEASY(" & KK & ")" & ",RMEASZ(" & KK & ")"
+                        sMeasureRef = cUP.CSVFeatureName
+                        If Not String.IsNullOrEmpty(sMeasureRef) Then
+                            RMEAS_Uerpsungspunkt = ",RMEASX(" & sMeasureRef & ")" & ",RMEASY(" & sMeasureRef & ")" & ",RMEASZ(" & sMeasureRef & ")"
                         End If
                         ' These coordinates are written with the default number conversion,
                         ' without rounding. The edge point above is rounded to three decimals.

@@ -221,16 +221,16 @@ Partial Public Class ClsCSVFeatures
         Do While Not srReader.EndOfStream
             Dim tmpstr As String
             tmpstr = srReader.ReadLine()
-            Dim totell As String
-            totell = ""
+            Dim cleanedLine As String
+            cleanedLine = ""
             ' Every control character is dropped, tabs included. Line structure survives because
             ' WriteLine re-adds the line break.
             For Each c As Char In tmpstr
                 If Not Char.IsControl(c) Then
-                    totell = totell & c
+                    cleanedLine = cleanedLine & c
                 End If
             Next
-            MyStreamWriter.WriteLine(totell)
+            MyStreamWriter.WriteLine(cleanedLine)
         Loop
         ' stream Writer safe speichern
         srReader.Close()

@@ -125,8 +125,8 @@ Partial Public Class ClsCSVFeatures
                         End If
 
                         If I = 0 Then
-                            Dim arrDummy() As String = SingleLine.Split(","c)
-                            If (arrDummy.Length = 7) Or (arrDummy.Length = 4) Then
+                            Dim arrFields() As String = SingleLine.Split(","c)
+                            If (arrFields.Length = 7) Or (arrFields.Length = 4) Then
                                 ' Bei manchen Toleranzlisten dürfen die Felder ROUND und ENTITIES
                                 ' nicht vorkommen (Datei ist im falschen Format)
                                 bAssignDimensions = True
@@ -603,8 +603,8 @@ Partial Public Class ClsCSVFeatures
                                                 ' Passes a fresh DoWorkEventArgs, so a cancel set
                                                 ' inside Einlesen_CSVZeile does not reach e. A
                                                 ' Nothing result aborts the whole read with False.
-                                                Dim dov = Einlesen_CSVZeile(NewFeature, CSVSettings, ENUM_OPERATION.Read, New System.ComponentModel.DoWorkEventArgs(NewFeature))
-                                                If dov Is Nothing Then
+                                                Dim readFeature = Einlesen_CSVZeile(NewFeature, CSVSettings, ENUM_OPERATION.Read, New System.ComponentModel.DoWorkEventArgs(NewFeature))
+                                                If readFeature Is Nothing Then
                                                     b_ReturnValue = False
                                                     Exit Function
                                                 End If

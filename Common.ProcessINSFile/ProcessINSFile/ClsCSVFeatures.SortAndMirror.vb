@@ -660,43 +660,43 @@ Namespace ProcessINSFile
                     ' The conversion from string to Double and back uses the current culture both
                     ' ways. Text that is not a number throws, and the partly mirrored clone is
                     ' then returned without IsMirroredAlready set.
-                    Dim help As Double = -CType(FeatureToMirror.Y, Double)
+                    Dim mirroredValue As Double = -CType(FeatureToMirror.Y, Double)
                     ' Coordinates keep three decimals and vector components seven, so -12.3456 is
                     ' written as "-12.346".
-                    FeatureMirror.Y = help.ToString("F3")
+                    FeatureMirror.Y = mirroredValue.ToString("F3")
                 End If
 
                 If Not String.IsNullOrEmpty(FeatureToMirror.J) Then
-                    Dim help As Double = -CType(FeatureToMirror.J, Double)
-                    FeatureMirror.J = help.ToString("F7")
+                    Dim mirroredValue As Double = -CType(FeatureToMirror.J, Double)
+                    FeatureMirror.J = mirroredValue.ToString("F7")
                 End If
 
                 If Not String.IsNullOrEmpty(FeatureToMirror.JUnflipped) Then
-                    Dim help As Double = -CType(FeatureToMirror.JUnflipped, Double)
-                    FeatureMirror.JUnflipped = help.ToString("F7")
+                    Dim mirroredValue As Double = -CType(FeatureToMirror.JUnflipped, Double)
+                    FeatureMirror.JUnflipped = mirroredValue.ToString("F7")
                     ' Only JUnflipped is carried into UnflippedSurfaceVector. J1 and J2 have no
                     ' vector updated here.
                     FeatureMirror.UnflippedSurfaceVector.J = CDbl(FeatureMirror.JUnflipped)
                 End If
 
                 If Not String.IsNullOrEmpty(FeatureToMirror.J1) Then
-                    Dim help As Double = -CType(FeatureToMirror.J1, Double)
-                    FeatureMirror.J1 = help.ToString("F7")
+                    Dim mirroredValue As Double = -CType(FeatureToMirror.J1, Double)
+                    FeatureMirror.J1 = mirroredValue.ToString("F7")
                 End If
 
                 If Not String.IsNullOrEmpty(FeatureToMirror.J1Unflipped) Then
-                    Dim help As Double = -CType(FeatureToMirror.J1Unflipped, Double)
-                    FeatureMirror.J1Unflipped = help.ToString("F7")
+                    Dim mirroredValue As Double = -CType(FeatureToMirror.J1Unflipped, Double)
+                    FeatureMirror.J1Unflipped = mirroredValue.ToString("F7")
                 End If
 
                 If Not String.IsNullOrEmpty(FeatureToMirror.J2) Then
-                    Dim help As Double = -CType(FeatureToMirror.J2, Double)
-                    FeatureMirror.J2 = help.ToString("F7")
+                    Dim mirroredValue As Double = -CType(FeatureToMirror.J2, Double)
+                    FeatureMirror.J2 = mirroredValue.ToString("F7")
                 End If
 
                 If Not String.IsNullOrEmpty(FeatureToMirror.J2Unflipped) Then
-                    Dim help As Double = -CType(FeatureToMirror.J2Unflipped, Double)
-                    FeatureMirror.J2Unflipped = help.ToString("F7")
+                    Dim mirroredValue As Double = -CType(FeatureToMirror.J2Unflipped, Double)
+                    FeatureMirror.J2Unflipped = mirroredValue.ToString("F7")
                 End If
 
                 FeatureMirror.IsMirroredAlready = True

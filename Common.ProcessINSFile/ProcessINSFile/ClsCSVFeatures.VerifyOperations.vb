@@ -291,9 +291,9 @@ Namespace ProcessINSFile
                         ' PadRight widens the columns to 24 and 16 characters but never truncates,
                         ' so longer names shift the later columns. A CSVFeatureName or ID of
                         ' Nothing throws and ends the loop in the catch.
-                        Dim teststr = item.CSVFeatureName.PadRight(24) & "," & Plane.ID.PadRight(16) & "," & DistancesToSectionCutPlanes
+                        Dim reportLine = item.CSVFeatureName.PadRight(24) & "," & Plane.ID.PadRight(16) & "," & DistancesToSectionCutPlanes
                         If Not SW Is Nothing Then
-                            SW.WriteLine(teststr)
+                            SW.WriteLine(reportLine)
                             ' Each line is flushed at once, so the file already holds every
                             ' written line even before the caller closes it.
                             SW.Flush()
