@@ -86,10 +86,10 @@ Namespace ProcessINSFile
             Dim blnRetVal As Boolean = False
             Try
                 If PCDCmd Is Nothing Then Throw New Exception("PCDCmd Is Nothing")
-                Dim objMoves As PCDLRN.Commands = PCDCmd.Parent
+                Dim objCommands As PCDLRN.Commands = PCDCmd.Parent
                 ' This moves the program's insertion point to just after this command, and it
                 ' stays there after the method returns.
-                objMoves.InsertionPointAfter(PCDCmd)
+                objCommands.InsertionPointAfter(PCDCmd)
 
                 ' A new PointData is created, so XYZ holds the numbers as they were at this call
                 ' rather than the move's own point object.
@@ -110,8 +110,8 @@ Namespace ProcessINSFile
             Dim blnRetVal As Boolean = False
             Try
                 If PCDCmd Is Nothing Then Throw New Exception("PCDCmd Is Nothing")
-                Dim objMoves As PCDLRN.Commands = PCDCmd.Parent
-                objMoves.InsertionPointAfter(PCDCmd)
+                Dim objCommands As PCDLRN.Commands = PCDCmd.Parent
+                objCommands.InsertionPointAfter(PCDCmd)
                 PCDCmd.MoveCommand.XYZ = XYZ
                 ' ReDraw runs only after the new position has been assigned.
                 PCDCmd.ReDraw()

@@ -102,10 +102,10 @@ Exit_Function:
 
                     'getting the knwon element name in the partprogram
                     Dim CSVOPR As CSV_OPR = csvFeature.OPR
-                    Dim PVFeatureNameOPs As PCDLRN.Command = pcdCommands.Item(CSVOPR.Name)
+                    Dim OPRCommand As PCDLRN.Command = pcdCommands.Item(CSVOPR.Name)
 
                     'is the PCD-feature-element an outer contour based esf ?
-                    If Not PVFeatureNameOPs Is Nothing AndAlso New ClsCommandWrapper(PVFeatureNameOPs, Nothing).IsESF Then
+                    If Not OPRCommand Is Nothing AndAlso New ClsCommandWrapper(OPRCommand, Nothing).IsESF Then
 
                         ' For example, operation "OPS1" and feature "F1" give "OPS1.ITEM[F1]".
                         ' ESFInfo parses this same form.

@@ -402,7 +402,7 @@ Namespace ProcessINSFile
             StrMessage = String.Format("{0} - {1}", ConstClassName, ConstSubName)
 
             Dim ThereAreManyExistingFeatures As Boolean
-            Dim dummy_ICSVFeatures As ICSVFeatures
+            Dim firstOccurrences As ICSVFeatures
             Dim CSVOperations As List(Of CSV_OPR)
 
             Try
@@ -410,8 +410,8 @@ Namespace ProcessINSFile
                 Verify_ThatFeaturesInCSVFileExistsOnlyOnce = False
 
                 ' Fresh collections on each call, so items from an earlier run are not counted as
-                ' duplicates. dummy_ICSVFeatures holds the first occurrence of each feature name.
-                dummy_ICSVFeatures = New ICSVFeatures
+                ' duplicates. firstOccurrences holds the first occurrence of each feature name.
+                firstOccurrences = New ICSVFeatures
                 CSVOperations = New List(Of CSV_OPR)
 
                 Dim StatusBarInfo = New ClsStatusBarInfo
@@ -468,13 +468,13 @@ Namespace ProcessINSFile
                                         For Each ThisElementOfCSVFeatures As ClsCSVFeature In ThisCSVOperation.FeatureInExecutionOrder
 
                                             Dim ThisCSVFeatureAlreadyExistsInCollection = FindCSVFeatureByName(ThisElementOfCSVFeatures.CSVFeatureName,
-                                                                                                  dummy_ICSVFeatures)
+                                                                                                  firstOccurrences)
 
                                             If ThisCSVFeatureAlreadyExistsInCollection Is Nothing Then
                                                 ' The first occurrence is registered and never
                                                 ' flagged. Only later occurrences with the same name
                                                 ' are reported.
-                                                dummy_ICSVFeatures.Add(CType(ThisElementOfCSVFeatures, ICSVFeature))
+                                                firstOccurrences.Add(CType(ThisElementOfCSVFeatures, ICSVFeature))
                                             Else
 
                                                 ' A name clash between sides is reported as a side
@@ -545,9 +545,9 @@ Namespace ProcessINSFile
                                 Case Else
 
                                     If FindCSVFeatureByName(ThisCSVFeature.CSVFeatureName,
-                                                            dummy_ICSVFeatures) Is Nothing Then
+                                                            firstOccurrences) Is Nothing Then
 
-                                        dummy_ICSVFeatures.Add(CType(ThisCSVFeature, ICSVFeature))
+                                        firstOccurrences.Add(CType(ThisCSVFeature, ICSVFeature))
 
                                     Else
 
