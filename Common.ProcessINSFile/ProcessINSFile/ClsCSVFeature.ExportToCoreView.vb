@@ -545,7 +545,7 @@ Partial Public Class ClsCSVFeature
     Public Function AssignWrappedPOPointCommand(cmd As PCDLRN.Command) As ENUM_AUTOMOVE
 
         Dim MethodName As String = String.Format("{0} - {1}", ConstClassName, "AssignWrappedPOPointCommand")
-        Dim erg As ENUM_AUTOMOVE = 0
+        Dim erg As ENUM_AUTOMOVE = ENUM_AUTOMOVE.AutoMoveNotDefined
         Try
             ' The wrapper is stored before the reads, so it remains assigned even if a later read
             ' fails.
@@ -560,7 +560,7 @@ Partial Public Class ClsCSVFeature
             End Try
 
             Me.AutoMoveType = Me.WrappedPOPunkt.WFeature.AutoMoveType
-            ' The caller receives the move type. It is 0 when any read before this point failed.
+            ' The caller receives the move type. It is AutoMoveNotDefined when any read before this point failed.
             erg = Me.AutoMoveType
 
         Catch ex As Exception
