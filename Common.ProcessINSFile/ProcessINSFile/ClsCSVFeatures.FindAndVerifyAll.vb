@@ -172,11 +172,7 @@ Namespace ProcessINSFile
             ' i_IDToFind is shared by every search on this instance, so interleaved searches
             ' overwrite each other's value.
             i_IDToFind = ID
-            Dim locResult As ClsCSVFeature
-
-            locResult = Me.Find(ID)
-
-            Return locResult
+            Return Me.Find(ID)
 
         End Function
 
@@ -506,9 +502,7 @@ Namespace ProcessINSFile
             ' List.Find hands only the item to FindOPRByID, so the name travels through
             ' i_IDToFind, set just above. There is no Try here, so if allOPRCommands is Nothing
             ' the exception reaches the caller.
-            Dim locResult As CSV_OPR = allOPRCommands.Find(AddressOf FindOPRByID)
-
-            Return locResult
+            Return allOPRCommands.Find(AddressOf FindOPRByID)
 
         End Function
 
