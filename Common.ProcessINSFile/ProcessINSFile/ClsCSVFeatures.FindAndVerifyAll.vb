@@ -701,13 +701,13 @@ Namespace ProcessINSFile
                     ' IndexOf returns the first position, so an item listed twice reports the
                     ' earlier progress value. The search also makes this loop quadratic in the
                     ' item count.
-                    Dim al = locCSVFeaturesAndOPRFiltered.IndexOf(CSVFeatureAndOperation) + 1
+                    Dim itemNumber = locCSVFeaturesAndOPRFiltered.IndexOf(CSVFeatureAndOperation) + 1
 
-                    statPGBValueLine.Value = al
+                    statPGBValueLine.Value = itemNumber
 
                     If i_AsyncWorker IsNot Nothing Then
                         If i_AsyncWorker.IsBusy = True Then
-                            statPGBValueLine.ReportProgressInPercentage(i_AsyncWorker, al, locCSVFeaturesAndOPRFiltered.Count, True)
+                            statPGBValueLine.ReportProgressInPercentage(i_AsyncWorker, itemNumber, locCSVFeaturesAndOPRFiltered.Count, True)
                         End If
                     End If
 
