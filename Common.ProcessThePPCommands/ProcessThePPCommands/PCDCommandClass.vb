@@ -135,7 +135,7 @@ Public Class PCDCommandClass
         Try
             ' Read after the base call, so this is the ID of the new item, and an existing entry
             ' is overwritten.
-            Dim i_Key As String = CType(Items.Item(index), PCDLRN.ICommand).ID
+            Dim i_Key As String = Items.Item(index).ID
             i_DataDictionary_Cmds.Item(i_Key) = item
         Catch ex As Exception
             MessageBox.Show(ex.Message, "PCDCommandClass  - SetItem()", MessageBoxButton.OK, MessageBoxImage.Warning)
@@ -231,9 +231,9 @@ Public Class PCDCommandClass
                 ' The range runs from the group's first to last command in the part program, so
                 ' any program commands between them are removed too.
                 Case Else
-                    Dim Vonid As String = CType(Me.Items.Item(0), PCDLRN.Command).ID
-                    Dim Bisid As String = CType(Me.Items.Item(Me.Items.Count - 1), PCDLRN.Command).ID
-                    CType(cmds, PCDLRN.ICommands).RemoveCommandRange(Me.Items.Item(0), Me.Items.Item(Me.Items.Count - 1))
+                    Dim Vonid As String = Me.Items.Item(0).ID
+                    Dim Bisid As String = Me.Items.Item(Me.Items.Count - 1).ID
+                    cmds.RemoveCommandRange(Me.Items.Item(0), Me.Items.Item(Me.Items.Count - 1))
 
             End Select
             res = True
@@ -288,7 +288,7 @@ Public Class PCDCommandClass
             ' Add throws on a duplicate key; the message then shows the command's numeric type.
             i_DataDictionary_Cmds.Add(Key, cmdPCD)
         Catch ex As Exception
-            MessageBox.Show(ex.Message & " " & CInt(CType(cmdPCD, PCDLRN.ICommand).Type), "PCDCommandClass - bwAsync_DoWork()", MessageBoxButton.OK, MessageBoxImage.Warning)
+            MessageBox.Show(ex.Message & " " & CInt(cmdPCD.Type), "PCDCommandClass - bwAsync_DoWork()", MessageBoxButton.OK, MessageBoxImage.Warning)
         End Try
 
     End Sub
