@@ -140,18 +140,18 @@ Public Class ClsAlignmentLabel
 
             ' A label that yields no command leaves its wrapper and UID as they were, so
             ' values from an earlier call on the same instance are kept.
-            Dim cmd As Command = CType(cmds, ICommands).Item(Label_S)
+            Dim cmd As Command = cmds.Item(Label_S)
             If Not cmd Is Nothing Then
                 wcmdLabel_S = New ClsCommandWrapper(cmd)
                 uidLabel_S = New ClsUID(CType(wcmdLabel_S, Command))
             End If
-            cmd = CType(cmds, ICommands).Item(Label_E)
+            cmd = cmds.Item(Label_E)
             If Not cmd Is Nothing Then
                 wcmdLabel_E = New ClsCommandWrapper(cmd)
                 uidLabel_E = New ClsUID(CType(wcmdLabel_E, Command))
             End If
 
-            cmd = CType(cmds, ICommands).Item(Label_Group)
+            cmd = cmds.Item(Label_Group)
             If Not cmd Is Nothing Then
                 wcmdStartGroup = New ClsCommandWrapper(cmd)
                 uidGroupStart = New ClsUID(CType(wcmdStartGroup, Command))
@@ -159,25 +159,25 @@ Public Class ClsAlignmentLabel
 
 
             ' The alignment command itself is looked up under the bare ID.
-            cmd = CType(cmds, ICommands).Item(ID)
+            cmd = cmds.Item(ID)
             If Not cmd Is Nothing Then
                 wcmdALGCommand = New ClsCommandWrapper(cmd)
                 uidLabel_ALGCommand = New ClsUID(CType(wcmdALGCommand, Command))
             End If
 
-            cmd = CType(cmds, ICommands).Item(Label_ALG_Done)
+            cmd = cmds.Item(Label_ALG_Done)
             If Not cmd Is Nothing Then
                 wcmdALGDone = New ClsCommandWrapper(cmd)
                 uidLabel_ALG_Done = New ClsUID(CType(wcmdALGDone, Command))
             End If
 
-            cmd = CType(cmds, ICommands).Item(Label_ALG_AllDone)
+            cmd = cmds.Item(Label_ALG_AllDone)
             If Not cmd Is Nothing Then
                 wcmdALGAllDone = New ClsCommandWrapper(cmd)
                 uidLabel_ALG_AllDone = New ClsUID(CType(wcmdALGAllDone, Command))
             End If
 
-            cmd = CType(cmds, ICommands).Item(Label_ALG_HRPS)
+            cmd = cmds.Item(Label_ALG_HRPS)
             If Not cmd Is Nothing Then
                 wcmdALGHrps = New ClsCommandWrapper(cmd)
                 uidLabel_ALG_Hrps = New ClsUID(CType(wcmdALGHrps, Command))

@@ -210,13 +210,12 @@ Public Class ClsFeatureLabel
         Try
             ' The lookup runs before wcmd is cleared. If it throws, wcmd keeps its earlier
             ' value while Nothing is returned.
-            Dim cmd As Command = CType(_Cmds, ICommands).Item(_Label)
+            Dim cmd As Command = _Cmds.Item(_Label)
 
             wcmd = Nothing
             If cmd IsNot Nothing Then
                 wcmd = New ClsCommandWrapper(cmd)
-                Dim uid As New ClsUID(CType(wcmd, Command))
-                Return uid
+                Return New ClsUID(CType(wcmd, Command))
             Else
                 Return Nothing
             End If
