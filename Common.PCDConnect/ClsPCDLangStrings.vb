@@ -37,8 +37,8 @@ Public Class ClsPCDLangStrings
         Try
             If Not _cmd Is Nothing Then
                 With _cmd
-                    _PathLinesCreatedMessage = CType(.SolveExpression("GETSETTING(""LangStr(2518)"")"), PCDLRN.IVariable).StringValue
-                    _HideProbePathLinesMessage = CType(.SolveExpression("GETSETTING(""LangStr(33000)"")"), PCDLRN.IVariable).StringValue
+                    _PathLinesCreatedMessage = .SolveExpression("GETSETTING(""LangStr(2518)"")").StringValue
+                    _HideProbePathLinesMessage = .SolveExpression("GETSETTING(""LangStr(33000)"")").StringValue
                 End With
             End If
         Catch ex As Exception
