@@ -41,29 +41,29 @@ Namespace PCDConnectRessources
         ''' values work; every other code except "de" also gets English.
         ''' </summary>
         Public Function Read_ResX(language As String, key As String) As String
-            Dim oMyEnum As ResXResourceReader
+            Dim resxReader As ResXResourceReader
 
             Select Case language
                 Case "de"
-                    oMyEnum = New ResXResourceReader(ReadRESX_de)
+                    resxReader = New ResXResourceReader(ReadRESX_de)
                 Case "gb", "en"
-                    oMyEnum = New ResXResourceReader(ReadRESX_gb)
+                    resxReader = New ResXResourceReader(ReadRESX_gb)
                 Case Else
-                    oMyEnum = New ResXResourceReader(ReadRESX_gb)
+                    resxReader = New ResXResourceReader(ReadRESX_gb)
             End Select
 
             Dim dictionayEntry As DictionaryEntry
 
             ' Each call opens the file and scans it from the start. The first entry whose key
             ' matches exactly, case included, is returned.
-            For Each dictionayEntry In oMyEnum
+            For Each dictionayEntry In resxReader
 
                 If dictionayEntry.Key.ToString() = key Then
                     Return dictionayEntry.Value.ToString()
                 End If
             Next
 
-            oMyEnum.Close()
+            resxReader.Close()
 
             ' A missing key returns an empty string, so callers show blank text instead of
             ' failing.
