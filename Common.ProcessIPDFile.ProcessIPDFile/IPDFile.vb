@@ -207,11 +207,11 @@ Public Class IPDFile
         ' value comes from column 5, or column 6 after a VERSION line with 2. Sections or keys
         ' not listed are ignored, and a later line for the same setting overwrites an earlier
         ' one.
-        Dim NumofPart As Integer 'for each column in read row
+        Dim NumofLines As Integer 'lines counted in the file
         Try
             Dim SplitStr As String() 'array
 
-            Dim sVersionPart As String = ""
+            Dim sSection As String = ""
             ' Example: after a VERSION line with 2, SplitStr(5 + StepPart) reads index 6;
             ' without it, index 5. Only lines after the VERSION line are affected, and a
             ' VERSION other than 2 leaves the current offset as it is.
@@ -225,7 +225,7 @@ Public Class IPDFile
             Dim str As New IO.StreamReader(fsr)
 
             Do Until IsNothing(str.ReadLine)
-                NumofPart += 1
+                NumofLines += 1
             Loop
             str.Close()
             fsr.Close()
@@ -263,9 +263,9 @@ Public Class IPDFile
                     Case "NEWOBJECT"
                         ' Setting lines before the first NEWOBJECT meet an empty section name
                         ' and are ignored.
-                        sVersionPart = SplitStr(1)
+                        sSection = SplitStr(1)
                     Case "DISPLAY_HITS"
-                        Select Case sVersionPart
+                        Select Case sSection
                             Case "AUTO_LINE"
                                 ' Numeric type settings are stored one higher than in the
                                 ' file: a 0 in the file becomes 1, a 2 becomes 3. CInt rounds
@@ -287,7 +287,7 @@ Public Class IPDFile
                                 oDefAutoPolygon.Display_Hits = CInt(SplitStr(5 + StepPart)) + 1
                         End Select
                     Case "SHOW_DETAILS"
-                        Select Case sVersionPart
+                        Select Case sSection
                             Case "AUTO_LINE"
                                 oDefAutoLine.Show_Details = CInt(SplitStr(5 + StepPart)) + 1
                             Case "AUTO_PLANE"
@@ -312,7 +312,7 @@ Public Class IPDFile
                                 oDefAutoPolygon.Show_Details = CInt(SplitStr(5 + StepPart)) + 1
                         End Select
                     Case "DISPLAY_ADVANCED_PARAMETERS"
-                        Select Case sVersionPart
+                        Select Case sSection
                             Case "LASER_CYLINDER_FEATURE"
                             Case "LASER_SLOT_SQUARE_FEATURE"
                             Case "LASER_SLOT_ROUND_FEATURE"
@@ -321,7 +321,7 @@ Public Class IPDFile
                             Case "LASER_EDGE_POINT_FEATURE"
                         End Select
                     Case "COORD_TYPE"
-                        Select Case sVersionPart
+                        Select Case sSection
                             Case "AUTO_LINE"
                                 oDefAutoLine.Coord_Type = CInt(SplitStr(5 + StepPart)) + 1
                             Case "AUTO_PLANE"
@@ -346,35 +346,35 @@ Public Class IPDFile
                                 oDefAutoPolygon.Coord_Type = CInt(SplitStr(5 + StepPart)) + 1
                         End Select
                     Case "SNAP_TYPE"
-                        If sVersionPart = "AUTO_SURFACE_FEATURE" Then
+                        If sSection = "AUTO_SURFACE_FEATURE" Then
                             oDefAutoSurfacePoint.Snap_Type = CInt(SplitStr(5 + StepPart)) + 1
-                        ElseIf sVersionPart = "AUTO_VECTOR_FEATURE" Then
+                        ElseIf sSection = "AUTO_VECTOR_FEATURE" Then
                             oDefAutoVectorPoint.Snap_Type = CInt(SplitStr(5 + StepPart)) + 1
                         End If
                     Case "DISPLAY_TYPE"
-                        If sVersionPart = "AUTO_PLANE" Then
+                        If sSection = "AUTO_PLANE" Then
                             oDefAutoPlane.Display_Type = CInt(SplitStr(5 + StepPart)) + 1
                         End If
                     Case "MEASURE_ORDER_TYPE"
-                        If sVersionPart = "AUTO_EDGE_FEATURE" Then
+                        If sSection = "AUTO_EDGE_FEATURE" Then
                             oDefAutoEdge.Measure_Order_Type = CInt(SplitStr(5 + StepPart)) + 1
                         End If
                     Case "SLOT_MIN_MAX_TYPE"
-                        If sVersionPart = "AUTO_SQUARE_SLOT" Then
+                        If sSection = "AUTO_SQUARE_SLOT" Then
                             oDefAutoSquareSlot.Slot_MinMax_Type = CInt(SplitStr(5 + StepPart)) + 1
                         End If
                     Case "THEOBF_TYPE"
                         ' Taken only in the AUTO_CYLINDER section and only when column 5 holds
                         ' exactly "1"; otherwise TheoBF_Type keeps its previous value.
-                        If SplitStr(5) = "1" AndAlso sVersionPart = "AUTO_CYLINDER" Then
+                        If SplitStr(5) = "1" AndAlso sSection = "AUTO_CYLINDER" Then
                             oDefAutoCylinder.TheoBF_Type = CInt(SplitStr(5 + StepPart)) + 1
                         End If
                     Case "BOUND_TYPE"
-                        If sVersionPart = "AUTO_LINE" Then
+                        If sSection = "AUTO_LINE" Then
                             oDefAutoLine.Bound_Type = CInt(SplitStr(5 + StepPart)) + 1
                         End If
                     Case "FINDHOLE_TYPE"
-                        Select Case sVersionPart
+                        Select Case sSection
                             Case "AUTO_CIRCLE"
                                 oDefAutoCircle.FoundHole_Type = CInt(SplitStr(5 + StepPart)) + 1
                             Case "AUTO_CYLINDER"
@@ -387,7 +387,7 @@ Public Class IPDFile
                                 oDefAutoPolygon.FoundHole_Type = CInt(SplitStr(5 + StepPart)) + 1
                         End Select
                     Case "CIRC_TYPE"
-                        Select Case sVersionPart
+                        Select Case sSection
                             Case "AUTO_CIRCLE"
                                 oDefAutoCircle.Circ_Type = CInt(SplitStr(5 + StepPart)) + 1
                             Case "AUTO_CYLINDER"
@@ -396,7 +396,7 @@ Public Class IPDFile
                                 oDefAutoPolygon.Circ_Type = CInt(SplitStr(5 + StepPart)) + 1
                         End Select
                     Case "BF_MATH_TYPE"
-                        Select Case sVersionPart
+                        Select Case sSection
                             Case "AUTO_CIRCLE"
                                 oDefAutoCircle.BF_Math_Type = CInt(SplitStr(5 + StepPart)) + 1
                             Case "AUTO_CYLINDER"
@@ -405,7 +405,7 @@ Public Class IPDFile
                                 oDefAutoPolygon.BF_Math_Type = CInt(SplitStr(5 + StepPart)) + 1
                         End Select
                     Case "MOVE_TYPE"
-                        Select Case sVersionPart
+                        Select Case sSection
                             Case "AUTO_LINE"
                                 oDefAutoLine.Move_Type = CInt(SplitStr(5 + StepPart)) + 1
                             Case "AUTO_PLANE"
@@ -430,7 +430,7 @@ Public Class IPDFile
                                 oDefAutoPolygon.Move_Type = CInt(SplitStr(5 + StepPart)) + 1
                         End Select
                     Case "F_AUTOMOVE"
-                        Select Case sVersionPart
+                        Select Case sSection
                             Case "AUTO_LINE"
                                 ' Stored as the raw field text with no offset added, unlike
                                 ' the numeric type settings.
@@ -457,7 +457,7 @@ Public Class IPDFile
                                 oDefAutoPolygon.F_AutoMove = SplitStr(5 + StepPart)
                         End Select
                     Case "READPOS_TYPE"
-                        Select Case sVersionPart
+                        Select Case sSection
                             Case "AUTO_CIRCLE"
                                 oDefAutoCircle.ReadPos_Type = CInt(SplitStr(5 + StepPart)) + 1
                             Case "AUTO_CYLINDER"
@@ -470,7 +470,7 @@ Public Class IPDFile
                                 oDefAutoPolygon.ReadPos_Type = CInt(SplitStr(5 + StepPart)) + 1
                         End Select
                     Case "USEPIN_TYPE"
-                        Select Case sVersionPart
+                        Select Case sSection
                             Case "AUTO_CIRCLE"
                                 oDefAutoCircle.UsePin_Type = CInt(SplitStr(5 + StepPart)) + 1
                             Case "AUTO_ROUND_SLOT"
@@ -479,7 +479,7 @@ Public Class IPDFile
                                 oDefAutoSquareSlot.UsePin_Type = CInt(SplitStr(5 + StepPart)) + 1
                         End Select
                     Case "N_HITS"
-                        Select Case sVersionPart
+                        Select Case sSection
                             Case "AUTO_LINE"
                                 oDefAutoLine.N_Hits = SplitStr(5 + StepPart)
                             Case "AUTO_PLANE"
@@ -496,7 +496,7 @@ Public Class IPDFile
                                 oDefAutoPolygon.N_Hits = SplitStr(5 + StepPart)
                         End Select
                     Case "N_ROWS"
-                        Select Case sVersionPart
+                        Select Case sSection
                             Case "AUTO_PLANE"
                                 oDefAutoPlane.N_Rows = SplitStr(5 + StepPart)
                             Case "AUTO_CYLINDER"
@@ -505,7 +505,7 @@ Public Class IPDFile
                                 oDefAutoSphere.N_Rows = SplitStr(5 + StepPart)
                         End Select
                     Case "INIT_HITS"
-                        Select Case sVersionPart
+                        Select Case sSection
                             Case "AUTO_CIRCLE"
                                 oDefAutoCircle.Init_Hits = SplitStr(5 + StepPart)
                             Case "AUTO_CYLINDER"
@@ -522,7 +522,7 @@ Public Class IPDFile
                                 oDefAutoSurfacePoint.Init_Hits = SplitStr(5 + StepPart)
                         End Select
                     Case "PERM_HITS"
-                        Select Case sVersionPart
+                        Select Case sSection
                             Case "AUTO_CIRCLE"
                                 oDefAutoCircle.Perm_Hits = SplitStr(5 + StepPart)
                             Case "AUTO_CYLINDER"
@@ -541,11 +541,11 @@ Public Class IPDFile
                                 oDefAutoPolygon.Perm_Hits = SplitStr(5 + StepPart)
                         End Select
                     Case "MEAS_ANGLE"
-                        If sVersionPart = "AUTO_ROUND_SLOT" Then
+                        If sSection = "AUTO_ROUND_SLOT" Then
                             oDefAutoRoundslot.Meas_Angle = SplitStr(5 + StepPart)
                         End If
                     Case "AUTO_ONERROR_TYPE"
-                        Select Case sVersionPart
+                        Select Case sSection
                             Case "AUTO_CIRCLE"
                                 oDefAutoCircle.Auto_Onerror_Type = CInt(SplitStr(5 + StepPart)) + 1
                             Case "AUTO_CYLINDER"
@@ -566,7 +566,7 @@ Public Class IPDFile
                     Case "THICKNESS_TYPE"
                         'Liest alle Werte, wenn der Schlüssel vorhanden ist
                         If SplitStr(1) = "1=1" Or SplitStr(1) = "0=1" Then
-                            Select Case sVersionPart
+                            Select Case sSection
                                 Case "AUTO_LINE"
                                     oDefAutoLine.Thickness_Type = CInt(SplitStr(5 + StepPart)) + 1
                                 Case "AUTO_PLANE"
@@ -591,9 +591,9 @@ Public Class IPDFile
                                     oDefAutoPolygon.Thickness_Type = CInt(SplitStr(5 + StepPart)) + 1
                             End Select
                         ElseIf SplitStr(1) = "2=1" Then
-                            If sVersionPart = "AUTO_EDGE_FEATURE" Then
+                            If sSection = "AUTO_EDGE_FEATURE" Then
                                 oDefAutoEdge.EdgeThickness_type = CInt(SplitStr(5 + StepPart)) + 1
-                            ElseIf sVersionPart = "AUTO_ROUND_SLOT" Then
+                            ElseIf sSection = "AUTO_ROUND_SLOT" Then
                                 ' A round slot gets this property from both "1=1" and "2=1"
                                 ' lines, so the one later in the file wins.
                                 oDefAutoRoundslot.Thickness_Type = CInt(SplitStr(5 + StepPart)) + 1
@@ -602,7 +602,7 @@ Public Class IPDFile
                     Case "F_THICKNESS"
                         'Liest alle Werte, wenn der Schlüssel vorhanden ist
                         If SplitStr(1) = "1=1" Or SplitStr(1) = "0=1" Then
-                            Select Case sVersionPart
+                            Select Case sSection
                                 Case "AUTO_LINE"
                                     oDefAutoLine.F_Thickness = SplitStr(5 + StepPart)
                                 Case "AUTO_PLANE"
@@ -627,23 +627,23 @@ Public Class IPDFile
                                     oDefAutoPolygon.F_Thickness = SplitStr(5 + StepPart)
                             End Select
                         ElseIf SplitStr(1) = "2=1" Then
-                            If sVersionPart = "AUTO_EDGE_FEATURE" Then
+                            If sSection = "AUTO_EDGE_FEATURE" Then
                                 oDefAutoEdge.F_EdgeThickness = SplitStr(5 + StepPart)
                             End If
                         End If
                     ' Writes the same property as a "2=1" THICKNESS_TYPE line; whichever comes
                     ' later in the file wins.
                     Case "THICKNESS_TYPE_EDGE"
-                        If sVersionPart = "AUTO_EDGE_FEATURE" Then
+                        If sSection = "AUTO_EDGE_FEATURE" Then
                             oDefAutoEdge.EdgeThickness_type = CInt(SplitStr(5 + StepPart) + 1)
                         End If
                     ' Same target as a "2=1" F_THICKNESS line; the later line wins.
                     Case "F_THICKNESS_EDGE"
-                        If sVersionPart = "AUTO_EDGE_FEATURE" Then
+                        If sSection = "AUTO_EDGE_FEATURE" Then
                             oDefAutoEdge.F_EdgeThickness = SplitStr(5 + StepPart)
                         End If
                     Case "F_SPACER"
-                        Select Case sVersionPart
+                        Select Case sSection
                             Case "AUTO_PLANE"
                                 oDefAutoPlane.F_Spacer = SplitStr(5 + StepPart)
                             Case "AUTO_CIRCLE"
@@ -664,7 +664,7 @@ Public Class IPDFile
                                 oDefAutoPolygon.F_Spacer = SplitStr(5 + StepPart)
                         End Select
                     Case "F_PITCH"
-                        Select Case sVersionPart
+                        Select Case sSection
                             Case "AUTO_CIRCLE"
                                 oDefAutoCircle.F_Pitch = SplitStr(5 + StepPart)
                             Case "AUTO_CYLINDER"
@@ -673,7 +673,7 @@ Public Class IPDFile
                                 oDefAutoPolygon.F_Pitch = SplitStr(5 + StepPart)
                         End Select
                     Case "F_DEPTH"
-                        Select Case sVersionPart
+                        Select Case sSection
                             Case "AUTO_LINE"
                                 oDefAutoLine.F_Depth = SplitStr(5 + StepPart)
                             Case "AUTO_CIRCLE"
@@ -690,21 +690,21 @@ Public Class IPDFile
                                 oDefAutoPolygon.F_Depth = SplitStr(5 + StepPart)
                         End Select
                     Case "F_INDENT"
-                        If sVersionPart = "AUTO_EDGE_FEATURE" Then
+                        If sSection = "AUTO_EDGE_FEATURE" Then
                             oDefAutoEdge.F_Indent = SplitStr(5 + StepPart)
                         End If
                     Case "F_CORNER_RADIUS"
-                        If sVersionPart = "AUTO_SQUARE_SLOT" Then
+                        If sSection = "AUTO_SQUARE_SLOT" Then
                             oDefAutoSquareSlot.F_Corner_Radius = SplitStr(5 + StepPart)
                         End If
                     Case "PATTERN_TYPE"
-                        If sVersionPart = "AUTO_PLANE" Then
+                        If sSection = "AUTO_PLANE" Then
                             oDefAutoPlane.Pattern_Type = CInt(SplitStr(5 + StepPart)) + 1
                         End If
                     ' Column 1 "1=1" fills Start_Ang and "2=1" fills Start_Ang2; other values
                     ' are ignored. END_ANG below follows the same rule.
                     Case "START_ANG"
-                        If sVersionPart = "AUTO_SPHERE" Then
+                        If sSection = "AUTO_SPHERE" Then
                             Select Case (SplitStr(1))
                                 Case "1=1"
                                     oDefAutoSphere.Start_Ang = SplitStr(5 + StepPart)
@@ -713,7 +713,7 @@ Public Class IPDFile
                             End Select
                         End If
                     Case "END_ANG"
-                        If sVersionPart = "AUTO_SPHERE" Then
+                        If sSection = "AUTO_SPHERE" Then
                             Select Case (SplitStr(1))
                                 Case "1=1"
                                     oDefAutoSphere.End_Ang = SplitStr(5 + StepPart)
@@ -722,7 +722,7 @@ Public Class IPDFile
                             End Select
                         End If
                     Case "VOID_DETECT"
-                        Select Case sVersionPart
+                        Select Case sSection
                             Case "AUTO_LINE"
                                 oDefAutoLine.Void_Detect = CInt(SplitStr(5 + StepPart)) + 1
                             Case "AUTO_PLANE"
