@@ -178,7 +178,7 @@ Public Class TransformationMatrix
         ' the XML declaration; the result is always a .NET string. Example:
         ' Serialize(Encoding.Unicode) returns text whose declaration says utf-16.
         Dim byteEncoding As Encoding = encoding
-        Dim str As StreamReader = Nothing
+        Dim reader As StreamReader = Nothing
         Dim mem As MemoryStream = Nothing
 
         Try
@@ -201,13 +201,13 @@ Public Class TransformationMatrix
             ' The reader decodes with the chosen encoding unless it finds a byte order mark. An
             ' encoding that writes a mark, such as Encoding.Unicode, is detected from it, and the
             ' mark does not appear in the returned string.
-            str = New StreamReader(mem, byteEncoding)
-            Return str.ReadToEnd()
+            reader = New StreamReader(mem, byteEncoding)
+            Return reader.ReadToEnd()
         Finally
             ' Disposing the reader also disposes mem. The second Dispose on mem is harmless
             ' and covers the case where the reader was never created.
-            If Not str Is Nothing Then
-                str.Dispose()
+            If Not reader Is Nothing Then
+                reader.Dispose()
             End If
             If Not mem Is Nothing Then
                 mem.Dispose()
@@ -485,7 +485,7 @@ Public MustInherit Class GeometricObject
     Public Overridable Overloads Function Serialize(encoding As Encoding) As String
 
         Dim byteEncoding As Encoding = encoding
-        Dim str As StreamReader = Nothing
+        Dim reader As StreamReader = Nothing
         Dim mem As MemoryStream = Nothing
 
         Try
@@ -505,11 +505,11 @@ Public MustInherit Class GeometricObject
 
             ' Save to string
             mem.Seek(0, SeekOrigin.Begin)
-            str = New StreamReader(mem, byteEncoding)
-            Return str.ReadToEnd()
+            reader = New StreamReader(mem, byteEncoding)
+            Return reader.ReadToEnd()
         Finally
-            If Not str Is Nothing Then
-                str.Dispose()
+            If Not reader Is Nothing Then
+                reader.Dispose()
             End If
             If Not mem Is Nothing Then
                 mem.Dispose()
@@ -851,7 +851,7 @@ Public MustInherit Class Part
         ' written with root GeometricObject. Held in a Part variable, the root is Part. A file
         ' can only be read back by the LoadFromFile of the class whose root it carries.
         Dim byteEncoding As Encoding = encoding
-        Dim str As StreamReader = Nothing
+        Dim reader As StreamReader = Nothing
         Dim mem As MemoryStream = Nothing
 
         Try
@@ -868,11 +868,11 @@ Public MustInherit Class Part
 
             ' Save to string
             mem.Seek(0, SeekOrigin.Begin)
-            str = New StreamReader(mem, byteEncoding)
-            Return str.ReadToEnd()
+            reader = New StreamReader(mem, byteEncoding)
+            Return reader.ReadToEnd()
         Finally
-            If Not str Is Nothing Then
-                str.Dispose()
+            If Not reader Is Nothing Then
+                reader.Dispose()
             End If
             If Not mem Is Nothing Then
                 mem.Dispose()
@@ -1071,7 +1071,7 @@ Public Class Feature
         ' Feature reached through a GeometricObject variable is written by GeometricObject's
         ' serializer instead, with root GeometricObject.
         Dim byteEncoding As Encoding = encoding
-        Dim str As StreamReader = Nothing
+        Dim reader As StreamReader = Nothing
         Dim mem As MemoryStream = Nothing
 
         Try
@@ -1088,11 +1088,11 @@ Public Class Feature
 
             ' Save to string
             mem.Seek(0, SeekOrigin.Begin)
-            str = New StreamReader(mem, byteEncoding)
-            Return str.ReadToEnd()
+            reader = New StreamReader(mem, byteEncoding)
+            Return reader.ReadToEnd()
         Finally
-            If Not str Is Nothing Then
-                str.Dispose()
+            If Not reader Is Nothing Then
+                reader.Dispose()
             End If
             If Not mem Is Nothing Then
                 mem.Dispose()

@@ -105,30 +105,30 @@ Public Class Datum
     ''' </summary>
     Public Overridable Shadows Function Serialize(ByVal encoding As System.Text.Encoding) As String
 
-        Dim objectInstance As System.IO.StreamReader = Nothing
-        Dim xmlDoc As System.IO.MemoryStream = Nothing
+        Dim streamReader As System.IO.StreamReader = Nothing
+        Dim memoryStream As System.IO.MemoryStream = Nothing
 
         Try
-            xmlDoc = New System.IO.MemoryStream
+            memoryStream = New System.IO.MemoryStream
             Dim settings As New System.Xml.XmlWriterSettings()
             settings.Encoding = encoding
-            Dim writer As System.Xml.XmlWriter = System.Xml.XmlWriter.Create(xmlDoc, settings)
+            Dim writer As System.Xml.XmlWriter = System.Xml.XmlWriter.Create(memoryStream, settings)
             Serializer.Serialize(writer, Me)
             ' The serializer leaves the stream at its end. Without rewinding, ReadToEnd would
             ' return an empty string.
-            xmlDoc.Seek(0, System.IO.SeekOrigin.Begin)
+            memoryStream.Seek(0, System.IO.SeekOrigin.Begin)
 
             ' The bytes are decoded with the encoding argument unless a byte-order mark names
             ' another encoding.
-            objectInstance = New System.IO.StreamReader(xmlDoc, encoding)
-            Return objectInstance.ReadToEnd
+            streamReader = New System.IO.StreamReader(memoryStream, encoding)
+            Return streamReader.ReadToEnd
         Finally
             'clean up
-            If Not (objectInstance Is Nothing) Then
-                objectInstance.Dispose()
+            If Not (streamReader Is Nothing) Then
+                streamReader.Dispose()
             End If
-            If Not (xmlDoc Is Nothing) Then
-                xmlDoc.Dispose()
+            If Not (memoryStream Is Nothing) Then
+                memoryStream.Dispose()
             End If
         End Try
     End Function
@@ -173,15 +173,15 @@ Public Class Datum
     ''' throw InvalidOperationException.
     ''' </summary>
     Public Shared Function Deserialize(ByVal xml As String) As Datum
-        Dim objectInstance As System.IO.StringReader = Nothing
+        Dim stringReader As System.IO.StringReader = Nothing
 
         Try
-            objectInstance = New System.IO.StringReader(xml)
-            Return CType(Serializer.Deserialize(System.Xml.XmlReader.Create(objectInstance)), Datum)
+            stringReader = New System.IO.StringReader(xml)
+            Return CType(Serializer.Deserialize(System.Xml.XmlReader.Create(stringReader)), Datum)
         Finally
             'clean up
-            If Not (objectInstance Is Nothing) Then
-                objectInstance.Dispose()
+            If Not (stringReader Is Nothing) Then
+                stringReader.Dispose()
             End If
         End Try
     End Function
@@ -421,26 +421,26 @@ Public Class Vector3D
     ''' </summary>
     Public Overridable Function Serialize(ByVal encoding As System.Text.Encoding) As String
 
-        Dim objectInstance As System.IO.StreamReader = Nothing
-        Dim xmlDoc As System.IO.MemoryStream = Nothing
+        Dim streamReader As System.IO.StreamReader = Nothing
+        Dim memoryStream As System.IO.MemoryStream = Nothing
 
         Try
-            xmlDoc = New System.IO.MemoryStream
+            memoryStream = New System.IO.MemoryStream
             Dim settings As New System.Xml.XmlWriterSettings()
             settings.Encoding = encoding
-            Dim writer As System.Xml.XmlWriter = System.Xml.XmlWriter.Create(xmlDoc, settings)
+            Dim writer As System.Xml.XmlWriter = System.Xml.XmlWriter.Create(memoryStream, settings)
             Serializer.Serialize(writer, Me)
-            xmlDoc.Seek(0, System.IO.SeekOrigin.Begin)
+            memoryStream.Seek(0, System.IO.SeekOrigin.Begin)
 
-            objectInstance = New System.IO.StreamReader(xmlDoc, encoding)
-            Return objectInstance.ReadToEnd
+            streamReader = New System.IO.StreamReader(memoryStream, encoding)
+            Return streamReader.ReadToEnd
         Finally
             'clean up
-            If Not (objectInstance Is Nothing) Then
-                objectInstance.Dispose()
+            If Not (streamReader Is Nothing) Then
+                streamReader.Dispose()
             End If
-            If Not (xmlDoc Is Nothing) Then
-                xmlDoc.Dispose()
+            If Not (memoryStream Is Nothing) Then
+                memoryStream.Dispose()
             End If
         End Try
     End Function
@@ -473,15 +473,15 @@ Public Class Vector3D
     ''' namespace. Coordinates missing from the XML stay 0 with their Specified flags False.
     ''' </summary>
     Public Shared Function Deserialize(ByVal xml As String) As Vector3D
-        Dim objectInstance As System.IO.StringReader = Nothing
+        Dim stringReader As System.IO.StringReader = Nothing
 
         Try
-            objectInstance = New System.IO.StringReader(xml)
-            Return CType(Serializer.Deserialize(System.Xml.XmlReader.Create(objectInstance)), Vector3D)
+            stringReader = New System.IO.StringReader(xml)
+            Return CType(Serializer.Deserialize(System.Xml.XmlReader.Create(stringReader)), Vector3D)
         Finally
             'clean up
-            If Not (objectInstance Is Nothing) Then
-                objectInstance.Dispose()
+            If Not (stringReader Is Nothing) Then
+                stringReader.Dispose()
             End If
         End Try
     End Function
@@ -638,26 +638,26 @@ Public Class DatumTarget
     ''' </summary>
     Public Overridable Shadows Function Serialize(ByVal encoding As System.Text.Encoding) As String
 
-        Dim objectInstance As System.IO.StreamReader = Nothing
-        Dim xmlDoc As System.IO.MemoryStream = Nothing
+        Dim streamReader As System.IO.StreamReader = Nothing
+        Dim memoryStream As System.IO.MemoryStream = Nothing
 
         Try
-            xmlDoc = New System.IO.MemoryStream
+            memoryStream = New System.IO.MemoryStream
             Dim settings As New System.Xml.XmlWriterSettings()
             settings.Encoding = encoding
-            Dim writer As System.Xml.XmlWriter = System.Xml.XmlWriter.Create(xmlDoc, settings)
+            Dim writer As System.Xml.XmlWriter = System.Xml.XmlWriter.Create(memoryStream, settings)
             Serializer.Serialize(writer, Me)
-            xmlDoc.Seek(0, System.IO.SeekOrigin.Begin)
+            memoryStream.Seek(0, System.IO.SeekOrigin.Begin)
 
-            objectInstance = New System.IO.StreamReader(xmlDoc, encoding)
-            Return objectInstance.ReadToEnd
+            streamReader = New System.IO.StreamReader(memoryStream, encoding)
+            Return streamReader.ReadToEnd
         Finally
             'clean up
-            If Not (objectInstance Is Nothing) Then
-                objectInstance.Dispose()
+            If Not (streamReader Is Nothing) Then
+                streamReader.Dispose()
             End If
-            If Not (xmlDoc Is Nothing) Then
-                xmlDoc.Dispose()
+            If Not (memoryStream Is Nothing) Then
+                memoryStream.Dispose()
             End If
         End Try
     End Function
@@ -690,15 +690,15 @@ Public Class DatumTarget
     ''' namespace.
     ''' </summary>
     Public Shared Function Deserialize(ByVal xml As String) As DatumTarget
-        Dim objectInstance As System.IO.StringReader = Nothing
+        Dim stringReader As System.IO.StringReader = Nothing
 
         Try
-            objectInstance = New System.IO.StringReader(xml)
-            Return CType(Serializer.Deserialize(System.Xml.XmlReader.Create(objectInstance)), DatumTarget)
+            stringReader = New System.IO.StringReader(xml)
+            Return CType(Serializer.Deserialize(System.Xml.XmlReader.Create(stringReader)), DatumTarget)
         Finally
             'clean up
-            If Not (objectInstance Is Nothing) Then
-                objectInstance.Dispose()
+            If Not (stringReader Is Nothing) Then
+                stringReader.Dispose()
             End If
         End Try
     End Function
@@ -1016,26 +1016,26 @@ Public Class InspectionPlan
     ''' </summary>
     Public Overridable Shadows Function Serialize(ByVal encoding As System.Text.Encoding) As String
 
-        Dim objectInstance As System.IO.StreamReader = Nothing
-        Dim xmlDoc As System.IO.MemoryStream = Nothing
+        Dim streamReader As System.IO.StreamReader = Nothing
+        Dim memoryStream As System.IO.MemoryStream = Nothing
 
         Try
-            xmlDoc = New System.IO.MemoryStream
+            memoryStream = New System.IO.MemoryStream
             Dim settings As New System.Xml.XmlWriterSettings()
             settings.Encoding = encoding
-            Dim writer As System.Xml.XmlWriter = System.Xml.XmlWriter.Create(xmlDoc, settings)
+            Dim writer As System.Xml.XmlWriter = System.Xml.XmlWriter.Create(memoryStream, settings)
             Serializer.Serialize(writer, Me)
-            xmlDoc.Seek(0, System.IO.SeekOrigin.Begin)
+            memoryStream.Seek(0, System.IO.SeekOrigin.Begin)
 
-            objectInstance = New System.IO.StreamReader(xmlDoc, encoding)
-            Return objectInstance.ReadToEnd
+            streamReader = New System.IO.StreamReader(memoryStream, encoding)
+            Return streamReader.ReadToEnd
         Finally
             'clean up
-            If Not (objectInstance Is Nothing) Then
-                objectInstance.Dispose()
+            If Not (streamReader Is Nothing) Then
+                streamReader.Dispose()
             End If
-            If Not (xmlDoc Is Nothing) Then
-                xmlDoc.Dispose()
+            If Not (memoryStream Is Nothing) Then
+                memoryStream.Dispose()
             End If
         End Try
     End Function
@@ -1068,15 +1068,15 @@ Public Class InspectionPlan
     ''' namespace.
     ''' </summary>
     Public Shared Function Deserialize(ByVal xml As String) As InspectionPlan
-        Dim objectInstance As System.IO.StringReader = Nothing
+        Dim stringReader As System.IO.StringReader = Nothing
 
         Try
-            objectInstance = New System.IO.StringReader(xml)
-            Return CType(Serializer.Deserialize(System.Xml.XmlReader.Create(objectInstance)), InspectionPlan)
+            stringReader = New System.IO.StringReader(xml)
+            Return CType(Serializer.Deserialize(System.Xml.XmlReader.Create(stringReader)), InspectionPlan)
         Finally
             'clean up
-            If Not (objectInstance Is Nothing) Then
-                objectInstance.Dispose()
+            If Not (stringReader Is Nothing) Then
+                stringReader.Dispose()
             End If
         End Try
     End Function

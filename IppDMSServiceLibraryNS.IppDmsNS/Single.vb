@@ -171,31 +171,31 @@ Private Shared sSerializer As XmlSerializer
 ''' </summary>
 ''' <returns>string XML value</returns>
 Public Overridable Overloads Function Serialize(encoding As System.Text.Encoding) As String
-    Dim srMsg As StreamReader = Nothing
-    Dim msg = New MemoryStream()
+    Dim sr As StreamReader = Nothing
+    Dim ms = New MemoryStream()
     Try
         'xml writer settings
         Dim settings As XmlWriterSettings = New XmlWriterSettings()
         settings.Encoding = encoding
-        ' The writer puts bytes in the given encoding into msg. It adds a declaration naming
+        ' The writer puts bytes in the given encoding into ms. It adds a declaration naming
         ' that encoding and, for UTF-8, a byte-order mark.
-        Dim xwr As XmlWriter = XmlWriter.Create(msg, settings)
+        Dim xwr As XmlWriter = XmlWriter.Create(ms, settings)
         Serializer.Serialize(xwr, Me)
         ' Serializing leaves the position at the end, so it is moved back before reading.
-        msg.Seek(0, SeekOrigin.[Begin])
+        ms.Seek(0, SeekOrigin.[Begin])
         ' The reader decodes with the given encoding unless a byte-order mark names another
         ' Unicode encoding. It drops the mark, so the returned string starts at the declaration.
-        srMsg = New StreamReader(msg, encoding)
-        Return srMsg.ReadToEnd()
+        sr = New StreamReader(ms, encoding)
+        Return sr.ReadToEnd()
     Finally
 
-        If srMsg IsNot Nothing Then
-            ' Disposing srMsg also closes msg. Disposing msg again has no further effect, and
-            ' it still covers the case where srMsg was never created.
-            srMsg.Dispose()
+        If sr IsNot Nothing Then
+            ' Disposing sr also closes ms. Disposing ms again has no further effect, and
+            ' it still covers the case where sr was never created.
+            sr.Dispose()
         End If
-        If msg IsNot Nothing Then
-            msg.Dispose()
+        If ms IsNot Nothing Then
+            ms.Dispose()
         End If
     End Try
 End Function
@@ -479,24 +479,24 @@ Public Overridable Overloads Function Serialize(encoding As System.Text.Encoding
     ' version instead of replacing it. A call through an IPE_Geometric reference runs the base
     ' version, which writes an IPE_Geometric root with xsi:type instead of an
     ' IPE_RoundedEdgeJoint root.
-    Dim srMsg As StreamReader = Nothing
-    Dim msg = New MemoryStream()
+    Dim sr As StreamReader = Nothing
+    Dim ms = New MemoryStream()
     Try
         'xml writer settings
         Dim settings As XmlWriterSettings = New XmlWriterSettings()
         settings.Encoding = encoding
-        Dim xwr As XmlWriter = XmlWriter.Create(msg, settings)
+        Dim xwr As XmlWriter = XmlWriter.Create(ms, settings)
         Serializer.Serialize(xwr, Me)
-        msg.Seek(0, SeekOrigin.[Begin])
-        srMsg = New StreamReader(msg, encoding)
-        Return srMsg.ReadToEnd()
+        ms.Seek(0, SeekOrigin.[Begin])
+        sr = New StreamReader(ms, encoding)
+        Return sr.ReadToEnd()
     Finally
 
-        If srMsg IsNot Nothing Then
-            srMsg.Dispose()
+        If sr IsNot Nothing Then
+            sr.Dispose()
         End If
-        If msg IsNot Nothing Then
-            msg.Dispose()
+        If ms IsNot Nothing Then
+            ms.Dispose()
         End If
     End Try
 End Function
@@ -734,27 +734,27 @@ Private Shared sSerializer As XmlSerializer
 ''' </summary>
 ''' <returns>string XML value</returns>
 Public Overridable Overloads Function Serialize(encoding As System.Text.Encoding) As String
-    Dim srMsg As StreamReader = Nothing
-    Dim msg = New MemoryStream()
+    Dim sr As StreamReader = Nothing
+    Dim ms = New MemoryStream()
     Try
         'xml writer settings
         Dim settings As XmlWriterSettings = New XmlWriterSettings()
         settings.Encoding = encoding
-        Dim xwr As XmlWriter = XmlWriter.Create(msg, settings)
+        Dim xwr As XmlWriter = XmlWriter.Create(ms, settings)
         ' Me is always a concrete subtype here, so the root is written as IPE_Prismatic with
         ' an xsi:type naming that subtype. A subtype missing from the XmlInclude list throws
         ' InvalidOperationException.
         Serializer.Serialize(xwr, Me)
-        msg.Seek(0, SeekOrigin.[Begin])
-        srMsg = New StreamReader(msg, encoding)
-        Return srMsg.ReadToEnd()
+        ms.Seek(0, SeekOrigin.[Begin])
+        sr = New StreamReader(ms, encoding)
+        Return sr.ReadToEnd()
     Finally
 
-        If srMsg IsNot Nothing Then
-            srMsg.Dispose()
+        If sr IsNot Nothing Then
+            sr.Dispose()
         End If
-        If msg IsNot Nothing Then
-            msg.Dispose()
+        If ms IsNot Nothing Then
+            ms.Dispose()
         End If
     End Try
 End Function
@@ -957,26 +957,26 @@ Private Shared sSerializer As XmlSerializer
 ''' </summary>
 ''' <returns>string XML value</returns>
 Public Overridable Overloads Function Serialize(encoding As System.Text.Encoding) As String
-    Dim srMsg As StreamReader = Nothing
-    Dim msg = New MemoryStream()
+    Dim sr As StreamReader = Nothing
+    Dim ms = New MemoryStream()
     Try
         'xml writer settings
         Dim settings As XmlWriterSettings = New XmlWriterSettings()
         settings.Encoding = encoding
-        Dim xwr As XmlWriter = XmlWriter.Create(msg, settings)
+        Dim xwr As XmlWriter = XmlWriter.Create(ms, settings)
         ' Called through an IPE_Prismatic or IPE_Geometric reference, the hidden base versions
         ' run instead, and the root element takes that base name.
         Serializer.Serialize(xwr, Me)
-        msg.Seek(0, SeekOrigin.[Begin])
-        srMsg = New StreamReader(msg, encoding)
-        Return srMsg.ReadToEnd()
+        ms.Seek(0, SeekOrigin.[Begin])
+        sr = New StreamReader(ms, encoding)
+        Return sr.ReadToEnd()
     Finally
 
-        If srMsg IsNot Nothing Then
-            srMsg.Dispose()
+        If sr IsNot Nothing Then
+            sr.Dispose()
         End If
-        If msg IsNot Nothing Then
-            msg.Dispose()
+        If ms IsNot Nothing Then
+            ms.Dispose()
         End If
     End Try
 End Function

@@ -66,7 +66,7 @@ Public Class IPE_RectangularHole
     ''' declared type of the reference, not on the runtime type of the object.
     ''' </summary>
     Public Overridable Shadows Function Serialize(ByVal encoding As Encoding) As String
-        Dim stringReader As System.IO.StreamReader = Nothing
+        Dim streamReader As System.IO.StreamReader = Nothing
         Dim memoryStream As System.IO.MemoryStream = Nothing
         Try
             memoryStream = New System.IO.MemoryStream
@@ -83,13 +83,13 @@ Public Class IPE_RectangularHole
             ' The reader uses the given encoding unless it detects a byte order mark. For
             ' example, Encoding.Unicode writes a UTF-16 mark that the reader detects, and a
             ' UTF-8 mark is removed rather than returned as text.
-            stringReader = New System.IO.StreamReader(memoryStream, encoding)
-            Return stringReader.ReadToEnd
+            streamReader = New System.IO.StreamReader(memoryStream, encoding)
+            Return streamReader.ReadToEnd
         Finally
             ' Disposing the reader also closes the memory stream; the second Dispose below
             ' then does nothing.
-            If (Not (stringReader) Is Nothing) Then
-                stringReader.Dispose
+            If (Not (streamReader) Is Nothing) Then
+                streamReader.Dispose
             End If
             If (Not (memoryStream) Is Nothing) Then
                 memoryStream.Dispose
@@ -307,7 +307,7 @@ Public Class IPE_RoundedRectangularHole
     ''' CornerRadius is included.
     ''' </summary>
     Public Overridable Shadows Function Serialize(ByVal encoding As Encoding) As String
-        Dim stringReader As System.IO.StreamReader = Nothing
+        Dim streamReader As System.IO.StreamReader = Nothing
         Dim memoryStream As System.IO.MemoryStream = Nothing
         Try
             memoryStream = New System.IO.MemoryStream
@@ -316,11 +316,11 @@ Public Class IPE_RoundedRectangularHole
             Dim xmlWriter As XmlWriter = XmlWriter.Create(memoryStream, xmlWriterSettings)
             Serializer.Serialize(xmlWriter, Me)
             memoryStream.Seek(0, System.IO.SeekOrigin.Begin)
-            stringReader = New System.IO.StreamReader(memoryStream, encoding)
-            Return stringReader.ReadToEnd
+            streamReader = New System.IO.StreamReader(memoryStream, encoding)
+            Return streamReader.ReadToEnd
         Finally
-            If (Not (stringReader) Is Nothing) Then
-                stringReader.Dispose
+            If (Not (streamReader) Is Nothing) Then
+                streamReader.Dispose
             End If
             If (Not (memoryStream) Is Nothing) Then
                 memoryStream.Dispose
@@ -511,7 +511,7 @@ Public Class IPE_OblongHole
     ''' handling work as described for the other Serialize methods.
     ''' </summary>
     Public Overridable Shadows Function Serialize(ByVal encoding As Encoding) As String
-        Dim stringReader As System.IO.StreamReader = Nothing
+        Dim streamReader As System.IO.StreamReader = Nothing
         Dim memoryStream As System.IO.MemoryStream = Nothing
         Try
             memoryStream = New System.IO.MemoryStream
@@ -520,11 +520,11 @@ Public Class IPE_OblongHole
             Dim xmlWriter As XmlWriter = XmlWriter.Create(memoryStream, xmlWriterSettings)
             Serializer.Serialize(xmlWriter, Me)
             memoryStream.Seek(0, System.IO.SeekOrigin.Begin)
-            stringReader = New System.IO.StreamReader(memoryStream, encoding)
-            Return stringReader.ReadToEnd
+            streamReader = New System.IO.StreamReader(memoryStream, encoding)
+            Return streamReader.ReadToEnd
         Finally
-            If (Not (stringReader) Is Nothing) Then
-                stringReader.Dispose
+            If (Not (streamReader) Is Nothing) Then
+                streamReader.Dispose
             End If
             If (Not (memoryStream) Is Nothing) Then
                 memoryStream.Dispose
@@ -702,7 +702,7 @@ Public MustInherit Class IPE_Freeform
     ''' instantiated.
     ''' </summary>
     Public Overridable Shadows Function Serialize(ByVal encoding As Encoding) As String
-        Dim stringReader As System.IO.StreamReader = Nothing
+        Dim streamReader As System.IO.StreamReader = Nothing
         Dim memoryStream As System.IO.MemoryStream = Nothing
         Try
             memoryStream = New System.IO.MemoryStream
@@ -711,11 +711,11 @@ Public MustInherit Class IPE_Freeform
             Dim xmlWriter As XmlWriter = XmlWriter.Create(memoryStream, xmlWriterSettings)
             Serializer.Serialize(xmlWriter, Me)
             memoryStream.Seek(0, System.IO.SeekOrigin.Begin)
-            stringReader = New System.IO.StreamReader(memoryStream, encoding)
-            Return stringReader.ReadToEnd
+            streamReader = New System.IO.StreamReader(memoryStream, encoding)
+            Return streamReader.ReadToEnd
         Finally
-            If (Not (stringReader) Is Nothing) Then
-                stringReader.Dispose
+            If (Not (streamReader) Is Nothing) Then
+                streamReader.Dispose
             End If
             If (Not (memoryStream) Is Nothing) Then
                 memoryStream.Dispose
@@ -876,7 +876,7 @@ Public Class IPE_Face
     ''' reference instead runs the base version and produces the base root form.
     ''' </summary>
     Public Overridable Shadows Function Serialize(ByVal encoding As Encoding) As String
-        Dim stringReader As System.IO.StreamReader = Nothing
+        Dim streamReader As System.IO.StreamReader = Nothing
         Dim memoryStream As System.IO.MemoryStream = Nothing
         Try
             memoryStream = New System.IO.MemoryStream
@@ -885,11 +885,11 @@ Public Class IPE_Face
             Dim xmlWriter As XmlWriter = XmlWriter.Create(memoryStream, xmlWriterSettings)
             Serializer.Serialize(xmlWriter, Me)
             memoryStream.Seek(0, System.IO.SeekOrigin.Begin)
-            stringReader = New System.IO.StreamReader(memoryStream, encoding)
-            Return stringReader.ReadToEnd
+            streamReader = New System.IO.StreamReader(memoryStream, encoding)
+            Return streamReader.ReadToEnd
         Finally
-            If (Not (stringReader) Is Nothing) Then
-                stringReader.Dispose
+            If (Not (streamReader) Is Nothing) Then
+                streamReader.Dispose
             End If
             If (Not (memoryStream) Is Nothing) Then
                 memoryStream.Dispose

@@ -65,31 +65,31 @@ Public Class DisplayID
     Public Overridable Function Serialize(encoding As Encoding) As String  
         Dim str As String  
         Dim sread As StreamReader = Nothing  
-        Dim sw As MemoryStream = Nothing  
+        Dim ms As MemoryStream = Nothing  
         Try  
-            sw = New MemoryStream()  
+            ms = New MemoryStream()  
             Dim xmlSettings As XmlWriterSettings = New XmlWriterSettings()  
             xmlSettings.Encoding = encoding  
             ' The encoding set above is written into the XML declaration and used for the bytes
             ' placed in the MemoryStream.
-            Dim xmlWriter As XmlWriter = XmlWriter.Create(sw, xmlSettings)  
+            Dim xmlWriter As XmlWriter = XmlWriter.Create(ms, xmlSettings)  
             Serializer.Serialize(xmlWriter, Me)  
             ' Rewinds to the first byte written. The writer leaves the position at the end, and
             ' reading from there would return an empty string.
-            sw.Seek(0, SeekOrigin.Begin)  
+            ms.Seek(0, SeekOrigin.Begin)  
             ' This reader decodes with the given encoding unless a byte order mark says otherwise.
             ' The encoding argument therefore governs the declaration, the bytes, and how they are
             ' read back into the string.
-            sread = New StreamReader(sw, encoding)  
+            sread = New StreamReader(ms, encoding)  
             str = sread.ReadToEnd()  
         Finally  
-            ' Disposing the reader also closes the MemoryStream, so the Dispose of sw below acts
+            ' Disposing the reader also closes the MemoryStream, so the Dispose of ms below acts
             ' on a stream that is already closed, which is allowed.
             If Not sread Is Nothing Then  
                 sread.Dispose()  
             End If  
-            If Not sw Is Nothing Then  
-                sw.Dispose()  
+            If Not ms Is Nothing Then  
+                ms.Dispose()  
             End If  
         End Try  
         Return str  
@@ -329,22 +329,22 @@ Public Class ProductStructureContext
     Public Overridable Shadows Function Serialize(encoding As Encoding) As String  
         Dim str As String  
         Dim sread As StreamReader = Nothing  
-        Dim sw As MemoryStream = Nothing  
+        Dim ms As MemoryStream = Nothing  
         Try  
-            sw = New MemoryStream()  
+            ms = New MemoryStream()  
             Dim xmlSettings As XmlWriterSettings = New XmlWriterSettings()  
             xmlSettings.Encoding = encoding  
-            Dim xmlWriter As XmlWriter = XmlWriter.Create(sw, xmlSettings)  
+            Dim xmlWriter As XmlWriter = XmlWriter.Create(ms, xmlSettings)  
             Serializer.Serialize(xmlWriter, Me)  
-            sw.Seek(0, SeekOrigin.Begin)  
-            sread = New StreamReader(sw, encoding)  
+            ms.Seek(0, SeekOrigin.Begin)  
+            sread = New StreamReader(ms, encoding)  
             str = sread.ReadToEnd()  
         Finally  
             If Not sread Is Nothing Then  
                 sread.Dispose()  
             End If  
-            If Not sw Is Nothing Then  
-                sw.Dispose()  
+            If Not ms Is Nothing Then  
+                ms.Dispose()  
             End If  
         End Try  
         Return str  
@@ -588,22 +588,22 @@ Public Class InspectionTask
     Public Overridable Shadows Function Serialize(encoding As Encoding) As String  
         Dim str As String  
         Dim sread As StreamReader = Nothing  
-        Dim sw As MemoryStream = Nothing  
+        Dim ms As MemoryStream = Nothing  
         Try  
-            sw = New MemoryStream()  
+            ms = New MemoryStream()  
             Dim xmlSettings As XmlWriterSettings = New XmlWriterSettings()  
             xmlSettings.Encoding = encoding  
-            Dim xmlWriter As XmlWriter = XmlWriter.Create(sw, xmlSettings)  
+            Dim xmlWriter As XmlWriter = XmlWriter.Create(ms, xmlSettings)  
             Serializer.Serialize(xmlWriter, Me)  
-            sw.Seek(0, SeekOrigin.Begin)  
-            sread = New StreamReader(sw, encoding)  
+            ms.Seek(0, SeekOrigin.Begin)  
+            sread = New StreamReader(ms, encoding)  
             str = sread.ReadToEnd()  
         Finally  
             If Not sread Is Nothing Then  
                 sread.Dispose()  
             End If  
-            If Not sw Is Nothing Then  
-                sw.Dispose()  
+            If Not ms Is Nothing Then  
+                ms.Dispose()  
             End If  
         End Try  
         Return str  
@@ -804,22 +804,22 @@ Public Class Comment
     Public Overridable Shadows Function Serialize(encoding As Encoding) As String  
         Dim str As String  
         Dim sread As StreamReader = Nothing  
-        Dim sw As MemoryStream = Nothing  
+        Dim ms As MemoryStream = Nothing  
         Try  
-            sw = New MemoryStream()  
+            ms = New MemoryStream()  
             Dim xmlSettings As XmlWriterSettings = New XmlWriterSettings()  
             xmlSettings.Encoding = encoding  
-            Dim xmlWriter As XmlWriter = XmlWriter.Create(sw, xmlSettings)  
+            Dim xmlWriter As XmlWriter = XmlWriter.Create(ms, xmlSettings)  
             Serializer.Serialize(xmlWriter, Me)  
-            sw.Seek(0, SeekOrigin.Begin)  
-            sread = New StreamReader(sw, encoding)  
+            ms.Seek(0, SeekOrigin.Begin)  
+            sread = New StreamReader(ms, encoding)  
             str = sread.ReadToEnd()  
         Finally  
             If Not sread Is Nothing Then  
                 sread.Dispose()  
             End If  
-            If Not sw Is Nothing Then  
-                sw.Dispose()  
+            If Not ms Is Nothing Then  
+                ms.Dispose()  
             End If  
         End Try  
         Return str  

@@ -52,7 +52,7 @@ Namespace Global.IppDMSServiceLibraryNS
             '''<summary>Serializes current Alignment_Bestfit object into an XML document</summary>
             '''<returns>string XML value</returns>
             Public Overloads Overridable Function Serialize(ByVal encoding As System.Text.Encoding) As String
-                Dim stringReader As System.IO.StreamReader = Nothing
+                Dim streamReader As System.IO.StreamReader = Nothing
                 Dim memoryStream As System.IO.MemoryStream = Nothing
                 Try
                     memoryStream = New System.IO.MemoryStream
@@ -68,13 +68,13 @@ Namespace Global.IppDMSServiceLibraryNS
                     ' A new StreamReader looks for a byte-order mark and otherwise decodes with
                     ' the chosen encoding. It turns the bytes written in that encoding back into a
                     ' .NET string.
-                    stringReader = New System.IO.StreamReader(memoryStream, encoding)
-                    Return stringReader.ReadToEnd
+                    streamReader = New System.IO.StreamReader(memoryStream, encoding)
+                    Return streamReader.ReadToEnd
                 Finally
                     ' Disposing the reader also closes the memory stream beneath it, which makes
                     ' the second Dispose do nothing further.
-                    If (Not (stringReader) Is Nothing) Then
-                        stringReader.Dispose
+                    If (Not (streamReader) Is Nothing) Then
+                        streamReader.Dispose
                     End If
                     If (Not (memoryStream) Is Nothing) Then
                         memoryStream.Dispose
@@ -311,7 +311,7 @@ Namespace Global.IppDMSServiceLibraryNS
             '''<summary>Serializes current AllPScontexts object into an XML document</summary>
             '''<returns>string XML value</returns>
             Public Overridable Function Serialize(ByVal encoding As System.Text.Encoding) As String
-                Dim stringReader As System.IO.StreamReader = Nothing
+                Dim streamReader As System.IO.StreamReader = Nothing
                 Dim memoryStream As System.IO.MemoryStream = Nothing
                 Try
                     memoryStream = New System.IO.MemoryStream
@@ -321,11 +321,11 @@ Namespace Global.IppDMSServiceLibraryNS
                     Serializer.Serialize(xmlWriter, Me)
                     ' The stream must be rewound, or ReadToEnd would return an empty string.
                     memoryStream.Seek(0, System.IO.SeekOrigin.Begin)
-                    stringReader = New System.IO.StreamReader(memoryStream, encoding)
-                    Return stringReader.ReadToEnd
+                    streamReader = New System.IO.StreamReader(memoryStream, encoding)
+                    Return streamReader.ReadToEnd
                 Finally
-                    If (Not (stringReader) Is Nothing) Then
-                        stringReader.Dispose
+                    If (Not (streamReader) Is Nothing) Then
+                        streamReader.Dispose
                     End If
                     If (Not (memoryStream) Is Nothing) Then
                         memoryStream.Dispose
@@ -512,7 +512,7 @@ Namespace Global.IppDMSServiceLibraryNS
             '''<summary>Serializes current AnalysisTemplateList object into an XML document</summary>
             '''<returns>string XML value</returns>
             Public Overridable Function Serialize(ByVal encoding As System.Text.Encoding) As String
-                Dim stringReader As System.IO.StreamReader = Nothing
+                Dim streamReader As System.IO.StreamReader = Nothing
                 Dim memoryStream As System.IO.MemoryStream = Nothing
                 Try
                     memoryStream = New System.IO.MemoryStream
@@ -523,11 +523,11 @@ Namespace Global.IppDMSServiceLibraryNS
                     ' Rewinding is required, because writing leaves the position at the end of the
                     ' stream.
                     memoryStream.Seek(0, System.IO.SeekOrigin.Begin)
-                    stringReader = New System.IO.StreamReader(memoryStream, encoding)
-                    Return stringReader.ReadToEnd
+                    streamReader = New System.IO.StreamReader(memoryStream, encoding)
+                    Return streamReader.ReadToEnd
                 Finally
-                    If (Not (stringReader) Is Nothing) Then
-                        stringReader.Dispose
+                    If (Not (streamReader) Is Nothing) Then
+                        streamReader.Dispose
                     End If
                     If (Not (memoryStream) Is Nothing) Then
                         memoryStream.Dispose
@@ -714,7 +714,7 @@ Namespace Global.IppDMSServiceLibraryNS
             '''<summary>Serializes current InspectionList object into an XML document</summary>
             '''<returns>string XML value</returns>
             Public Overridable Function Serialize(ByVal encoding As System.Text.Encoding) As String
-                Dim stringReader As System.IO.StreamReader = Nothing
+                Dim streamReader As System.IO.StreamReader = Nothing
                 Dim memoryStream As System.IO.MemoryStream = Nothing
                 Try
                     memoryStream = New System.IO.MemoryStream
@@ -724,11 +724,11 @@ Namespace Global.IppDMSServiceLibraryNS
                     Serializer.Serialize(xmlWriter, Me)
                     ' The stream must be rewound before reading, or the result would be empty.
                     memoryStream.Seek(0, System.IO.SeekOrigin.Begin)
-                    stringReader = New System.IO.StreamReader(memoryStream, encoding)
-                    Return stringReader.ReadToEnd
+                    streamReader = New System.IO.StreamReader(memoryStream, encoding)
+                    Return streamReader.ReadToEnd
                 Finally
-                    If (Not (stringReader) Is Nothing) Then
-                        stringReader.Dispose
+                    If (Not (streamReader) Is Nothing) Then
+                        streamReader.Dispose
                     End If
                     If (Not (memoryStream) Is Nothing) Then
                         memoryStream.Dispose
@@ -917,7 +917,7 @@ Namespace Global.IppDMSServiceLibraryNS
             '''<summary>Serializes current InspectionPlanList object into an XML document</summary>
             '''<returns>string XML value</returns>
             Public Overridable Function Serialize(ByVal encoding As System.Text.Encoding) As String
-                Dim stringReader As System.IO.StreamReader = Nothing
+                Dim streamReader As System.IO.StreamReader = Nothing
                 Dim memoryStream As System.IO.MemoryStream = Nothing
                 Try
                     memoryStream = New System.IO.MemoryStream
@@ -928,11 +928,11 @@ Namespace Global.IppDMSServiceLibraryNS
                     ' Rewinding is required before reading back, or ReadToEnd would return an
                     ' empty string.
                     memoryStream.Seek(0, System.IO.SeekOrigin.Begin)
-                    stringReader = New System.IO.StreamReader(memoryStream, encoding)
-                    Return stringReader.ReadToEnd
+                    streamReader = New System.IO.StreamReader(memoryStream, encoding)
+                    Return streamReader.ReadToEnd
                 Finally
-                    If (Not (stringReader) Is Nothing) Then
-                        stringReader.Dispose
+                    If (Not (streamReader) Is Nothing) Then
+                        streamReader.Dispose
                     End If
                     If (Not (memoryStream) Is Nothing) Then
                         memoryStream.Dispose
