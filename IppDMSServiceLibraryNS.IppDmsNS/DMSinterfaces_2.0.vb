@@ -177,7 +177,6 @@ Public Class TransformationMatrix
         ' The encoding only decides the bytes the writer produces and the encoding named in
         ' the XML declaration; the result is always a .NET string. Example:
         ' Serialize(Encoding.Unicode) returns text whose declaration says utf-16.
-        Dim byteEncoding As Encoding = encoding
         Dim reader As StreamReader = Nothing
         Dim mem As MemoryStream = Nothing
 
@@ -187,7 +186,7 @@ Public Class TransformationMatrix
 
             ' XML writer settings
             Dim xws As New XmlWriterSettings()
-            xws.Encoding = byteEncoding
+            xws.Encoding = encoding
 
             ' Write XML to memory stream
             Dim xw = XmlWriter.Create(mem, xws)
@@ -201,7 +200,7 @@ Public Class TransformationMatrix
             ' The reader decodes with the chosen encoding unless it finds a byte order mark. An
             ' encoding that writes a mark, such as Encoding.Unicode, is detected from it, and the
             ' mark does not appear in the returned string.
-            reader = New StreamReader(mem, byteEncoding)
+            reader = New StreamReader(mem, encoding)
             Return reader.ReadToEnd()
         Finally
             ' Disposing the reader also disposes mem. The second Dispose on mem is harmless
@@ -484,7 +483,6 @@ Public MustInherit Class GeometricObject
     ''' <returns>string XML value</returns>
     Public Overridable Overloads Function Serialize(encoding As Encoding) As String
 
-        Dim byteEncoding As Encoding = encoding
         Dim reader As StreamReader = Nothing
         Dim mem As MemoryStream = Nothing
 
@@ -494,7 +492,7 @@ Public MustInherit Class GeometricObject
 
             ' XML writer settings
             Dim xws As New XmlWriterSettings()
-            xws.Encoding = byteEncoding
+            xws.Encoding = encoding
 
             ' Write XML to memory stream
             Dim xw = XmlWriter.Create(mem, xws)
@@ -505,7 +503,7 @@ Public MustInherit Class GeometricObject
 
             ' Save to string
             mem.Seek(0, SeekOrigin.Begin)
-            reader = New StreamReader(mem, byteEncoding)
+            reader = New StreamReader(mem, encoding)
             Return reader.ReadToEnd()
         Finally
             If Not reader Is Nothing Then
@@ -850,7 +848,6 @@ Public MustInherit Class Part
         ' type of the variable picks the version. A Part held in a GeometricObject variable is
         ' written with root GeometricObject. Held in a Part variable, the root is Part. A file
         ' can only be read back by the LoadFromFile of the class whose root it carries.
-        Dim byteEncoding As Encoding = encoding
         Dim reader As StreamReader = Nothing
         Dim mem As MemoryStream = Nothing
 
@@ -860,7 +857,7 @@ Public MustInherit Class Part
 
             ' XML writer settings
             Dim xws As New XmlWriterSettings()
-            xws.Encoding = byteEncoding
+            xws.Encoding = encoding
 
             ' Write XML to memory stream
             Dim xw = XmlWriter.Create(mem, xws)
@@ -868,7 +865,7 @@ Public MustInherit Class Part
 
             ' Save to string
             mem.Seek(0, SeekOrigin.Begin)
-            reader = New StreamReader(mem, byteEncoding)
+            reader = New StreamReader(mem, encoding)
             Return reader.ReadToEnd()
         Finally
             If Not reader Is Nothing Then
@@ -1070,7 +1067,6 @@ Public Class Feature
         ' Feature and no xsi:type attribute. Its Serialize also hides GeometricObject's. A
         ' Feature reached through a GeometricObject variable is written by GeometricObject's
         ' serializer instead, with root GeometricObject.
-        Dim byteEncoding As Encoding = encoding
         Dim reader As StreamReader = Nothing
         Dim mem As MemoryStream = Nothing
 
@@ -1080,7 +1076,7 @@ Public Class Feature
 
             ' XML writer settings
             Dim xws As New XmlWriterSettings()
-            xws.Encoding = byteEncoding
+            xws.Encoding = encoding
 
             ' Write XML to memory stream
             Dim xw = XmlWriter.Create(mem, xws)
@@ -1088,7 +1084,7 @@ Public Class Feature
 
             ' Save to string
             mem.Seek(0, SeekOrigin.Begin)
-            reader = New StreamReader(mem, byteEncoding)
+            reader = New StreamReader(mem, encoding)
             Return reader.ReadToEnd()
         Finally
             If Not reader Is Nothing Then
