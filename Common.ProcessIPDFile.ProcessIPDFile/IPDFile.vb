@@ -222,27 +222,27 @@ Public Class IPDFile
             ' already open for writing elsewhere also fails. Both end in the warning in the
             ' catch.
             Dim fsr As New IO.FileStream(sIPDefault, IO.FileMode.Open, IO.FileAccess.Read)
-            Dim str As New IO.StreamReader(fsr)
+            Dim reader As New IO.StreamReader(fsr)
 
-            Do Until IsNothing(str.ReadLine)
+            Do Until IsNothing(reader.ReadLine)
                 NumofLines += 1
             Loop
-            str.Close()
+            reader.Close()
             fsr.Close()
 
             ' The counting pass leaves the reader at end of file, so the file is opened again
             ' for parsing.
             fsr = New IO.FileStream(sIPDefault, IO.FileMode.Open, IO.FileAccess.Read)
-            str = New IO.StreamReader(fsr)
+            reader = New IO.StreamReader(fsr)
 
             Dim row As Integer = 0 'Row to process
 
             'Reading line by line until end
-            Do While str.Peek() <> -1
+            Do While reader.Peek() <> -1
 
                 row += 1
 
-                Dim sLine As String = str.ReadLine()
+                Dim sLine As String = reader.ReadLine()
 
                 Console.WriteLine(sLine)         ' Print out the row
 
@@ -747,7 +747,7 @@ Public Class IPDFile
                 End Select
             Loop
             'Closing time
-            str.Close()
+            reader.Close()
             fsr.Close()
 
         Catch ex As Exception
