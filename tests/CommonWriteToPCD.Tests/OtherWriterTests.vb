@@ -5,7 +5,7 @@ Imports Common.WriteToPCD.WriteFeaturesToPP
 Imports PCDLRN
 Imports Xunit
 
-Public Class MendsWriterRestTests
+Public Class OtherWriterTests
 
     ' With no relative-measure features given, the fields name the current alignment itself, not
     ' its escaped text (the writer escapes once on its own).

@@ -5,7 +5,7 @@ Imports PCDLRN
 Imports Xunit
 
 ' Writers of WriteFeaturesToPP on plain plan input.
-Public Class MendsWriteFeaturesTests
+Public Class WriteFeaturesTests
 
     ' A feature of the mobile arm in a program whose only tip command is the master arm's: the walk
     ' back finds no tip for the feature's arm, ends at the first command, and the turned alignment

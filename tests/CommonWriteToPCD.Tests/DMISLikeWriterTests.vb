@@ -7,7 +7,7 @@ Imports PCDLRN
 Imports Xunit
 
 ' Writers of Schreibe_DMISLikeToPP that build constructions and alignments.
-Public Class MendsDMISLikeTests
+Public Class DMISLikeWriterTests
 
     Private Const Flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
 
