@@ -59,56 +59,56 @@ Namespace ViewModel_TreeView
         End Property
         Public ReadOnly Property ID As String
             Get
-                Return (CType(_VWCA, VW_HOLE)).ID
+                Return _VWCA.ID
             End Get
         End Property
         Public ReadOnly Property Feature As ViewModel_VWPoint
             Get
                 ' A new point view model is built on every get, so two reads never return the same
                 ' instance.
-                Return New ViewModel_VWPoint(_PCDCmd, (CType(_VWCA, VW_HOLE)).Feature)
+                Return New ViewModel_VWPoint(_PCDCmd, _VWCA.Feature)
             End Get
         End Property
         Public ReadOnly Property HOLE_Search As Integer
             Get
-                Return (CType(_VWCA, VW_HOLE)).HOLE_Search
+                Return _VWCA.HOLE_Search
             End Get
         End Property
         Public ReadOnly Property SafeDistance As Double
             Get
-                Return (CType(_VWCA, VW_HOLE)).SafeDistance
+                Return _VWCA.SafeDistance
             End Get
         End Property
         Public ReadOnly Property StartAngle As Double
             Get
-                ' StartAngle and the diameters come from VW_CA itself. The other values are read
-                ' through its VW_HOLE view.
+                ' StartAngle and the diameters come from VW_CA itself. The other values are those
+                ' of its base class VW_HOLE.
                 Return _VWCA.StartAngle
             End Get
         End Property
         Public ReadOnly Property ShortDepth As Double
             Get
-                Return (CType(_VWCA, VW_HOLE)).ShortDepth
+                Return _VWCA.ShortDepth
             End Get
         End Property
         Public ReadOnly Property LongDepth As Double
             Get
-                Return (CType(_VWCA, VW_HOLE)).LongDepth
+                Return _VWCA.LongDepth
             End Get
         End Property
         Public ReadOnly Property ShortSpacer As Double
             Get
-                Return (CType(_VWCA, VW_HOLE)).ShortSpacer
+                Return _VWCA.ShortSpacer
             End Get
         End Property
         Public ReadOnly Property LongSpacer As Double
             Get
-                Return (CType(_VWCA, VW_HOLE)).LongSpacer
+                Return _VWCA.LongSpacer
             End Get
         End Property
         Public ReadOnly Property SafeMovePnt As oXYZ
             Get
-                Return (CType(_VWCA, VW_HOLE)).SafeMovePnt
+                Return _VWCA.SafeMovePnt
             End Get
         End Property
 

@@ -50,12 +50,12 @@ Namespace ViewModel_TreeView
 
         Public ReadOnly Property Type As String
             Get
-                Return (CType(_VWDx, VW_HOLE)).ID
+                Return _VWDx.ID
             End Get
         End Property
         Public ReadOnly Property ID As String
             Get
-                Return (CType(_VWDx, VW_HOLE)).ID
+                Return _VWDx.ID
             End Get
         End Property
 
@@ -63,48 +63,48 @@ Namespace ViewModel_TreeView
             Get
                 ' A new point view model is built on every get, so two reads never return the same
                 ' instance.
-                Return New ViewModel_VWPoint(_PCDCmd, (CType(_VWDx, VW_HOLE)).Feature)
+                Return New ViewModel_VWPoint(_PCDCmd, _VWDx.Feature)
             End Get
         End Property
         Public ReadOnly Property HOLE_Search As Integer
             Get
-                Return (CType(_VWDx, VW_HOLE)).HOLE_Search
+                Return _VWDx.HOLE_Search
             End Get
         End Property
         Public ReadOnly Property SafeDistance As Double
             Get
-                Return (CType(_VWDx, VW_HOLE)).SafeDistance
+                Return _VWDx.SafeDistance
             End Get
         End Property
         Public ReadOnly Property ShortDepth As Double
             Get
-                Return (CType(_VWDx, VW_HOLE)).ShortDepth
+                Return _VWDx.ShortDepth
             End Get
         End Property
         Public ReadOnly Property LongDepth As Double
             Get
-                Return (CType(_VWDx, VW_HOLE)).LongDepth
+                Return _VWDx.LongDepth
             End Get
         End Property
         Public ReadOnly Property ShortSpacer As Double
             Get
-                Return (CType(_VWDx, VW_HOLE)).ShortSpacer
+                Return _VWDx.ShortSpacer
             End Get
         End Property
         Public ReadOnly Property LongSpacer As Double
             Get
-                Return (CType(_VWDx, VW_HOLE)).LongSpacer
+                Return _VWDx.LongSpacer
             End Get
         End Property
         Public ReadOnly Property SafeMovePnt As oXYZ
             Get
-                Return (CType(_VWDx, VW_HOLE)).SafeMovePnt
+                Return _VWDx.SafeMovePnt
             End Get
         End Property
 
         ''' <summary>
-        ''' Width and length come from VW_DG itself. The hole values are read through its VW_HOLE
-        ''' view.
+        ''' Width and length come from VW_DG itself. The hole values are those of its base class
+        ''' VW_HOLE.
         ''' </summary>
         Public ReadOnly Property MeasWidth As Double
             Get

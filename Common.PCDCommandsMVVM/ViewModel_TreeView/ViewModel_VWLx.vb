@@ -29,7 +29,7 @@ Namespace ViewModel_TreeView
 
                 '...PCDCMD ist die/das Original VWCR_…
                 '....IVWFeature.Read_FromCommand_…
-                CType(_VWLx, VW_HOLE).Read_FromCommand_VWHoleFeature(PCDCmd, Nothing)
+                _VWLx.Read_FromCommand_VWHoleFeature(PCDCmd, Nothing)
                 ' Assigned only after the read returns. If the read throws, _PCDCmd stays Nothing
                 ' and Feature and LoadChildren cannot reach the command.
                 _PCDCmd = PCDCmd
@@ -44,12 +44,12 @@ Namespace ViewModel_TreeView
 
         Public ReadOnly Property Type As String
             Get
-                Return (CType(_VWLx, VW_HOLE)).ID
+                Return _VWLx.ID
             End Get
         End Property
         Public ReadOnly Property ID As String
             Get
-                Return (CType(_VWLx, VW_HOLE)).ID
+                Return _VWLx.ID
             End Get
         End Property
 
@@ -58,42 +58,42 @@ Namespace ViewModel_TreeView
             Get
                 ' A new point view model is built on every get, so two reads never return the same
                 ' instance.
-                Return New ViewModel_VWPoint(_PCDCmd, (CType(_VWLx, VW_HOLE)).Feature)
+                Return New ViewModel_VWPoint(_PCDCmd, _VWLx.Feature)
             End Get
         End Property
         Public ReadOnly Property HOLE_Search As Integer
             Get
-                Return (CType(_VWLx, VW_HOLE)).HOLE_Search
+                Return _VWLx.HOLE_Search
             End Get
         End Property
         Public ReadOnly Property SafeDistance As Double
             Get
-                Return (CType(_VWLx, VW_HOLE)).SafeDistance
+                Return _VWLx.SafeDistance
             End Get
         End Property
         Public ReadOnly Property ShortDepth As Double
             Get
-                Return (CType(_VWLx, VW_HOLE)).ShortDepth
+                Return _VWLx.ShortDepth
             End Get
         End Property
         Public ReadOnly Property LongDepth As Double
             Get
-                Return (CType(_VWLx, VW_HOLE)).LongDepth
+                Return _VWLx.LongDepth
             End Get
         End Property
         Public ReadOnly Property ShortSpacer As Double
             Get
-                Return (CType(_VWLx, VW_HOLE)).ShortSpacer
+                Return _VWLx.ShortSpacer
             End Get
         End Property
         Public ReadOnly Property LongSpacer As Double
             Get
-                Return (CType(_VWLx, VW_HOLE)).LongSpacer
+                Return _VWLx.LongSpacer
             End Get
         End Property
         Public ReadOnly Property SafeMovePnt As oXYZ
             Get
-                Return (CType(_VWLx, VW_HOLE)).SafeMovePnt
+                Return _VWLx.SafeMovePnt
             End Get
         End Property
 
