@@ -55,16 +55,14 @@ Namespace ViewModel_TreeView
         <Category("Assignment")>
         Public ReadOnly Property RightSideOfExpression As String
             Get
-                Dim aRight As String = _PCDFlowControlCmd.GetRightSideOfExpression
-                Return aRight
+                Return _PCDFlowControlCmd.GetRightSideOfExpression
             End Get
         End Property
 
         <Category("Assignment")>
         Public ReadOnly Property LeftSideOfExpression As String
             Get
-                Dim aLeft As String = _PCDFlowControlCmd.GetLeftSideOfExpression
-                Return aLeft
+                Return _PCDFlowControlCmd.GetLeftSideOfExpression
             End Get
         End Property
 

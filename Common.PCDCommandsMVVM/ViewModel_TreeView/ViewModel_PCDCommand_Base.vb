@@ -110,8 +110,7 @@ Namespace ViewModel_TreeView
             Get
                 ' Type is exposed as text for binding. AssignImage compares the underlying value
                 ' with numeric cases instead of this string.
-                Dim sType As String = wPCDCmd.Type.ToString
-                Return sType
+                Return wPCDCmd.Type.ToString
             End Get
         End Property
 

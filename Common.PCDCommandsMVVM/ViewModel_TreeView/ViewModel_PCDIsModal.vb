@@ -143,8 +143,7 @@ Namespace ViewModel_TreeView
             Get
                 Dim aParent As Command = _PCDModalCmd.Parent
                 Const aFieldID As Short = 460
-                Dim aFindHolePercent As String = aParent.GetText(CType(aFieldID, PCDLRN.ENUM_FIELD_TYPES), 0)
-                Return aFindHolePercent
+                Return aParent.GetText(CType(aFieldID, PCDLRN.ENUM_FIELD_TYPES), 0)
             End Get
         End Property
 

@@ -25,8 +25,7 @@ Namespace ViewModel_TreeView
 
         Public ReadOnly Property XYZ() As Wrapper_PCDPointData
             Get
-                Dim aXYZ As New Wrapper_PCDPointData(_PCDMove.XYZ)
-                Return aXYZ
+                Return New Wrapper_PCDPointData(_PCDMove.XYZ)
             End Get
         End Property
         ''' <summary>
