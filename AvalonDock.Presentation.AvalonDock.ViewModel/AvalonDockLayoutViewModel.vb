@@ -92,9 +92,7 @@ Public Class AvalonDockLayoutViewModel
 
                                                                            If Debugger.IsAttached Then Debugger.Break()
                                                                        Catch ex As Exception
-                                                                           Dim mExMsg As String = ex.Message
-
-                                                                           MessageBox.Show(mExMsg, mName, MessageBoxButton.OK, MessageBoxImage.Warning)
+                                                                           MessageBox.Show(ex.Message, mName, MessageBoxButton.OK, MessageBoxImage.Warning)
 
                                                                        Finally
                                                                            mParent.IsBusy = False
@@ -175,9 +173,7 @@ Public Class AvalonDockLayoutViewModel
                                                                                            dialog = Nothing
 
                                                                                        Catch ex As Exception
-                                                                                           Dim mExMsg As String = ex.Message
-
-                                                                                           MessageBox.Show(mExMsg, mName, MessageBoxButton.OK, MessageBoxImage.Warning)
+                                                                                           MessageBox.Show(ex.Message, mName, MessageBoxButton.OK, MessageBoxImage.Warning)
 
                                                                                        Finally
                                                                                            mParent.IsBusy = False
@@ -254,9 +250,7 @@ Public Class AvalonDockLayoutViewModel
                                                                                            dialog = Nothing
 
                                                                                        Catch ex As Exception
-                                                                                           Dim mExMsg As String = ex.Message
-
-                                                                                           MessageBox.Show(mExMsg, mName, MessageBoxButton.OK, MessageBoxImage.Warning)
+                                                                                           MessageBox.Show(ex.Message, mName, MessageBoxButton.OK, MessageBoxImage.Warning)
 
                                                                                        Finally
                                                                                            If Not loadStarted Then mParent.IsBusy = False
@@ -428,9 +422,7 @@ Public Class AvalonDockLayoutViewModel
                                                                          loadStarted = True
 
                                                                      Catch ex As Exception
-                                                                         Dim mExMsg As String = ex.Message
-
-                                                                         MessageBox.Show(mExMsg, mName, MessageBoxButton.OK, MessageBoxImage.Warning)
+                                                                         MessageBox.Show(ex.Message, mName, MessageBoxButton.OK, MessageBoxImage.Warning)
 
                                                                      Finally
                                                                          If Not wasBusy AndAlso Not loadStarted Then mParent.IsBusy = False
@@ -652,9 +644,7 @@ Public Class AvalonDockLayoutViewModel
             WeakReferenceMessenger.Default.Send(msgLayout)
 
         Catch ex As Exception
-            Dim mExMsg As String = ex.Message
-
-            MessageBox.Show(mExMsg, mName, MessageBoxButton.OK, MessageBoxImage.Warning)
+            MessageBox.Show(ex.Message, mName, MessageBoxButton.OK, MessageBoxImage.Warning)
         End Try
     End Sub
 
