@@ -34,8 +34,7 @@ namespace CSVConverter.Viewmodel
                 Title = "Datagrid";
 
                 // The pack URI requires the image to be built into the CSVToPCDConverter assembly.
-                var _iconSource = new BitmapImage(new Uri("pack://application:,,,/CSVToPCDConverter;component/Images/config-datagrid.png"));
-                base.IconSource = _iconSource;
+                base.IconSource = new BitmapImage(new Uri("pack://application:,,,/CSVToPCDConverter;component/Images/config-datagrid.png"));
             }
             catch (Exception ex)
             {

@@ -39,8 +39,7 @@ namespace CSVConverter.Viewmodel
 
                 Title = "Debug";
 
-                var _iconSource = new BitmapImage(new Uri("pack://application:,,,/CSVToPCDConverter;component/Images/Toolkit_4.png"));
-                base.IconSource = _iconSource;
+                base.IconSource = new BitmapImage(new Uri("pack://application:,,,/CSVToPCDConverter;component/Images/Toolkit_4.png"));
 
                 // Runs after the settings are stored, so it can read DebugSettings.
                 OpenLogfileIfRequested();
