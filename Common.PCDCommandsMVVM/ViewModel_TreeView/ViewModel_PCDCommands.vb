@@ -48,7 +48,7 @@ Partial Public Class ViewModel_PCDCommands
     ''' <remarks></remarks>
     Dim Pcd As PCDLRN.Application
 
-    Dim i_Date1 As DateTime
+    Dim i_StartTime As DateTime
 
     Dim NumThreads As Integer = 32  ' Anzahl der Threads oder Tasks
 
@@ -323,7 +323,7 @@ Partial Public Class ViewModel_PCDCommands
     Private Sub bwAsync_DoWork(ByVal sender As Object, ByVal e As DoWorkEventArgs)
         Dim _RecallCommand As PCDLRN.Command = Nothing
         Try
-            Me.i_Date1 = System.DateTime.Now
+            Me.i_StartTime = System.DateTime.Now
 
             Dim GroupStart As PCDLRN.Command = Nothing
             Dim GroupEnd As PCDLRN.Command = Nothing
@@ -470,12 +470,12 @@ LblNext1:
                 If e.Cancelled Then
 
                 Else
-                    Dim _Date2 As DateTime = System.DateTime.Now
+                    Dim _CurrentTime As DateTime = System.DateTime.Now
 
                     ' The time is measured from the start of DoWork. Only the Hours, Minutes and
                     ' Seconds parts are used, so 3725 s shows as 01:02:05 and whole days are
                     ' dropped.
-                    Dim ts As TimeSpan = New TimeSpan(_Date2.Ticks - Me.i_Date1.Ticks)
+                    Dim ts As TimeSpan = New TimeSpan(_CurrentTime.Ticks - Me.i_StartTime.Ticks)
 
                     Dim _RunTime As String = "Time to Convert the inner commands :"
 
@@ -497,8 +497,8 @@ LblNext1:
         Try
             Dim ReportText As Object = e.UserState
 
-            Dim _Date2 As DateTime = System.DateTime.Now
-            Dim ts As TimeSpan = New TimeSpan(_Date2.Ticks - Me.i_Date1.Ticks)
+            Dim _CurrentTime As DateTime = System.DateTime.Now
+            Dim ts As TimeSpan = New TimeSpan(_CurrentTime.Ticks - Me.i_StartTime.Ticks)
 
             Dim _RunTime As String = ts.Hours.ToString.PadLeft(2, "0"c) & ":" & ts.Minutes.ToString.PadLeft(2, "0"c) & ":" & ts.Seconds.ToString.PadLeft(2, "0"c)
 

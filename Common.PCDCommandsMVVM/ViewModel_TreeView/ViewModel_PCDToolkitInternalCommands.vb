@@ -80,8 +80,8 @@ Namespace ViewModel_TreeView
                                 ' Anything else, including Nothing, ends the action without a
                                 ' message.
                                 If parameter Is Nothing Then Return
-                                Dim x As ViewModel_PCDToolkitInternalCommands = TryCast(parameter, ViewModel_PCDToolkitInternalCommands)
-                                If x Is Nothing Then Return
+                                Dim toolkitNode As ViewModel_PCDToolkitInternalCommands = TryCast(parameter, ViewModel_PCDToolkitInternalCommands)
+                                If toolkitNode Is Nothing Then Return
 
                                 Trace.WriteLine(Content)
 
@@ -92,7 +92,7 @@ Namespace ViewModel_TreeView
                                 ' shown in a message box and not rethrown.
                                 Dim aParent As ViewModel_PCDCommands = TryCast(Me.Parent.Parent, ViewModel_PCDCommands)
                                 If aParent Is Nothing Then Return
-                                aParent.ConvertToInnerCommands_FromBackgroundWorker(x)
+                                aParent.ConvertToInnerCommands_FromBackgroundWorker(toolkitNode)
 
                             Catch ex As Exception
                                 MessageBox.Show(ex.Message, Content, MessageBoxButton.OK, MessageBoxImage.Exclamation)
