@@ -202,7 +202,7 @@ Namespace WriteFeaturesToPP
                             ' its main axis, instead of as an auto feature.
                             Dim iLine As IppDmsNS.IPE_Line = curCSVFeature.IppDmsFeature.IPELine
                             If Not (iLine Is Nothing) Then
-                                Dim pcdWayLine As New Common.Math.WAI.Line(New Common.Math.WAI.Point(CDbl(iLine.Origin.x), CDbl(iLine.Origin.y), CDbl(iLine.Origin.z)), New Vektor3(iLine.MainAxis.x, iLine.MainAxis.y, iLine.MainAxis.z))
+                                Dim pcdWayLine As New Common.Math.WAI.Line(New Common.Math.WAI.Point(iLine.Origin.x, iLine.Origin.y, iLine.Origin.z), New Vektor3(iLine.MainAxis.x, iLine.MainAxis.y, iLine.MainAxis.z))
                                 ' The generic line is always written with a fixed length of 100,
                                 ' whatever the plan data says.
                                 pcdWayLine.Length = 100

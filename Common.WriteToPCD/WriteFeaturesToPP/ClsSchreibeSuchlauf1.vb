@@ -59,7 +59,7 @@ Namespace WriteFeaturesToPP
 
             Try
 
-                Dim PPCmds As PCDLRN.Commands = CType(cmd.Parent, PCDLRN.Commands)
+                Dim PPCmds As PCDLRN.Commands = cmd.Parent
                 Dim curPrePoint As Double = GetCurrentPrehit(cmd)
 
                 ''--* read out generic measplan feature name
@@ -401,7 +401,7 @@ Namespace WriteFeaturesToPP
             Dim sProcedureName As String = String.Format(CultureInfo.CurrentCulture, "{0} - {1}", "ClsSchreibeSuchlauf1", "Schreibe_Suchlauf1_ManuelleInLochmitteFahren")
 
             Try
-                Dim PPCmds As PCDLRN.Commands = CType(cmd.Parent, PCDLRN.Commands)
+                Dim PPCmds As PCDLRN.Commands = cmd.Parent
                 Dim curPrePoint As Double = GetCurrentPrehit(cmd)
                 Dim NormalVector As New Vektor3
 
@@ -651,7 +651,7 @@ Namespace WriteFeaturesToPP
 
 
             Try
-                Dim PPCmds As PCDLRN.Commands = CType(cmd.Parent, PCDLRN.Commands)
+                Dim PPCmds As PCDLRN.Commands = cmd.Parent
 
                 cmd = PPCmds.Add(PCDLRN.OBTYPE.COMMENT_CMD_, True)
                 '' Assign current arm Toggle-Ein/Aus

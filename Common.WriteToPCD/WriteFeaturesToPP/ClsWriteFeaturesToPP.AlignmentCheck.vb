@@ -506,11 +506,11 @@ ExitLBL:
 
                     ' The command ID is the feature ID with the prefix "CF_", while field type
                     ' 3 receives the feature ID without it.
-                    CType(cmd, PCDLRN.Command).ID = "CF_" & oPMPAlnFeature.ID
+                    cmd.ID = "CF_" & oPMPAlnFeature.ID
                     cmd.PutText(oPMPAlnFeature.ID, CType(3, PCDLRN.ENUM_FIELD_TYPES), 0)
 
                     'update the Coordinates and the Vectors
-                    UpdateAutoElementKoordinatenUndVektor(oPMPAlnFeature, CType(cmd, PCDLRN.Command))
+                    UpdateAutoElementKoordinatenUndVektor(oPMPAlnFeature, cmd)
                     cmd.SetToggleString(1, CType(40, PCDLRN.ENUM_FIELD_TYPES), 0)
                     cmd.ReDraw()
                     cmd.Marked = True

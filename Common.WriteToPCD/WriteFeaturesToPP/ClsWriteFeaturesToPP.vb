@@ -446,7 +446,7 @@ Namespace WriteFeaturesToPP
               ' directly.
               rstr = CStr(rVariable.LongValue).Replace("""", "")
             Case PCDLRN.VARIABLE_TYPE_TYPES.VARIABLE_TYPE_STRING
-              rstr = CStr(rVariable.StringValue).Replace("""", "")
+              rstr = rVariable.StringValue.Replace("""", "")
             Case PCDLRN.VARIABLE_TYPE_TYPES.VARIABLE_TYPE_DOUBLE
               ' ToString uses the current culture, the same culture CDbl uses in
               ' LeseNorralorHeader, so the value converts back consistently.

@@ -218,9 +218,9 @@ Module Module_HitPattern_LochBlau
                         '--------------------------------------------------------
                         'Von hier wird der Vektor gesetzt
                         '--------------------------------------------------------
-                        mxVWEdgePoint.HitOnFeature.Point = theProjectedFeatHitToFeatureCenter - CDbl(curCSVFeature.MeasureDepth) * VecOrient
+                        mxVWEdgePoint.HitOnFeature.Point = theProjectedFeatHitToFeatureCenter - curCSVFeature.MeasureDepth * VecOrient
                         mxVWEdgePoint.HitOnFeature.Vector = theFeatHit.Vector
-                        Dim curMeasureDepth As Double = CDbl(curCSVFeature.MeasureDepth)
+                        Dim curMeasureDepth As Double = curCSVFeature.MeasureDepth
                         If curCSVFeature.IsMarkedForFlipVector Then
                         End If
                         mxVWEdgePoint.HitOnFeature1.Point = theProjectedFeatHitToFeatureCenter - curMeasureDepth * VecOrient

@@ -107,18 +107,18 @@ Public Module Module_VorausrichtungLagebestimmung_LD
             cmd.Marked = True
             ' Coordinates are written as text with ten decimals, so the feature keeps the computed
             ' position to that precision.
-            cmd.PutText(CDbl(vPKreuz4.X).ToString("F10"), ENUM_FIELD_TYPES.ENUM_FT_COORD_FX, 0)
-            cmd.PutText(CDbl(vPKreuz4.Y).ToString("F10"), ENUM_FIELD_TYPES.ENUM_FT_COORD_FY, 0)
-            cmd.PutText(CDbl(vPKreuz4.Z).ToString("F10"), ENUM_FIELD_TYPES.ENUM_FT_COORD_FZ, 0)
-            cmd.PutText(CDbl(m_FeatureNormalVector.I).ToString("F10"), ENUM_FIELD_TYPES.ENUM_FT_VEC_FI, 0)
-            cmd.PutText(CDbl(m_FeatureNormalVector.J).ToString("F10"), ENUM_FIELD_TYPES.ENUM_FT_VEC_FJ, 0)
-            cmd.PutText(CDbl(m_FeatureNormalVector.K).ToString("F10"), ENUM_FIELD_TYPES.ENUM_FT_VEC_FK, 0)
-            cmd.PutText(CDbl(vPKreuz4.X).ToString("F10"), ENUM_FIELD_TYPES.ENUM_FT_COORD_TX, 0)
-            cmd.PutText(CDbl(vPKreuz4.Y).ToString("F10"), ENUM_FIELD_TYPES.ENUM_FT_COORD_TY, 0)
-            cmd.PutText(CDbl(vPKreuz4.Z).ToString("F10"), ENUM_FIELD_TYPES.ENUM_FT_COORD_TZ, 0)
-            cmd.PutText(CDbl(m_FeatureNormalVector.I).ToString("F10"), ENUM_FIELD_TYPES.ENUM_FT_VEC_CI, 0)
-            cmd.PutText(CDbl(m_FeatureNormalVector.J).ToString("F10"), ENUM_FIELD_TYPES.ENUM_FT_VEC_CJ, 0)
-            cmd.PutText(CDbl(m_FeatureNormalVector.K).ToString("F10"), ENUM_FIELD_TYPES.ENUM_FT_VEC_CK, 0)
+            cmd.PutText(vPKreuz4.X.ToString("F10"), ENUM_FIELD_TYPES.ENUM_FT_COORD_FX, 0)
+            cmd.PutText(vPKreuz4.Y.ToString("F10"), ENUM_FIELD_TYPES.ENUM_FT_COORD_FY, 0)
+            cmd.PutText(vPKreuz4.Z.ToString("F10"), ENUM_FIELD_TYPES.ENUM_FT_COORD_FZ, 0)
+            cmd.PutText(m_FeatureNormalVector.I.ToString("F10"), ENUM_FIELD_TYPES.ENUM_FT_VEC_FI, 0)
+            cmd.PutText(m_FeatureNormalVector.J.ToString("F10"), ENUM_FIELD_TYPES.ENUM_FT_VEC_FJ, 0)
+            cmd.PutText(m_FeatureNormalVector.K.ToString("F10"), ENUM_FIELD_TYPES.ENUM_FT_VEC_FK, 0)
+            cmd.PutText(vPKreuz4.X.ToString("F10"), ENUM_FIELD_TYPES.ENUM_FT_COORD_TX, 0)
+            cmd.PutText(vPKreuz4.Y.ToString("F10"), ENUM_FIELD_TYPES.ENUM_FT_COORD_TY, 0)
+            cmd.PutText(vPKreuz4.Z.ToString("F10"), ENUM_FIELD_TYPES.ENUM_FT_COORD_TZ, 0)
+            cmd.PutText(m_FeatureNormalVector.I.ToString("F10"), ENUM_FIELD_TYPES.ENUM_FT_VEC_CI, 0)
+            cmd.PutText(m_FeatureNormalVector.J.ToString("F10"), ENUM_FIELD_TYPES.ENUM_FT_VEC_CJ, 0)
+            cmd.PutText(m_FeatureNormalVector.K.ToString("F10"), ENUM_FIELD_TYPES.ENUM_FT_VEC_CK, 0)
             ' The midpoint feature references both probed points by ID. The first rotation below
             ' references this feature.
             cmd.PutText(AlignmentID1, ENUM_FIELD_TYPES.ENUM_FT_ID, 0)

@@ -159,15 +159,15 @@ Namespace WriteFeaturesToPP
                     cmd.Marked = True
 
                     ' Set the Current
-                    cmd.PutText(CStr(I.ToString(F)), PCDLRN.ENUM_FIELD_TYPES.FTYPE_POINT1_UNIT_VECTOR_I)
-                    cmd.PutText(CStr(J.ToString(F)), PCDLRN.ENUM_FIELD_TYPES.FTYPE_POINT1_UNIT_VECTOR_J)
-                    cmd.PutText(CStr(K.ToString(F)), PCDLRN.ENUM_FIELD_TYPES.FTYPE_POINT1_UNIT_VECTOR_K)
-                    cmd.PutText(CStr(I.ToString(F)), PCDLRN.ENUM_FIELD_TYPES.FTYPE_WORKPIECE_VECTOR_VI)
-                    cmd.PutText(CStr(J.ToString(F)), PCDLRN.ENUM_FIELD_TYPES.FTYPE_WORKPIECE_VECTOR_VJ)
-                    cmd.PutText(CStr(K.ToString(F)), PCDLRN.ENUM_FIELD_TYPES.FTYPE_WORKPIECE_VECTOR_VK)
-                    cmd.PutText(CStr(I.ToString(F)), PCDLRN.ENUM_FIELD_TYPES.FTYPE_CONTACTING_MEMBER_VECTOR_VI)
-                    cmd.PutText(CStr(J.ToString(F)), PCDLRN.ENUM_FIELD_TYPES.FTYPE_CONTACTING_MEMBER_VECTOR_VJ)
-                    cmd.PutText(CStr(K.ToString(F)), PCDLRN.ENUM_FIELD_TYPES.FTYPE_CONTACTING_MEMBER_VECTOR_VK)
+                    cmd.PutText(I.ToString(F), PCDLRN.ENUM_FIELD_TYPES.FTYPE_POINT1_UNIT_VECTOR_I)
+                    cmd.PutText(J.ToString(F), PCDLRN.ENUM_FIELD_TYPES.FTYPE_POINT1_UNIT_VECTOR_J)
+                    cmd.PutText(K.ToString(F), PCDLRN.ENUM_FIELD_TYPES.FTYPE_POINT1_UNIT_VECTOR_K)
+                    cmd.PutText(I.ToString(F), PCDLRN.ENUM_FIELD_TYPES.FTYPE_WORKPIECE_VECTOR_VI)
+                    cmd.PutText(J.ToString(F), PCDLRN.ENUM_FIELD_TYPES.FTYPE_WORKPIECE_VECTOR_VJ)
+                    cmd.PutText(K.ToString(F), PCDLRN.ENUM_FIELD_TYPES.FTYPE_WORKPIECE_VECTOR_VK)
+                    cmd.PutText(I.ToString(F), PCDLRN.ENUM_FIELD_TYPES.FTYPE_CONTACTING_MEMBER_VECTOR_VI)
+                    cmd.PutText(J.ToString(F), PCDLRN.ENUM_FIELD_TYPES.FTYPE_CONTACTING_MEMBER_VECTOR_VJ)
+                    cmd.PutText(K.ToString(F), PCDLRN.ENUM_FIELD_TYPES.FTYPE_CONTACTING_MEMBER_VECTOR_VK)
 
                     ' Flipped features write the given X, Y, Z into all three point fields
                     ' unchanged.
@@ -202,14 +202,14 @@ Namespace WriteFeaturesToPP
 
                     ' The second point carries the given vector, while the feature vector below
                     ' carries the unflipped CSV vector.
-                    cmd.PutText(CStr(I.ToString(F)), PCDLRN.ENUM_FIELD_TYPES.FTYPE_POINT2_UNIT_VECTOR_I)
-                    cmd.PutText(CStr(J.ToString(F)), PCDLRN.ENUM_FIELD_TYPES.FTYPE_POINT2_UNIT_VECTOR_J)
-                    cmd.PutText(CStr(K.ToString(F)), PCDLRN.ENUM_FIELD_TYPES.FTYPE_POINT2_UNIT_VECTOR_K)
+                    cmd.PutText(I.ToString(F), PCDLRN.ENUM_FIELD_TYPES.FTYPE_POINT2_UNIT_VECTOR_I)
+                    cmd.PutText(J.ToString(F), PCDLRN.ENUM_FIELD_TYPES.FTYPE_POINT2_UNIT_VECTOR_J)
+                    cmd.PutText(K.ToString(F), PCDLRN.ENUM_FIELD_TYPES.FTYPE_POINT2_UNIT_VECTOR_K)
                     ' CDbl turns the unflipped components into numbers before they are formatted
                     ' with F.
-                    cmd.PutText(CStr(CDbl(curCSVFeature.IUnflipped).ToString(F)), PCDLRN.ENUM_FIELD_TYPES.FTYPE_FEATURE_VECTOR1)
-                    cmd.PutText(CStr(CDbl(curCSVFeature.JUnflipped).ToString(F)), PCDLRN.ENUM_FIELD_TYPES.FTYPE_FEATURE_VECTOR2)
-                    cmd.PutText(CStr(CDbl(curCSVFeature.KUnflipped).ToString(F)), PCDLRN.ENUM_FIELD_TYPES.FTYPE_FEATURE_VECTOR3)
+                    cmd.PutText(CDbl(curCSVFeature.IUnflipped).ToString(F), PCDLRN.ENUM_FIELD_TYPES.FTYPE_FEATURE_VECTOR1)
+                    cmd.PutText(CDbl(curCSVFeature.JUnflipped).ToString(F), PCDLRN.ENUM_FIELD_TYPES.FTYPE_FEATURE_VECTOR2)
+                    cmd.PutText(CDbl(curCSVFeature.KUnflipped).ToString(F), PCDLRN.ENUM_FIELD_TYPES.FTYPE_FEATURE_VECTOR3)
 
                     cmd.SetToggleString(Cmd_Toggles.PCD_MA_COORD, PCDLRN.ENUM_FIELD_TYPES.FTYPE_TOGGLE4)
 
@@ -357,9 +357,9 @@ Namespace WriteFeaturesToPP
                 cmd.Marked = True
 
                 ' Fill in the Vector Values
-                cmd.PutText(CStr(I.ToString(F)), PCDLRN.ENUM_FIELD_TYPES.FTYPE_POINT2_UNIT_VECTOR_I)
-                cmd.PutText(CStr(J.ToString(F)), PCDLRN.ENUM_FIELD_TYPES.FTYPE_POINT2_UNIT_VECTOR_J)
-                cmd.PutText(CStr(K.ToString(F)), PCDLRN.ENUM_FIELD_TYPES.FTYPE_POINT2_UNIT_VECTOR_K)
+                cmd.PutText(I.ToString(F), PCDLRN.ENUM_FIELD_TYPES.FTYPE_POINT2_UNIT_VECTOR_I)
+                cmd.PutText(J.ToString(F), PCDLRN.ENUM_FIELD_TYPES.FTYPE_POINT2_UNIT_VECTOR_J)
+                cmd.PutText(K.ToString(F), PCDLRN.ENUM_FIELD_TYPES.FTYPE_POINT2_UNIT_VECTOR_K)
 
                 cmd.SetToggleString(Cmd_Toggles.PCD_MA_COORD, PCDLRN.ENUM_FIELD_TYPES.FTYPE_TOGGLE4)
 

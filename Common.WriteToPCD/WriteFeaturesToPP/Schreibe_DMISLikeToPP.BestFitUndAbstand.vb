@@ -99,7 +99,7 @@ Partial Public Module Schreibe_DMISLikeToPP
                 For Each feature In OPR.FeatureInExecutionOrder
                     ' The ID is looked up in the part program's command list, so the reference
                     ' matches the command as it exists there.
-                    Dim featureNameToUse As String = feature.Get_CurrentIDFromPartProgram(CType(cmd.Parent, PCDLRN.Commands))
+                    Dim featureNameToUse As String = feature.Get_CurrentIDFromPartProgram(cmd.Parent)
 
                     ' IndexOf returns the first match, so a feature listed twice is written to the
                     ' same slot both times.
@@ -248,8 +248,8 @@ Partial Public Module Schreibe_DMISLikeToPP
                                 ' An ID returned by Schreibe_Abstand that differs from the
                                 ' requested one is treated as a clash. It aborts the remaining
                                 ' dimensions, and the list built so far is still returned.
-                                If Schreibe_Abstand(cmd, sDimXID, curOPR.FeatureInExecutionOrder(0).IDFullNameInPP(CType(cmd.Parent, PCDLRN.Commands)),
-                                                                curOPR.FeatureInExecutionOrder(1).IDFullNameInPP(CType(cmd.Parent, PCDLRN.Commands)), curCSVFeature, "2D", "XAXIS") <> sDimXID Then
+                                If Schreibe_Abstand(cmd, sDimXID, curOPR.FeatureInExecutionOrder(0).IDFullNameInPP(cmd.Parent),
+                                                                curOPR.FeatureInExecutionOrder(1).IDFullNameInPP(cmd.Parent), curCSVFeature, "2D", "XAXIS") <> sDimXID Then
                                     Throw New Exception("Couldn't write Dimension Command: " & sDimXID & vbNewLine &
                                                         "Dimension ID already exists in current pp")
                                 End If
@@ -263,8 +263,8 @@ Partial Public Module Schreibe_DMISLikeToPP
                             If String.Equals(TolY.OutputFlag, "1") Then
                                 Schreibe_ActiveWorkplane(cmd, CType(0, ENUM_AXIS_TYPE), curCSVFeature.ArmAssignment)
                                 Schreibe_KommentarzeilenFürCSVFeature(cmd, curCSVFeature, Nothing)
-                                If Schreibe_Abstand(cmd, sDimYID, curOPR.FeatureInExecutionOrder(0).IDFullNameInPP(CType(cmd.Parent, PCDLRN.Commands)),
-                                                                    curOPR.FeatureInExecutionOrder(1).IDFullNameInPP(CType(cmd.Parent, PCDLRN.Commands)), curCSVFeature, "2D", "YAXIS") <> sDimYID Then
+                                If Schreibe_Abstand(cmd, sDimYID, curOPR.FeatureInExecutionOrder(0).IDFullNameInPP(cmd.Parent),
+                                                                    curOPR.FeatureInExecutionOrder(1).IDFullNameInPP(cmd.Parent), curCSVFeature, "2D", "YAXIS") <> sDimYID Then
                                     Throw New Exception("Couldn't write Dimension Command: " & sDimYID & vbNewLine &
                                                         "Dimension ID already exists in current pp")
                                 End If
@@ -279,8 +279,8 @@ Partial Public Module Schreibe_DMISLikeToPP
                                 ' workplane, so it inherits whichever one was written last.
                                 Schreibe_ActiveWorkplane(cmd, CType(1, ENUM_AXIS_TYPE), curCSVFeature.ArmAssignment)
                                 Schreibe_KommentarzeilenFürCSVFeature(cmd, curCSVFeature, Nothing)
-                                If Schreibe_Abstand(cmd, sDimZID, curOPR.FeatureInExecutionOrder(0).IDFullNameInPP(CType(cmd.Parent, PCDLRN.Commands)),
-                                                                curOPR.FeatureInExecutionOrder(1).IDFullNameInPP(CType(cmd.Parent, PCDLRN.Commands)), curCSVFeature, "2D", "ZAXIS") <> sDimZID Then
+                                If Schreibe_Abstand(cmd, sDimZID, curOPR.FeatureInExecutionOrder(0).IDFullNameInPP(cmd.Parent),
+                                                                curOPR.FeatureInExecutionOrder(1).IDFullNameInPP(cmd.Parent), curCSVFeature, "2D", "ZAXIS") <> sDimZID Then
                                     Throw New Exception("Couldn't write Dimension Command: " & sDimZID & vbNewLine &
                                                         "Dimension ID already exists in current pp")
                                 End If
@@ -293,8 +293,8 @@ Partial Public Module Schreibe_DMISLikeToPP
 
                             If String.Equals(Tol3D.OutputFlag, "1") Then
                                 Schreibe_KommentarzeilenFürCSVFeature(cmd, curCSVFeature, Nothing)
-                                If Schreibe_Abstand(cmd, sDim3DID, curOPR.FeatureInExecutionOrder(0).IDFullNameInPP(CType(cmd.Parent, PCDLRN.Commands)),
-                                                    curOPR.FeatureInExecutionOrder(1).IDFullNameInPP(CType(cmd.Parent, PCDLRN.Commands)), curCSVFeature, "3D", "NONE") <> sDim3DID Then
+                                If Schreibe_Abstand(cmd, sDim3DID, curOPR.FeatureInExecutionOrder(0).IDFullNameInPP(cmd.Parent),
+                                                    curOPR.FeatureInExecutionOrder(1).IDFullNameInPP(cmd.Parent), curCSVFeature, "3D", "NONE") <> sDim3DID Then
                                     Throw New Exception("Couldn't write Dimension Command: " & sDim3DID & vbNewLine &
                                                         "Dimension ID already exists in current pp")
                                 End If

@@ -96,7 +96,7 @@ Partial Public Module Schreibe_DMISLikeToPP
                 Dim varTDIAM As PCDLRN.Variable = Cmd.SolveExpression("PROBEDATA(""TDIAM"")")
                 Dim ClsVar As New ClsVariableWrapper(varTDIAM)
                 ' Example: TDIAM 4 gives a radius of 2.
-                curProbeRad = CDbl(varTDIAM.DoubleValue / 2)
+                curProbeRad = varTDIAM.DoubleValue / 2
                 ' A zero diameter is treated as an error: it is reported, and 0 is still returned.
                 ' Callers therefore get 0 for a laser probe, a Nothing Cmd or a failed lookup
                 ' alike.
@@ -301,7 +301,7 @@ Partial Public Module Schreibe_DMISLikeToPP
 
             'Aktuelle Geometrie abfragen
 
-            CurProbeRad = CDbl(varTDIAM.DoubleValue / 2)
+            CurProbeRad = varTDIAM.DoubleValue / 2
             ' Example: a diameter of "5" gives FeatRad 2.5, and TDIAM 2 gives a probe radius of 1.
             ' A prehit of 2 makes 2.5 < 3, so a new PREHIT of 1.5 is written. Equality is not
             ' shortened. The probe radius comes straight from TDIAM, with no laser check.
@@ -336,7 +336,7 @@ Partial Public Module Schreibe_DMISLikeToPP
             Dim FeatRad As Double = Get_NominalFeatureRadiusFromCSVFeature(curCSVFeature)
 
             'Aktuelle Geometrie abfragen
-            CurProbeRad = CDbl(varTDIAM.DoubleValue / 2)
+            CurProbeRad = varTDIAM.DoubleValue / 2
             ' Same rule as for the prehit, applied to the current retract. A new RETRACT of
             ' FeatRad minus the probe radius is written only when the retract plus the probe
             ' radius exceeds the feature radius.
