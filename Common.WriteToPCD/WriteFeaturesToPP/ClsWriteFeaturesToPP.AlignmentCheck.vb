@@ -82,8 +82,7 @@ Namespace WriteFeaturesToPP
                                 oPMPAlnInfo = New PMPAlnInfo
                                 oPMPAlnInfo.AlnString = tmpElement
                                 oAlnFeature.AlnInfo = oPMPAlnInfo
-                                Dim elPMPFeature As PMPFeature = oAlnFeature
-                                elPMPAlnFeatures.Add(elPMPFeature)
+                                elPMPAlnFeatures.Add(oAlnFeature)
                                 Exit For
 
                             End If

@@ -90,10 +90,9 @@ Namespace WriteFeaturesToPP
                     .SetToggleString(2, ENUM_FIELD_TYPES.FIELD_TYPE_ALIGN_LIST, 0)
                 End With
 
-                Dim CmdUID1 As Command = cmd
                 ' Stored in the module-wide m_LastAlignmentUID so the alignment can be found again
                 ' later by unique ID.
-                CmdUID1.GetUniqueID(m_LastAlignmentUID.Hi, m_LastAlignmentUID.Lo)
+                cmd.GetUniqueID(m_LastAlignmentUID.Hi, m_LastAlignmentUID.Lo)
 
                 Select Case _TransOffsetMode
                     Case TRANS_OFFSET_MODE.POINT_MODE
