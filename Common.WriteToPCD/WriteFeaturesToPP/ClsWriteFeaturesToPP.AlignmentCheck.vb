@@ -216,13 +216,13 @@ Namespace WriteFeaturesToPP
                 Next elPMPFeature1  'for Alignment element
 
                 '-------------------------------------------       Nochmal überprüfung, ob das Alignment-Set vollständig vorhanden ist   -------------------------------------------
-                Dim StopThis As Boolean = True
+                Dim bAlignmentSetComplete As Boolean = True
                 ' At least three F axis entries are needed for the level plane.
                 If iCntF < 3 Then
                     Dim sHint As String = res.Read_ResX(m_Language, "msgNotEnoughLevelFeatures")
                     System.Windows.Forms.MessageBox.Show(res.Read_ResX(m_Language, "msgNotEnoughLevelFeatures"), My.Application.Info.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     sErrorString &= vbNewLine & sHint
-                    StopThis = False
+                    bAlignmentSetComplete = False
                     GoTo ExitLBL
                 End If
                 ' A 3-2-1 alignment needs six axis entries, e.g. 3 F + 2 H + 1 H. Small h and
@@ -231,7 +231,7 @@ Namespace WriteFeaturesToPP
                     Dim sHint As String = res.Read_ResX(m_Language, "msgNotEnoughHauptaufnahmepunkte")
                     System.Windows.Forms.MessageBox.Show(sHint, My.Application.Info.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     sErrorString &= vbNewLine & sHint
-                    StopThis = False
+                    bAlignmentSetComplete = False
                     GoTo ExitLBL
                 End If
 
@@ -308,14 +308,14 @@ Namespace WriteFeaturesToPP
                 vbNewLine & "Level  : " & iCntLevelCheck &
                 vbNewLine & "Rotate : " & iCntRotateCheck &
                 vbNewLine & "Origin : " & iCntOriginCheck & vbNewLine & vbNewLine
-                    StopThis = False
+                    bAlignmentSetComplete = False
                     GoTo ExitLBL
                 End If
 
                 ' Only this line sets the result. Every GoTo ExitLBL and every caught
                 ' exception leave tmpResponse False, so the function returns True only when
                 ' all three checks pass.
-                tmpResponse = StopThis
+                tmpResponse = bAlignmentSetComplete
 
 ExitLBL:
             Catch exp As Exception

@@ -390,7 +390,7 @@ Namespace WriteFeaturesToPP
           Return False
         End If
         Dim z As Integer = 0
-        Dim something As String
+        Dim sCmdType As String
         ' Inspects at most 10 commands after the header and stops at the first one that is not an
         ' assignment.
         For z = 1 To 10
@@ -399,8 +399,8 @@ Namespace WriteFeaturesToPP
           If CurCmd.Type <> OBTYPE.CTASSIGNMENT Then
             Exit For
           End If
-          something = CurCmd.Type.ToString
-          Trace.WriteLine(String.Format("{0} - cmd ({1})", "LeseNorralorHeader", something))
+          sCmdType = CurCmd.Type.ToString
+          Trace.WriteLine(String.Format("{0} - cmd ({1})", "LeseNorralorHeader", sCmdType))
           Dim curFlowControlCmd As PCDLRN.FlowControlCmd = CurCmd.FlowControlCommand
           Dim strLeftSide As String = curFlowControlCmd.GetLeftSideOfExpression
           Dim strRightSide As String = curFlowControlCmd.GetRightSideOfExpression

@@ -121,8 +121,8 @@ Public Module Module_VorausrichtungÜberVAP
                 Dim oAusrichtung As New NS_WritePCDCommandsFromCSVFeature.ClsWritePCDCommandsFromCSVFeature(curCSVFeature, curCSVFeature.AsyncBackgroundWorker)
                 ' The hit is built from the transformed position, so the offset goes to the point
                 ' as probed, not its CAD position.
-                Dim oVapDancerEngel As New clsVWHit(oTempVAP.Point, oTempVAP.Vector, oVAP.ID)
-                oAusrichtung.SchreibeVWAusrichtung.AusrichtungTransOffsetAufVWHIT(cmd, oVapDancerEngel)
+                Dim oVapHitInPart As New clsVWHit(oTempVAP.Point, oTempVAP.Vector, oVAP.ID)
+                oAusrichtung.SchreibeVWAusrichtung.AusrichtungTransOffsetAufVWHIT(cmd, oVapHitInPart)
             End If
         Catch ex As Exception
             ' Errors are only shown, not rethrown; the caller still gets the empty string.

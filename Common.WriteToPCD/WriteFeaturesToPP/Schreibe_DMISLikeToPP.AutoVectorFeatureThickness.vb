@@ -321,10 +321,10 @@ Namespace WriteFeaturesToPP
                 End If
 
                 If CSVFeature.IsMarkedForFlipVector = True Then
-                    Dim TROORG As New Common.Math.WAI.Point()
+                    Dim ptTarget As New Common.Math.WAI.Point()
                     ' Compute the target of the vector using the same process as the Laser
-                    TROORG = curVect.Point + CSVFeature.Thick * curVect.Vector
-                    i_TargPoint.XYZ(TROORG.X, TROORG.Y, TROORG.Z)
+                    ptTarget = curVect.Point + CSVFeature.Thick * curVect.Vector
+                    i_TargPoint.XYZ(ptTarget.X, ptTarget.Y, ptTarget.Z)
                     ' The flipped vector is minus the unflipped CSV vector, so negating it again
                     ' reports IUnflipped, JUnflipped and KUnflipped.
                     i_ReportVector.XYZ(-curVect.Vector.I, -curVect.Vector.J, -curVect.Vector.K)

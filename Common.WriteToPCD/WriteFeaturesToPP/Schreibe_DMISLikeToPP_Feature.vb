@@ -296,15 +296,15 @@ Namespace WriteFeaturesToPP
                 'die up-vec nochmals nach der Ausrichtung nachsetzen
                 'diese Vektoren sollten in allen anderen Qpunktmethoden passen, da sie vom Zentrumsvektor abhängen
                 'und durch die Transformation nicht abgezogen werden können
-                Dim topolmocro As PCDLRN.FeatCmd = cmd.FeatureCommand
+                Dim featureCmd As PCDLRN.FeatCmd = cmd.FeatureCommand
                 cmds.InsertionPointAfter(cmd)
                 ' Read after the insertion point is moved, so the ID names the alignment in effect
                 ' at the feature.
                 Dim aliname As String = cmds.CurrentAlignment.ID
                 ' The transformed vector is written again after the feature exists, for both data
                 ' types 36 and 43, in the coordinate system of the alignment named by aliname.
-                topolmocro.PutData(vpNormalMeasVecDown.ToPCDPointData, CType(36, PCDLRN.FDATA_TYPES), CType(100, PCDLRN.FDATA_DATASET), CType(13, PCDLRN.FDATA_COORDSYS), aliname, CType(0, PCDLRN.ENUM_PLANE_TYPE))
-                topolmocro.PutData(vpNormalMeasVecDown.ToPCDPointData, CType(43, PCDLRN.FDATA_TYPES), CType(100, PCDLRN.FDATA_DATASET), CType(13, PCDLRN.FDATA_COORDSYS), aliname, CType(0, PCDLRN.ENUM_PLANE_TYPE))
+                featureCmd.PutData(vpNormalMeasVecDown.ToPCDPointData, CType(36, PCDLRN.FDATA_TYPES), CType(100, PCDLRN.FDATA_DATASET), CType(13, PCDLRN.FDATA_COORDSYS), aliname, CType(0, PCDLRN.ENUM_PLANE_TYPE))
+                featureCmd.PutData(vpNormalMeasVecDown.ToPCDPointData, CType(43, PCDLRN.FDATA_TYPES), CType(100, PCDLRN.FDATA_DATASET), CType(13, PCDLRN.FDATA_COORDSYS), aliname, CType(0, PCDLRN.ENUM_PLANE_TYPE))
 
                 cmd.ReDraw()
 

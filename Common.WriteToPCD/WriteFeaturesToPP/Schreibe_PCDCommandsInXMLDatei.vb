@@ -349,8 +349,8 @@ Public Class Schreibe_PCDCommandsInXMLDatei
             If My.Settings.bWriteAlignmentMatrix Then
                 ' The identity offset set above, so the recalled alignment reports a zero
                 ' CAD-to-part offset.
-                Dim sTermps As New Math.WAI.Point(m_CadToPartDMISMatrix.Offset.X, m_CadToPartDMISMatrix.Offset.Y, m_CadToPartDMISMatrix.Offset.Z)
-                XMLSchreibe_AlignmentMatrixes(w, sTermps)
+                Dim ptCadToPartOffset As New Math.WAI.Point(m_CadToPartDMISMatrix.Offset.X, m_CadToPartDMISMatrix.Offset.Y, m_CadToPartDMISMatrix.Offset.Z)
+                XMLSchreibe_AlignmentMatrixes(w, ptCadToPartOffset)
             End If
             Call XMLSchreibe_CommandEnd(w)
         Catch ex As Exception
