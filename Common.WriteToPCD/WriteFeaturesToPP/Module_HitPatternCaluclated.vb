@@ -691,7 +691,7 @@ Module Module_HitPatternCaluclated
                         ' These copies are taken before the projections below move the feature
                         ' points. FeatHitsCALC therefore holds the points as built around the
                         ' feature center.
-                        VWLochMessung.FeatHitsCALC.Add(CType(FeatHitBP.Clone(), VectorPoint))
+                        VWLochMessung.FeatHitsCALC.Add(FeatHitBP.Clone())
                     Next
 
                     For Each SurfHitBP As VectorPoint In SurfHitsBP
@@ -1035,7 +1035,7 @@ Module Module_HitPatternCaluclated
 
                     For Each LageBestHit As VectorPoint In LagebestHitsBP
                         ' The copy is taken before this hit is projected and shifted.
-                        VWLochMessung.LagebestHitsCALC.Add(CType(LageBestHit.Clone(), VectorPoint))
+                        VWLochMessung.LagebestHitsCALC.Add(LageBestHit.Clone())
                         Dim LageBestHitCAD As New Common.ProcessINSFile.VWLochmessung.clsVWHit
                         LageBestHitCAD.VP = LageBestHit
                         Dim LageBestHitLine As New Line(LageBestHit.Point, TestCenter)

@@ -133,8 +133,8 @@ Module Module_HitPattern_LochBlau
                             theHitOnFeatureOffset = theHitOnFeature + curPrehit * VecOrient
                             theMoveToMeasureSurfaceHit = mxVWEdgePoint.HitOnSurface.Point + curPrehit * mxVWEdgePoint.HitOnSurface.Vector
 
-                            mxVWEdgePoint.MoveToMeasureSurfaceHit = TryCast(theMoveToMeasureSurfaceHit.Clone, Common.Math.WAI.Point)
-                            mxVWEdgePoint.MoveBetweenSurfaceAndFeatureHit = TryCast(theHitOnFeatureOffset.Clone, Common.Math.WAI.Point)
+                            mxVWEdgePoint.MoveToMeasureSurfaceHit = theMoveToMeasureSurfaceHit.Clone
+                            mxVWEdgePoint.MoveBetweenSurfaceAndFeatureHit = theHitOnFeatureOffset.Clone
                             r_VWEdgePoints.Add(mxVWEdgePoint)
                             If 0 = 1 Then
                                 Schreibe_AutoVectorFeature(curCSVFeature, cmd, mxVWEdgePoint.MoveBetweenSurfaceAndFeatureHit.X, mxVWEdgePoint.MoveBetweenSurfaceAndFeatureHit.Y, mxVWEdgePoint.MoveBetweenSurfaceAndFeatureHit.Z, 0, 0, 1, "<Current Alignment>", Nothing)
