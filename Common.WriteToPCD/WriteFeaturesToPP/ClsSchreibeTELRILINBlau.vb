@@ -272,11 +272,11 @@ Namespace WriteFeaturesToPP
                     Case Else
                         ' Only flipped features of the generic types get this offset alignment. It
                         ' is written again after the measurement with both the third argument and
-                        ' IsXMLExport False.
+                        ' IsTranslateCadToPartMatrixXML False.
                         If curCSVFeature.IsMarkedForFlipVector Then
-                            Dim ListOfOffsetOfFeature As Boolean = False
-                            Dim IsXMLExport As Boolean = True
-                            Schreibe_Ausrichtung_Offset_Thickness(cmd, curCSVFeature, True, ListOfOffsetOfFeature, IsXMLExport)
+                            Dim IsTranslateCadToPartMatrix As Boolean = False
+                            Dim IsTranslateCadToPartMatrixXML As Boolean = True
+                            Schreibe_Ausrichtung_Offset_Thickness(cmd, curCSVFeature, True, IsTranslateCadToPartMatrix, IsTranslateCadToPartMatrixXML)
                         End If
                 End Select
                 'Move zur Soll Lochposition
@@ -382,9 +382,9 @@ Namespace WriteFeaturesToPP
                         ENUM_VWMP.IOK
                     Case Else
                         If curCSVFeature.IsMarkedForFlipVector Then
-                            Dim ListOfOffsetOfFeature As Boolean = False
-                            Dim IsXMLExport As Boolean = False
-                            Schreibe_Ausrichtung_Offset_Thickness(cmd, curCSVFeature, False, ListOfOffsetOfFeature, IsXMLExport)
+                            Dim IsTranslateCadToPartMatrix As Boolean = False
+                            Dim IsTranslateCadToPartMatrixXML As Boolean = False
+                            Schreibe_Ausrichtung_Offset_Thickness(cmd, curCSVFeature, False, IsTranslateCadToPartMatrix, IsTranslateCadToPartMatrixXML)
                         End If
                 End Select
                 Dim cmdPt As PCDLRN.Command = Nothing

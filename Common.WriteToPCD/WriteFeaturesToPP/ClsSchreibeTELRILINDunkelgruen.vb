@@ -173,13 +173,13 @@ Public Class ClsSchreibeTELRILINDunkelgruen
 
                 Case Else
                     If curCSVFeature.IsMarkedForFlipVector Then
-                        Dim IsPointsSameDirectionAsPlane As Boolean = False
-                        Dim IsNorminalDepthMirrored As Boolean = True
+                        Dim IsTranslateCadToPartMatrix As Boolean = False
+                        Dim IsTranslateCadToPartMatrixXML As Boolean = True
                         ' This offset alignment before measuring passes True as third argument and
-                        ' a mirrored nominal depth. The call after the hole measurement passes
+                        ' for IsTranslateCadToPartMatrixXML. The call after the hole measurement passes
                         ' False for both, so the two calls are not interchangeable.
                         Schreibe_Ausrichtung_Offset_Thickness(cmd, curCSVFeature, True,
-                                                              IsPointsSameDirectionAsPlane, IsNorminalDepthMirrored)
+                                                              IsTranslateCadToPartMatrix, IsTranslateCadToPartMatrixXML)
                     End If
             End Select
 
@@ -497,9 +497,9 @@ Public Class ClsSchreibeTELRILINDunkelgruen
                 Case Else
                     ' Ausrichtung Offsetverschiebung in Richtung Dickenoffset
                     If curCSVFeature.IsMarkedForFlipVector Then
-                        Dim IsPointsSameDirectionAsPlane As Boolean = False
-                        Dim IsNorminalDepthMirrored As Boolean = False
-                        Schreibe_Ausrichtung_Offset_Thickness(cmd, curCSVFeature, False, IsPointsSameDirectionAsPlane, IsNorminalDepthMirrored)
+                        Dim IsTranslateCadToPartMatrix As Boolean = False
+                        Dim IsTranslateCadToPartMatrixXML As Boolean = False
+                        Schreibe_Ausrichtung_Offset_Thickness(cmd, curCSVFeature, False, IsTranslateCadToPartMatrix, IsTranslateCadToPartMatrixXML)
 
                         Schreibe_DMISLikeToPP.Schreibe_ConstructedAlignment_Plane(cmd, curCSVFeature)
                     End If

@@ -280,12 +280,12 @@ Public Class ClsSchreibeTELRILINHellgruen
 
                 Case Else
                     If curCSVFeature.IsMarkedForFlipVector = True Then
-                        Dim BooIsOffsetObjectPlane As Boolean = False
-                        Dim BooIsThickObjectFromDerFläche As Boolean = True
+                        Dim IsTranslateCadToPartMatrix As Boolean = False
+                        Dim IsTranslateCadToPartMatrixXML As Boolean = True
                         Module_OffsetAusrichtung.Schreibe_Ausrichtung_Offset_Thickness(cmd,
                                                                                                                                                                 curCSVFeature,
                                                                                                                                                                         True,
-                                                                                                                                                                                BooIsOffsetObjectPlane, BooIsThickObjectFromDerFläche)
+                                                                                                                                                                                IsTranslateCadToPartMatrix, IsTranslateCadToPartMatrixXML)
                     End If
             End Select
 
@@ -560,12 +560,12 @@ Public Class ClsSchreibeTELRILINHellgruen
                     ' Unlike the first, it runs with both flags False and is followed by a
                     ' constructed plane alignment.
                     If curCSVFeature.IsMarkedForFlipVector = True Then
-                        Dim BooIsOffsetObjectPlane As Boolean = False
-                        Dim BooIsThickObjectFromDerFläche As Boolean = False
+                        Dim IsTranslateCadToPartMatrix As Boolean = False
+                        Dim IsTranslateCadToPartMatrixXML As Boolean = False
                         Module_OffsetAusrichtung.Schreibe_Ausrichtung_Offset_Thickness(cmd,
                                                                                                                                                                 curCSVFeature,
                                                                                                                                                                         False,
-                                                                                                                                                                                BooIsOffsetObjectPlane, BooIsThickObjectFromDerFläche)
+                                                                                                                                                                                IsTranslateCadToPartMatrix, IsTranslateCadToPartMatrixXML)
                         'Constructed Alignment is created for objects with Roational UV DOF
                         Schreibe_ConstructedAlignment_Plane(cmd, curCSVFeature)
                     End If

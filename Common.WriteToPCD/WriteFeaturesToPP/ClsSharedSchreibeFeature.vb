@@ -844,9 +844,9 @@ Public Class ClsSharedSchreibeFeature
             Dim blnCheckMeasureStrategy = True
 
             clsSuchlauf1.Schreibe_Suchlauf1_VariableSL1(cmd, curCSVFeature, blnCheckMeasureStrategy)
-            Dim boolMeasureAccordingToStrategy = False
+            Dim IsRotateToPlaneKS = False
 
-            m_AlignmentID_SL1_2 = clsSuchlauf1.Schreibe_Suchlauf1_Schaftantastung(cmd, curCSVFeature, strMeasFeatureID, boolMeasureAccordingToStrategy)
+            m_AlignmentID_SL1_2 = clsSuchlauf1.Schreibe_Suchlauf1_Schaftantastung(cmd, curCSVFeature, strMeasFeatureID, IsRotateToPlaneKS)
 
             ' Choose next ID
             Dim sKreisEbenen_ID As String = String.Empty
