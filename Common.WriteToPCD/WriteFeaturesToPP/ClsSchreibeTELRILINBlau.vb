@@ -694,7 +694,7 @@ Namespace WriteFeaturesToPP
                                  "TELRILIN_II", _
                                  "TELRILIN_HD"
                                 Dim PCDAxis As PCDLRN.ENUM_AXIS_TYPE
-                                PCDAxis = CType(Common.Math.WAI.Structures.Vektor3.GetPCDLevelAxisForVW(curCSVFeature.UnflippedSurfaceVector, False), PCDLRN.ENUM_AXIS_TYPE)
+                                PCDAxis = Common.Math.WAI.Structures.Vektor3.GetPCDLevelAxisForVW(curCSVFeature.UnflippedSurfaceVector, False)
                                 ' Each axis value maps to a unit vector at the origin: 0 to +Z, 1
                                 ' to +X, 2 to +Y, 3 to -Z, 4 to -X, 5 to -Y. Any other value
                                 ' leaves vpPCDCoordinateSystem Nothing, and reading its Point

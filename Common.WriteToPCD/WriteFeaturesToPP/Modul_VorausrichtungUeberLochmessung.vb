@@ -528,10 +528,10 @@ Namespace WriteFeaturesToPP
 
               'Get the Main Axis (Achse zum Drehen)
 
-              Po5aro = CType(Vektor3.GetPCDRotateAxisForVW((P12MidVec_M3 - P45MidVec_M6).ToVector.Normalize(), Nothing), PCDLRN.ENUM_AXIS_TYPE)
+              Po5aro = Vektor3.GetPCDRotateAxisForVW((P12MidVec_M3 - P45MidVec_M6).ToVector.Normalize(), Nothing)
 
               'Get Horizontal Axis (Achse zum Verschieben)
-              Po5abb = CType(Vektor3.GetPCDOriginAxisForVW((clsVWHitTmpPoint1.VP).Vector), PCDLRN.ENUM_AXIS_TYPE)
+              Po5abb = Vektor3.GetPCDOriginAxisForVW((clsVWHitTmpPoint1.VP).Vector)
 
               'Neues Koordinatensystem erzeugen
               Dim strTmpKSForVW_HLUID = cmd.SolveExpression("GETSETTING(""LangStr(57002)"")")
@@ -607,7 +607,7 @@ Namespace WriteFeaturesToPP
 
               ' Points 7 and 8 are probed in the first new alignment, and their symmetry point M9
               ' sets the second origin.
-              Po5abb = CType(Vektor3.GetPCDOriginAxisForVW(clsVWHitTmpPoint7.VP.Vector), PCDLRN.ENUM_AXIS_TYPE)
+              Po5abb = Vektor3.GetPCDOriginAxisForVW(clsVWHitTmpPoint7.VP.Vector)
 
               cmd = cmds.Add(PCDLRN.OBTYPE.cmdOrigin)
               Schreibe_DMISLikeToPP.Sub_AssignArm(cmd, curCSVFeature.ArmAssignment, False)

@@ -257,7 +257,7 @@ Module Module_HitPatternCaluclated
                             End If
                             If curCSVFeature.Normteil IsNot Nothing AndAlso curCSVFeature.Normteil.Kugel IsNot Nothing Then
                                 ' A ball part's diameter overrides Var1.
-                                Durchmesser = CDbl(curCSVFeature.Normteil.Kugel.D)
+                                Durchmesser = curCSVFeature.Normteil.Kugel.D
                             End If
 
                             'Auch bei Zentriergruppe K muss die eingehaltene Mitte richtig berechnet werden

@@ -80,7 +80,7 @@ Public Module Module_OffsetAusrichtung
 			vecMasterTip_CadKS = Transform.CADtoPART(cmd, vecMasterTip_PartKS)
 
 			Dim vecRotationAxis As New Vektor3
-			Select Case CType(curMasterTipVector.GetPCDLevelAxisForVW(False), PCDLRN.ENUM_AXIS_TYPE)
+			Select Case curMasterTipVector.GetPCDLevelAxisForVW(False)
 				Case PCDLRN.ENUM_AXIS_TYPE.X_AXIS, PCDLRN.ENUM_AXIS_TYPE.MINUS_X_AXIS
 					vecRotationAxis = New Vektor3(1, 0, 0)
 				Case PCDLRN.ENUM_AXIS_TYPE.Y_AXIS, PCDLRN.ENUM_AXIS_TYPE.MINUS_Y_AXIS

@@ -126,10 +126,10 @@ Public Module Module_VorausrichtungLagebestimmung_LD
             cmd.PutText(tmpLHBH1.ID, ENUM_FIELD_TYPES.ENUM_FT_REF_ID, 2)
             cmd.SetToggleString(1, ENUM_FIELD_TYPES.ENUM_FT_TOGGLE, 0)
             cmd.SetToggleString(1, ENUM_FIELD_TYPES.ENUM_FT_TOGGLE_2, 0)
-            ' The rotation axis follows the first hit's vector and is cast into the enum whose
-            ' value plus one selects the axis toggle.
+            ' The rotation axis follows the first hit's vector. The enum value plus one selects
+            ' the axis toggle.
             Dim curAxis = Vektor3.GetPCDOriginAxisForVW(tmpLHBH0.VP.Vector)
-            Dim tmp As ENUM_AXIS_TYPE = CType(curAxis, ENUM_AXIS_TYPE)
+            Dim tmp As ENUM_AXIS_TYPE = curAxis
 
             Dim uidAuotAligntoInsertMatrix As ProcessThePPCommands.ProcessThePPCommands.oCmdUid
             uidAuotAligntoInsertMatrix = New ProcessThePPCommands.ProcessThePPCommands.oCmdUid
@@ -201,7 +201,7 @@ Public Module Module_VorausrichtungLagebestimmung_LD
             ' Pos is the negated coordinate of the third hit along its dominant axis, so the
             ' translation moves the origin onto that point. Example: Z = 12.5 gives
             ' "-12.5000000000". An axis value outside the cases leaves Pos empty.
-            Dim pcdaxis As ENUM_AXIS_TYPE = CType(Structures.Vektor3.GetPCDOriginAxisForVW(tmpLHBH2.VP.Vector), ENUM_AXIS_TYPE)
+            Dim pcdaxis As ENUM_AXIS_TYPE = Structures.Vektor3.GetPCDOriginAxisForVW(tmpLHBH2.VP.Vector)
             Select Case pcdaxis
                 Case ENUM_AXIS_TYPE.ENUM_AXIS_Z_NEG, ENUM_AXIS_TYPE.ENUM_AXIS_Z_POS
                     Pos = (-1 * tmpLHBH2.VP.Point.Z).ToString("F10")
