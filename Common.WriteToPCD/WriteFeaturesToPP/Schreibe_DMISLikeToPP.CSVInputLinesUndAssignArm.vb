@@ -182,7 +182,7 @@ Partial Public Module Schreibe_DMISLikeToPP
             Dim tmpOffset As String = curCSVFeature.ThicknessOffset
             ' CDbl and ToString both use the current culture, so Thick must use the system decimal
             ' separator. A non-numeric Thick throws here, before any command is added.
-            Dim TMPVAL = CDbl(curCSVFeature.Thick)
+            Dim dThickness = CDbl(curCSVFeature.Thick)
 
             Select Case m_FeaturePCDLevelAxis
 
@@ -192,14 +192,14 @@ Partial Public Module Schreibe_DMISLikeToPP
                     ' For the X and Z level axes the thickness is negated before IsNegative is
                     ' applied; Y and the move_ axes keep its sign. Example: Thick 2.5 on Z gives
                     ' -2.5, or 2.5 with IsNegative; on Y it gives 2.5, or -2.5 with IsNegative.
-                    TMPVAL = TMPVAL * (-1)
+                    dThickness = dThickness * (-1)
 
             End Select
 
             If IsNegative = True Then
-                tmpOffset = (-TMPVAL).ToString()
+                tmpOffset = (-dThickness).ToString()
             Else
-                tmpOffset = TMPVAL.ToString()
+                tmpOffset = dThickness.ToString()
             End If
 
             Dim tmpNumberOfAxis As Integer
