@@ -160,7 +160,7 @@ Namespace NS_WritePCDCommandsFromOPR
                 Schreibe_DMISLikeToPP.Sub_AssignArm(cmd, CSVFeature.ArmAssignment, False)
                 cmd.Marked = True
 
-                Dim lSoll As PCDLRN.ENUM_AXIS_TYPE = CType(nominalVector.GetPCDRotateAxisForVW(), PCDLRN.ENUM_AXIS_TYPE)
+                Dim lSoll As PCDLRN.ENUM_AXIS_TYPE = nominalVector.GetPCDRotateAxisForVW()
 
                 ' The toggle index is one above the axis value, e.g. an axis value of 2 sets
                 ' toggle 3.
@@ -203,8 +203,8 @@ Namespace NS_WritePCDCommandsFromOPR
                 Dim nominalVector As Vektor3 = CSVFeature.Vector.ToLocalCoordinates(cmd)
                 Dim orientNominal As Vektor3 = CSVFeature.OrientVector.ToLocalCoordinates(cmd)
 
-                Dim lnominal As PCDLRN.ENUM_AXIS_TYPE = CType(nominalVector.GetPCDRotateAxisForVW(), PCDLRN.ENUM_AXIS_TYPE)
-                Dim lorientnominal As PCDLRN.ENUM_AXIS_TYPE = CType(orientNominal.GetPCDRotateAxisForVW(), PCDLRN.ENUM_AXIS_TYPE)
+                Dim lnominal As PCDLRN.ENUM_AXIS_TYPE = nominalVector.GetPCDRotateAxisForVW()
+                Dim lorientnominal As PCDLRN.ENUM_AXIS_TYPE = orientNominal.GetPCDRotateAxisForVW()
 
                 cmd = _Cmds.Add(CType(597, PCDLRN.OBTYPE), True)
                 Schreibe_DMISLikeToPP.Sub_AssignArm(cmd, CSVFeature.ArmAssignment, False)
@@ -346,7 +346,7 @@ Namespace NS_WritePCDCommandsFromOPR
                 cmd = _Cmds.Add(CType(2, PCDLRN.OBTYPE), True)
                 Schreibe_DMISLikeToPP.Sub_AssignArm(cmd, CSVFeature.ArmAssignment, False)
                 cmd.Marked = True
-                Dim l As PCDLRN.ENUM_AXIS_TYPE = CType(nominalVector.GetPCDRotateAxisForVW(), PCDLRN.ENUM_AXIS_TYPE)
+                Dim l As PCDLRN.ENUM_AXIS_TYPE = nominalVector.GetPCDRotateAxisForVW()
 
                 'Zielrich
                 cmd.SetToggleString(1 + l, CType(132, PCDLRN.ENUM_FIELD_TYPES), 0)
@@ -406,9 +406,9 @@ Namespace NS_WritePCDCommandsFromOPR
                 '' Pruefen ob Lochrichtung flach oder senkrecht
 
 
-                Dim lLoc As PCDLRN.ENUM_AXIS_TYPE = CType(lochVector.GetPCDRotateAxisForVW(), PCDLRN.ENUM_AXIS_TYPE)
+                Dim lLoc As PCDLRN.ENUM_AXIS_TYPE = lochVector.GetPCDRotateAxisForVW()
 
-                Dim lSoll As PCDLRN.ENUM_AXIS_TYPE = CType(orientvector.GetPCDRotateAxisForVW(), PCDLRN.ENUM_AXIS_TYPE)
+                Dim lSoll As PCDLRN.ENUM_AXIS_TYPE = orientvector.GetPCDRotateAxisForVW()
 
 
                 cmd = _Cmds.Add(CType(597, PCDLRN.OBTYPE), True)
@@ -519,9 +519,9 @@ Namespace NS_WritePCDCommandsFromOPR
                 '' Pruefen ob Lochrichtung flach oder senkrecht
 
 
-                Dim lLoc As PCDLRN.ENUM_AXIS_TYPE = CType(lochVector.GetPCDRotateAxisForVW(), PCDLRN.ENUM_AXIS_TYPE)
+                Dim lLoc As PCDLRN.ENUM_AXIS_TYPE = lochVector.GetPCDRotateAxisForVW()
 
-                Dim lSoll As PCDLRN.ENUM_AXIS_TYPE = CType(orientvector.GetPCDRotateAxisForVW(), PCDLRN.ENUM_AXIS_TYPE)
+                Dim lSoll As PCDLRN.ENUM_AXIS_TYPE = orientvector.GetPCDRotateAxisForVW()
 
 
                 ' No line is built here. The new alignment starts from sPlaneID, and only a
@@ -606,9 +606,9 @@ Namespace NS_WritePCDCommandsFromOPR
                 '' Pruefen ob Lochrichtung flach oder senkrecht
 
 
-                Dim lLoc As PCDLRN.ENUM_AXIS_TYPE = CType(lochVector.GetPCDRotateAxisForVW(), PCDLRN.ENUM_AXIS_TYPE)
+                Dim lLoc As PCDLRN.ENUM_AXIS_TYPE = lochVector.GetPCDRotateAxisForVW()
 
-                Dim lSoll As PCDLRN.ENUM_AXIS_TYPE = CType(orientvector.GetPCDRotateAxisForVW(), PCDLRN.ENUM_AXIS_TYPE)
+                Dim lSoll As PCDLRN.ENUM_AXIS_TYPE = orientvector.GetPCDRotateAxisForVW()
 
 
                 Dim sPlaneID As String = _Cmds.CurrentAlignment.ID
@@ -686,8 +686,8 @@ Namespace NS_WritePCDCommandsFromOPR
 
                 Dim orientWinkel As Double = Winkel.GetWinkelToVector(orientvector, lochVector, vec)
 
-                Dim lLoc As PCDLRN.ENUM_AXIS_TYPE = CType(lochVector.GetPCDRotateAxisForVW(), PCDLRN.ENUM_AXIS_TYPE)
-                Dim lSoll As PCDLRN.ENUM_AXIS_TYPE = CType(orientvector.GetPCDRotateAxisForVW(), PCDLRN.ENUM_AXIS_TYPE)
+                Dim lLoc As PCDLRN.ENUM_AXIS_TYPE = lochVector.GetPCDRotateAxisForVW()
+                Dim lSoll As PCDLRN.ENUM_AXIS_TYPE = orientvector.GetPCDRotateAxisForVW()
 
 
                 cmd = _Cmds.Add(CType(597, PCDLRN.OBTYPE), True)
@@ -786,8 +786,8 @@ Namespace NS_WritePCDCommandsFromOPR
                 Dim nominalPlaneOrientVektor As Vektor3 = CSVFeature.MathAttibutesMTA.PlaneOrientVektorCAD.ToLocalCoordinates(cmd)
 
 
-                Dim lFeatureVector As PCDLRN.ENUM_AXIS_TYPE = CType(nominalVector.GetPCDRotateAxisForVW(), PCDLRN.ENUM_AXIS_TYPE)
-                Dim lorientfeature As PCDLRN.ENUM_AXIS_TYPE = CType(nominalFeatureOrientVektor.GetPCDRotateAxisForVW(), PCDLRN.ENUM_AXIS_TYPE)
+                Dim lFeatureVector As PCDLRN.ENUM_AXIS_TYPE = nominalVector.GetPCDRotateAxisForVW()
+                Dim lorientfeature As PCDLRN.ENUM_AXIS_TYPE = nominalFeatureOrientVektor.GetPCDRotateAxisForVW()
 
                 cmd = _Cmds.Add(CType(597, PCDLRN.OBTYPE), True)
                 Schreibe_DMISLikeToPP.Sub_AssignArm(cmd, CSVFeature.ArmAssignment, False)
@@ -906,11 +906,11 @@ Namespace NS_WritePCDCommandsFromOPR
                 Dim nominalVectorLinie As Vektor3 = New WAI.Vektor3(ActlinDirFromLine)
                 Dim ActPntFromLine As WAI.Point = New WAI.Point(ActlinPntFromLine)
 
-                Dim lnominal As PCDLRN.ENUM_AXIS_TYPE = CType(nominalVector.GetPCDRotateAxisForVW(), PCDLRN.ENUM_AXIS_TYPE)
+                Dim lnominal As PCDLRN.ENUM_AXIS_TYPE = nominalVector.GetPCDRotateAxisForVW()
                 ' The line direction's axis goes to index 1 of the rotation and the feature
                 ' vector's axis to index 2, the same order as in
                 ' EindrehenAufSollLochrichtungNebenachse.
-                Dim lorientnominal As PCDLRN.ENUM_AXIS_TYPE = CType(nominalVectorLinie.GetPCDRotateAxisForVW(), PCDLRN.ENUM_AXIS_TYPE)
+                Dim lorientnominal As PCDLRN.ENUM_AXIS_TYPE = nominalVectorLinie.GetPCDRotateAxisForVW()
 
                 ' This ID is read before the new alignment is added, so it names the alignment in
                 ' effect before this block. It is written as the base of the new one.
@@ -1326,7 +1326,7 @@ Namespace NS_WritePCDCommandsFromOPR
 
 
                 ''nominalVector ist der Einschraubvektor
-                Dim lLoc As PCDLRN.ENUM_AXIS_TYPE = CType(SymHit.Vector.GetPCDLevelAxisForVW(False), PCDLRN.ENUM_AXIS_TYPE)
+                Dim lLoc As PCDLRN.ENUM_AXIS_TYPE = SymHit.Vector.GetPCDLevelAxisForVW(False)
 
                 '*** Ausgleichen
                 Dim sAlignmentCmd_ID As String = Common.WriteToPCD.WriteFeaturesToPP.GetID.GetNextID(CSVFeature, Common.WriteToPCD.WriteFeaturesToPP.GetID.ENUM_GETNEXTID_TYPE.AUSRICHTUNG)
@@ -1500,7 +1500,7 @@ Namespace NS_WritePCDCommandsFromOPR
                 ' Kreisebene hinzufügen
 
                 Dim nominalVectorKreisebene As Vektor3 = CSVFeature.UnflippedVector.ToLocalCoordinates(cmd)
-                Dim l As PCDLRN.ENUM_AXIS_TYPE = CType(nominalVectorKreisebene.GetPCDLevelAxisForVW(False), PCDLRN.ENUM_AXIS_TYPE)
+                Dim l As PCDLRN.ENUM_AXIS_TYPE = nominalVectorKreisebene.GetPCDLevelAxisForVW(False)
                 ' The hit joins the measured circle point, the unflipped nominal vector and the
                 ' circle's ID.
                 Dim cLoch As New clsVWHit(ActPntFromLine, nominalVectorKreisebene, cmdKreisSuchlauf1.ID)
@@ -1584,7 +1584,7 @@ Namespace NS_WritePCDCommandsFromOPR
                 '' Kreisebene hinzufügen
 
                 Dim nominalVectorKreisebene As Vektor3 = CSVFeature.UnflippedVector.ToLocalCoordinates(cmd)
-                Dim l As PCDLRN.ENUM_AXIS_TYPE = CType(nominalVectorKreisebene.GetPCDLevelAxisForVW(False), PCDLRN.ENUM_AXIS_TYPE)
+                Dim l As PCDLRN.ENUM_AXIS_TYPE = nominalVectorKreisebene.GetPCDLevelAxisForVW(False)
                 Dim blnIsrelevantZAchse As Boolean = False
                 Dim blnIsRelevantyAchse As Boolean = False
                 Dim blnIsrelevantxAchse As Boolean = False
