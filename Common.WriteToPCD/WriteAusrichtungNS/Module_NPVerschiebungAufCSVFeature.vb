@@ -62,7 +62,7 @@ Module Module_NPVerschiebungAufCSVFeature
             ' The first reference of the new alignment is the name PC-DMIS returns for this
             ' language string, followed by the currently active alignment.
             Dim strNominal As String = cmd.SolveExpression("GETSETTING(""LangStr(57002)"")").StringValue
-            Dim strCurrentID As String = CStr(cmds.CurrentAlignment.ID)
+            Dim strCurrentID As String = cmds.CurrentAlignment.ID
 
             Dim arrExp() As String = {strNominal, strCurrentID}
 
@@ -192,7 +192,7 @@ Module Module_NPVerschiebungAufCSVFeature
             m_AlignmentID_LearnMode = nextFeatureID
 
             Dim strNominal As String = cmd.SolveExpression("GETSETTING(""LangStr(57002)"")").StringValue
-            Dim strCurrentID As String = CStr(cmds.CurrentAlignment.ID)
+            Dim strCurrentID As String = cmds.CurrentAlignment.ID
 
             Dim arrExp() As String = {strNominal, strCurrentID}
 
