@@ -898,7 +898,7 @@ Namespace NS_WritePCDCommandsFromCSVFeature
                 Cmd.Marked = True
                 Cmd.PutText("3", CType(58, ENUM_FIELD_TYPES), 0)
                 Dim uidEndifAssignAlignType As New Common.PCDWrapper.ClsUID(Cmd)
-                Cmd = DirectCast(uidAssignAlignType, Common.PCDWrapper.ClsUidBase).FindCommandAndPositionCursorBehindIt
+                Cmd = uidAssignAlignType.FindCommandAndPositionCursorBehindIt
                 ' The expression is set on the opening command only once both commands exist. SL3
                 ' is written by SchreibeAssignmentForSL3, which every shown caller places before
                 ' this block.
@@ -998,7 +998,7 @@ Namespace NS_WritePCDCommandsFromCSVFeature
 
                 ' The cursor moves behind the closing command so the caller's next command lands
                 ' outside the block. The returned command is that closing command.
-                Cmd = DirectCast(uidEndifAssignAlignType, Common.PCDWrapper.ClsUidBase).FindCommandAndPositionCursorBehindIt
+                Cmd = uidEndifAssignAlignType.FindCommandAndPositionCursorBehindIt
                 currentCommands.InsertionPointAfter(Cmd)
 
                 SchreibeAusrichtenLangesLangloch = Cmd
@@ -1038,7 +1038,7 @@ Namespace NS_WritePCDCommandsFromCSVFeature
                 Dim uidEndifAssignAlignType As New Common.PCDWrapper.ClsUID(Cmd)
                 ' As in the non-DK block, the closing command already exists, so everything below
                 ' is inserted between the two commands.
-                Cmd = DirectCast(uidAssignAlignType, Common.PCDWrapper.ClsUidBase).FindCommandAndPositionCursorBehindIt
+                Cmd = uidAssignAlignType.FindCommandAndPositionCursorBehindIt
                 Cmd.SetExpression("SL3==1", CType(134, ENUM_FIELD_TYPES), 0)
                 currentCommands.InsertionPointAfter(Cmd)
 
@@ -1207,7 +1207,7 @@ Namespace NS_WritePCDCommandsFromCSVFeature
 
                 ' Moving behind the closing command means whatever the caller writes next lands
                 ' outside the block.
-                Cmd = DirectCast(uidEndifAssignAlignType, Common.PCDWrapper.ClsUidBase).FindCommandAndPositionCursorBehindIt
+                Cmd = uidEndifAssignAlignType.FindCommandAndPositionCursorBehindIt
                 currentCommands.InsertionPointAfter(Cmd)
 
                 SchreibeAusrichtenLangesLanglochDK = Cmd
@@ -1272,7 +1272,7 @@ Namespace NS_WritePCDCommandsFromCSVFeature
                 cmd.Marked = True
                 Dim uidEndMeas As New Common.PCDWrapper.ClsUID(cmd)
 
-                cmd = DirectCast(uidSlot, Common.PCDWrapper.ClsUidBase).FindCommandAndPositionCursorBehindIt
+                cmd = uidSlot.FindCommandAndPositionCursorBehindIt
                 currentCommands.InsertionPointAfter(cmd)
                 cmd.SetToggleString(1, CType(39, ENUM_FIELD_TYPES), 0)
                 cmd.SetToggleString(2, CType(40, ENUM_FIELD_TYPES), 0)
@@ -1330,11 +1330,11 @@ Namespace NS_WritePCDCommandsFromCSVFeature
 
                 ' Evaluation runs only after all points exist under the slot. Evaluating earlier
                 ' would see fewer points than NumHits.
-                cmd = DirectCast(uidSlot, Common.PCDWrapper.ClsUidBase).FindCommandAndPositionCursorBehindIt
+                cmd = uidSlot.FindCommandAndPositionCursorBehindIt
                 featCmd.Evaluate(CType(3, EVALUATION_TYPES))
                 cmd.ReDraw()
                 currentCommands.InsertionPointAfter(cmd)
-                cmd = DirectCast(uidEndMeas, Common.PCDWrapper.ClsUidBase).FindCommandAndPositionCursorBehindIt
+                cmd = uidEndMeas.FindCommandAndPositionCursorBehindIt
                 currentCommands.InsertionPointAfter(cmd)
             Catch ex As Exception
                 MessageBox.Show(ex.Message, sFunctionname, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -1399,7 +1399,7 @@ Namespace NS_WritePCDCommandsFromCSVFeature
                 Cmd.Marked = True
                 Dim uidEndMeas As New Common.PCDWrapper.ClsUID(Cmd)
 
-                Cmd = DirectCast(uidSlot, Common.PCDWrapper.ClsUidBase).FindCommandAndPositionCursorBehindIt
+                Cmd = uidSlot.FindCommandAndPositionCursorBehindIt
                 ' The ID is written only after both commands exist and the cursor is back on the
                 ' slot.
                 Cmd.PutText(sMeasSlotID, CType(2, ENUM_FIELD_TYPES), 0)
@@ -1421,14 +1421,14 @@ Namespace NS_WritePCDCommandsFromCSVFeature
                     Cmd.SetToggleString(2, CType(281, ENUM_FIELD_TYPES), 0)
                 Next
 
-                Cmd = DirectCast(uidSlot, Common.PCDWrapper.ClsUidBase).FindCommandAndPositionCursorBehindIt
+                Cmd = uidSlot.FindCommandAndPositionCursorBehindIt
                 ' The count is written only after all hits exist; for example, eight hits give the
                 ' text "8".
                 Cmd.PutText(CStr(hits.Count), CType(70, ENUM_FIELD_TYPES), 0)
                 Cmd.SetToggleString(2, CType(66, ENUM_FIELD_TYPES), 0)
                 Cmd.FeatureCommand.Evaluate(CType(3, EVALUATION_TYPES))
                 Cmd.ReDraw()
-                Cmd = DirectCast(uidEndMeas, Common.PCDWrapper.ClsUidBase).FindCommandAndPositionCursorBehindIt
+                Cmd = uidEndMeas.FindCommandAndPositionCursorBehindIt
                 currentCommands.InsertionPointAfter(Cmd)
                 Schreibe_MEASURED_SQUARE_SLOT = Cmd
             Catch ex As Exception
