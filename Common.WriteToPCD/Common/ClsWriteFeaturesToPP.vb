@@ -130,7 +130,7 @@ Partial Public Class ClsWriteFeaturesToPP
                 Dim myFeatCmd As PCDLRN.FeatCmd = cmd.FeatureCommand
                 Dim myPointData As PCDLRN.PointData = TryCast(CreateObject("PCDLRN.PointData"), PCDLRN.PointData)
                 Select Case curCSVFeature.PCDFeatureFeatureType
-                    Case 650, 651
+                    Case PCDObjektTyp.Bohrung_650, PCDObjektTyp.Zapfen_651
                         myFeatCmd.PutVector(CType(2002, PCDLRN.FVECTOR_TYPES), CType(100, PCDLRN.FDATA_DATASET),
                                             curCSVFeature.I1, curCSVFeature.J1, curCSVFeature.K1)
                         ' Var1 goes to the data slot that receives DVal in
@@ -152,7 +152,7 @@ Partial Public Class ClsWriteFeaturesToPP
                                     myFeatCmd.PermHits = 3
                             End Select
                         End If
-                    Case 648 'Kreis
+                    Case PCDObjektTyp.Kreis_648 'Kreis
                         ' Circle, sphere and hexagon take their size from Var2, while slot and
                         ' stud put Var1 into data slot 6.
                         myPointData.X = curCSVFeature.Var2
@@ -165,7 +165,7 @@ Partial Public Class ClsWriteFeaturesToPP
                                     myFeatCmd.PermHits = 3
                             End Select
                         End If
-                    Case 657
+                    Case PCDObjektTyp.Kugel_657
                         'Kugel
                         myPointData.X = curCSVFeature.Var2
                         myFeatCmd.PutData(myPointData, CType(6, PCDLRN.FDATA_TYPES), CType(100, PCDLRN.FDATA_DATASET), CType(13, PCDLRN.FDATA_COORDSYS), "", CType(0, PCDLRN.ENUM_PLANE_TYPE))
