@@ -526,9 +526,9 @@ Namespace NS_WritePCDCommandsFromCSVFeature
 
                 ' Each call returns the new axis line, so the next axis is placed after it and the
                 ' list order is kept.
-                For Each ccd As IppDMSServiceLibraryNS.IppDMSwh.QCSingle In _QCSinglesDirctionaryItem.Value
+                For Each axisQCSingle As IppDMSServiceLibraryNS.IppDMSwh.QCSingle In _QCSinglesDirctionaryItem.Value
 
-                    Dimensionscmd = Schreibe_DimensionAxisIppDMS(ccd, Dimensionscmd)
+                    Dimensionscmd = Schreibe_DimensionAxisIppDMS(axisQCSingle, Dimensionscmd)
 
                 Next
 

@@ -1421,12 +1421,12 @@ Namespace NS_WritePCDCommandsFromOPR
                 ' missing ID is named in the exception. The check for an existing feature set runs
                 ' only after this loop.
                 For Each CmdFeat In OPR.FeatureInExecutionOrder
-                    Dim su As String = CmdFeat.IDInAttachPP
-                    Dim cmdf As PCDLRN.Command = cmds.Item(su)
+                    Dim sIDInAttachPP As String = CmdFeat.IDInAttachPP
+                    Dim cmdf As PCDLRN.Command = cmds.Item(sIDInAttachPP)
                     If cmdf Is Nothing Then
-                        Throw New Exception("cmdFeature Is Nothing" & ControlChars.NewLine & ControlChars.NewLine & su)
+                        Throw New Exception("cmdFeature Is Nothing" & ControlChars.NewLine & ControlChars.NewLine & sIDInAttachPP)
                     End If
-                    sFeatures.Add(su)
+                    sFeatures.Add(sIDInAttachPP)
                 Next
                 sCmd = OPR.Name
                 Dim cmdFeatureSet As PCDLRN.Command = cmds.Item(sCmd)
