@@ -946,17 +946,17 @@ Namespace NS_WritePCDCommandsFromCSVFeature
 
                 ' This list needs at least four hits: 0 and 1 for the line, and 2 and 3 for the
                 ' mid-point.
-                Dim clsAzuisHits As clsVWHits = CSVFeature.Hitpattern.VWLochMessung.GetAlignHitsFlipDependent
+                Dim clsAlignHits As clsVWHits = CSVFeature.Hitpattern.VWLochMessung.GetAlignHitsFlipDependent
 
                 Dim hitP5 As New clsVWHit
-                hitP5.VP = clsAzuisHits(0).VP.ToLocalCoordinates(Cmd)
+                hitP5.VP = clsAlignHits(0).VP.ToLocalCoordinates(Cmd)
                 hitP5.ID = GetID.GetNextID(CSVFeature, GetID.ENUM_GETNEXTID_TYPE.POINT)
                 ClsSharedSchreibeFeature.ContactVectorPoint(Cmd, hitP5.VP, CSVFeature.ArmAssignment, hitP5.ID)
 
                 Schreibe_DMISLikeToPP.Schreibe_KommentarNoReport(Cmd, strKommentartext6, CSVFeature, ENUM_SCHRITT.Schritt20)
 
                 Dim hitP6 As New clsVWHit
-                hitP6.VP = clsAzuisHits(1).VP.ToLocalCoordinates(Cmd)
+                hitP6.VP = clsAlignHits(1).VP.ToLocalCoordinates(Cmd)
                 hitP6.ID = GetID.GetNextID(CSVFeature, GetID.ENUM_GETNEXTID_TYPE.POINT)
                 ClsSharedSchreibeFeature.ContactVectorPoint(Cmd, hitP6.VP, CSVFeature.ArmAssignment, hitP6.ID)
 
@@ -972,7 +972,7 @@ Namespace NS_WritePCDCommandsFromCSVFeature
 
                 Schreibe_DMISLikeToPP.Schreibe_KommentarNoReport(Cmd, strKommentartext10, CSVFeature, ENUM_SCHRITT.Schritt24)
                 Dim hitP7 As New clsVWHit
-                hitP7.VP = clsAzuisHits(2).VP.ToLocalCoordinates(Cmd)
+                hitP7.VP = clsAlignHits(2).VP.ToLocalCoordinates(Cmd)
                 hitP7.ID = GetID.GetNextID(CSVFeature, GetID.ENUM_GETNEXTID_TYPE.POINT)
                 ClsSharedSchreibeFeature.ContactVectorPoint(Cmd, hitP7.VP, CSVFeature.ArmAssignment, hitP7.ID)
                 Schreibe_DMISLikeToPP.Schreibe_KommentarNoReport(Cmd, strKommentartext11, CSVFeature, ENUM_SCHRITT.Schritt25)
@@ -980,7 +980,7 @@ Namespace NS_WritePCDCommandsFromCSVFeature
 
                 Schreibe_DMISLikeToPP.Schreibe_KommentarNoReport(Cmd, strKommentartext12, CSVFeature, ENUM_SCHRITT.Schritt26)
                 Dim hitP8 As New clsVWHit
-                hitP8.VP = clsAzuisHits(3).VP.ToLocalCoordinates(Cmd)
+                hitP8.VP = clsAlignHits(3).VP.ToLocalCoordinates(Cmd)
                 hitP8.ID = GetID.GetNextID(CSVFeature, GetID.ENUM_GETNEXTID_TYPE.POINT)
                 ClsSharedSchreibeFeature.ContactVectorPoint(Cmd, hitP8.VP, CSVFeature.ArmAssignment, hitP8.ID)
 
@@ -1044,7 +1044,7 @@ Namespace NS_WritePCDCommandsFromCSVFeature
 
                 clsLangLochHits = CSVFeature.Hitpattern.VWLochMessung.GetFeatureHitsAtMeasureDepthFlipDependent
 
-                Dim clsAzuisHits As clsVWHits = CSVFeature.Hitpattern.VWLochMessung.GetAlignHitsFlipDependent
+                Dim clsAlignHits As clsVWHits = CSVFeature.Hitpattern.VWLochMessung.GetAlignHitsFlipDependent
 
                 Dim VWEdgePoints As List(Of clsVWEdgePoint) = CSVFeature.Hitpattern.VWLochMessung.GetVWEdgePointsAlignFlipDependent.ToList
 
