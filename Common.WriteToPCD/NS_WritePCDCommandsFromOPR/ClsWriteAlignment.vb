@@ -949,9 +949,9 @@ Namespace NS_WritePCDCommandsFromOPR
                 ' The translation axis comes from the cross product of the measured line direction
                 ' and the nominal feature vector, so it is perpendicular to both. A line parallel
                 ' to the feature vector gives a zero cross product.
-                Dim eZielrich As PCDLRN.ENUM_AXIS_TYPE = CType(( _
+                Dim eZielrich As PCDLRN.ENUM_AXIS_TYPE = ( _
                             WAI.Structures.Vektor3.GetPCDOriginAxisForVW _
-                            (WAI.Structures.Vektor3.Cross(nominalVectorLinie, nominalVector))), PCDLRN.ENUM_AXIS_TYPE)
+                            (WAI.Structures.Vektor3.Cross(nominalVectorLinie, nominalVector)))
 
                 cmd = _Cmds.Add(CType(4, PCDLRN.OBTYPE), True)
                 Schreibe_DMISLikeToPP.Sub_AssignArm(cmd, CSVFeature.ArmAssignment, False)
@@ -1078,9 +1078,9 @@ Namespace NS_WritePCDCommandsFromOPR
                 End If
                 ' The rotation axis is derived from the measured plane vector, not from a nominal
                 ' one.
-                lActWS_PlaneVector = CType(( _
+                lActWS_PlaneVector = ( _
                                             WAI.Structures.Vektor3.GetPCDLevelAxisForVW _
-                                            (ActPlaneLeVec, False)), PCDLRN.ENUM_AXIS_TYPE)
+                                            (ActPlaneLeVec, False))
 
                 '' Kommentarfeld milauschecken
                 Dim var As Variable = cmd.SolveExpression("GETSETTING(""LangStr(57002)"")")
