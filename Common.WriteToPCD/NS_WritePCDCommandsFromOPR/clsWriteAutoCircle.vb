@@ -197,26 +197,26 @@ Namespace NS_WritePCDCommandsFromOPR
         ''' Maps axis types 0 to 5 onto 4 to 9, so 2 gives 6. Any other value gives 0.
         ''' </summary>
         Private Function GetToggleIndexFromAxisType(ByVal _AxisType As PCDLRN.ENUM_AXIS_TYPE) As Integer
-            Dim oRet As Integer = 0
+            Dim toggleIndex As Integer = 0
             Try
                 Select Case _AxisType
                     Case CType(0, PCDLRN.ENUM_AXIS_TYPE)
-                        oRet = 4
+                        toggleIndex = 4
                     Case CType(1, PCDLRN.ENUM_AXIS_TYPE)
-                        oRet = 5
+                        toggleIndex = 5
                     Case CType(2, PCDLRN.ENUM_AXIS_TYPE)
-                        oRet = 6
+                        toggleIndex = 6
                     Case CType(3, PCDLRN.ENUM_AXIS_TYPE)
-                        oRet = 7
+                        toggleIndex = 7
                     Case CType(4, PCDLRN.ENUM_AXIS_TYPE)
-                        oRet = 8
+                        toggleIndex = 8
                     Case CType(5, PCDLRN.ENUM_AXIS_TYPE)
-                        oRet = 9
+                        toggleIndex = 9
                 End Select
             Catch ex As Exception
                 MessageBox.Show(ex.Message, "GetToggleIndexFromAxisType", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             End Try
-            Return oRet
+            Return toggleIndex
         End Function
 
     End Class

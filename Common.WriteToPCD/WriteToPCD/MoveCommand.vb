@@ -20,7 +20,7 @@ Namespace Global.Common.WriteToPCD
                                                ByVal ArmAssignment As Common.ProcessINSFile.ProcessINSFile.ENUM_ARMASSIGNMENT) As Boolean
 
             Const sSubOrFunctionName As String = "MoveCommand - IncrementalMove()"
-            Dim iRet As Boolean = False
+            Dim bRet As Boolean = False
 
             Dim oCmds As PCDLRN.Commands
 
@@ -45,12 +45,12 @@ Namespace Global.Common.WriteToPCD
                 cmd.PutText(X.ToString(F), PCDLRN.ENUM_FIELD_TYPES.FIELDTYPE_XTARGET, 0)
                 cmd.PutText(Y.ToString(F), PCDLRN.ENUM_FIELD_TYPES.FIELDTYPE_YTARGET, 0)
                 cmd.PutText(Z.ToString(F), PCDLRN.ENUM_FIELD_TYPES.FIELDTYPE_ZTARGET, 0)
-                iRet = True
+                bRet = True
             Catch ex As Exception
                 MessageBox.Show(ex.Message, sSubOrFunctionName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             End Try
 
-            Return iRet
+            Return bRet
         End Function
 
     End Class
