@@ -1515,7 +1515,7 @@ Public Class IXVIVANIppExport
                                 MeasuredDiameter = ClsFeature.GetFormattedString(IXVIVANIppFeature.MeasuredDiameter, IXVIVANIppFeature.CultureInfo)
                                 IXVIVANIppFeature.FeatureFields(HeaderOfCsvFileTrimmedList.IndexOf("IPE.Characteristic.1")) = MeasuredDiameter
 
-                                DiameterDifference = ClsFeature.GetFormattedCoordinate(CDbl(IXVIVANIppFeature.MeasuredDiameter) - CDbl(IXVIVANIppFeature.NominalDiameter), IXVIVANIppFeature.CultureInfo)
+                                DiameterDifference = ClsFeature.GetFormattedCoordinate(IXVIVANIppFeature.MeasuredDiameter - IXVIVANIppFeature.NominalDiameter, IXVIVANIppFeature.CultureInfo)
                                 If IXVIVANIppFeature.Ausgabesteuerung.Is_1 Then
                                     IXVIVANIppFeature.FeatureFields(HeaderOfCsvFileTrimmedList.IndexOf("QC.DeviationCharacteristic.1")) = DiameterDifference
                                 End If
@@ -1533,7 +1533,7 @@ Public Class IXVIVANIppExport
 
                                 IXVIVANIppFeature.FeatureFields(HeaderOfCsvFileTrimmedList.IndexOf("IPE.Characteristic.1")) = MeasuredWidth
 
-                                WidthDifference = ClsFeature.GetFormattedCoordinate(CDbl(IXVIVANIppFeature.MeasuredWidth) - CDbl(IXVIVANIppFeature.NominalWidth), IXVIVANIppFeature.CultureInfo)
+                                WidthDifference = ClsFeature.GetFormattedCoordinate(IXVIVANIppFeature.MeasuredWidth - IXVIVANIppFeature.NominalWidth, IXVIVANIppFeature.CultureInfo)
                                 If IXVIVANIppFeature.Ausgabesteuerung.Is_1 Then
                                     IXVIVANIppFeature.FeatureFields(HeaderOfCsvFileTrimmedList.IndexOf("QC.DeviationCharacteristic.1")) = WidthDifference
                                 End If
@@ -1545,7 +1545,7 @@ Public Class IXVIVANIppExport
 
                                 IXVIVANIppFeature.FeatureFields(HeaderOfCsvFileTrimmedList.IndexOf("IPE.Characteristic.2")) = MeasuredLength
 
-                                LengthDifference = ClsFeature.GetFormattedCoordinate(CDbl(IXVIVANIppFeature.MeasuredLength) - CDbl(IXVIVANIppFeature.NominalLength), IXVIVANIppFeature.CultureInfo)
+                                LengthDifference = ClsFeature.GetFormattedCoordinate(IXVIVANIppFeature.MeasuredLength - IXVIVANIppFeature.NominalLength, IXVIVANIppFeature.CultureInfo)
                                 If IXVIVANIppFeature.Ausgabesteuerung.Is_1 Then
                                     IXVIVANIppFeature.FeatureFields(HeaderOfCsvFileTrimmedList.IndexOf("QC.DeviationCharacteristic.2")) = LengthDifference
                                 End If
