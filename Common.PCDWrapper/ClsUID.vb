@@ -37,7 +37,7 @@ Public Class ClsUidBase
         cmd.GetUniqueID(_Hi, _Lo)
         Hi = _Hi
         Lo = _Lo
-        Cmds = If(_Cmds, CType(cmd.Parent, Commands))
+        Cmds = If(_Cmds, cmd.Parent)
     End Sub
 
     ''' <summary>
