@@ -139,9 +139,7 @@ Public Class ClsImportIXVIVANIppCSVFileFromComment
                         If (CMD.IsComment) Then
 
                             Comment = CMD.CommentCommand
-                            Dim KommentarZeile As String
-                            KommentarZeile = Comment.GetLine(1)
-                            LineList.Add(KommentarZeile)
+                            LineList.Add(Comment.GetLine(1))
 
                         Else
                             Exit For

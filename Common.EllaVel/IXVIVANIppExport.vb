@@ -583,9 +583,7 @@ Public Class IXVIVANIppExport
 
                 If FIRoaming.Exists Then
 
-                    Dim LastWriteTimeDateTime As DateTime = FIRoaming.LastWriteTimeUtc
-
-                    Dim LastWriteTime As DateTime = LastWriteTimeDateTime.ToUniversalTime
+                    Dim LastWriteTime As DateTime = FIRoaming.LastWriteTimeUtc.ToUniversalTime
 
                     ' The roaming copy is trusted only if its own write time still equals the
                     ' ticks stored in the comment. LastWriteTimeUtc is already UTC, so
@@ -1306,9 +1304,7 @@ Public Class IXVIVANIppExport
                     IXVIVANIppFeature.FeatureFields(HeaderOfCsvFileTrimmedList.IndexOf("QC.DeviationPos.Z")) = DeltaZ
                     IXVIVANIppFeature.FeatureFields(HeaderOfCsvFileTrimmedList.IndexOf("QC.DeviationCharacteristic.1")) = DeltaV
 
-                    Dim IXVIVANIppFeatureLineForExport1 As String = IXVIVANIppFeature.CreateFeatureLineForCSVExport
-
-                    Me.CSVLinesForExport.Add(IXVIVANIppFeatureLineForExport1)
+                    Me.CSVLinesForExport.Add(IXVIVANIppFeature.CreateFeatureLineForCSVExport)
 
                     ReturnValue = True
 
@@ -1425,11 +1421,7 @@ Public Class IXVIVANIppExport
                     End If
 
 
-                    Dim IXVIVANIppFeatureLineForExport2 As String
-
-                    IXVIVANIppFeatureLineForExport2 = IXVIVANIppFeature.CreateFeatureLineForCSVExport
-
-                    Me.CSVLinesForExport.Add(IXVIVANIppFeatureLineForExport2)
+                    Me.CSVLinesForExport.Add(IXVIVANIppFeature.CreateFeatureLineForCSVExport)
 
                     ReturnValue = True
 

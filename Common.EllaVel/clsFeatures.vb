@@ -21,20 +21,17 @@ Public Class clsFeatures : Inherits Collection(Of ClsFeature)
         Get
             ' Subtracts the minimum from the maximum. Min -0.2 and
             ' max 0.3 give 0.5, and min 0.1 and max 0.3 give 0.2.
-            Dim _Range As Double = MaxX() - MinX()
-            Return _Range
+            Return MaxX() - MinX()
         End Get
     End Property
     Public ReadOnly Property RangeY() As Double
         Get
-            Dim _Range As Double = MaxY() - MinY()
-            Return _Range
+            Return MaxY() - MinY()
         End Get
     End Property
     Public ReadOnly Property RangeZ() As Double
         Get
-            Dim _Range As Double = MaxZ() - MinZ()
-            Return _Range
+            Return MaxZ() - MinZ()
         End Get
     End Property
     ''' <summary>
