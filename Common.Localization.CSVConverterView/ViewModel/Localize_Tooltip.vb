@@ -656,11 +656,9 @@ Namespace ViewModel
 
         Public ReadOnly Property VerifySectionCutPlanes() As String
             Get
-                ' The local VerifyAll hides the VerifyAll property inside this getter. It reads
-                ' Button_ÜberprüfenAller.ToolTipText, not Button_VerifyAll. The two texts are
-                ' joined by one space, so "A" and "B" give "A B".
-                Dim VerifyAll As String = m_Res.Read_ResX(i_Language, "Button_ÜberprüfenAller.ToolTipText") & " " & m_Res.Read_ResX(i_Language, "MenuItem_SectionCutPlanes.Header")
-                Return VerifyAll
+                ' This reads Button_ÜberprüfenAller.ToolTipText, not Button_VerifyAll. The two
+                ' texts are joined by one space, so "A" and "B" give "A B".
+                Return m_Res.Read_ResX(i_Language, "Button_ÜberprüfenAller.ToolTipText") & " " & m_Res.Read_ResX(i_Language, "MenuItem_SectionCutPlanes.Header")
             End Get
         End Property
         Public ReadOnly Property ChangeManagerVerify() As String
