@@ -59,7 +59,7 @@ Public Class ClsImportIXVIVANIppCSVFileFromComment
                 Exit Sub
             End If
 
-            Dim OldSyntax As String = Nothing
+            Dim OpenGroupText As String = Nothing
             ' The group "<ID>_GROUP" is optional. Without it, the group toggle is neither read nor
             ' changed.
             Dim ImportGroup As PCDLRN.Command = COMs.Item(COMImport.ID & "_GROUP")
@@ -68,10 +68,10 @@ Public Class ClsImportIXVIVANIppCSVFileFromComment
             If (ImportGroup IsNot Nothing) Then
 
 
-                If String.IsNullOrEmpty(OldSyntax) Then
-                    OldSyntax = My.Resources.Resources.ResourceManager.GetString("ReportProgress_OpenGroup")
+                If String.IsNullOrEmpty(OpenGroupText) Then
+                    OpenGroupText = My.Resources.Resources.ResourceManager.GetString("ReportProgress_OpenGroup")
 
-                    StatusBarInfo.Message = OldSyntax & " " & COMImport.ID & "_GROUP...."
+                    StatusBarInfo.Message = OpenGroupText & " " & COMImport.ID & "_GROUP...."
                     AsyncWorker.ReportProgress(0, StatusBarInfo)
                 End If
 
@@ -156,9 +156,9 @@ Public Class ClsImportIXVIVANIppCSVFileFromComment
                 ' leaves it as set above.
                 If (GroupStateOpenClose = 1) Then
 
-                    OldSyntax = My.Resources.Resources.ResourceManager.GetString("ReportProgress_OpenGroup")
+                    OpenGroupText = My.Resources.Resources.ResourceManager.GetString("ReportProgress_OpenGroup")
 
-                    StatusBarInfo.Message = OldSyntax & " " & ImportGroup.ID & "...."
+                    StatusBarInfo.Message = OpenGroupText & " " & ImportGroup.ID & "...."
                     _AsyncWorker.ReportProgress(0, StatusBarInfo)
 
                     ImportGroup.SetToggleString(1, CType(136, ENUM_FIELD_TYPES), 0)

@@ -1087,25 +1087,25 @@ Public Class IXVIVANIppExport
         Dim result As String = String.Empty
 
         Try
-            Dim PartNumber As String = String.Empty
+            Dim VariableValue As String = String.Empty
 
             Dim variable As PCDLRN.Variable = PP.GetVariableValue(sVariableName)
 
             If variable IsNot Nothing Then
                 Select Case variable.VariableType
                     Case VARIABLE_TYPE_TYPES.VARIABLE_TYPE_LONG
-                        PartNumber = CStr(variable.LongValue).Replace("""", "")
+                        VariableValue = CStr(variable.LongValue).Replace("""", "")
                     Case VARIABLE_TYPE_TYPES.VARIABLE_TYPE_STRING
-                        PartNumber = variable.StringValue.Replace("""", "")
+                        VariableValue = variable.StringValue.Replace("""", "")
                     Case VARIABLE_TYPE_TYPES.VARIABLE_TYPE_DOUBLE
-                        PartNumber = variable.DoubleValue.ToString
+                        VariableValue = variable.DoubleValue.ToString
                     Case Else
                         Throw New Exception("Not yet supported VariableType - " & CInt(variable.VariableType))
                 End Select
 
             End If
 
-            result = PartNumber
+            result = VariableValue
 
         Catch ex As Exception
 
@@ -1135,25 +1135,25 @@ Public Class IXVIVANIppExport
         Dim result As String = String.Empty
 
         Try
-            Dim PartNumber As String = String.Empty
+            Dim VariableValue As String = String.Empty
 
             Dim variable As PCDLRN.Variable = _cmd.OptimizedSolveExpression(_VariableName)
 
             If variable IsNot Nothing Then
                 Select Case variable.VariableType
                     Case VARIABLE_TYPE_TYPES.VARIABLE_TYPE_LONG
-                        PartNumber = CStr(variable.LongValue).Replace("""", "")
+                        VariableValue = CStr(variable.LongValue).Replace("""", "")
                     Case VARIABLE_TYPE_TYPES.VARIABLE_TYPE_STRING
-                        PartNumber = variable.StringValue.Replace("""", "")
+                        VariableValue = variable.StringValue.Replace("""", "")
                     Case VARIABLE_TYPE_TYPES.VARIABLE_TYPE_DOUBLE
-                        PartNumber = variable.DoubleValue.ToString
+                        VariableValue = variable.DoubleValue.ToString
                     Case Else
                         Throw New Exception("Not yet supported VariableType - " & CInt(variable.VariableType))
                 End Select
 
             End If
 
-            result = PartNumber
+            result = VariableValue
 
         Catch ex As Exception
 
