@@ -1356,13 +1356,13 @@ Public Class IXVIVANIppExport
 
                     End If
 
-                    Dim cls1 As ClsFeature = ImportCSVFileFromComment.FeatureList(Operand1)
-                    Dim cls2 As ClsFeature = ImportCSVFileFromComment.FeatureList(Operand2)
+                    Dim OperandFeature1 As ClsFeature = ImportCSVFileFromComment.FeatureList(Operand1)
+                    Dim OperandFeature2 As ClsFeature = ImportCSVFileFromComment.FeatureList(Operand2)
 
                     ' Both operands must be measured before the distance is built from their
                     ' measured points.
-                    Dim IsMeasured1 As Boolean = cls1.GetMeasuredFeature(Me, ImportCSVFileFromComment, PCD)
-                    Dim IsMeasured2 As Boolean = cls2.GetMeasuredFeature(Me, ImportCSVFileFromComment, PCD)
+                    Dim IsMeasured1 As Boolean = OperandFeature1.GetMeasuredFeature(Me, ImportCSVFileFromComment, PCD)
+                    Dim IsMeasured2 As Boolean = OperandFeature2.GetMeasuredFeature(Me, ImportCSVFileFromComment, PCD)
 
                     If Not IsMeasured1 OrElse Not IsMeasured2 Then
 
@@ -1374,9 +1374,9 @@ Public Class IXVIVANIppExport
 
                     ' auf die nach IXVIVAN Vogabe auszugebenden Werte rechnen
 
-                    Dim IXVIVANIppDimension As New WAI.Distance(cls1.MeasuredPoint,
-                            cls2.MeasuredPoint,
-                            cls1.MeasuredDeltaAVector)
+                    Dim IXVIVANIppDimension As New WAI.Distance(OperandFeature1.MeasuredPoint,
+                            OperandFeature2.MeasuredPoint,
+                            OperandFeature1.MeasuredDeltaAVector)
 
 
                     ' Export der Zahlen für das CSV File a) Type 
