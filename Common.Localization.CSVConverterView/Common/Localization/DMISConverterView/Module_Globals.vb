@@ -233,7 +233,7 @@ Namespace Global.Common.Localization.DMISConverterView
                 End Select
 
                 ' Construction fills w with all dialog texts for the language.
-                Dim CATV As New DialogResources(w, _Language)
+                Dim DialogTexts As New DialogResources(w, _Language)
 
                 ' Close writes the collected entries out as resx XML. Without it the file would
                 ' not hold them.
