@@ -634,13 +634,10 @@ Public Class IXVIVANIppExport
 
             End If
 
-            Dim HeaderfieldsLine As String
-            HeaderfieldsLine = ImportCSVFileFromComment.HeaderFieldsLine
-
 
             ' The header fields line is always the first export line. Feature lines follow in
             ' FeatureList order, and features that fail or are unsupported add no line.
-            CSVLinesForExport.Add(HeaderfieldsLine)
+            CSVLinesForExport.Add(ImportCSVFileFromComment.HeaderFieldsLine)
 
             Dim ReadFeatureStr As String = My.Resources.ResourceManager.GetString("ReportProgress_ReadingFeature")
 
