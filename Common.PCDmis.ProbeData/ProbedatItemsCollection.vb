@@ -19,8 +19,7 @@ Public Class ProbedatItemsCollection
                 For Each Item As KeyValuePair(Of String, List(Of String)) In LinesPerItemDictionary
                     ' This constructor keeps only the entry's key as the name. One failing
                     ' entry aborts the whole collection after its message box.
-                    Dim MyProbedatItem As New ProbedatItem(Item)
-                    Me.Add(MyProbedatItem)
+                    Me.Add(New ProbedatItem(Item))
                 Next
             End If
         Catch ex As Exception
