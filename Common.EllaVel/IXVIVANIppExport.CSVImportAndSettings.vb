@@ -202,9 +202,7 @@ Public Class ClsImportIXVIVANIppCSVFileFromComment
             Using (sr)
                 Do Until sr.EndOfStream
                     LineList.Add(sr.ReadLine)
-                    ' A BackgroundWorker that reports progress must be given. With Nothing this
-                    ' call throws, and the Catch shows the message.
-                    AsyncWorker.ReportProgress(0, StatusbarInfo)
+                    AsyncWorker?.ReportProgress(0, StatusbarInfo)
                 Loop
             End Using
 
@@ -529,7 +527,7 @@ Public Class ClsImportIXVIVANIppCSVFileFromComment
                 ' the index of its first copy, and in comment mode that decides whether it is
                 ' taken as an info line.
                 Dim LineNumber As Integer = CommentLinesList.IndexOf(KommentarZeile)
-                _AsyncWorker.ReportProgress(LineNumber + 1, StatusBarInfo)
+                _AsyncWorker?.ReportProgress(LineNumber + 1, StatusBarInfo)
 
                 Select Case _
                        EnumReadFrom
