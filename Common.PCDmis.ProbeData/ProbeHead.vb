@@ -5,12 +5,12 @@ Imports System.Windows
 ''' </summary>
 Public Class ProbeHead
     Private _ProbedatItem As ProbedatItem
-    Private _AutojointDictionary As Dictionary(Of String, Autojoint)
+    Private _AutojointDictionary As New Dictionary(Of String, Autojoint)
     Sub New(ProbeHeadProbedatItem As ProbedatItem)
         Dim sMsg As String = $"Class { NameOf(Tip)} - Sub New()"
         Try
-            ' Returns early without creating AutojointDictionary. AutojointA, AutojointB and
-            ' ToString all read that dictionary.
+            ' Returns early with AutojointDictionary left empty, so AutojointA and AutojointB
+            ' give default angles and ToString counts no autojoints.
             If ProbeHeadProbedatItem Is Nothing OrElse
                 ProbeHeadProbedatItem.ListOfLinesPerItem Is Nothing Then Exit Sub
             ProbedatItem = ProbeHeadProbedatItem
@@ -68,7 +68,7 @@ Public Class ProbeHead
         End Get
     End Property
     Public Overrides Function ToString() As String
-        Return $"{ProbedatItem.ItemName} Autojoints #{AutojointDictionary.Count}"
+        Return $"{ProbedatItem?.ItemName} Autojoints #{AutojointDictionary.Count}"
     End Function
 
 
