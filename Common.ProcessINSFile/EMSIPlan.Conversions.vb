@@ -546,11 +546,11 @@ labExit:
 
             For Each match As System.Text.RegularExpressions.Match In matchedTexts
                 Dim mChar As Char() = match.ToString().ToCharArray()
-                Select Case mChar(1)
+                Select Case mChar(7)
                     Case "L"c
-                        sChar(match.Index + 1) = "R"c
+                        sChar(match.Index + 7) = "R"c
                     Case "R"c
-                        sChar(match.Index + 1) = "L"c
+                        sChar(match.Index + 7) = "L"c
                 End Select
             Next
             retval = New String(sChar)
