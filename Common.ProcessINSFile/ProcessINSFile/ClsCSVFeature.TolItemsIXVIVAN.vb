@@ -639,7 +639,7 @@ Partial Public Class ClsCSVFeature
                                     .Type = "10"
                                     .AxisLetter = "X"
                                     .PossibleAxisLetters = {"10"}
-                                    .Nominal = Me.Y
+                                    .Nominal = Me.X
                                     .Upper = Me.CSVSettings.DimensionTolerance.ToString("F3")
                                     .Lower = (-Me.CSVSettings.DimensionTolerance).ToString("F3")
                                     .IsUpperFromDefaultTolerance = True
@@ -656,7 +656,7 @@ Partial Public Class ClsCSVFeature
                                     .Type = "11"
                                     .AxisLetter = "Y"
                                     .PossibleAxisLetters = {"11"}
-                                    .Nominal = Me.Z
+                                    .Nominal = Me.Y
                                     .Upper = Me.CSVSettings.DimensionTolerance.ToString("F3")
                                     .Lower = (-Me.CSVSettings.DimensionTolerance).ToString("F3")
                                     .IsUpperFromDefaultTolerance = True
@@ -673,7 +673,7 @@ Partial Public Class ClsCSVFeature
                                     .Type = "12"
                                     .AxisLetter = "Z"
                                     .PossibleAxisLetters = {"12"}
-                                    .Nominal = Me.X
+                                    .Nominal = Me.Z
                                     .Upper = Me.CSVSettings.DimensionTolerance.ToString("F3")
                                     .Lower = (-Me.CSVSettings.DimensionTolerance).ToString("F3")
                                     .IsUpperFromDefaultTolerance = True
