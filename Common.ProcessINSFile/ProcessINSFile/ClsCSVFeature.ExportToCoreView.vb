@@ -164,20 +164,20 @@ Partial Public Class ClsCSVFeature
                                                 Dim h As Double = Me.Normteil.Gewindestift.H
                                                 ' The height is written negated. For example, H = 12
                                                 ' gives -12.
-                                                Featureinfo = Featureinfo & "CYLNDR, INNER, " & Ist & ", " & Me.Normteil.Gewindestift.D & ", " & (-h)
+                                                Featureinfo = Featureinfo & "CYLNDR, INNER, " & Ist & ", " & Me.Normteil.Gewindestift.D.ToString(Globalization.CultureInfo.InvariantCulture) & ", " & (-h).ToString(Globalization.CultureInfo.InvariantCulture)
                                             Case NORMTEILTYP.KEGEL
                                                 Dim T As Double = Me.Normteil.Kegel.T
                                                 ' The cone length is T + H + R. For example, T = 5,
                                                 ' H = 10 and R = 2 give 17.
                                                 Dim s As Double = T + Me.Normteil.Kegel.H + Me.Normteil.Kegel.R
-                                                Featureinfo = Featureinfo & "CONE, INNER, " & Ist & ", " & Me.Normteil.Kegel.D1 & ", " & Me.Normteil.Kegel.D2 & ", " & s
+                                                Featureinfo = Featureinfo & "CONE, INNER, " & Ist & ", " & Me.Normteil.Kegel.D1.ToString(Globalization.CultureInfo.InvariantCulture) & ", " & Me.Normteil.Kegel.D2.ToString(Globalization.CultureInfo.InvariantCulture) & ", " & s.ToString(Globalization.CultureInfo.InvariantCulture)
                                             Case NORMTEILTYP.KUGEL
-                                                Featureinfo = Featureinfo & "SPHERE, INNER, " & Ist & ", " & Me.Normteil.Kugel.D
+                                                Featureinfo = Featureinfo & "SPHERE, INNER, " & Ist & ", " & Me.Normteil.Kugel.D.ToString(Globalization.CultureInfo.InvariantCulture)
                                             Case NORMTEILTYP.ZYLINDER
                                                 Dim s As Double = Me.Normteil.Zylinder.H
                                                 ' The cylinder height is written negated, as for the
                                                 ' thread pin.
-                                                Featureinfo = Featureinfo & "CYLNDR, INNER, " & Ist & ", " & Me.Normteil.Zylinder.D & ", " & (-s)
+                                                Featureinfo = Featureinfo & "CYLNDR, INNER, " & Ist & ", " & Me.Normteil.Zylinder.D.ToString(Globalization.CultureInfo.InvariantCulture) & ", " & (-s).ToString(Globalization.CultureInfo.InvariantCulture)
                                             ' An unlisted Normteil type leaves the FEAT line with
                                             ' no geometry after "FEAT / ".
                                             Case Else
