@@ -307,8 +307,6 @@ Namespace ProcessINSFile
                     Verify_ThatAllMSTForTELRILINAreDefinedCompletely = True
                 End If
 
-                Verify_ThatAllMSTForTELRILINAreDefinedCompletely = True
-
             Catch ex As Exception
 
                 ' The ID of the item being examined is added to the message so the failing CSV
