@@ -252,12 +252,6 @@ Partial Public Class ClsCSVFeatures
 
             End If
 
-
-            ' Reaching this point always yields True, even when features were flagged above. False
-            ' comes only from the early exit after a message box, so with IsShowMessageBox False
-            ' callers must read MissingParametersForStandartPart and StatusFeatures to learn the
-            ' outcome.
-            Verify_ThatAllNormteileArePresentNew = True
         Catch ex As Exception
             ' Exceptions are shown to the user and not rethrown.
             MessageBox.Show(ex.Message, CurContextInfo, MessageBoxButton.OK, MessageBoxImage.Exclamation)
