@@ -261,6 +261,7 @@ Partial Public Class ClsCSVFeatures
                                     ' Now set the flag to indicate that we are inspecting a set of PCD features,
                                     ' NOT non-PCD features such as OPR, TOL, etc.
                                     bInSetCommandFound = True
+                                    bSet_IsCurrentlyProcessed = False
                                     Continue For
                                 Case "TOL"
                                     Dim TOL = New CSV_TOL(SingleLine, CSVSettings) With {
