@@ -183,8 +183,7 @@ Namespace ProcessINSFile
             Write_VWCBFeature = False
 
             Try
-                Write_VWCBFeature(cmd, New ClsCSVFeature)
-                Write_VWCBFeature = True
+                Write_VWCBFeature = Write_VWCBFeature(cmd, New ClsCSVFeature)
 
             Catch ex As Exception
                 MessageBox.Show(ex.Message, "Write_VWCBFeature", MessageBoxButton.OK, MessageBoxImage.Exclamation)
