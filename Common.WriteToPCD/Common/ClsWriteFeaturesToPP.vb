@@ -29,10 +29,11 @@ Partial Public Class ClsWriteFeaturesToPP
                 curCmd.SetToggleString(1, CType(43, PCDLRN.ENUM_FIELD_TYPES), 0)
                 Select Case curEl.PCDFeaturetyp
                     Case PCDObjektTyp.Kante_642 'Flächenvektor ist bei Kante immer der Punktvektor
-                        ' The stored option is compared with the resource text for the current
-                        ' m_Language. A value stored in another language never matches, so the
-                        ' Else branch with swapped vectors is taken.
-                        If myVALVIVIAPlanProperties.KantenPunktVektorIsEdgeVector = res.Read_ResX(m_Language, "Displayname_Description_KantenPunktVektorIsEdgeVector_Option2") Then
+                        ' The stored option is compared with the edge text of both resource
+                        ' languages, so a value saved while the program ran in the other
+                        ' language still matches.
+                        If myVALVIVIAPlanProperties.KantenPunktVektorIsEdgeVector = res.Read_ResX("de", "Displayname_Description_KantenPunktVektorIsEdgeVector_Option2") OrElse
+                           myVALVIVIAPlanProperties.KantenPunktVektorIsEdgeVector = res.Read_ResX("gb", "Displayname_Description_KantenPunktVektorIsEdgeVector_Option2") Then
                             ' With the option set, the point vector goes to type 1 and the
                             ' secondary vector to type 19. Otherwise the two are swapped.
                             myFeatCmd.PutVector(CType(1, PCDLRN.FVECTOR_TYPES), CType(100, PCDLRN.FDATA_DATASET), curEl.XVec, curEl.YVec, curEl.ZVec)

@@ -29,4 +29,25 @@ Public Class WriteFeaturesTests
         Assert.True(cmds.Count > count)
     End Sub
 
+    ' The edge option saved as "Kante" while the program ran in German still means the edge in
+    ' English: the point vector is the surface vector (type 1) and the secondary vector type 19.
+    <Fact>
+    Public Sub EdgeOptionSavedInGermanKeepsThePointVectorAsSurfaceVectorInEnglish()
+        Dim cmds = New Application().ActivePartProgram.Commands
+        Dim cmd = cmds.Add(OBTYPE.EDGEPTCMD, True)
+        Dim w = CType(Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(ClsWriteFeaturesToPP)), ClsWriteFeaturesToPP)
+        Dim field = Function(n As String) GetType(ClsWriteFeaturesToPP).GetField(n, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        field("myVALVIVIAPlanProperties").SetValue(w, New AudiplanProperties With {.KantenPunktVektorIsEdgeVector = "Kante"})
+        field("cmd").SetValue(w, cmd)
+        Module_GlobalDeclarations.m_Language = "gb"
+        Module_GlobalDeclarations.m_DefAutoEdge = New Common.ProcessIPDFile.ProcessIPDFile.PCDAutoEdge With {
+            .F_AutoMove = "0", .F_Thickness = "0", .F_EdgeThickness = "0", .F_Spacer = "0", .F_Indent = "0", .F_Depth = "0"}
+        Dim el As New PMPFeature With {.PCDFeaturetyp = PCDObjektTyp.Kante_642, .ZVec = 1, .XNebenachseVec = 1}
+
+        w.UpdateAutoElementKoordinatenUndVektor(el, cmd)
+        Dim i, j, k As Double
+        Assert.True(cmd.FeatureCommand.GetVector(CType(1, FVECTOR_TYPES), CType(100, FDATA_DATASET), i, j, k))
+        Assert.Equal({0.0, 0.0, 1.0}, {i, j, k})
+    End Sub
+
 End Class
