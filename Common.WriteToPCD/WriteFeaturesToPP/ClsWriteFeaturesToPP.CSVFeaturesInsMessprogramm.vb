@@ -42,6 +42,12 @@ Namespace WriteFeaturesToPP
                             Exit For
                         End If
                     Next
+                    ' Without a declaration in the ten commands, the saved alignment belongs
+                    ' directly behind the alignment itself.
+                    If curUIDCmd Is Nothing Then
+                        curUIDCmd = curUid
+                        curPcdCmd = cMds.Item(sAlgnID)
+                    End If
 
                     Dim bSaveWKSFound As Boolean = False
                     curPcdCmd.Next()

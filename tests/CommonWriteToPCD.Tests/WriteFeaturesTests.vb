@@ -50,4 +50,21 @@ Public Class WriteFeaturesTests
         Assert.Equal({0.0, 0.0, 1.0}, {i, j, k})
     End Sub
 
+    ' An alignment with no declaration among the ten commands after it gets the saved alignment
+    ' (WKS.aln) right behind it.
+    <Fact>
+    Public Sub AlignmentWithoutADeclarationBehindItGetsTheSavedAlignmentBehindIt()
+        Dim cmds = New Application().ActivePartProgram.Commands
+        Dim cmd = cmds.Add(OBTYPE.START_ALIGN, True)
+        cmd.ID = "WKS"
+        cmds.Add(OBTYPE.END_ALIGN, True)
+
+        Dim saved = ClsWriteFeaturesToPP.Schreibe_WKS_SaveAlignment(cmd, "WKS")
+        Assert.NotNull(saved)
+        Assert.Equal("WKS.aln", saved.GetText(ENUM_FIELD_TYPES.PCDFLD_ALIGNMENT_SAVE_ALIGNMENT_NAME, 0))
+        Dim behind = cmds.Item("WKS")
+        behind.Next()
+        Assert.Equal("WKS.aln", behind.GetText(ENUM_FIELD_TYPES.PCDFLD_ALIGNMENT_SAVE_ALIGNMENT_NAME, 0))
+    End Sub
+
 End Class
