@@ -152,15 +152,15 @@ Public Class ClsFeatureMessungLochHellgruen
                         cmd = ThePruefplan.Add(CType(202, OBTYPE), True)
                         Sub_AssignArm(cmd, curCSVFeature.ArmAssignment, False)
                     Case "TELRILIN_LE"
-                        Select Case curCSVFeature.Normteil.Typ
-                            Case NORMTEILTYP.NORMTEILTYP_AUFHALTER, NORMTEILTYP.NORMTEILTYP_KONTERMUTTER, NORMTEILTYP.NORMTEILTYP_MUTTER
+                        Select Case curCSVFeature.Normteil?.Typ
+                            Case Else
                                 Schreibe_KommentarNoReport(cmd, "$$ BEFEHLSFOLGE NORMTEIL-GEWINDE MESSUNG FUER " & curCSVFeature.CSVFeatureName, curCSVFeature.ArmAssignment)
                                 cmd = ThePruefplan.Add(CType(202, OBTYPE), True)
                                 Sub_AssignArm(cmd, curCSVFeature.ArmAssignment, False)
                         End Select
                     Case "TELRILIN_LD"
                         Select Case curCSVFeature.Normteil.Typ
-                            Case NORMTEILTYP.NORMTEILTYP_GEWINDESTIFT
+                            Case Else
                                 Schreibe_KommentarNoReport(cmd, "$$ BEFEHLSFOLGE NORMTEIL-GEWINDESTIFT MESSUNG FUER " & curCSVFeature.CSVFeatureName, curCSVFeature.ArmAssignment)
                                 cmd = ThePruefplan.Add(CType(206, OBTYPE), True)
                                 Sub_AssignArm(cmd, curCSVFeature.ArmAssignment, False)
