@@ -31,14 +31,11 @@ Partial Public Class ClsCSVFeatures
             Select Case CSVSettings.Firma
                 Case ENUM_COMPANIES.GM
                     ' These Firma values go to their own readers, and all others go through
-                    ' the command parser below. The generic and NORRALOR results are returned as is. The
-                    ' other two return True once their call completes without throwing.
-                    GM_CSV.Einlesen(FI, al, CSVSettings.SelectedLanguage, locAllCSVFeatures, i_AsyncWorker)
-                    b_ReturnValue = True
+                    ' the command parser below. The readers' results are returned as is.
+                    b_ReturnValue = GM_CSV.Einlesen(FI, al, CSVSettings.SelectedLanguage, locAllCSVFeatures, i_AsyncWorker)
                 Case ENUM_COMPANIES.IXVIVAN
                     EinlesenBMWCSV = New ClsEinlesenBMWCSV
-                    EinlesenBMWCSV.Einlesen(FI, al, locAllCSVFeatures, i_AsyncWorker)
-                    b_ReturnValue = True
+                    b_ReturnValue = EinlesenBMWCSV.Einlesen(FI, al, locAllCSVFeatures, i_AsyncWorker)
                 Case ENUM_COMPANIES.Generisch
                     b_ReturnValue = Generic_CSV.Einlesen(FI, al, CSVSettings.SelectedLanguage, locAllCSVFeatures, i_AsyncWorker)
                 Case ENUM_COMPANIES.ENUM_NORRALOR
