@@ -389,11 +389,11 @@ Namespace WriteFeaturesToPP
         ''' 
         '''   [2    CMD    ]-----------------------------------
         '''        FLOWCTL
-        '''        Assign,CHK_R16003139,If(R16003139.Y.OUTTOL,0,1)
+        '''        Assign,CHK_R16003139,If(R16003139.Y.OUTTOL,0,CHK_R16003139)
         ''' 
         '''   [3    CMD    ]-----------------------------------
         '''        FLOWCTL
-        '''        Assign,CHK_R16003139,If(R16003139.X.OUTTOL,0,1)
+        '''        Assign,CHK_R16003139,If(R16003139.X.OUTTOL,0,CHK_R16003139)
         ''' 
         '''   [4    CMD    ]-----------------------------------
         '''        REPEAT,IF,....,,CHK_R16003139 == 0,....,....,....,......,.,.,.,.,.,.,.,.,.,Y,0,.,0
@@ -415,6 +415,9 @@ Namespace WriteFeaturesToPP
             ' when the f or h adjust flag for that axis is set. `Or` evaluates both flags.
             Try
                 If bcheckFeature Then
+                    ' What an in-tolerance axis assigns: 1 before the first assignment, then the
+                    ' variable itself, so an earlier out-of-tolerance axis keeps it at 0.
+                    Dim sInTol As String = "1"
 
                     'Verschiebung in X-Richtung
                     If elPmp.AlnInfo.AdjustFeature_f.X Or elPmp.AlnInfo.AdjustFeature_h.X Then
@@ -422,12 +425,14 @@ Namespace WriteFeaturesToPP
                         cmd = cmds.Add(OBTYPE.OB_FLOWCTL, True) 'Steuerbefehl für eine Flusskontrolle(Label,Abfrage,Schleife,Funktion)
                         Dim flowCmd = cmd.FlowControlCommand
                         ' Every axis writes the same variable, CHK_ plus the element ID. At run
-                        ' time the value is 0 when that axis is out of tolerance and 1 otherwise.
+                        ' time the value is 0 when that axis or an axis assigned before it is out
+                        ' of tolerance and 1 otherwise.
                         ' Example: R16003139 gives CHK_R16003139 = If(R16003139.X.OUTTOL,0,1).
                         flowCmd.SetLeftSideOfAssignment("CHK_" & elPmp.ID)
                         ' The tolerance check reads the dimension named by PCD_DimensionID, not
                         ' the element ID.
-                        flowCmd.SetRightSideOfAssignment("If(" & elPmp.PCD_DimensionID & ".X.OUTTOL,0,1)")
+                        flowCmd.SetRightSideOfAssignment("If(" & elPmp.PCD_DimensionID & ".X.OUTTOL,0," & sInTol & ")")
+                        sInTol = "CHK_" & elPmp.ID
                         cmd.Marked = True
                     End If
 
@@ -440,7 +445,8 @@ Namespace WriteFeaturesToPP
                         cmd = cmds.Add(OBTYPE.OB_FLOWCTL, True) 'Steuerbefehl für eine Flusskontrolle(Label,Abfrage,Schleife,Funktion)
                         Dim flowCmd = cmd.FlowControlCommand
                         flowCmd.SetLeftSideOfAssignment("CHK_" & elPmp.ID)
-                        flowCmd.SetRightSideOfAssignment("If(" & elPmp.PCD_DimensionID & ".Y.OUTTOL,0,1)")
+                        flowCmd.SetRightSideOfAssignment("If(" & elPmp.PCD_DimensionID & ".Y.OUTTOL,0," & sInTol & ")")
+                        sInTol = "CHK_" & elPmp.ID
                         cmd.Marked = True
                     End If
 
@@ -452,13 +458,14 @@ Namespace WriteFeaturesToPP
                         cmd = cmds.Add(OBTYPE.OB_FLOWCTL, True) 'Steuerbefehl für eine Flusskontrolle(Label,Abfrage,Schleife,Funktion)
                         Dim flowCmd = cmd.FlowControlCommand
                         flowCmd.SetLeftSideOfAssignment("CHK_" & elPmp.ID)
-                        flowCmd.SetRightSideOfAssignment("If(" & elPmp.PCD_DimensionID & ".Z.OUTTOL,0,1)")
+                        flowCmd.SetRightSideOfAssignment("If(" & elPmp.PCD_DimensionID & ".Z.OUTTOL,0," & sInTol & ")")
+                        sInTol = "CHK_" & elPmp.ID
 
                         cmd.Marked = True
                     End If
 
                     cmds.InsertionPointAfter(cmd)
-                    ' The repeat runs while CHK_ plus the ID equals 0, that is, while the last
+                    ' The repeat runs while CHK_ plus the ID equals 0, that is, while any
                     ' assigned axis check is out of tolerance.
                     cmd = cmds.Add(OBTYPE.OB_REP, True) 'Steuerbefehl für eine Repeat-Schleife
                     Dim flowCmd1 = cmd.FlowControlCommand

@@ -67,4 +67,34 @@ Public Class WriteFeaturesTests
         Assert.Equal("WKS.aln", behind.GetText(ENUM_FIELD_TYPES.PCDFLD_ALIGNMENT_SAVE_ALIGNMENT_NAME, 0))
     End Sub
 
+    ' X and Z are to be adjusted; X is out of tolerance and Z, assigned last, is in: the check
+    ' variable stays 0, so the repeat loop still runs for X.
+    <Fact>
+    Public Sub RepeatCheckKeepsAnEarlierAxisOutOfToleranceWhenTheLastIsIn()
+        Dim cmds = New Application().ActivePartProgram.Commands
+        Dim w = CType(Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(ClsWriteFeaturesToPP)), ClsWriteFeaturesToPP)
+        Dim field = Function(n As String) GetType(ClsWriteFeaturesToPP).GetField(n, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        field("cmds").SetValue(w, cmds)
+        field("cmd").SetValue(w, cmds.Add(OBTYPE.OB_COMMENT, True))
+        Dim el As New PMPFeature With {.ID = "R1", .PCD_DimensionID = "LOC1", .AlnInfo = New PMPAlnInfo With {
+            .AdjustFeature_f = New PMPAlnAxis With {.X = True, .Z = True}, .AdjustFeature_h = New PMPAlnAxis}}
+
+        w.SchreibeWiederHolschleifeFürHilfRPSPunkte(el, True)
+
+        Dim outOfTol As New Dictionary(Of String, Boolean) From {{"X", True}, {"Z", False}}
+        Dim vars As New Dictionary(Of String, Integer)
+        Dim loopExpression As String = Nothing
+        For i = 1 To cmds.Count
+            Dim c = cmds.Item(i)
+            If c.Type = OBTYPE.OB_REP Then loopExpression = c.FlowControlCommand.Expression : Exit For
+            If c.Type <> OBTYPE.OB_FLOWCTL Then Continue For
+            Dim m = Text.RegularExpressions.Regex.Match(c.FlowControlCommand.GetRightSideOfExpression(), "^If\(LOC1\.([XYZ])\.OUTTOL,0,(\w+)\)$")
+            Assert.True(m.Success, c.FlowControlCommand.GetRightSideOfExpression())
+            Dim inTol = If(m.Groups(2).Value = "1", 1, vars(m.Groups(2).Value))
+            vars(c.FlowControlCommand.GetLeftSideOfExpression()) = If(outOfTol(m.Groups(1).Value), 0, inTol)
+        Next
+        Assert.Equal("CHK_R1 == 0", loopExpression)
+        Assert.Equal(0, vars("CHK_R1"))
+    End Sub
+
 End Class
