@@ -364,7 +364,7 @@ Partial Public Class ClsWriteFeaturesToPP
 
     ''' <summary>
     ''' Handles exactly two features, using their full IDs in the part program. It writes only when
-    ''' the OPR name contains "_VB".
+    ''' the OPR name contains "_VH".
     ''' </summary>
     Public Shared Sub Schreibe_VH(ByRef cmd As PCDLRN.Command,
                                   curOPR As ProcessINSFile.ProcessINSFile.CSV_OPR)
@@ -390,7 +390,7 @@ Partial Public Class ClsWriteFeaturesToPP
                     sIDRefFeature1 = curOPR.FeatureInExecutionOrder(1).IDFullNameInPP
                     sIDRefFeature2 = curOPR.FeatureInExecutionOrder(0).IDFullNameInPP
 
-                    If curOPR.Name.Contains("_VB") Then
+                    If curOPR.Name.Contains("_VH") Then
                         Dim cmd1 As PCDLRN.Command = Nothing
                         ' Here the projected point is named "PP_" plus the first feature's ID, not
                         ' the OPR name.
