@@ -175,13 +175,13 @@ Public Module Module_OffsetAusrichtung
 			Select Case m_FeaturePCDLevelAxis
 				Case PCDLRN.ENUM_AXIS_TYPE.X_AXIS, PCDLRN.ENUM_AXIS_TYPE.MINUS_X_AXIS
 					iAxis = 1
-					strZ = strOffset
+					strX = strOffset
 				Case PCDLRN.ENUM_AXIS_TYPE.Y_AXIS, PCDLRN.ENUM_AXIS_TYPE.MINUS_Y_AXIS
 					iAxis = 2
 					strY = strOffset
 				Case PCDLRN.ENUM_AXIS_TYPE.Z_AXIS, PCDLRN.ENUM_AXIS_TYPE.MINUS_Z_AXIS
 					iAxis = 3
-					strX = strOffset
+					strZ = strOffset
 			End Select
 
 			' The XML offset keeps the unshifted matrix origin unless
