@@ -424,10 +424,10 @@ Partial Public Module Schreibe_DMISLikeToPP
 			Dim CM_VWFeatureInPCD As ChangeManager_VWFeatureInPCD = VW_Feature.CM_VWFeatureInPCD
 
 			'Hier kommt der Verweis auf das aktuelle PP-Command Objekt
-			Dim CM_AlignCmds As ChangeManager_AlignCmds = CM_VWFeatureInPCD.CM_AlignCmds
+			Dim CM_AlignCmds As ChangeManager_AlignCmds = CM_VWFeatureInPCD?.CM_AlignCmds
 
 			'<ChangeManager>
-			Dim CM_PPCmds As PCDCommandClass = CM_VWFeatureInPCD.CM_PPCmds
+			Dim CM_PPCmds As PCDCommandClass = CM_VWFeatureInPCD?.CM_PPCmds
 			Dim curCSVFeature As ClsCSVFeature = VW_Feature.CSVFeature
 
 			curCommands.InsertionPointAfter(cmd)
@@ -437,7 +437,7 @@ Partial Public Module Schreibe_DMISLikeToPP
 			Dim PCD_Alignment_NVM_ID As String = curCommands.CurrentAlignment.ID()
 			' The index is read before any command is added, so the three new alignment commands
 			' are later inserted at the place cmd had in the tracked list.
-			Dim PCD_Alignment_NVM_CommandIndex As Integer = CM_VWFeatureInPCD.CM_PPCmds.IndexOf(cmd)
+			Dim PCD_Alignment_NVM_CommandIndex As Integer = If(CM_PPCmds?.IndexOf(cmd), -1)
 			'start Rotate=1 x / y / z axis about angle
 			'Der Matrix-Updater verlangt, dass vor dem ersten RotateMove ein Align da sein muss.
 
