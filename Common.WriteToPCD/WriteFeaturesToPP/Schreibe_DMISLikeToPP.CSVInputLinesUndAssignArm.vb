@@ -298,13 +298,12 @@ Partial Public Module Schreibe_DMISLikeToPP
             Dim tmp_Fall As PCDLRN.Variable
             tmp_Fall = cmd.SolveExpression("GETSETTING(""LangStr(57002)"")")
 
+            ' The ID list is built before the new alignment ID is generated, so the second
+            ' parameter is the previous ID, as in Schreibe_Ausrichtung_Offset.
+            Dim tmpIDs() As String = {tmp_Fall.StringValue, m_AlignmentID_LearnMode}
+
             'Neue Alignment-ID Generieren
             m_AlignmentID_LearnMode = GetNextID(curCSVFeature, GetID.ENUM_GETNEXTID_TYPE.AUSRICHTUNG)
-
-            ' The ID list is built after the new alignment ID is generated, so the second
-            ' parameter is the new ID itself. Schreibe_Ausrichtung_Offset passes the previous ID
-            ' there instead.
-            Dim tmpIDs() As String = {tmp_Fall.StringValue, m_AlignmentID_LearnMode}
 
             cmd = oCmds.Add(PCDLRN.OBTYPE.T_TB_CHECK_ALIGNMENT, True)
 

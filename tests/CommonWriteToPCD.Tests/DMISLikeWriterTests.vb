@@ -122,4 +122,22 @@ Public Class DMISLikeWriterTests
         Assert.Equal("L" & Common.WriteToPCD.My.MySettings.Default.ConstSlotID & "1", slot.GetText(ENUM_FIELD_TYPES.dhyphstr01))
     End Sub
 
+    ' The translated check alignment names the alignment before it as its previous alignment, as
+    ' the offset check alignment does, and takes the new ID as its own.
+    <Fact>
+    Public Sub TranslatedCheckAlignmentReferencesThePreviousAlignment()
+        Dim cmds = New Application().ActivePartProgram.Commands
+        Dim cmd = cmds.CurrentCommand
+        Dim f = Merkmal(cmds, "H1", {"10", "-5", "0"}, {"0", "0", "1"})
+        ZaehlerAufNull()
+        Module_GlobalDeclarations.m_AlignmentID_LearnMode = "LDZ7"
+
+        Schreibe_DMISLikeToPP.Schreibe_Ausrichtung_Trans(cmd, f, "ZY1")
+
+        Dim check = cmds.Cast(Of Command).Single(Function(c) c.Type = OBTYPE.T_TB_CHECK_ALIGNMENT)
+        Assert.Equal("LDZ7", check.GetText(ENUM_FIELD_TYPES.ENUM_FIELD_OTHER_PARAMETER, 2))
+        Assert.NotEqual("LDZ7", Module_GlobalDeclarations.m_AlignmentID_LearnMode)
+        Assert.Equal(Module_GlobalDeclarations.m_AlignmentID_LearnMode, check.GetText(ENUM_FIELD_TYPES.ENUM_FIELD_REMARK, 0))
+    End Sub
+
 End Class
