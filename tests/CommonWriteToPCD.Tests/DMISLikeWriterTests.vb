@@ -122,6 +122,21 @@ Public Class DMISLikeWriterTests
         Assert.Equal("L" & Common.WriteToPCD.My.MySettings.Default.ConstSlotID & "1", slot.GetText(ENUM_FIELD_TYPES.dhyphstr01))
     End Sub
 
+    ' A best-fit line carries the two direction vectors it is given, not the feature normal.
+    <Fact>
+    Public Sub BestFitLineTakesTheGivenDirections()
+        Dim cmds = New Application().ActivePartProgram.Commands
+        Dim cmd = cmds.CurrentCommand
+        Module_GlobalDeclarations.m_FeatureNormalVector = New Common.Math.WAI.Vektor3(0, 0, 1)
+        Dim args As Object() = {cmd, New Common.Math.WAI.Point(0, 0, 0), New Common.Math.WAI.Point(4, 0, 0),
+            New Common.Math.WAI.Vektor3(1, 0, 0), New Common.Math.WAI.Vektor3(0, 1, 0), "P1", "P2", "LN1", ENUM_ARMASSIGNMENT.Left}
+        Dim id = GetType(Schreibe_DMISLikeToPP).GetMethod("Schreibe_CONST_BF_LINE", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, args)
+
+        Assert.Equal("LN1", id)
+        Dim line = CType(args(0), Command)
+        Assert.Equal({1.0, 0.0, 0.0, 0.0, 1.0, 0.0}, {310, 311, 312, 313, 314, 315}.Select(Function(t) CDbl(line.GetText(CType(t, ENUM_FIELD_TYPES), 0))).ToArray())
+    End Sub
+
     ' The translated check alignment names the alignment before it as its previous alignment, as
     ' the offset check alignment does, and takes the new ID as its own.
     <Fact>
@@ -138,6 +153,34 @@ Public Class DMISLikeWriterTests
         Assert.Equal("LDZ7", check.GetText(ENUM_FIELD_TYPES.ENUM_FIELD_OTHER_PARAMETER, 2))
         Assert.NotEqual("LDZ7", Module_GlobalDeclarations.m_AlignmentID_LearnMode)
         Assert.Equal(Module_GlobalDeclarations.m_AlignmentID_LearnMode, check.GetText(ENUM_FIELD_TYPES.ENUM_FIELD_REMARK, 0))
+    End Sub
+
+    ' In XML output the [name]_ZZ offset point is named after the current feature and offsets
+    ' from the reference feature, whose coordinates it starts from.
+    <Fact>
+    Public Sub XmlOffsetPointNamesTheCurrentFeatureAndRefersToTheReference()
+        Dim cmds = New Application().ActivePartProgram.Commands
+        Dim cmd = cmds.Add(OBTYPE.kPoint, True)
+        Dim f = Merkmal(cmds, "P1_ZZ", {"10", "5", "0"}, {"0", "0", "1"})
+        Dim r = Merkmal(cmds, "P1", {"8", "5", "1"}, {"0", "0", "1"})
+        Dim sw As New StringWriter()
+        Module_GlobalDeclarations.m_XMLTextWriter = New XmlTextWriter(sw)
+        Module_GlobalDeclarations.m_XMLTextWriter.WriteStartElement("Commands")
+        Module_GlobalDeclarations.m_IsXMLFileAskedFor = True
+        Try
+            Assert.Equal("P1_ZZ", Schreibe_DMISLikeToPP.Schreibe_ConstructedPoint_Offset_TELRILIN_ZZ(cmd, f, r))
+        Finally
+            Module_GlobalDeclarations.m_IsXMLFileAskedFor = False
+        End Try
+        Module_GlobalDeclarations.m_XMLTextWriter.WriteEndElement()
+        Module_GlobalDeclarations.m_XMLTextWriter.Flush()
+        Dim written = XElement.Parse(sw.ToString()).Element("Command")
+        Dim feld = Function(d As String) written.Descendants("DataField").First(Function(x) x.@Description = d).@Value
+        Assert.Equal("Constructed Offset Point", written.@Type)
+        Assert.Equal({8.0, 5.0, 1.0}, {"Theoretical X", "Theoretical Y", "Theoretical Z"}.Select(Function(d) CDbl(feld(d))).ToArray())
+        Assert.Equal("P1", feld("Reference Id"))
+        Assert.Equal({2.0, 0.0, -1.0}, written.Descendants("DataField").Where(Function(x) x.@Description = "Offset").Select(Function(x) CDbl(x.@Value)).ToArray())
+        Assert.Equal("P1_ZZ", feld("Id"))
     End Sub
 
 End Class
