@@ -51,8 +51,8 @@ Namespace ProcessINSFile
         ''' Copies the file into List_WithAlsoTheMirroredFeatures. Each right-side feature is
         ''' followed by its mirrored left-side line, and unsupported commands are collected in
         ''' MyNotSupportedCommands. A feature starting with L, or one that cannot be parsed, returns
-        ''' LEFT_FEATURES_FOUND at once. CSVFileHeader and MyNotSupportedCommands must be assigned
-        ''' before the call.
+        ''' LEFT_FEATURES_FOUND at once, and so does any exception. CSVFileHeader and
+        ''' MyNotSupportedCommands must be assigned before the call.
         ''' </summary>
         Public Function CreateFile_WithAlsoTheLeftCSVFeatures(sLanromexTxtDatei As String, ByRef locAllCSVFeatures As ClsCSVFeatures,
                                                               CurrentCSVSettings As oCSVSettings,
@@ -60,8 +60,8 @@ Namespace ProcessINSFile
                                                               Localize As Localize,
                                                               AsyncWorker As BackgroundWorker) As ENUM_IMPORT_ERRORS
 
-            ' The catch block does not change this value. An exception therefore still returns
-            ' NO_ERRORS_FOUND, after the message box.
+            ' The catch block sets LEFT_FEATURES_FOUND, so the partial list of an aborted run is
+            ' not taken for a complete one.
             CreateFile_WithAlsoTheLeftCSVFeatures = ENUM_IMPORT_ERRORS.NO_ERRORS_FOUND
 
             Dim Sub_Name As String = String.Format("{0} - {1}", ConstClassName, "CreateFile_WithAlsoTheLeftCSVFeatures")
@@ -434,6 +434,7 @@ Namespace ProcessINSFile
             Catch ex As Exception
                 ' The line number is 1-based. After a PIT step it points at the confirm line.
                 MessageBox.Show($"{ex.Message}{vbCrLf}{vbCrLf}Zeile {loopCounter + 1}", Sub_Name, MessageBoxButton.OK, MessageBoxImage.Exclamation)
+                CreateFile_WithAlsoTheLeftCSVFeatures = ENUM_IMPORT_ERRORS.LEFT_FEATURES_FOUND
             End Try
         End Function
 
