@@ -574,22 +574,25 @@ Partial Public Class ClsCSVFeature
 
                 ' Index 1 and index 10 (zero-based) are swapped between L and R, and every other
                 ' character is kept. "GC10-01-01L-S01-A01" has L at index 10 and becomes
-                ' "GC10-01-01R-S01-A01". An ID shorter than 11 characters throws here; the catch
-                ' shows it and the result stays empty.
-                Select Case ID(1)
-                    Case "L"
-                        ID(1) = "R"
-                    Case "R"
-                        ID(1) = "L"
+                ' "GC10-01-01R-S01-A01". A shorter ID is swapped only at the positions it has.
+                If ID.Length > 1 Then
+                    Select Case ID(1)
+                        Case "L"
+                            ID(1) = "R"
+                        Case "R"
+                            ID(1) = "L"
 
-                End Select
+                    End Select
+                End If
 
-                Select Case ID(10)
-                    Case "L"
-                        ID(10) = "R"
-                    Case "R"
-                        ID(10) = "L"
-                End Select
+                If ID.Length > 10 Then
+                    Select Case ID(10)
+                        Case "L"
+                            ID(10) = "R"
+                        Case "R"
+                            ID(10) = "L"
+                    End Select
+                End If
 
 
                 Get_MirroredFeatureID = Convert.ToString(New String(ID))
