@@ -237,10 +237,10 @@ Namespace ProcessINSFile
                                                                                         ' nominal feature. Each call uses the current
                                                                                         ' command at the time it runs.
                                                                                         Me.Struktur.TmpStrukturLabel(Me.Cmds.CurrentCommand)
-                                                                                        ' The feature writer is reached through Struktur's
-                                                                                        ' feature, while the line attribute comes from this
-                                                                                        ' instance's CSVFeature.
-                                                                                        Me.Struktur.CSVFeature.Schreibe.Feature.WriteNominalFeatureWithLineInFeatureDirection(Me.Cmds.CurrentCommand, CSVFeature.MathAttibutesMTA.LineInSolllochRichtungCAD)
+                                                                                        ' The feature writer and the line attribute are both
+                                                                                        ' reached through Struktur's feature, which is also set
+                                                                                        ' when this instance was built from an operation.
+                                                                                        Me.Struktur.CSVFeature.Schreibe.Feature.WriteNominalFeatureWithLineInFeatureDirection(Me.Cmds.CurrentCommand, Me.Struktur.CSVFeature.MathAttibutesMTA.LineInSolllochRichtungCAD)
 
                                                                                         System.Diagnostics.Debugger.Break()
                                                                                     Catch ex As Exception
