@@ -279,7 +279,8 @@ Namespace ProcessINSFile
           SW.WriteLine("TXT," & TextCommand & ",,,,,,,," & 3)
 
           ' Texts are written in the order T3, T2, T1. T3 and T1 are written only when
-          ' IsT1WrittenToTheCSVFile is set, while a non-empty T2 is always written.
+          ' IsT1WrittenToTheCSVFile is set, otherwise as a blank line, so the block keeps the
+          ' three lines its header announces. A non-empty T2 is always written.
           If Not String.IsNullOrEmpty(LocVWFeature.T3) Then
             Dim T3 As String = LocVWFeature.T3
             matchMP = regMPVW.Matches(T3)
@@ -293,6 +294,8 @@ Namespace ProcessINSFile
             End If
             If LocTELRILIN_DefaultParams.IsT1WrittenToTheCSVFile Then
               SW.WriteLine(T3)
+            Else
+              SW.WriteLine("")
             End If
 
           Else
@@ -322,6 +325,8 @@ Namespace ProcessINSFile
             '//New implementation Solution for Issue 203278
             If LocTELRILIN_DefaultParams.IsT1WrittenToTheCSVFile Then
               SW.WriteLine(T1)
+            Else
+              SW.WriteLine("")
             End If
           Else
             SW.WriteLine("")
