@@ -16,7 +16,8 @@ Public Class ViewModel_PCDDMISMatrix
 
     Public ReadOnly Property ID As String
         Get
-            Return _PCDCmd.ID
+            ' The node is built from a matrix alone and gets no command, so it has no ID.
+            Return _PCDCmd?.ID
         End Get
     End Property
 
