@@ -44,7 +44,7 @@ Namespace ViewModel_TreeView
 
         Public ReadOnly Property Type As String
             Get
-                Return _VWLx.ID
+                Return _VWLx.MP
             End Get
         End Property
         Public ReadOnly Property ID As String
