@@ -58,7 +58,7 @@ namespace Common.ExportToIGES
             // The joining code below always uses a literal comma and semicolon, whatever these
             // hold.
             this.ParameterDelimiterCharacter = ",";
-            this.RecordDelimiterCharacter = ",";
+            this.RecordDelimiterCharacter = ";";
             this.ProductIdentificationFromSendingSystem = string.Empty;
             this.FileName = string.Empty;
             this.NativeSystemID = string.Empty;
@@ -477,8 +477,8 @@ namespace Common.ExportToIGES
                     bool isIntegerField = IntegerIndex.Contains<int>(i + 1);
                     bool isRealField = RealIndex.Contains<int>(i + 1);
                     // The first field has no leading comma, the last one gets a closing ";" and
-                    // the rest are preceded by ",". For example, fields "1H," and "1H," start the
-                    // line as "1H,,1H,".
+                    // the rest are preceded by ",". For example, fields "1H," and "1H;" start the
+                    // line as "1H,,1H;".
                     if (i == 0)
                     {
                         aLine = field;
