@@ -247,7 +247,7 @@ Public Class ClsSchreibeVx
     End Sub
     ''' <summary>
     ''' Same flow as VB, but it uses IDFullNameInPP and names the projected point PP_&lt;reference
-    ''' name&gt; instead of PP_&lt;OPR name&gt;. Only "_VB" names write anything.
+    ''' name&gt; instead of PP_&lt;OPR name&gt;. Only "_VH" names write anything.
     ''' </summary>
     Public Shared Sub Schreibe_VH(ByRef cmd As PCDLRN.Command,
                                   curOPR As Common.ProcessINSFile.ProcessINSFile.CSV_OPR)
@@ -285,7 +285,7 @@ Public Class ClsSchreibeVx
 
                     ' normal PL - PNT
 
-                    If curOPR.Name.Contains("_VB") Then
+                    If curOPR.Name.Contains("_VH") Then
                         ' create the projected Feature Name on the moved PnaturalPt_I1 
                         Dim PPFeatureCommand As Command = Nothing
                         '' Line PL - PNT
