@@ -1909,8 +1909,7 @@ Namespace ProcessINSFile
         ''' Swaps the side marker of a feature ID. Only the characters at zero-based index 1 and 10
         ''' are changed: L becomes R and R becomes L, and any other character there stays as it is.
         ''' For example, "XL00000000R1" becomes "XR00000000L1". Applying the swap twice gives back
-        ''' the original ID. An ID shorter than 11 characters throws inside the Try, shows a message
-        ''' box and returns String.Empty.
+        ''' the original ID. A shorter ID is swapped only at the positions it has.
         ''' </summary>
         Public Shared Function Get_MirroredFeatureID(sOriginalFeatureID As String) As String
             Get_MirroredFeatureID = String.Empty
@@ -1922,18 +1921,22 @@ Namespace ProcessINSFile
                 ' ToCharArray works on a copy, so the caller's string is never changed. The result
                 ' is built from the edited copy.
                 Dim stringArra_OF_SingleMerkmalsCharacters() As Char = sOriginalFeatureID.ToCharArray
-                Select Case stringArra_OF_SingleMerkmalsCharacters(1)
-                    Case "L"c
-                        stringArra_OF_SingleMerkmalsCharacters(1) = "R"c
-                    Case "R"c
-                        stringArra_OF_SingleMerkmalsCharacters(1) = "L"c
-                End Select
-                Select Case stringArra_OF_SingleMerkmalsCharacters(10)
-                    Case "L"c
-                        stringArra_OF_SingleMerkmalsCharacters(10) = "R"c
-                    Case "R"c
-                        stringArra_OF_SingleMerkmalsCharacters(10) = "L"c
-                End Select
+                If stringArra_OF_SingleMerkmalsCharacters.Length > 1 Then
+                    Select Case stringArra_OF_SingleMerkmalsCharacters(1)
+                        Case "L"c
+                            stringArra_OF_SingleMerkmalsCharacters(1) = "R"c
+                        Case "R"c
+                            stringArra_OF_SingleMerkmalsCharacters(1) = "L"c
+                    End Select
+                End If
+                If stringArra_OF_SingleMerkmalsCharacters.Length > 10 Then
+                    Select Case stringArra_OF_SingleMerkmalsCharacters(10)
+                        Case "L"c
+                            stringArra_OF_SingleMerkmalsCharacters(10) = "R"c
+                        Case "R"c
+                            stringArra_OF_SingleMerkmalsCharacters(10) = "L"c
+                    End Select
+                End If
                 Get_MirroredFeatureID = Convert.ToString(New String(stringArra_OF_SingleMerkmalsCharacters))
             Catch ex As Exception
                 MessageBox.Show(ex.Message, "Get_MirroredFeatureID - " & sOriginalFeatureID, MessageBoxButton.OK, MessageBoxImage.Exclamation)
