@@ -24,6 +24,22 @@ Public Class DMISLikeWriterTests
         Return f
     End Function
 
+    ' Runs the writers with XML output asked for and gives back the written Commands element.
+    Private Shared Function InXml(write As Action) As XElement
+        Dim sw As New StringWriter()
+        Module_GlobalDeclarations.m_XMLTextWriter = New XmlTextWriter(sw)
+        Module_GlobalDeclarations.m_XMLTextWriter.WriteStartElement("Commands")
+        Module_GlobalDeclarations.m_IsXMLFileAskedFor = True
+        Try
+            write()
+        Finally
+            Module_GlobalDeclarations.m_IsXMLFileAskedFor = False
+        End Try
+        Module_GlobalDeclarations.m_XMLTextWriter.WriteEndElement()
+        Module_GlobalDeclarations.m_XMLTextWriter.Flush()
+        Return XElement.Parse(sw.ToString())
+    End Function
+
     Private Shared Sub ZaehlerAufNull()
         With Common.WriteToPCD.My.MySettings.Default
             .CounterPoint_L = 0
@@ -61,25 +77,16 @@ Public Class DMISLikeWriterTests
         Dim cmd = cmds.Add(OBTYPE.kPoint, True)
         cmd.ID = "P1"
         Dim f = Merkmal(cmds, "KP1", {"10", "-5", "0"}, {"0", "0", "1"})
-        Dim sw As New StringWriter()
-        Module_GlobalDeclarations.m_XMLTextWriter = New XmlTextWriter(sw)
-        Module_GlobalDeclarations.m_XMLTextWriter.WriteStartElement("Commands")
-        Module_GlobalDeclarations.m_IsXMLFileAskedFor = True
-        Try
-            Assert.Equal("KP1", Schreibe_DMISLikeToPP.Schreibe_ConstructedCircle_Projection(cmd, "KR1", f, "EB1"))
+        Dim written = InXml(Sub()
+                                Assert.Equal("KP1", Schreibe_DMISLikeToPP.Schreibe_ConstructedCircle_Projection(cmd, "KR1", f, "EB1"))
 
-            cmd = cmds.Item("P1")
-            Dim count = cmds.Count
-            Dim id = Schreibe_DMISLikeToPP.Schreibe_AutoVectorFeature_OhneACTLThickness(f, cmd, 1, 2, 3, 0, 0, 1, Nothing, "LPZ9")
-            Assert.NotEqual("P1", id)
-            Assert.Equal("P1", cmd.ID)
-            Assert.Equal(count, cmds.Count)
-        Finally
-            Module_GlobalDeclarations.m_IsXMLFileAskedFor = False
-        End Try
-        Module_GlobalDeclarations.m_XMLTextWriter.WriteEndElement()
-        Module_GlobalDeclarations.m_XMLTextWriter.Flush()
-        Dim written = XElement.Parse(sw.ToString()).Elements("Command").ToList()
+                                cmd = cmds.Item("P1")
+                                Dim count = cmds.Count
+                                Dim id = Schreibe_DMISLikeToPP.Schreibe_AutoVectorFeature_OhneACTLThickness(f, cmd, 1, 2, 3, 0, 0, 1, Nothing, "LPZ9")
+                                Assert.NotEqual("P1", id)
+                                Assert.Equal("P1", cmd.ID)
+                                Assert.Equal(count, cmds.Count)
+                            End Sub).Elements("Command").ToList()
         Assert.Equal({"Constructed Projection Circle", "VECTOR POINT (CONTACT)"}, written.Select(Function(c) c.@Type).ToArray())
         Assert.Equal("LPZ9", written(1).Descendants("DataField").First(Function(d) d.@Description = "Id").@Value)
     End Sub
@@ -163,18 +170,7 @@ Public Class DMISLikeWriterTests
         Dim cmd = cmds.Add(OBTYPE.kPoint, True)
         Dim f = Merkmal(cmds, "P1_ZZ", {"10", "5", "0"}, {"0", "0", "1"})
         Dim r = Merkmal(cmds, "P1", {"8", "5", "1"}, {"0", "0", "1"})
-        Dim sw As New StringWriter()
-        Module_GlobalDeclarations.m_XMLTextWriter = New XmlTextWriter(sw)
-        Module_GlobalDeclarations.m_XMLTextWriter.WriteStartElement("Commands")
-        Module_GlobalDeclarations.m_IsXMLFileAskedFor = True
-        Try
-            Assert.Equal("P1_ZZ", Schreibe_DMISLikeToPP.Schreibe_ConstructedPoint_Offset_TELRILIN_ZZ(cmd, f, r))
-        Finally
-            Module_GlobalDeclarations.m_IsXMLFileAskedFor = False
-        End Try
-        Module_GlobalDeclarations.m_XMLTextWriter.WriteEndElement()
-        Module_GlobalDeclarations.m_XMLTextWriter.Flush()
-        Dim written = XElement.Parse(sw.ToString()).Element("Command")
+        Dim written = InXml(Sub() Assert.Equal("P1_ZZ", Schreibe_DMISLikeToPP.Schreibe_ConstructedPoint_Offset_TELRILIN_ZZ(cmd, f, r))).Element("Command")
         Dim feld = Function(d As String) written.Descendants("DataField").First(Function(x) x.@Description = d).@Value
         Assert.Equal("Constructed Offset Point", written.@Type)
         Assert.Equal({8.0, 5.0, 1.0}, {"Theoretical X", "Theoretical Y", "Theoretical Z"}.Select(Function(d) CDbl(feld(d))).ToArray())
