@@ -164,8 +164,6 @@ Namespace WriteFeaturesToPP
                     cmd.SetToggleString(1, ENUM_FIELD_TYPES.FLD_SS_LN_AUTO_MEAS, 0)
                     cmd.ReDraw()
 
-                    SchreibeAbhängigeEbeneImElement(Cornerpunkt)
-
                     cmds.InsertionPointAfter(cmd)
                     ' The corner point is built from the intersection line and its own plane. It
                     ' carries the vector computed above and the corner coordinates passed in.
@@ -188,6 +186,9 @@ Namespace WriteFeaturesToPP
                     ' to, as for the reference points above.
                     SchreibeKommentareZeile(Cornerpunkt, myVALVIVIAPlanProperties.ZweiarmProgrammJaNein)
                     SchreibeZugehörendesQualitätskriterium(Cornerpunkt, myVALVIVIAPlanProperties.ZweiarmProgrammJaNein, False)
+
+                    ' Its own plane refers to the corner point, so it follows the finished point.
+                    SchreibeAbhängigeEbeneImElement(Cornerpunkt)
                 End If
 
             Catch ex As Exception
@@ -317,8 +318,6 @@ Namespace WriteFeaturesToPP
                     cmd.SetToggleString(1, ENUM_FIELD_TYPES.FLD_SS_LN_AUTO_MEAS, 0)
                     cmd.ReDraw()
 
-                    SchreibeAbhängigeEbeneImElement(Cornerpunkt)
-
 
                     'Die Startebene CornerPunkt schreiben
                     cmds.InsertionPointAfter(cmd)
@@ -347,7 +346,7 @@ Namespace WriteFeaturesToPP
                     cmd.SetToggleString(1, ENUM_FIELD_TYPES.FLD_PLN_DIR_COUNT, 0)
                     cmd.SetToggleString(1, ENUM_FIELD_TYPES.FLD_MODE, 0)
 
-                    ' The point comes last because it references both the line and the plane by
+                    ' The point follows the line and the plane because it references both by
                     ' name.
                     cmds.InsertionPointAfter(cmd)
                     cmd = cmds.Add(OBTYPE.OB_POINT, True)   'Das Vektorelement wird als OB_Point dargestellt
@@ -369,6 +368,9 @@ Namespace WriteFeaturesToPP
 
                     SchreibeKommentareZeile(Cornerpunkt, myVALVIVIAPlanProperties.ZweiarmProgrammJaNein)
                     SchreibeZugehörendesQualitätskriterium(Cornerpunkt, myVALVIVIAPlanProperties.ZweiarmProgrammJaNein, False)
+
+                    ' Its own plane refers to the corner point, so it follows the finished point.
+                    SchreibeAbhängigeEbeneImElement(Cornerpunkt)
                 End If
             Catch ex As Exception
                 GenericExeptionMessage(ex, "SchreibenDerDreiCornerpunktElemente")

@@ -97,4 +97,27 @@ Public Class WriteFeaturesTests
         Assert.Equal(0, vars("CHK_R1"))
     End Sub
 
+    ' A corner point from three and from two features: the corner's dependent plane follows the
+    ' finished corner point it refers to.
+    <Fact>
+    Public Sub CornerPointPrecedesItsDependentPlane()
+        Dim el = Function(id As String, i As Double, j As Double, k As Double) New PMPFeature With {.ID = id, .PCDFeaturetyp = 1, .XVec = i, .YVec = j, .ZVec = k, .Erule = "NONE", .RMEASFeatureIDs = {id}}
+        Dim writers As New List(Of Action(Of ClsWriteFeaturesToPP)) From {
+            Sub(w) w.SchreibenDerVierCornerpunktElemente(New PMPFeatures From {el("R0", 0, 0, 1), el("R1", 1, 0, 0), el("R2", 0, 1, 0)}, el("C1", 0, 0, 0)),
+            Sub(w) w.SchreibenDerDreiCornerpunktElemente(New PMPFeatures From {el("R0", 1, 0, 0), el("R1", 0, 1, 0)}, el("C1", 5, 5, 5))}
+        For Each schreibe In writers
+            Dim cmds = New Application().ActivePartProgram.Commands
+            Dim w = CType(Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(ClsWriteFeaturesToPP)), ClsWriteFeaturesToPP)
+            Dim field = Function(n As String) GetType(ClsWriteFeaturesToPP).GetField(n, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            field("myVALVIVIAPlanProperties").SetValue(w, New AudiplanProperties)
+            field("cmds").SetValue(w, cmds)
+            field("cmd").SetValue(w, cmds.Add(OBTYPE.OB_COMMENT, True))
+            Module_GlobalDeclarations.m_Language = "gb"
+
+            schreibe(w)
+            Dim ids = cmds.Cast(Of Command).Select(Function(c) c.ID).Where(Function(id) id <> "").ToList()
+            Assert.True(ids.IndexOf("C1") >= 0 AndAlso ids.IndexOf("C1") < ids.LastIndexOf("PLANE_C1"), String.Join(" ", ids))
+        Next
+    End Sub
+
 End Class
