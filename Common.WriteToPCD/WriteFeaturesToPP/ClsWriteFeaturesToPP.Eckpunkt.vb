@@ -323,10 +323,11 @@ Namespace WriteFeaturesToPP
                     cmds.InsertionPointAfter(cmd)
                     ' The constructed plane gets the corner point and corner vector twice. The
                     ' first set goes into the PNT/VEC fields and the second into the POI/DIR
-                    ' fields. The values use the default ToString of the doubles.
+                    ' fields. The values use the default ToString of the doubles. Its name is
+                    ' apart from "PLANE_", which the corner point's own dependent plane takes.
                     cmd = cmds.Add(OBTYPE.OB_CONST_PLANE, True)
                     cmd.Marked = True
-                    cmd.ID = "PLANE_" & Cornerpunkt.ID
+                    cmd.ID = "STARTPLANE_" & Cornerpunkt.ID
                     cmd.PutText(Cornerpunkt.XVal.ToString, ENUM_FIELD_TYPES.FLD_PNT_0_0_X, 0)
                     cmd.PutText(Cornerpunkt.YVal.ToString, ENUM_FIELD_TYPES.FLD_PNT_0_0_Y, 0)
                     cmd.PutText(Cornerpunkt.ZVal.ToString, ENUM_FIELD_TYPES.FLD_PNT_0_0_Z, 0)
@@ -346,8 +347,8 @@ Namespace WriteFeaturesToPP
                     cmd.SetToggleString(1, ENUM_FIELD_TYPES.FLD_PLN_DIR_COUNT, 0)
                     cmd.SetToggleString(1, ENUM_FIELD_TYPES.FLD_MODE, 0)
 
-                    ' The point follows the line and the plane because it references both by
-                    ' name.
+                    ' The point follows the line and the start plane because it references both
+                    ' by name.
                     cmds.InsertionPointAfter(cmd)
                     cmd = cmds.Add(OBTYPE.OB_POINT, True)   'Das Vektorelement wird als OB_Point dargestellt
                     cmd.Marked = True
@@ -359,7 +360,7 @@ Namespace WriteFeaturesToPP
                     fc.PutVector(FVECTOR_TYPES.FT_VECTOR_1, FDATA_DATASET.FD_DATASET_1, Cornerpunkt.XVec, Cornerpunkt.YVec, Cornerpunkt.ZVec)
                     fc.PutPoint(FPOINT_TYPES.FT_POINT_0, FDATA_DATASET.FD_DATASET_1, Cornerpunkt.XVal, Cornerpunkt.YVal, Cornerpunkt.ZVal)
                     cmd.PutText("LINE_" & Cornerpunkt.ID, ENUM_FIELD_TYPES.FLD_PLANE_IDA, 1)
-                    cmd.PutText("PLANE_" & Cornerpunkt.ID, ENUM_FIELD_TYPES.FLD_PLANE_IDA, 2)
+                    cmd.PutText("STARTPLANE_" & Cornerpunkt.ID, ENUM_FIELD_TYPES.FLD_PLANE_IDA, 2)
                     cmd.SetToggleString(1, ENUM_FIELD_TYPES.FLD_MODE, 0)
                     cmd.SetToggleString(1, ENUM_FIELD_TYPES.FLD_ELEMENT_TYPE, 0)
                     cmd.SetToggleString(1, ENUM_FIELD_TYPES.FLD_SS_LN_AUTO_MEAS, 0)

@@ -98,9 +98,9 @@ Public Class WriteFeaturesTests
     End Sub
 
     ' A corner point from three and from two features: the corner's dependent plane follows the
-    ' finished corner point it refers to.
+    ' finished corner point it refers to, and no two written commands share an ID.
     <Fact>
-    Public Sub CornerPointPrecedesItsDependentPlane()
+    Public Sub CornerPointPrecedesItsDependentPlaneAndIDsStayUnique()
         Dim el = Function(id As String, i As Double, j As Double, k As Double) New PMPFeature With {.ID = id, .PCDFeaturetyp = 1, .XVec = i, .YVec = j, .ZVec = k, .Erule = "NONE", .RMEASFeatureIDs = {id}}
         Dim writers As New List(Of Action(Of ClsWriteFeaturesToPP)) From {
             Sub(w) w.SchreibenDerVierCornerpunktElemente(New PMPFeatures From {el("R0", 0, 0, 1), el("R1", 1, 0, 0), el("R2", 0, 1, 0)}, el("C1", 0, 0, 0)),
@@ -117,6 +117,7 @@ Public Class WriteFeaturesTests
             schreibe(w)
             Dim ids = cmds.Cast(Of Command).Select(Function(c) c.ID).Where(Function(id) id <> "").ToList()
             Assert.True(ids.IndexOf("C1") >= 0 AndAlso ids.IndexOf("C1") < ids.LastIndexOf("PLANE_C1"), String.Join(" ", ids))
+            Assert.Equal(ids.Count, ids.Distinct().Count())
         Next
     End Sub
 
