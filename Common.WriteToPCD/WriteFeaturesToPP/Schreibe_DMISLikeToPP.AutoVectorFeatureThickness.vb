@@ -27,7 +27,7 @@ Namespace WriteFeaturesToPP
             Try
                 Dim CSVDefaults As Common.ProcessIPDFile.ProcessIPDFile.IPDDefaults = Nothing
 
-                ' Without a CSV feature no defaults are written.
+                ' Without a CSV feature no defaults, arm or generated point ID are written.
                 If curCSVFeature IsNot Nothing Then
                     ' If we have a Feature, We want the defaults for the that feature
                     CSVDefaults = curCSVFeature.Parent.IPDDefaults
@@ -53,7 +53,7 @@ Namespace WriteFeaturesToPP
                     cmd = commands.Add(PCDLRN.OBTYPE.AUTO_VECTOR_POINT, True)
                 End If
                 Dim FeatCmd As PCDLRN.FeatCmd = cmd.FeatureCommand
-                Sub_AssignArm(cmd, curCSVFeature.ArmAssignment, False)
+                If curCSVFeature IsNot Nothing Then Sub_AssignArm(cmd, curCSVFeature.ArmAssignment, False)
                 ' Fill in the misc items used in all probe configurations
                 ' Only for the laser probe. ( For contact probe since day it is not it is used)
                 If (CSVDefaults IsNot Nothing) Then
@@ -63,7 +63,7 @@ Namespace WriteFeaturesToPP
                     End If
                 End If
 
-                cmd.PutText(GetID.GetNextID(curCSVFeature, GetID.ENUM_GETNEXTID_TYPE.POINT), PCDLRN.ENUM_FIELD_TYPES.FTYPE_POINT_ID)
+                If curCSVFeature IsNot Nothing Then cmd.PutText(GetID.GetNextID(curCSVFeature, GetID.ENUM_GETNEXTID_TYPE.POINT), PCDLRN.ENUM_FIELD_TYPES.FTYPE_POINT_ID)
 
                 cmd.Marked = True
 
