@@ -187,7 +187,9 @@ Public Class ClsSchreibeOPR
 
                             ' The progress value is the 1-based position of the feature in
                             ' execution order.
-                            _StatusBarInfo.Value = curOPR.FeatureInExecutionOrder.IndexOf(curIXVIVANIppFeature) + 1
+                            If _StatusBarInfo IsNot Nothing Then
+                                _StatusBarInfo.Value = curOPR.FeatureInExecutionOrder.IndexOf(curIXVIVANIppFeature) + 1
+                            End If
 
                             Dim curCSVFeature_Rund As ClsCSVFeature = curIXVIVANIppFeature
                             If curCSVFeature_Rund Is Nothing = False Then
@@ -206,7 +208,7 @@ Public Class ClsSchreibeOPR
                                 If AsyncWorker.CancellationPending Then
                                     e.Cancel = True
                                     Return False
-                                Else
+                                ElseIf _StatusBarInfo IsNot Nothing Then
                                     AsyncWorker.ReportProgress(_StatusBarInfo.Value, _StatusBarInfo)
                                 End If
 
