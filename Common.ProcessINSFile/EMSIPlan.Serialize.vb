@@ -125,11 +125,11 @@ Partial Public Class EMSIPlan
 
                         Dim pcdAxis As PCDLRN.ENUM_AXIS_TYPE = Vektor3.GetPCDLevelAxisForVW(New Vektor3(locFeatEdgePoint.I2, locFeatEdgePoint.J2, locFeatEdgePoint.K2), False)
                         ' The character at index 11 is replaced by a converted axis name only
-                        ' when a location dimension exists and its axis list is Nothing.
+                        ' when a location dimension exists and has an axis list.
                         ' Otherwise the original character stays.
                         Dim str_Ausgangspunkt_AxisName As String = str_Ausgangspunkt
                         If locPlanFeature.LocationDimension IsNot Nothing Then
-                            If locPlanFeature.LocationDimension.DimensionAxisList Is Nothing Then
+                            If locPlanFeature.LocationDimension.DimensionAxisList IsNot Nothing Then
                                 str_Ausgangspunkt_AxisName = Convert_ERule(str_Ausgangspunkt, pcdAxis, locPlanFeature.LocationDimension.DimensionAxisList)
                             End If
                         End If
@@ -144,7 +144,7 @@ Partial Public Class EMSIPlan
                         Dim str_Level_AxisName As String = str_Ausgangspunkt
                         Dim pcdAxis1 As PCDLRN.ENUM_AXIS_TYPE = Vektor3.GetPCDLevelAxisForVW(New Vektor3(locFeatEdgePoint.I, locFeatEdgePoint.J, locFeatEdgePoint.K), False)
                         If locPlanFeature.LocationDimension IsNot Nothing Then
-                            If locPlanFeature.LocationDimension.DimensionAxisList Is Nothing Then
+                            If locPlanFeature.LocationDimension.DimensionAxisList IsNot Nothing Then
                                 str_Level_AxisName = Convert_ERule(str_Ausgangspunkt, pcdAxis1, locPlanFeature.LocationDimension.DimensionAxisList)
                             End If
                         End If
