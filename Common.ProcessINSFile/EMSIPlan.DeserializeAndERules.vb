@@ -380,6 +380,7 @@ Partial Public Class EMSIPlan
                 If planobj.IType = ENUM_TYPE.POINT Then
                     ' Only point commands get here, so the cast to a point holds.
                     Dim LocFeaturePoint = CType(planobj, EMSIPlanFeatPOINT)
+                    If LocFeaturePoint.Label.Length < 5 Then Continue For
                     'nach Funktionspunkt (Feature) suchen, der BA_01 im Namen hat
                     Select Case LocFeaturePoint.Label.Substring(LocFeaturePoint.Label.Length - 5, 5)
                         Case "BA_01"
