@@ -432,6 +432,7 @@ Partial Public Class EMSIPlan
                             Dim DimCircleFeaturePoint = LocPlan.FindPointByIndex(Index_BH_01_FeaturePoint + 2)
                             Dim BA_01_FeaturePoint = LocPlan.FindPointByIndex(Index_BH_01_FeaturePoint + 3)
                             Dim DimPlaneFeaturePoint = LocPlan.FindPointByIndex(Index_BH_01_FeaturePoint + 4)
+                            If BK_01_FeaturePoint Is Nothing OrElse DimCircleFeaturePoint Is Nothing Then Continue For
                             Dim EMSPlanFeature_BH_01 = CType(i_Features.FindByID(BH_01_FeaturePoint.Label), EMSIPlanFeature)
                             Dim EMSPlanFeature_DimCircle = CType(i_Features.FindByID(DimCircleFeaturePoint.Label), EMSIPlanFeature)
                             Dim EMSPlanFeature_BK_01 = CType(i_Features.FindByID(BK_01_FeaturePoint.Label), EMSIPlanFeature)
