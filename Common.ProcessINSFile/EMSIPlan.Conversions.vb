@@ -197,9 +197,9 @@ Partial Public Class EMSIPlan
                                 If pln Is Nothing Then Continue For
                                 Dim mp As New VW_CB
                                 Dim objCircle As EMSIPlanFeatCIRCLE = LocPlan.FindCircleByID(pnCmd.ILabel)
+                                LocPlan.IPCommands.Remove(pln)
                                 Dim ix As Integer = LocPlan.IPCommands.IndexOf(objCircle)
                                 mp.Feature = Convert_EMSPlanFeature_To_VWFeature(pnFeat, LocPlan, objCircle)
-                                LocPlan.IPCommands.Remove(pln)
                                 LocPlan.IPCommands.Insert(ix, mp)
                                 mp.Feature.PlaneVector.I = CType(pln.I, Double)
                                 mp.Feature.PlaneVector.J = CType(pln.J, Double)
