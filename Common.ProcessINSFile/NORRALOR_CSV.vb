@@ -508,6 +508,8 @@ Module NORRALOR_CSV
 
 
       Dim oMessbareTieflochbohrung As ClsCSVFeature
+      ' A seat that no deep hole crosses has no intersection collection and gets no circles.
+      If _Elementsitz.NorralorAttributes.SchnittpunktMitTieflochbohrungCollection Is Nothing Then Return True
       For Each oTieflochbohrung As ClsCSVFeature In _Elementsitz.NorralorAttributes.SchnittpunktMitTieflochbohrungCollection
 
         If oTieflochbohrung.NorralorAttributes.SchnittpunktListMitElementsitzDictionary Is Nothing Then Continue For
@@ -632,6 +634,8 @@ Module NORRALOR_CSV
 
     Try
 
+      ' A seat without circles has no collection and nothing to sort.
+      If _Elementsitz.NorralorAttributes.MessbareTieflochbohrungCollection Is Nothing Then Return True
       ' Angles are computed first, then the circles are put in ascending order into a new
       ' collection that replaces the old one.
       For Each CSVFeatureItem As ClsCSVFeature In _Elementsitz.NorralorAttributes.MessbareTieflochbohrungCollection
