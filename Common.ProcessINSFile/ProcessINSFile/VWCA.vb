@@ -507,8 +507,9 @@ Namespace ProcessINSFile
                 ' but keep LE as original, for LE there are 2 different variants
                 ss = VWCA.MP.Substring(2, 2)
                 iss = VWCA.CSVFeature.MST.ParamPairs.Count
-                ' LE need one parameter for Inner check diameter 
-                If ss = "LE" Then iss += 1
+                ' LE need the standard part parameter; it is counted only when the pairs lack it,
+                ' as only then it is appended below.
+                If ss = "LE" AndAlso VWCA.CSVFeature.MST.ParamPairs.Find_ByParamPairName("TELRILIN_STANDARDPART") Is Nothing Then iss += 1
 
                 ' The count is the strategy name plus one name and value per pair, e.g. iMST 5
                 ' with three pairs gives "MST,MST5,7,TELRILIN_CA". For LE the extra pair counted is the
