@@ -981,6 +981,8 @@ Namespace VWLochmessung
             If CSVFeature.IsMarkedForFlipVector Then
               result = Me.IstEbene1HitsFlipped
             Else
+              ' A reversed copy, so the stored IstEbene1Hits keep their order.
+              result = New clsVWSurfaceHits(Me.IstEbene1Hits)
               result.Reverse()
             End If
           Case Else
