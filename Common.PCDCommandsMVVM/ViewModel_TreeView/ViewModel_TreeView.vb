@@ -151,11 +151,11 @@ Public Class TreeViewHelper
     Private Shared behaviors As Dictionary(Of DependencyObject, TreeViewSelectedItemBehavior) = New Dictionary(Of DependencyObject, TreeViewSelectedItemBehavior)
 
     ''' <summary>
-    ''' The default is Nothing and the callback fires only on a change, so a TreeView gets its
-    ''' behaviour only after a first non-Nothing value.
+    ''' The callback fires only on a change, so the default is an object no binding gives: a
+    ''' TreeView then gets its behaviour with the first bound value, Nothing included.
     ''' </summary>
     Public Shared ReadOnly SelectedItemProperty As DependencyProperty =
-            DependencyProperty.RegisterAttached("SelectedItem", GetType(Object), GetType(TreeViewHelper), New UIPropertyMetadata(Nothing, AddressOf SelectedItemChanged))
+            DependencyProperty.RegisterAttached("SelectedItem", GetType(Object), GetType(TreeViewHelper), New UIPropertyMetadata(New Object(), AddressOf SelectedItemChanged))
 
     Public Shared Function GetSelectedItem(obj As DependencyObject) As Object
         Return obj.GetValue(SelectedItemProperty)
