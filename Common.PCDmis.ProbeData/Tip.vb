@@ -67,14 +67,15 @@ Public Class Tip
                     End If
                 ElseIf sZeile.StartsWith("hotspot", StringComparison.CurrentCulture) Then
                     ' The trimmed line needs exactly 10 fields. Fields 1-3 are the point, 4-6
-                    ' the vector, 8 the diameter and 9 the type, and field 7 is not read. CDbl
-                    ' uses the current culture's decimal separator, and a non-numeric field
-                    ' throws.
+                    ' the vector, 8 the diameter and 9 the type, and field 7 is not read. The
+                    ' numbers are read with the file's decimal point whatever the culture, and a
+                    ' non-numeric field throws.
                     Flds = sZeile.Trim.Split(" "c)
                     If Flds.Length = 10 Then
-                        _Point = New Point(CDbl(Flds(1)), CDbl(Flds(2)), CDbl(Flds(3)))
-                        _Vector = New Vektor3(CDbl(Flds(4)), CDbl(Flds(5)), CDbl(Flds(6)))
-                        _Diameter = CDbl(Flds(8))
+                        Dim inv = Globalization.CultureInfo.InvariantCulture
+                        _Point = New Point(Double.Parse(Flds(1), inv), Double.Parse(Flds(2), inv), Double.Parse(Flds(3), inv))
+                        _Vector = New Vektor3(Double.Parse(Flds(4), inv), Double.Parse(Flds(5), inv), Double.Parse(Flds(6), inv))
+                        _Diameter = Double.Parse(Flds(8), inv)
                         ' The type from a hotspot line replaces one from an ITEM line read
                         ' earlier, so line order decides which type wins.
                         _Type = Flds(9)
