@@ -196,10 +196,10 @@ Namespace ProcessINSFile
                                                                                     End Try
 
                                                                                 End Sub, Function(obj)
-                                                                                             ' Once Cmds is set it is kept, so this lookup runs
-                                                                                             ' only while Cmds is Nothing. If the user later
-                                                                                             ' switches part programs, both commands keep using
-                                                                                             ' the commands of the program found first.
+                                                                                             ' Cmds is cleared first, so this lookup runs on each
+                                                                                             ' check and both commands follow the part program
+                                                                                             ' that is active now, not the one found first.
+                                                                                             Me.Cmds = Nothing
                                                                                              If Me.Cmds Is Nothing Then
                                                                                                  ' TryCast gives Nothing when the "AppPcd" resource
                                                                                                  ' is missing or of another type. In that case the
@@ -248,6 +248,7 @@ Namespace ProcessINSFile
                                                                                     End Try
 
                                                                                 End Sub, Function(obj)
+                                                                                             Me.Cmds = Nothing
                                                                                              If Me.Cmds Is Nothing Then
                                                                                                  Dim PcdApplication As PCDLRN.Application = TryCast(Application.Current.TryFindResource("AppPcd"), PCDLRN.Application)
                                                                                                  If PcdApplication IsNot Nothing Then
