@@ -569,7 +569,6 @@ Namespace ProcessINSFile
                 If ThereAreManyExistingFeatures = False Then
                     Verify_ThatFeaturesInCSVFileExistsOnlyOnce = True
                 End If
-                Verify_ThatFeaturesInCSVFileExistsOnlyOnce = True
 
 
             Catch ex As Exception
