@@ -565,8 +565,10 @@ Partial Public Class ClsCSVFeatures
 
         Catch ex As Exception
             ' Any exception shows the 1-based line number and ends the run. The function then
-            ' returns NO_ERRORS_FOUND from its start value, with only the lines gathered so far.
+            ' returns LEFT_FEATURES_FOUND, so the lines gathered so far are not taken for a
+            ' complete list.
             MessageBox.Show(ex.Message & vbNewLine & vbNewLine & "Zeile " & (iTraversal + 1), METHOD_NAME, MessageBoxButton.OK, MessageBoxImage.Exclamation)
+            CreateFile_WithAlsoTheLeftCSVFeaturesNew = ENUM_IMPORT_ERRORS.LEFT_FEATURES_FOUND
         End Try
 
     End Function
