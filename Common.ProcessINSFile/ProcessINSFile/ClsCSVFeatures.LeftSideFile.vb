@@ -346,8 +346,13 @@ Namespace ProcessINSFile
 
                                                     Case Else
 
+                                                        List_WithAlsoTheMirroredFeatures.Add(CSVLine)
+
                                                 End Select
 
+                                            Else
+
+                                                List_WithAlsoTheMirroredFeatures.Add(CSVLine)
 
                                             End If
 

@@ -359,9 +359,8 @@ Partial Public Class ClsCSVFeatures
                                         ' with 7 fields or PITCH4,4 with 8 fields get here, and
                                         ' the last three characters of the name field decide the
                                         ' handling. An OPR that fails this shape, or whose name
-                                        ' ends in neither SYM nor PIT, is added to neither list
-                                        ' and so drops out of the output. The tests use the
-                                        ' trimmed fields.
+                                        ' ends in neither SYM nor PIT, is copied unchanged. The
+                                        ' tests use the trimmed fields.
                                         sSymPit = oParts(1).Substring(oParts(1).Length - 3, 3)
                                         Select Case sSymPit
                                             Case "SYM"
@@ -486,7 +485,11 @@ Partial Public Class ClsCSVFeatures
                                                     End If
 
                                                 End If
+                                            Case Else
+                                                List_WithAlsoTheLeftFeatures.Add(sText)
                                         End Select
+                                    Else
+                                        List_WithAlsoTheLeftFeatures.Add(sText)
                                     End If
                                 Else
                                     MyNotSupportedCommands.Add(New oNotSupportedCommand(iTraversal, oParts(0).Trim, sText))
