@@ -242,7 +242,7 @@ Namespace ProcessINSFile
                                                                                         ' when this instance was built from an operation.
                                                                                         Me.Struktur.CSVFeature.Schreibe.Feature.WriteNominalFeatureWithLineInFeatureDirection(Me.Cmds.CurrentCommand, Me.Struktur.CSVFeature.MathAttibutesMTA.LineInSolllochRichtungCAD)
 
-                                                                                        System.Diagnostics.Debugger.Break()
+                                                                                        If System.Diagnostics.Debugger.IsAttached Then System.Diagnostics.Debugger.Break()
                                                                                     Catch ex As Exception
                                                                                         MessageBox.Show(ex.Message, StrMethodeName, MessageBoxButton.OK, MessageBoxImage.Exclamation)
                                                                                     End Try
