@@ -1802,7 +1802,7 @@ Namespace ProcessINSFile
                     End If
                 End If
                 ' Reached only when a contour point is missing. The function then returns Nothing.
-                Debugger.Break()
+                If Debugger.IsAttached Then Debugger.Break()
             Catch ex As Exception
                 MessageBox.Show(ex.Message, sFullMethodeName, MessageBoxButton.OK, MessageBoxImage.Exclamation)
             End Try
