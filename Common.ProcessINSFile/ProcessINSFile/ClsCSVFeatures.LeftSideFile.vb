@@ -227,8 +227,8 @@ Namespace ProcessINSFile
                                                         'find pitch-value in Line nor now we have to change the pich-name because of the layout in s7
                                                         strArrIN = CSVLine.Split(","c)
 
-                                                        Dim EinFlag1 As String = strArrIN(4)
-                                                        Dim EinFlag2 As String = strArrIN(5)
+                                                        Dim EinFlag1 As String = sCSVRowOUT(4)
+                                                        Dim EinFlag2 As String = sCSVRowOUT(5)
 
                                                         ' One reference on each side means the symmetry
                                                         ' already covers both sides, so the line is copied
@@ -241,7 +241,7 @@ Namespace ProcessINSFile
                                                             ' "L12". The renamed line replaces the original line
                                                             ' rather than following it.
                                                             If (EinFlag1.StartsWith("R") AndAlso EinFlag2.StartsWith("R")) Then
-                                                                Dim newFeaturName As String = "L" + strArrIN(5).Substring(1, strArrIN(5).Length - 1)
+                                                                Dim newFeaturName As String = strArrIN(5).Replace(EinFlag2, "L" + EinFlag2.Substring(1))
                                                                 strArrIN(5) = newFeaturName
                                                                 Dim NewCSVLine As String = String.Join(",", strArrIN)
                                                                 List_WithAlsoTheMirroredFeatures.Add(NewCSVLine)

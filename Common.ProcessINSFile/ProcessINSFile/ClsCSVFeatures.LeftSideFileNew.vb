@@ -365,8 +365,8 @@ Partial Public Class ClsCSVFeatures
                                         Select Case sSymPit
                                             Case "SYM"
                                                 oOrigParts = sText.Split(CChar(","))
-                                                sOriginal3rdCSVColumn_RechteSeite = oOrigParts(4)
-                                                sOriginal4thCSVColumn_RechteSeite = oOrigParts(5)
+                                                sOriginal3rdCSVColumn_RechteSeite = oParts(4)
+                                                sOriginal4thCSVColumn_RechteSeite = oParts(5)
                                                 ' A pair with one L and one R point already spans
                                                 ' both sides, so the line is kept as is.
                                                 If (sOriginal3rdCSVColumn_RechteSeite.StartsWith("L") And sOriginal4thCSVColumn_RechteSeite.StartsWith("R")) OrElse
@@ -379,7 +379,7 @@ Partial Public Class ClsCSVFeatures
                                                     ' becomes L, and the new line replaces the original.
                                                     ' For example, "OPR,A.SYM,DIST,2,RP1,RP2" becomes
                                                     ' "OPR,A.SYM,DIST,2,RP1,LP2".
-                                                    sChanged5thCSVColumn_RechteSeite = "L" & oOrigParts(5).Substring(1, oOrigParts(5).Length - 1)
+                                                    sChanged5thCSVColumn_RechteSeite = oOrigParts(5).Replace(sOriginal4thCSVColumn_RechteSeite, "L" & sOriginal4thCSVColumn_RechteSeite.Substring(1))
                                                     oOrigParts(5) = sChanged5thCSVColumn_RechteSeite
                                                     oNewCSVInputLine = String.Join(",", oOrigParts)
                                                     List_WithAlsoTheLeftFeatures.Add(oNewCSVInputLine)
