@@ -172,8 +172,9 @@ Partial Public Class EMSIPlan
             For Each pnCmd As IPlanCommand In LocPlan
                 Select Case pnCmd.IType
                     Case CIRCLE, SQSLOT, RDSLOT, POLYGON
-                        ' Labels shorter than 14 characters throw here, and the catch ends the
-                        ' whole pass.
+                        ' Labels shorter than 14 characters carry no type code and are left
+                        ' unconverted.
+                        If pnCmd.ILabel.Length < 14 Then Continue For
                         sType = pnCmd.ILabel.Substring(12, 2)
                         ' Feature data comes from the shared i_Features list, not from the plan
                         ' command itself.
@@ -233,6 +234,7 @@ Partial Public Class EMSIPlan
                                 Continue For
                         End Select
                     Case ENUM_TYPE.POINT
+                        If pnCmd.ILabel.Length < 14 Then Continue For
                         sType = pnCmd.ILabel.Substring(12, 2)
                         Dim pnFeat As EMSIPlanFeature = CType(i_Features.FindByID(pnCmd.ILabel), EMSIPlanFeature)
                         Select Case sType
